@@ -1,0 +1,6 @@
+Namespace Prestamos
+Partial Class IngresoPrestamo
+    Inherits System.Windows.Forms.Form
+
+End Class
+End Namespace

@@ -1,0 +1,410 @@
+Imports System.Data.SqlClient
+Imports Funcion.Funcion
+Imports sentUsuarios
+Imports sentSucursal
+Imports sentMonedas
+Imports sentCotizaciones
+Imports SentTipoComprobante
+Imports SentRangoComprobante
+Imports SentRangoComprobanteDetalle
+Imports SentCobrador
+Imports SentCliente
+Imports Reportes
+Imports SentPrestamo
+Imports sentSolicitudPrestamo
+Imports SentCobro
+Imports SentEmpresa
+Imports sentFirmasAsociacion
+Imports SentEstadoPrestamo
+Imports SentTipoPrestamo
+Imports SentModulos
+Imports SentVentas
+Imports SentProiveedor
+Namespace Prestamos
+Partial Public Class OrdenPago
+    Inherits System.Windows.Forms.Form
+
+    Private Sub TextBox2_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox2.KeyDown
+        Select Case e.KeyCode
+            Case Keys.Up : TextBox1.Focus()
+            Case Keys.Down : TextBox11.Focus()
+        End Select
+    End Sub
+    Private Sub TextBox3_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox3.KeyDown
+        Select Case e.KeyCode
+            Case Keys.Up : TextBox2.Focus()
+            Case Keys.Down : Fecha1.Focus()
+        End Select
+    End Sub
+
+    Private Sub TextBox4_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox4.KeyDown
+        Select Case e.KeyCode
+            Case Keys.Up : TextBox3.Focus()
+            Case Keys.Down : TextBox8.Focus()
+        End Select
+    End Sub
+    Private Sub TextBox5_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox5.KeyDown
+        Select Case e.KeyCode
+            Case Keys.Up : TextBox4.Focus()
+            Case Keys.Down : TextBox6.Focus()
+        End Select
+    End Sub
+    Private Sub TextBox6_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+        Select Case e.KeyCode
+            Case Keys.Up : TextBox5.Focus()
+            Case Keys.Down : TxtMoneda1.Focus()
+        End Select
+    End Sub
+    Private Sub TxtMoneda1_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TxtMoneda1.KeyDown
+        Select Case e.KeyCode
+            Case Keys.Up : TextBox8.Focus()
+            Case Keys.Down : TxtMoneda1.Focus()
+        End Select
+    End Sub
+    Private Sub TextBox1_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox1.Validated
+        Mensaje(sentFuncion.crear_validated_codigo(cmdGrabar, TextBox1, TextBox2, "NROORDEN", "ORDENPAGO", "NROORDEN", CStr(EmpCodigo)), Nothing)
+    End Sub
+    Private Sub TextBox2_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox2.Validated
+        Mensaje(sentFuncion.validacion_codigo_tabla_dependiente(cmdGrabar, TextBox2, Label8, "CODSUCURSAL", "SUCURSAL", "DESSUCURSAL", "NUMSUCURSAL", CStr(EmpCodigo)), Nothing)
+    End Sub
+    Private Sub TextBox3_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox3.Validated
+        Mensaje(sentFuncion.validacion_codigo_tabla_dependiente(cmdGrabar, TextBox3, Label9, "CODPROVEEDOR", "PROVEEDOR", "RTRIM(APELLIDO)+' '+RTRIM(NOMBRE)", "NUMPROVEEDOR", CStr(EmpCodigo)), Nothing)
+
+    End Sub
+    Private Sub TextBox4_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox4.Validated
+        If TextBox4.Text.Length <> 0 Then
+            If Not IsDate(TextBox4.Text) Then 'convierte y valida una fecha
+                Mensaje("No ha ingresado una fecha correcta", Nothing)
+                TextBox4.Focus()
+            End If
+        End If
+    End Sub
+    Private Sub cmdReporte_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdReporte.Click
+        ImprimirOrdenPago()
+    End Sub
+
+    Private Sub TextBox8_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox8.Validated
+        Mensaje(sentFuncion.validacion_codigo_tabla_dependiente(cmdGrabar, TextBox8, Label15, "CODMONEDA", "MONEDA", "DESMONEDA", "NUMMONEDA", CStr(EmpCodigo)), Nothing)
+        MonedaCotizacion()
+    End Sub
+    Private Sub TextBox6_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox6.Validated
+        If cmdGrabar.Enabled Then
+
+
+            If cmdGrabar.Text = "&Grabar" Then
+                Dim codComprobante, codProveedor, existeCompro As Long
+                If TextBox6.TextLength = 0 Then Exit Sub
+                If TextBox5.Text.Trim = "" Then
+                    Mensaje("Ingrese el Tipo de Comprobante", Nothing)
+                    TextBox5.Focus()
+                    Exit Sub
+                ElseIf TextBox6.Text.Trim = "" Then
+                    Mensaje("Ingrese Numero de Comprobante", Nothing)
+                    TextBox6.Focus()
+                    Exit Sub
+                Else
+                    codComprobante = TextBox5.Tag
+                    codProveedor = TextBox3.Tag
+                    existeCompro = sentFuncion.Validar_Tabla("CODCOMPRA", "COMPRAS", "NUMCOMPRA", TextBox6.Text.Trim, EmpCodigo.ToString & " AND CODCOMPROBANTE = " & codComprobante & " AND CODPROVEEDOR = " & codProveedor & "")
+                    If sentFuncion.Validar_Tabla("CODCOMPRA", "ORDENPAGO", "CODCOMPRA", CStr(existeCompro), CStr(EmpCodigo)) > 0 Then
+                        Mensaje("Ya existe una Orden de Compra para este Comprobante", Nothing)
+                        TextBox6.Focus()
+                        Exit Sub
+                    ElseIf existeCompro = 0 Then
+                        Mensaje("Comprobante de Compras no Existe", Nothing)
+                        TextBox8.Text = ""
+                        TxtMoneda1.Text = ""
+                        TxtMoneda2.Text = ""
+                        TxtMoneda3.Text = ""
+
+                        TextBox8.Enabled = True
+                        TxtMoneda1.Enabled = True
+                        TxtMoneda2.Enabled = True
+                        TxtMoneda3.Enabled = True
+                        TextBox6.Focus()
+                    Else
+                        ExisteComprobanteCompra(existeCompro)
+                        TextBox7.Enabled = False
+                        TextBox8.Enabled = False
+                        TxtMoneda1.Enabled = False
+                        TxtMoneda2.Enabled = False
+                        TxtMoneda3.Enabled = False
+                    End If
+                End If
+            End If
+        End If
+    End Sub
+    Private Sub ExisteComprobanteCompra(ByVal existeCompro As Long)
+        'LIMPIAR BINDINGCONTEXT
+        TextBox8.DataBindings.Clear()
+        Label15.DataBindings.Clear()
+        TextBox6.DataBindings.Clear()
+        TextBox7.DataBindings.Clear()
+        TxtMoneda1.DataBindings.Clear()
+        TxtMoneda2.DataBindings.Clear()
+        TxtMoneda3.DataBindings.Clear()
+        dsMoverVentas.Dispose()
+        dsMoverVentas.Clear()
+        TextBox8.DataBindings.Add(New Binding("Text", dsMoverVentas, "Table.NUMMONEDA"))
+        TextBox8.DataBindings.Add(New Binding("Tag", dsMoverVentas, "Table.CODMONEDA"))
+        Label15.DataBindings.Add(New Binding("Text", dsMoverVentas, "Table.DESMONEDA"))
+        TextBox6.DataBindings.Add(New Binding("Tag", dsMoverVentas, "Table.CODCOMPRA"))
+        TextBox7.DataBindings.Add(New Binding("Text", dsMoverVentas, "Table.FECHACOMPRA"))
+        TxtMoneda1.DataBindings.Add(New Binding("Text", dsMoverVentas, "Table.COTIZACION1"))
+        TxtMoneda2.DataBindings.Add(New Binding("Text", dsMoverVentas, "Table.COTIZACION2"))
+        TxtMoneda3.DataBindings.Add(New Binding("Text", dsMoverVentas, "Table.TOTALCOMPRA"))
+        TxtMoneda1.TextoSQL(TxtMoneda1.Text)
+        TxtMoneda2.TextoSQL(TxtMoneda2.Text)
+        TxtMoneda3.TextoSQL(TxtMoneda3.Text)
+        TextBox9.Focus()
+    End Sub
+
+    Private Sub TextBox8_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextBox8.KeyPress
+        Dim keyascii As Short = Asc(e.KeyChar)
+        Dim sCad As Object = "abcdefghijklmnñopqrstuvwxyzABCDEFGHIJKLMNÑOPQRSTUVWXYZáéíóúÁÉÍÓÚ/&#@0123456789" & Chr(8) & Chr(13) & " *"
+        If InStr(sCad, Chr(keyascii)) = 0 Then
+            keyascii = 0
+        Else
+            If keyascii = 13 Then
+                TxtMoneda1.Focus()
+            End If
+            If keyascii = 42 Then
+                Dim dt As New DataSet
+                Buscar_Tabla("MONEDA", "DESMONEDA", "CODMONEDA", "NUMMONEDA", "Buscar Moneda", "", "", "", "", "", "", "", "", "", "", "", "")
+                Me.TextBox8.DataBindings.Clear()
+                TextBox8.Tag = Campo_clave_tablas
+                dt.Dispose()
+                dt.Clear()
+                dt = sentFuncion.DsRecorrerTabla("NUMMONEDA", "MONEDA", "CODMONEDA", Val(Campo_clave_tablas), EmpCodigo)
+                TextBox8.DataBindings.Add(New Binding("Text", dt, "Table.NUMCODIGO"))
+                Label15.Text = sentFuncion.Descripcion_Tabla("DESMONEDA", "MONEDA", "CODMONEDA", Campo_clave_tablas, EmpCodigo)
+                e.Handled = True
+            End If
+        End If
+        If keyascii = 0 Then e.Handled = True
+    End Sub
+    Private Sub TextBox5_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextBox5.KeyPress
+        Dim keyascii As Short = Asc(e.KeyChar)
+        If keyascii = 13 Then
+            TextBox6.Focus()
+        End If
+        If keyascii = 42 Then
+            Dim dt As New DataSet
+            Buscar_Tabla("TIPOCOMPROBANTE", "DESCOMPROBANTE", "CODCOMPROBANTE", "NUMTIPOCOMPRO", "Buscar Tipo de Comprobante", "", "", "", "", "", "", "", "", "", "", "", "")
+            TextBox5.DataBindings.Clear()
+            dt.Dispose()
+            dt.Clear()
+            dt = sentFuncion.DsRecorrerTabla("NUMTIPOCOMPRO", "TIPOCOMPROBANTE", "CODCOMPROBANTE", Val(Campo_clave_tablas), EmpCodigo)
+            TextBox5.DataBindings.Add(New Binding("Text", dt, "Table.NUMCODIGO"))
+            TextBox5.Text = TextBox5.Text.Trim
+            e.Handled = True
+        End If
+        If keyascii = 0 Then e.Handled = True
+    End Sub
+    Private Sub TextBox5_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox5.Validated
+        Mensaje(sentFuncion.validacion_codigo_tabla_dependiente(cmdGrabar, TextBox5, Label10, "CODCOMPROBANTE", "TIPOCOMPROBANTE", "DESCOMPROBANTE", "NUMTIPOCOMPRO", CStr(EmpCodigo)), Nothing)
+    End Sub
+    Private Sub TextBox6_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextBox6.KeyPress
+        Dim keyascii As Short = Asc(e.KeyChar)
+        Dim sCad As Object = "abcdefghijklmnñopqrstuvwxyzABCDEFGHIJKLMNÑOPQRSTUVWXYZáéíóúÁÉÍÓÚ/&#@0123456789" & Chr(8) & Chr(13) & " "
+        If InStr(sCad, Chr(keyascii)) = 0 Then
+            keyascii = 0
+        Else
+            If keyascii = 13 Then
+                If TextBox6.TextLength > 0 Then
+                    TextBox9.Focus()
+                Else
+                    TextBox8.Focus()
+                End If
+            End If
+        End If
+        If keyascii = 0 Then e.Handled = True
+    End Sub
+    Private Sub TextBox9_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextBox9.KeyPress
+        Dim keyascii As Short = Asc(e.KeyChar)
+        Dim sCad As Object = "abcdefghijklmnñopqrstuvwxyzABCDEFGHIJKLMNÑOPQRSTUVWXYZáéíóúÁÉÍÓÚ/&#@0123456789" & Chr(8) & Chr(13) & " "
+        If InStr(sCad, Chr(keyascii)) = 0 Then
+            keyascii = 0
+        Else
+            If keyascii = 13 Then
+                cmdGrabar.Focus()
+            End If
+        End If
+        If keyascii = 0 Then e.Handled = True
+    End Sub
+    Private Sub TxtMoneda3_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TxtMoneda3.KeyPress
+        Dim keyascii As Short = Asc(e.KeyChar)
+        If keyascii = 13 Then
+            If cmdGrabar.Enabled = True Then TextBox9.Focus()
+        End If
+    End Sub
+    Private Sub TxtMoneda2_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TxtMoneda2.KeyPress
+        Dim keyascii As Short = Asc(e.KeyChar)
+        If keyascii = 13 Then
+            If cmdGrabar.Enabled Then
+                TxtMoneda3.Focus()
+            End If
+        End If
+    End Sub
+    Private Sub MonedaCotizacion()
+        'Busca si existe una cotizacion para la fecha y la moneda seleccionada
+        'y muestra los valores de cotizacion en los controles de cotizacion, no los guarda
+        Try
+            Dim dt As New DataSet
+            dt = sentFuncion.Moneda_Cotizacion(EmpCodigo, TextBox8.Tag, TextBox4.Text)
+            TxtMoneda1.DataBindings.Clear()
+            TxtMoneda2.DataBindings.Clear()
+
+            rbCotizacion2Venta.DataBindings.Clear()
+            rbCotizacion1Compra.DataBindings.Clear()
+            rbCotizacion1Venta.DataBindings.Clear()
+            rbCotizacion2Compra.DataBindings.Clear()
+            TxtMoneda1.DataBindings.Add(New Binding("TEXT", dt, "Table.Cotizacion1Venta"))
+            TxtMoneda2.DataBindings.Add(New Binding("TEXT", dt, "Table.Cotizacion2Venta"))
+            TxtMoneda1.TextoSQL(TxtMoneda1.Text)
+            TxtMoneda2.TextoSQL(TxtMoneda2.Text)
+
+        Catch
+        Finally
+            If TxtMoneda1.Text.Length = 0 Or TxtMoneda2.Text.Length = 0 Then
+                Mensaje("No existe una cotización cargada para la fecha " & TextBox7.Text & " , por favor ingrese una", Nothing)
+            End If
+        End Try
+    End Sub
+    Private Sub DatosOrdenPago(ByVal CODPLANILLA As Long)
+        dtOrden = sentOrdenPago.DsRecorrerOrdenPago(CODPLANILLA)
+        If dtOrden.Rows.Count <> 0 Then
+            TextBox3.Tag = dtOrden.Rows(0).Item("CODPROVEEDOR")
+            TextBox3.Text = dtOrden.Rows(0).Item("NUMPROVEEDOR")
+            Label9.Text = dtOrden.Rows(0).Item("PROVEEDOR")
+            Fecha1.Text = dtOrden.Rows(0).Item("FECHAPLANILLA")
+            TextBox8.Tag = dtOrden.Rows(0).Item("CODMONEDA")
+            TextBox8.Text = dtOrden.Rows(0).Item("NUMMONEDA")
+            TxtMoneda1.TextoSQL(CStr(dtOrden.Rows(0).Item("COTIZACION1")))
+            TxtMoneda2.TextoSQL(CStr(dtOrden.Rows(0).Item("COTIZACION2")))
+            TxtMoneda3.TextoSQL(CStr(dtOrden.Rows(0).Item("TOTALFACTURAS")))
+            TxtMoneda4.TextoSQL(CStr(dtOrden.Rows(0).Item("TOTALCOMISION")))
+            TextBox3.Enabled = False
+            TextBox12.Enabled = False
+            TxtMoneda3.Enabled = False
+            TxtMoneda4.Enabled = False
+            TextBox9.Focus()
+        End If
+    End Sub
+    Private Sub rbCotizacion1Compra_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rbCotizacion1Compra.CheckedChanged
+        If cmdGrabar.Enabled = True Then
+            TxtMoneda1.Text = rbCotizacion1Compra.Tag
+            TxtMoneda1.TextoText(TxtMoneda1.Text)
+        End If
+    End Sub
+    Private Sub rbCotizacion1Venta_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rbCotizacion1Venta.CheckedChanged
+        If cmdGrabar.Enabled = True Then
+            TxtMoneda1.Text = rbCotizacion1Venta.Tag
+            TxtMoneda1.TextoText(TxtMoneda1.Text)
+        End If
+    End Sub
+    Private Sub rbCotizacion2Compra_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rbCotizacion2Compra.CheckedChanged
+        If cmdGrabar.Enabled = True Then
+            TxtMoneda2.Text = rbCotizacion2Compra.Tag
+            TxtMoneda2.TextoText(TxtMoneda2.Text)
+        End If
+    End Sub
+    Private Sub rbCotizacion2Venta_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rbCotizacion2Venta.CheckedChanged
+        If cmdGrabar.Enabled Then
+            TxtMoneda2.Text = rbCotizacion2Venta.Tag
+            TxtMoneda2.TextoText(TxtMoneda2.Text)
+        End If
+    End Sub
+
+    Private Sub TextBox11_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextBox11.KeyPress
+        Dim keyascii As Short = Asc(e.KeyChar)
+        If keyascii = 13 Then
+            TextBox3.Focus()
+        End If
+        If keyascii = 42 Then
+            Buscar_Tabla("PLANILLA P INNER JOIN PROVEEDOR PV ON P.CODPROVEEDOR=PV.CODPROVEEDOR", "(RTRIM(PV.APELLIDO)+'  ' +CAST(P.NUMPLANILLA AS VARCHAR)+'  '+CONVERT(VARCHAR(10), P.FECHAPLANILLA, 103))", _
+            "P.CODPLANILLA", "P.NUMPLANILLA", "Buscar Tipo de Comprobante", "P.CODEMPRESA = ", "", "", "", "", "", "", "", "", "", "", "")
+            If (CType(Campo_clave_tablas, Double)) <> 0 Then
+                TextBox11.Tag = Campo_clave_tablas
+                TextBox11.Text = Campo_numero_tablas
+            End If
+            keyascii = 0
+        End If
+        If keyascii = 0 Then
+            e.Handled = True
+        End If
+    End Sub
+
+    Private Sub TextBox11_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox11.KeyUp
+        Select Case e.KeyCode
+            Case Keys.Up : TextBox2.Focus()
+            Case Keys.Down : TextBox3.Focus()
+        End Select
+    End Sub
+
+    Private Sub TextBox11_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox11.Validated
+        Dim cad As String, nro As Integer
+        cad = "SELECT ISNULL(MAX(CODPLANILLA),0) AS MAXIMO FROM ORDENPAGO where CODPLANILLA = " & Val(TextBox11.Tag) & ""
+        nro = funcion.ExecuteScalar(cad)
+        If nro <> 0 Then
+            Dim fecha As String
+            fecha = funcion.ExecuteScalar("SELECT ISNULL(MAX(CONVERT(VARCHAR(10),FECHAPLANILLA,103)),'') AS FECHA FROM PLANILLA " & vbCrLf & _
+            " where CODPLANILLA= " & nro & " ")
+            men = "Ya se genero una orden de pago con esta planilla para este proveedor Favor Verifique...."
+            MsgBox(men, MsgBoxStyle.Critical, "Planilla")
+            TextBox11.Text = ""
+            TextBox11.Tag = 0
+            TextBox11.Focus()
+        Else
+            DatosOrdenPago(Val(TextBox11.Tag))
+            Dim Punto As String
+            Punto = "002"
+            Timbrado = "001"
+            ultimoNro = funcion.Descripcion_Tabla("ULTIMO", "DETPC", "CODSUCURSAL = " & SucCodigo & " And CODCOMPROBANTE = 6 AND IP", "002", EmpCodigo)
+            numVenta = ultimoNro
+            TextBox12.Text = (CType(numVenta, Double) + 1)
+            TextBox12.Text = Timbrado & Punto & TextBox12.Text.PadLeft(7, "0"c)
+            TextBox9.Text = "PAGOS A CASAS COMERCIALES"
+            TextBox13.Text = funcion.ExecuteScalar("SELECT ISNULL(MAX(DESCONCEPTO),'') FROM PRESTAMOCAJACONCEPTO WHERE CODCONCEPTO=16")
+            TextBox13.Focus()
+            ultimoo = funcion.Descripcion_Tabla("ULTIMO", "DETPC", "CODSUCURSAL = " & SucCodigo & " And CODCOMPROBANTE = 6 AND IP", "002", EmpCodigo)
+            If ultimoo = "" Then
+            Else
+                ultimoo = Val(ultimoo) + 1
+            End If
+        End If
+    End Sub
+
+    Private Sub Label10_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Label10.Click
+
+    End Sub
+
+    Private Sub TextBox11_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox11.TextChanged
+
+    End Sub
+
+    Private Sub TextBox2_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox2.TextChanged
+
+    End Sub
+
+    Private Sub TextBox3_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox3.TextChanged
+
+    End Sub
+
+    Private Sub TextBox4_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox4.TextChanged
+
+    End Sub
+
+    Private Sub TextBox8_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox8.TextChanged
+
+    End Sub
+
+    Private Sub TextBox9_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox9.TextChanged
+
+    End Sub
+
+    Private Sub Fecha1_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Fecha1.TextChanged
+
+    End Sub
+End Class
+End Namespace

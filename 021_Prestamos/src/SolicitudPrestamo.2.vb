@@ -1,0 +1,11 @@
+Namespace Prestamos
+Partial Public Class SolicitudPrestamo
+    Inherits System.Windows.Forms.Form
+
+#Region " Código generado por el Diseñador de Windows Forms "
+
+
+#End Region
+
+End Class
+End Namespace

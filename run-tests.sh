@@ -1,0 +1,17 @@
+#!/usr/bin/env bash
+# Builds every project of the solution and runs the tests under Mono (inside Xvfb, since tests make
+# forms). Prints the closing line "N passed, N failed"; exits non-zero when the build or a test fails.
+set -euo pipefail
+cd "$(dirname "$0")"
+export MONO_IOMAP=all
+dotnet build Prestamos.sln -nologo -v q -clp:ErrorsOnly
+runner="${NUGET_PACKAGES:-$HOME/.nuget/packages}/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"
+log=$(mktemp)
+status=0
+xvfb-run -a mono "$runner" tests/bin/Debug/net48/Tests.dll -noshadow 2>&1 | tee "$log" || status=$?
+summary=$(grep -E 'Total: [0-9]+, Errors: [0-9]+, Failed: [0-9]+, Skipped: [0-9]+' "$log" | tail -1)
+rm -f "$log"
+[ -n "$summary" ] || { echo "0 passed, 1 failed"; exit 1; }
+read -r total errors failed skipped < <(echo "$summary" | sed -E 's/.*Total: ([0-9]+), Errors: ([0-9]+), Failed: ([0-9]+), Skipped: ([0-9]+).*/\1 \2 \3 \4/')
+echo "$((total - failed - skipped)) passed, $((failed + errors)) failed, $skipped skipped"
+[ "$status" -eq 0 ] && [ "$failed" -eq 0 ] && [ "$errors" -eq 0 ]

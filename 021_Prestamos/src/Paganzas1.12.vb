@@ -4,7 +4,6 @@ Partial Public Class Paganzas1
 
 #Region "Variables"
 
-    Private Boleta As String
 
 #End Region
 

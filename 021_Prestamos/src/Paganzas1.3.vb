@@ -2,49 +2,9 @@ Namespace Prestamos
 Partial Public Class Paganzas1
     Inherits System.Windows.Forms.Form
 
-    Private Funcion As Funcion.Funcion
-    Private ZenriTro As ZenriTro.Paganzas
 
-    Private CargarDatos As Boolean
-    Private ds As DataSet
-    Dim myDataSet2
-    Private detFormaPago As DataTable
-    Private detCheque As DataTable
-    Private detFactura As DataTable
-    Private cantdecimalRecibo As Integer
-    Private codplanilla As Integer
-    Private Importe As String
-    Private numplanilla As String
 
-    Private sentFuncion As Funcion.Funcion
 
-    Friend WithEvents PanelDebitos As System.Windows.Forms.Panel
-    Friend WithEvents TxtMoneda12 As TxtMoneda.TxtMoneda
-    Friend WithEvents TextBox17 As System.Windows.Forms.TextBox
-    Friend WithEvents TxtMoneda14 As TxtMoneda.TxtMoneda
-    Friend WithEvents dgFacturas As System.Windows.Forms.DataGrid
-    Friend WithEvents CheckedListBox1 As System.Windows.Forms.CheckedListBox
-    Friend WithEvents Panelcheque As System.Windows.Forms.Panel
-    Friend WithEvents DgCheque As System.Windows.Forms.DataGrid
-    Friend WithEvents TextBox1 As System.Windows.Forms.TextBox
-    Friend WithEvents TextBox12 As System.Windows.Forms.TextBox
-    Friend WithEvents Label12 As System.Windows.Forms.Label
-    Friend WithEvents TxtMoneda3 As TxtMoneda.TxtMoneda
-    Friend WithEvents TxtMoneda1 As TxtMoneda.TxtMoneda
-    Friend WithEvents cot1venta As System.Windows.Forms.RadioButton
-    Friend WithEvents cot1compra As System.Windows.Forms.RadioButton
-    Friend WithEvents cot2venta As System.Windows.Forms.RadioButton
-    Friend WithEvents cot2compra As System.Windows.Forms.RadioButton
-    Friend WithEvents TxtMoneda26 As TxtMoneda.TxtMoneda
-    Friend WithEvents TxtMoneda25 As TxtMoneda.TxtMoneda
-    Friend WithEvents TextBox6 As System.Windows.Forms.TextBox
-    Friend WithEvents TextBox5 As System.Windows.Forms.TextBox
-    Friend WithEvents TextBox4 As System.Windows.Forms.TextBox
-    Friend WithEvents Label11 As System.Windows.Forms.Label
-    Friend WithEvents Label10 As System.Windows.Forms.Label
-    Friend WithEvents TextBox3 As System.Windows.Forms.TextBox
-    Friend WithEvents Label9 As System.Windows.Forms.Label
-    Friend WithEvents TextBox2 As System.Windows.Forms.TextBox
 
     Private Sub MonedaCotizacionRecibo()
         Try

@@ -4,11 +4,6 @@ Namespace Prestamos
 Partial Public Class Paganzas1
     Inherits System.Windows.Forms.Form
 
-    Private myDataSet As Object
-    Private candecimalMonedaPrincipal As Integer
-    Private EstadoFP As Integer
-    Private LineaFP As Integer
-    Private numcuenta As String
 
     Private Sub MakeDatasetFormaPago()
         ' These fields are locked before the line is stored, so they cannot be edited while the

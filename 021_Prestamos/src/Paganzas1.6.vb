@@ -6,8 +6,6 @@ Imports System.Data.OleDb
 Namespace Prestamos
 Partial Public Class Paganzas1
 	Inherits System.Windows.Forms.Form
-	Dim SimboloMonedaRecibo As String
-	Dim EstadoChe As Integer
 
 #Region " AREA FORMAS PAGO"
 	Public Sub MoverLinea(ByVal Objeto As Object, ByVal Mostrar As Boolean)

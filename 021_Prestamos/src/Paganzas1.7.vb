@@ -484,11 +484,6 @@ Partial Public Class Paganzas1
         End If
 
     End Sub
-    Friend WithEvents Label14 As System.Windows.Forms.Label
-    Friend WithEvents label30 As System.Windows.Forms.Label
-    Friend WithEvents Label25 As System.Windows.Forms.Label
-    Friend WithEvents TxtMoneda10 As TxtMoneda.TxtMoneda
-    Friend WithEvents Label59 As System.Windows.Forms.Label
 
 #End Region
 

@@ -5,7 +5,6 @@ Imports Funcion.Funcion
 Namespace Prestamos
 Partial Public Class Paganzas1
     Inherits System.Windows.Forms.Form
-    Dim LineaChe As Integer
 
 
     Private Sub MakeTablaCheque()

@@ -1,16 +1,6 @@
 Namespace Prestamos
 Partial Public Class Paganzas1
     Inherits System.Windows.Forms.Form
-    Dim LineaFactu, EstadoFactura, totalcomision As Integer
-    Friend WithEvents TextBox23 As System.Windows.Forms.TextBox
-    Friend WithEvents TxtMoneda15 As TxtMoneda.TxtMoneda
-    Friend WithEvents TxtMoneda13 As TxtMoneda.TxtMoneda
-    Friend WithEvents TxtMoneda11 As TxtMoneda.TxtMoneda
-    Friend WithEvents TextBox20 As System.Windows.Forms.TextBox
-    Friend WithEvents TxtMoneda9 As TxtMoneda.TxtMoneda
-    Friend WithEvents TextBox19 As System.Windows.Forms.TextBox
-    Friend WithEvents TextBox18 As System.Windows.Forms.TextBox
-    Friend WithEvents TextBox21 As System.Windows.Forms.TextBox
 
     Private Sub MakeDatasetFacturas()
         Dim CantidadDecimales, FilaNueva As Integer

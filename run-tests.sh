@@ -1,10 +1,17 @@
 #!/usr/bin/env bash
 # Builds every project of the solution and runs the tests under Mono (inside Xvfb, since tests make
-# forms). Prints the closing line "N passed, N failed"; exits non-zero when the build or a test fails.
+# forms), against a fresh database prestamos_test loaded from db/ through the SQL Server stand-in.
+# Prints the closing line "N passed, N failed"; exits non-zero when the build or a test fails.
 set -euo pipefail
 cd "$(dirname "$0")"
 export MONO_IOMAP=all
+export LANG=es_PY.UTF-8
 dotnet build Prestamos.sln -nologo -v q -clp:ErrorsOnly
+bash scripts/services.sh start
+trap 'bash scripts/services.sh stop' EXIT
+runuser -u postgres -- dropdb --if-exists prestamos_test
+runuser -u postgres -- createdb prestamos_test
+dotnet stubs/SqlServer/bin/Debug/net10.0/SqlServer.dll --database prestamos_test --load db/schema.sql db/seed.sql >/dev/null
 runner="${NUGET_PACKAGES:-$HOME/.nuget/packages}/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"
 log=$(mktemp)
 status=0

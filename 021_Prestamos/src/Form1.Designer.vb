@@ -1,6 +1,6 @@
 Namespace Prestamos
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
-Partial Class Form1
+Partial Class Rangodeprestamo
     Inherits System.Windows.Forms.Form
 
     'Form reemplaza a Dispose para limpiar la lista de componentes.
@@ -149,7 +149,7 @@ Partial Class Form1
         Me.Fecha1.TabIndex = 5
         Me.Fecha1.Text = "Fecha1"
         '
-        'Form1
+        'Rangodeprestamo
         '
         Me.AutoScaleBaseSize = New System.Drawing.Size(5, 13)
         Me.ClientSize = New System.Drawing.Size(568, 241)
@@ -163,7 +163,7 @@ Partial Class Form1
         Me.Controls.Add(Me.Label4)
         Me.Controls.Add(Me.cmdMostrar)
         Me.KeyPreview = True
-        Me.Name = "Form1"
+        Me.Name = "Rangodeprestamo"
         Me.ShowInTaskbar = False
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
         Me.Text = "Estado de Préstamos Entregados"

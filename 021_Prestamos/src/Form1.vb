@@ -1,5 +1,5 @@
 Namespace Prestamos
-Public Class Form1
+Public Class Rangodeprestamo
 #Region  "Variables"
     Dim i As Integer
     Dim tipo As Integer
@@ -47,8 +47,9 @@ Public Class Form1
 
     ''' <summary>
     ''' Reads ElriVo.xml from the executable's folder. The "add" entries under
-    ''' configuration/Usuario are matched by the form's Name. For Form1 the keys are "Form1" ("1"
-    ''' means maximised, anything else normal), "Form1Color1" and "Form1Color2". A missing file,
+    ''' configuration/Usuario are matched by the form's Name. For this form the keys are
+    ''' "Rangodeprestamo" ("1" means maximised, anything else normal), "RangodeprestamoColor1" and
+    ''' "RangodeprestamoColor2". A missing file,
     ''' node or attribute throws, and Load does not catch it.
     ''' </summary>
     Private Sub Configuraciones()

@@ -1,7 +1,7 @@
 Namespace Prestamos
 Partial Public Class MDIPrestamos
     Inherits System.Windows.Forms.Form
-    Private Sub MenuItem121_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem121_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem121.Click
         Dim frmproveedor As New Proveedor
 
         ' ModuloCodigo must be set before both calls, because the access check and the permission
@@ -22,7 +22,7 @@ Partial Public Class MDIPrestamos
 
     End Sub
 
-    Private Sub MenuItem126_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem126_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem126.Click
         Dim frmConcepto As New Concepto
 
         ModuloCodigo = "Concepto" 'tabla de modulos 
@@ -38,7 +38,7 @@ Partial Public Class MDIPrestamos
 
     End Sub
 
-    Private Sub MenuItem122_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem122_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem122.Click
         Dim frmRubro As New Rubro
 
         ModuloCodigo = "Rubro" 'tabla de modulos 
@@ -54,11 +54,11 @@ Partial Public Class MDIPrestamos
 
     End Sub
 
-    Private Sub MenuItem123_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem123_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem123.Click
 
     End Sub
 
-    Private Sub MenuItem124_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem124_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem124.Click
         ' This screen is governed by the "Seguro" module entry, the same one MenuItem125 checks,
         ' so one permission row controls both screens.
         Dim frmSeguro As New EventoSocial
@@ -74,7 +74,7 @@ Partial Public Class MDIPrestamos
 
     End Sub
 
-    Private Sub MenuItem125_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem125_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem125.Click
         Dim frmSeguro As New Seguro
         ModuloCodigo = "Seguro" 'tabla de modulos 
         If sentFuncion.Entrar_OpciondeMenu(UsuCodigo, ModuloCodigo, EmpCodigo, NumSistemas) = 0 Then
@@ -87,7 +87,7 @@ Partial Public Class MDIPrestamos
         End If
     End Sub
 
-    Private Sub MenuItem123_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem123_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem1.Click
         Dim frm As New Aporte
 
         ModuloCodigo = "Aporte" 'tabla de modulos 
@@ -106,7 +106,7 @@ Partial Public Class MDIPrestamos
     End Sub
 
 
-    Private Sub MenuItem130_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem130_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem130.Click
         Dim frmrango As New RangoPagosPorCliente
         ' MenuItem140 uses this same module entry and form, so both menu entries share one
         ' permission.
@@ -124,7 +124,7 @@ Partial Public Class MDIPrestamos
         End If
     End Sub
 
-    Private Sub MenuItem132_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem132_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem132.Click
         Dim frm As New AccesoCajero
         Dim fr As Ingreso
         frm.ShowDialog()
@@ -161,7 +161,7 @@ Partial Public Class MDIPrestamos
         End If
     End Sub
 
-    Private Sub MenuItem135_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem135_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem135.Click
         Dim frmPrestamoCajero As New PrestamoCajero
         ModuloCodigo = "Cajero" 'tabla de modulos 
         If sentFuncion.Entrar_OpciondeMenu(UsuCodigo, ModuloCodigo, EmpCodigo, NumSistemas) = 0 Then
@@ -178,7 +178,7 @@ Partial Public Class MDIPrestamos
     End Sub
 
   
-    Private Sub MenuItem134_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem134_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem134.Click
         Dim frCaja As New PrestamoCaja
         ModuloCodigo = "Caja" 'tabla de modulos 
         If sentFuncion.Entrar_OpciondeMenu(UsuCodigo, ModuloCodigo, EmpCodigo, NumSistemas) = 0 Then
@@ -194,7 +194,7 @@ Partial Public Class MDIPrestamos
         
     End Sub
 
-    Private Sub MenuItem133_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem133_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem133.Click
         Dim frm As New AccesoCajero
         Dim fr As CajaEgreso
         frm.ShowDialog()
@@ -226,7 +226,7 @@ Partial Public Class MDIPrestamos
         End If
     End Sub
 
-    Private Sub MenuItem136_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem136_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem136.Click
         Dim frmPrestamoCajaCajero As New PrestamoCajaCajero
         Dim cmdgrabar As New Button
         Dim cmdnuevo As New Button
@@ -245,11 +245,11 @@ Partial Public Class MDIPrestamos
 
     End Sub
 
-    Private Sub MenuItem139_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem139_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem139.Click
 
     End Sub
 
-    Private Sub MenuItem140_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem140_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem140.Click
         Dim frmrango As New RangoPagosPorCliente
         ModuloCodigo = "Registro de Cobros por Cliente"
         If sentFuncion.Entrar_OpciondeMenu(UsuCodigo, ModuloCodigo, EmpCodigo, NumSistemas) = 0 Then

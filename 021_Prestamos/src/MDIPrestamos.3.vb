@@ -11,7 +11,7 @@ Partial Public Class MDIPrestamos
     ''' Report screens follow a fixed order: menu access check, then AbreForm, then the button
     ''' permission call on the form that is already open.
     ''' </summary>
-    Private Sub MenuItem141_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem141_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem141.Click
         Dim Rangodp As New Rangodeprestamo
         ' ModuloCodigo is the key both checks look up, so it has to be set before
         ' Entrar_OpciondeMenu runs.
@@ -34,7 +34,7 @@ Partial Public Class MDIPrestamos
         End If
     End Sub
 
-    Private Sub MenuItem142_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem142_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem142.Click
         Dim rpf As New RangoPagosPorFecha
         ModuloCodigo = "Registro de Cobros por Fecha"
         If sentFuncion.Entrar_OpciondeMenu(UsuCodigo, ModuloCodigo, EmpCodigo, NumSistemas) = False Then
@@ -51,8 +51,8 @@ Partial Public Class MDIPrestamos
         End If
     End Sub
 
-    Private Sub MenuItem127_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        Dim EPP As New ExtractodeCuenta
+    Private Sub MenuItem127_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem127.Click
+        Dim EPP As New ExtractodeCuentaAso
         ModuloCodigo = "Extracto de Cuenta"
         If sentFuncion.Entrar_OpciondeMenu(UsuCodigo, ModuloCodigo, EmpCodigo, NumSistemas) = False Then
             MsgBox("Acceso Denegado", MsgBoxStyle.Critical + MsgBoxStyle.OKOnly, "Control de Acceso")
@@ -72,7 +72,7 @@ Partial Public Class MDIPrestamos
     ''' Maintenance screens set button permissions before ShowDialog. ShowDialog blocks until the
     ''' screen closes, so button state applied after it would never reach the user.
     ''' </summary>
-    Private Sub MenuItem130_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem130_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem2.Click
         Dim nOrdenE As New OrdenEmitida
         ModuloCodigo = "Ordenes Emitidas"
         If sentFuncion.Entrar_OpciondeMenu(UsuCodigo, ModuloCodigo, EmpCodigo, NumSistemas) = False Then
@@ -93,7 +93,7 @@ Partial Public Class MDIPrestamos
         End If
     End Sub
 
-    Private Sub MenuItem138_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem138_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem138.Click
         Dim OrdenesUtilizadas As New OrdenUtilizadas
         ModuloCodigo = "Ordenes Utilizadas"
         If sentFuncion.Entrar_OpciondeMenu(UsuCodigo, ModuloCodigo, EmpCodigo, NumSistemas) = False Then
@@ -112,7 +112,7 @@ Partial Public Class MDIPrestamos
         End If
     End Sub
 
-    Private Sub MenuItem146_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem146_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem146.Click
         Dim Aportes As New Aporte
         ModuloCodigo = "Aporte"
         If sentFuncion.Entrar_OpciondeMenu(UsuCodigo, ModuloCodigo, EmpCodigo, NumSistemas) = False Then
@@ -129,7 +129,7 @@ Partial Public Class MDIPrestamos
         End If
     End Sub
 
-    Private Sub MenuItem147_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem147_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem147.Click
         Dim RetiroAporte As New AporteRetiro
         ModuloCodigo = "Retiro de Aporte"
         If sentFuncion.Entrar_OpciondeMenu(UsuCodigo, ModuloCodigo, EmpCodigo, NumSistemas) = False Then
@@ -150,7 +150,7 @@ Partial Public Class MDIPrestamos
         End If
     End Sub
 
-    Private Sub MenuItem149_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem149_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem149.Click
         Dim Aportest As New AporteRetiroInf
         ' This report shares the "Retiro de Aporte" key with the withdrawal screen, so one
         ' permission record governs both; changing either string separates them.
@@ -169,7 +169,7 @@ Partial Public Class MDIPrestamos
         End If
     End Sub
 
-    Private Sub MenuItem148_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem148_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem148.Click
         Dim OrdeneU As New OrdenesUtilizadasInf
         ' This report shares the "Ordenes Utilizadas" key with the maintenance screen above, so
         ' both are granted or denied together.
@@ -188,7 +188,7 @@ Partial Public Class MDIPrestamos
         End If
     End Sub
 
-    Private Sub MenuItem128_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem128_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem128.Click
         Dim ExtraAporte As New ExtractoAporte
         ModuloCodigo = "Extracto Aporte"
         If sentFuncion.Entrar_OpciondeMenu(UsuCodigo, ModuloCodigo, EmpCodigo, NumSistemas) = False Then
@@ -205,7 +205,7 @@ Partial Public Class MDIPrestamos
         End If
     End Sub
 
-    Private Sub MenuItem151_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem151_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem151.Click
         Dim Planillascaja As New PlanillaDescuentocaja
         ModuloCodigo = "Planilla de Descuento"
         If sentFuncion.Entrar_OpciondeMenu(UsuCodigo, ModuloCodigo, EmpCodigo, NumSistemas) = False Then
@@ -222,11 +222,11 @@ Partial Public Class MDIPrestamos
         End If
     End Sub
 
-    Private Sub MenuItem143_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem143_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem143.Click
 
     End Sub
 
-    Private Sub MenuItem152_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem152_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem152.Click
         Dim Planillasocio As New PlanillaDescuentoAso
         ' Both discount-sheet screens use "Planilla de Descuento", so one permission record
         ' controls both menu items.
@@ -245,7 +245,7 @@ Partial Public Class MDIPrestamos
         End If
     End Sub
 
-    Private Sub MenuItem154_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem154_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem154.Click
         Dim nEvento As New Evento
         ModuloCodigo = "Evento Social"
         If sentFuncion.Entrar_OpciondeMenu(UsuCodigo, ModuloCodigo, EmpCodigo, NumSistemas) = False Then
@@ -262,7 +262,7 @@ Partial Public Class MDIPrestamos
         End If
     End Sub
 
-    Private Sub MenuItem155_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem155_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem155.Click
         Dim nSeguro As New SeguroMedico
         ModuloCodigo = "Seguro Medico"
         If sentFuncion.Entrar_OpciondeMenu(UsuCodigo, ModuloCodigo, EmpCodigo, NumSistemas) = False Then
@@ -279,7 +279,7 @@ Partial Public Class MDIPrestamos
         End If
     End Sub
 
-    Private Sub MenuItem156_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem156_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem156.Click
 
     End Sub
 
@@ -287,7 +287,7 @@ Partial Public Class MDIPrestamos
     ''' The cashier check runs before the menu access check. A user can pass the cashier dialog,
     ''' have the labels filled, and still be denied, in which case IngresoASO is never shown.
     ''' </summary>
-    Private Sub MenuItem158_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem158_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem158.Click
         Dim nCajero As New AccesoCajero
         ' ShowDialog hides a form on close but does not dispose it, so nCajero stays readable here
         ' and is disposed explicitly on both branches.
@@ -338,7 +338,7 @@ Partial Public Class MDIPrestamos
     ''' Same flow as the associates' income handler, but it opens Ingreso instead of IngresoASO; a
     ''' change to either handler usually has to be repeated in the other.
     ''' </summary>
-    Private Sub MenuItem160_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem160_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem160.Click
         Dim nCajero As New AccesoCajero
         nCajero.ShowDialog()
         ' Only a Tag equal to True continues; otherwise the dialog is disposed and no income

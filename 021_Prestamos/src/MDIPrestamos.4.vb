@@ -6,7 +6,7 @@ Partial Public Class MDIPrestamos
     ''' Opens the cash-out screen. The cashier must log in before the user's access to the "Egreso"
     ''' module is checked, so a user can pass the cashier login and still be refused.
     ''' </summary>
-    Private Sub MenuItem161_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem161_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem161.Click
         Dim Frm As New AccesoCajero
         ' A form shown with ShowDialog is not disposed when it closes, so its Tag can still be
         ' read here. Each branch below must then dispose it.
@@ -50,7 +50,7 @@ Partial Public Class MDIPrestamos
     ''' Each report item follows the same order: access check, open the form, then grant its show
     ''' button. A denied check returns before the form is opened.
     ''' </summary>
-    Private Sub MenuItem131_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem131_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem131.Click
         Dim frm As New RangoPagosPorClienteASO
         ModuloCodigo = "Pagos Por Cliente ASO"
         If sentFuncion.Entrar_OpciondeMenu(UsuCodigo, ModuloCodigo, EmpCodigo, NumSistemas) = False Then
@@ -66,11 +66,11 @@ Partial Public Class MDIPrestamos
         End If
     End Sub
 
-    Private Sub MenuItem159_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem159_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem159.Click
 
     End Sub
 
-    Private Sub MenuItem133_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem133_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem3.Click
         Dim frm As New RangoPagosPorCliente
         ModuloCodigo = "Registro de Cobros por Cliente"
         If sentFuncion.Entrar_OpciondeMenu(UsuCodigo, ModuloCodigo, EmpCodigo, NumSistemas) = False Then
@@ -83,7 +83,7 @@ Partial Public Class MDIPrestamos
         End If
     End Sub
 
-    Private Sub MenuItem139_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem139_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem4.Click
         Dim frm As New Rangodeprestamo
         ModuloCodigo = "Prestamos Entregados"
         If sentFuncion.Entrar_OpciondeMenu(UsuCodigo, ModuloCodigo, EmpCodigo, NumSistemas) = False Then
@@ -97,7 +97,7 @@ Partial Public Class MDIPrestamos
     End Sub
 
 
-    Private Sub MenuItem162_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem162_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem162.Click
         Dim frm As New RangoPagosPorFecha
         ModuloCodigo = "Registro de Cobros por Fecha"
         If sentFuncion.Entrar_OpciondeMenu(UsuCodigo, ModuloCodigo, EmpCodigo, NumSistemas) = False Then
@@ -111,8 +111,8 @@ Partial Public Class MDIPrestamos
     End Sub
 
 
-    Private Sub MenuItem163_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        Dim frm As New ExtractodeCuenta
+    Private Sub MenuItem163_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem163.Click
+        Dim frm As New ExtractodeCuentaAso
         ModuloCodigo = "Extracto de Cuenta"
         If sentFuncion.Entrar_OpciondeMenu(UsuCodigo, ModuloCodigo, EmpCodigo, NumSistemas) = False Then
             MsgBox("Acceso Denegado", MsgBoxStyle.Critical, "Control de Acceso")
@@ -124,7 +124,7 @@ Partial Public Class MDIPrestamos
         End If
     End Sub
 
-    Private Sub MenuItem165_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem165_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem165.Click
         Dim frm As New Evento_Cuotas
         ModuloCodigo = "Evento Cuotas"
         If sentFuncion.Entrar_OpciondeMenu(UsuCodigo, ModuloCodigo, EmpCodigo, NumSistemas) = False Then
@@ -137,7 +137,7 @@ Partial Public Class MDIPrestamos
         End If
     End Sub
 
-    Private Sub MenuItem166_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem166_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem166.Click
         Dim frm As New Evento_Pagos
         ModuloCodigo = "Evento Pagos"
         If sentFuncion.Entrar_OpciondeMenu(UsuCodigo, ModuloCodigo, EmpCodigo, NumSistemas) = False Then
@@ -151,15 +151,15 @@ Partial Public Class MDIPrestamos
     End Sub
 
     
-    Private Sub MenuItem164_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem164_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem164.Click
         
     End Sub
 
-    Private Sub MenuSueldos_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuSueldos_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuSueldos.Click
 
     End Sub
 
-    Private Sub MenuItem168_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem168_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem168.Click
         Dim frm As New LiquidacionDeCasaComercial
         ModuloCodigo = "Liquidacion de Casa Comercial"
         If sentFuncion.Entrar_OpciondeMenu(UsuCodigo, ModuloCodigo, EmpCodigo, NumSistemas) = False Then
@@ -172,7 +172,7 @@ Partial Public Class MDIPrestamos
         End If
     End Sub
 
-    Private Sub MenuItem169_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem169_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem169.Click
         Dim frm As New LiquidacionPORCasaComercial
         ModuloCodigo = "Liquidacion Por Casa Comercial"
         If sentFuncion.Entrar_OpciondeMenu(UsuCodigo, ModuloCodigo, EmpCodigo, NumSistemas) = False Then
@@ -186,7 +186,7 @@ Partial Public Class MDIPrestamos
 
     End Sub
 
-    Private Sub MenuItem170_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem170_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem170.Click
         Dim frm As New LiquidaciondeCasaCom_porSocio
         ModuloCodigo = "Liquidacion de Casa Comercial por Socio"
         If sentFuncion.Entrar_OpciondeMenu(UsuCodigo, ModuloCodigo, EmpCodigo, NumSistemas) = False Then
@@ -203,7 +203,7 @@ Partial Public Class MDIPrestamos
     ''' This item uses the same module name as MenuItem170_Click, so both reports are granted or
     ''' denied by one access entry.
     ''' </summary>
-    Private Sub MenuItem171_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem171_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem171.Click
         Dim frm As New LiquidacionResumendeSaldo
         ModuloCodigo = "Liquidacion de Casa Comercial por Socio"
         If sentFuncion.Entrar_OpciondeMenu(UsuCodigo, ModuloCodigo, EmpCodigo, NumSistemas) = False Then
@@ -216,7 +216,7 @@ Partial Public Class MDIPrestamos
         End If
     End Sub
 
-    Private Sub MenuItem172_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem172_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem172.Click
         Dim frm As New LiquidacionporfechaUtilizacion
         ModuloCodigo = "Liquidacion por fecha de utilizacion"
         If sentFuncion.Entrar_OpciondeMenu(UsuCodigo, ModuloCodigo, EmpCodigo, NumSistemas) = False Then
@@ -232,7 +232,7 @@ Partial Public Class MDIPrestamos
     ''' <summary>
     ''' Same cashier-login sequence as the cash-out item, but for the automatic payment screen.
     ''' </summary>
-    Private Sub MenuItem173_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem173_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem173.Click
 
         Dim Frm As New AccesoCajero
         Frm.ShowDialog()
@@ -272,7 +272,7 @@ Partial Public Class MDIPrestamos
     ''' Same as MenuItem173_Click, except that it opens frmPagoAutomaticoCaja. Both check the same
     ''' "Pago Automatico" module.
     ''' </summary>
-    Private Sub MenuItem174_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem174_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem174.Click
 
         Dim Frm As New AccesoCajero
         Frm.ShowDialog()
@@ -304,7 +304,7 @@ Partial Public Class MDIPrestamos
 
     End Sub
 
-    Private Sub MenuItem175_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem175_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem175.Click
         Dim frm As New ImpresionPagos
         ModuloCodigo = "Impresion de Pagos"
         If sentFuncion.Entrar_OpciondeMenu(UsuCodigo, ModuloCodigo, EmpCodigo, NumSistemas) = False Then
@@ -321,7 +321,7 @@ Partial Public Class MDIPrestamos
     ''' Unlike the other report items, this one grants the form's cmdGrabar button instead of
     ''' cmdMostrar.
     ''' </summary>
-    Private Sub MenuItem177_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem177_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem177.Click
         Dim frm As New Planilla
         ModuloCodigo = "Autorización de Préstamos Personales"
         If sentFuncion.Entrar_OpciondeMenu(UsuCodigo, ModuloCodigo, EmpCodigo, NumSistemas) = False Then

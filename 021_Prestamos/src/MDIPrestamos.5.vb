@@ -7,7 +7,7 @@ Partial Public Class MDIPrestamos
     ''' Payment orders need cashier sign-in first. The order form is built before the sign-in
     ''' dialog, but it is filled and opened only when sign-in succeeds.
     ''' </summary>
-    Private Sub MenuItem178_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem178_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem178.Click
         Dim fcobro As New OrdenPago
         Dim dtext As New AccesoCajero
         dtext.ShowDialog()
@@ -56,7 +56,7 @@ Partial Public Class MDIPrestamos
     ''' Maintenance screens use the sin_reporte variant. It takes the navigation, delete, search,
     ''' new and modify buttons, in that order.
     ''' </summary>
-    Private Sub MenuItem179_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem179_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem179.Click
         Dim fclases As New TipoFormaCobro
         ModuloCodigo = "Tipo de Forma de Cobro"
         If sentFuncion.Entrar_OpciondeMenu(UsuCodigo, ModuloCodigo, EmpCodigo, NumSistemas) = 0 Then
@@ -71,7 +71,7 @@ Partial Public Class MDIPrestamos
         End If
     End Sub
 
-    Private Sub MenuItem180_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem180_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem180.Click
         Dim fcobro As New Paganzas1
         ' Same module name as the cashier payment order, but this option asks for no cashier
         ' sign-in.
@@ -86,7 +86,7 @@ Partial Public Class MDIPrestamos
         End If
     End Sub
 
-    Private Sub MenuItem181_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem181_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem181.Click
         Dim frangoventas As New RangoExtractoCuentasProveedor
         ' The provider statement range screen takes its rights from the "Planilla de Descuento"
         ' module. Renaming either one changes who can open it.
@@ -101,7 +101,7 @@ Partial Public Class MDIPrestamos
         End If
     End Sub
 
-    Private Sub MenuItem182_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem182_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem182.Click
         Dim fcobro As New ExtractodeCuentaAso
         ModuloCodigo = "Extracto de Cuenta"
         If sentFuncion.Entrar_OpciondeMenu(UsuCodigo, ModuloCodigo, EmpCodigo, NumSistemas) = 0 Then
@@ -114,7 +114,7 @@ Partial Public Class MDIPrestamos
         End If
     End Sub
 
-    Private Sub MenuItem183_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem183_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem183.Click
         Dim fcobro As New DetalleAporte
         ModuloCodigo = "Detalle de Aportes"
         If sentFuncion.Entrar_OpciondeMenu(UsuCodigo, ModuloCodigo, EmpCodigo, NumSistemas) = 0 Then
@@ -131,11 +131,11 @@ Partial Public Class MDIPrestamos
     ''' <summary>
     ''' Empty handler: choosing this option does nothing.
     ''' </summary>
-    Private Sub MenuItem145_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem145_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem145.Click
 
     End Sub
 
-    Private Sub MenuItem184_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem184_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem184.Click
         Dim fcobro As New SeguroMedicoInf
         ModuloCodigo = "Seguro"
         If sentFuncion.Entrar_OpciondeMenu(UsuCodigo, ModuloCodigo, EmpCodigo, NumSistemas) = 0 Then
@@ -148,7 +148,7 @@ Partial Public Class MDIPrestamos
         End If
     End Sub
 
-    Private Sub MenuItem185_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem185_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem185.Click
         Dim fcobro As New ExtractoSeguroMedico
         ModuloCodigo = "Extracto Seguro Medico"
         If sentFuncion.Entrar_OpciondeMenu(UsuCodigo, ModuloCodigo, EmpCodigo, NumSistemas) = 0 Then
@@ -161,10 +161,10 @@ Partial Public Class MDIPrestamos
         End If
     End Sub
 
-    Private Sub MenuItem186_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem186_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem186.Click
     End Sub
 
-    Private Sub MenuItem187_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem187_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem187.Click
         Dim fcobro As New ModificarAutorizacionSolicitud
         ' Undoing an authorization is governed by a module of its own, separate from the
         ' authorization module.
@@ -181,7 +181,7 @@ Partial Public Class MDIPrestamos
     End Sub
 
 
-    Private Sub MenuItem189_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem189_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem189.Click
         Dim frango As New RangoCliente
         ModuloCodigo = "Registro de Clientes"
         If sentFuncion.Entrar_OpciondeMenu(UsuCodigo, ModuloCodigo, EmpCodigo, NumSistemas) = 0 Then
@@ -196,7 +196,7 @@ Partial Public Class MDIPrestamos
     End Sub
 
 
-    Private Sub MenuItem190_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem190_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem190.Click
         Dim frango As New RangoSocioPorCargo
         ModuloCodigo = "Rango Socio Por Cargo"
         If sentFuncion.Entrar_OpciondeMenu(UsuCodigo, ModuloCodigo, EmpCodigo, NumSistemas) = 0 Then
@@ -214,8 +214,8 @@ Partial Public Class MDIPrestamos
     ''' This handler, not the empty MenuItem186_Click above, is the one that holds the special
     ''' due-date change logic.
     ''' </summary>
-    Private Sub MenuItem186_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        Dim fcobro As New CambioVencimientoEspecial
+    Private Sub MenuItem186_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem5.Click
+        Dim fcobro As New CambioVencimientoAso
         ModuloCodigo = "Cambio de Vencimiento Especial"
         If sentFuncion.Entrar_OpciondeMenu(UsuCodigo, ModuloCodigo, EmpCodigo, NumSistemas) = 0 Then
             MsgBox("Acceso Denegado", MsgBoxStyle.Critical, "Control de Acceso")
@@ -229,7 +229,7 @@ Partial Public Class MDIPrestamos
         End If
     End Sub
 
-    Private Sub MenuItem49_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem49_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem49.Click
         Dim fclases As New CajaConcepto
         ModuloCodigo = "Concepto de Caja"
         If sentFuncion.Entrar_OpciondeMenu(UsuCodigo, ModuloCodigo, EmpCodigo, NumSistemas) = 0 Then
@@ -244,7 +244,7 @@ Partial Public Class MDIPrestamos
         End If
     End Sub
 
-    Private Sub MenuItem192_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem192_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem192.Click
         Dim frango As New RangoSolicitudPrestamosAprobados
         ModuloCodigo = "Solicitud Prestamos Aprobados"
         If sentFuncion.Entrar_OpciondeMenu(UsuCodigo, ModuloCodigo, EmpCodigo, NumSistemas) = 0 Then

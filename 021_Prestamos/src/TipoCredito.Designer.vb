@@ -40,7 +40,7 @@ Partial Class TipoCredito
         Me.FlatCheckBox1 = New System.Windows.Forms.CheckBox()
         Me.Panel1 = New System.Windows.Forms.Panel()
         Me.Label7 = New MetroFormCustomControls.CustomControl1()
-        Me.TxtConta1 = New TxtConta.TxtConta()
+        Me.TxtConta1 = New TextConta.TxtConta()
         Me.Label3 = New MetroFormCustomControls.CustomControl1()
         Me.Panel1.SuspendLayout()
         Me.SuspendLayout()
@@ -424,7 +424,7 @@ Partial Class TipoCredito
     Friend WithEvents FlatCheckBox1 As System.Windows.Forms.CheckBox
     Friend WithEvents Panel1 As System.Windows.Forms.Panel
     Friend WithEvents Label7 As MetroFormCustomControls.CustomControl1
-    Friend WithEvents TxtConta1 As TxtConta.TxtConta
+    Friend WithEvents TxtConta1 As TextConta.TxtConta
     Friend WithEvents Label3 As MetroFormCustomControls.CustomControl1
 End Class
 End Namespace

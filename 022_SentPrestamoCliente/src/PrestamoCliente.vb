@@ -1,6 +1,6 @@
 Imports System.Data.SqlClient
 
-Public Class PrestamoCliente
+Partial Public Class PrestamoCliente
 
     Private funcion As New Funcion.Funcion
     Private auditoria As New SentAuditoria.Auditoria

@@ -291,7 +291,7 @@ Partial Public Class Informes
                 dt1.Item("Numero17") = Math.Round((Subtotales10 - Iva10) / 1.1 * 10 / 100, candecimales)
                 ' The amount in words is rounded to candecimales before conversion and always ends
                 ' in " #-".
-                TotalAPagarLetras = "SON " & DesMoneda & " " & Funcion.Funcion.NumeroaLetras(Math.Round(TotalAPagar, candecimales)).Trim & " #-"
+                TotalAPagarLetras = "SON " & DesMoneda & " " & Global.Funcion.Funcion.NumeroaLetras(Math.Round(TotalAPagar, candecimales)).Trim & " #-"
                 dt1.Item("Campo3") = TotalAPagarLetras
                 .Tables("Detalle").Rows.Add(dt1)
 

@@ -1,7 +1,7 @@
 Imports Funcion
 Imports SentAuditoria
 
-Public Class Prestamo
+Partial Public Class Prestamo
     Private funcion As New Funcion.Funcion
     Private auditoria As New SentAuditoria.Auditoria
     Private ser As New BD.ABD

@@ -5,7 +5,7 @@ Imports BD
 Imports SentAuditoria
 
 
-Public Class SolicitudPrestamoCliente
+Partial Public Class SolicitudPrestamoCliente
     Dim funcion As New Funcion.Funcion
     Dim auditoria As New SentAuditoria.Auditoria
     Dim ser As New BD.ABD

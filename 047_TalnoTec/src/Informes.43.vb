@@ -233,7 +233,7 @@ Partial Public Class Informes
 
                 ' The currency name comes from the last header read. The words are built from the
                 ' payable amount rounded to the given decimals.
-                row1.Item("Campo3") = "SON " & desmoneda1 & " " & Funcion.Funcion.NumeroaLetras(Math.Round(descuentoglobal, candecimales)).Trim & " #-"
+                row1.Item("Campo3") = "SON " & desmoneda1 & " " & Global.Funcion.Funcion.NumeroaLetras(Math.Round(descuentoglobal, candecimales)).Trim & " #-"
                 dataset1.Tables("Detalle").Rows.Add(row1)
 
                 Dim j As Short

@@ -1,0 +1,231 @@
+Imports System.Configuration
+Imports System.Data.SqlClient
+Imports System.Net
+Imports System.Net.Sockets
+
+Namespace Prestamos
+''' <summary>
+''' The program's globals: the session that Acceso opens (user, company, branch, system, this
+''' workstation), the cashier session that AccesoCajero opens, the number formats, the results of
+''' the search dialogs, the objects the screens share, and the routines every screen calls.
+''' </summary>
+Public Module Principal
+
+    ' Sesión: usuario, empresa, sucursal y sistema (Acceso y la configuración del programa).
+    Public UsuCodigo As Long
+    Public UsuNivel As Integer
+    Public EmpCodigo As Long
+    Public EmpDescripcion As String = ""
+    Public SucCodigo As Long
+    Public SucDescripcion As String = ""
+    Public NroSucursal As String = ""
+    Public IpMaquina As String = ""
+    Public NumSistemas As String = ""
+    ''' <summary>The module (MODULOS.DESMODULO) that the menu handler checks and grants.</summary>
+    Public ModuloCodigo As String = ""
+
+    ' Caja: la caja y el cajero de la sesión de caja (AccesoCajero).
+    Public NumCaja As Long
+    Public NumeroCaja As String = ""
+    Public CodCobrador As Long
+    Public DesCobrador As String = ""
+
+    ''' <summary>The keys that the code fields let through: letters, digits, space, - . * and Backspace, Enter.</summary>
+    Public StringCadena As String = "0123456789ABCDEFGHIJKLMNÑOPQRSTUVWXYZabcdefghijklmnñopqrstuvwxyz -.*" & Chr(8) & Chr(13)
+    Public CANDECIMALESIMPORTE As Integer = 2
+    Public CANDECIMALESCANTIDAD As Integer = 2
+    ''' <summary>NUMMONEDA of the company's main currency (MONEDA.PRIORIDAD = 1).</summary>
+    Public MONEDA1 As String = ""
+    ''' <summary>The ledger account (CODPLANCUENTA) proposed for new clients; 0 proposes none.</summary>
+    Public CUENTACLIENTE As Long
+
+    ' Búsquedas: columnas y tabla que un formulario pasa a su buscador.
+    Public CodigoBus As String = ""
+    Public NumCodigoBus As String = ""
+    Public DescripcionBus As String = ""
+    Public NombretablaBus As String = ""
+
+    ' Objetos compartidos.
+    Public funcion As New Funcion.Funcion
+    Public informe As New TalnoTec.Informes
+    Public reporte As CrystalDecisions.CrystalReports.Engine.ReportDocument
+    Public Ver As VerInformes
+
+    ''' <summary>
+    ''' Shows a message: in the screen's popup when it has one, else in a message box. Nothing to
+    ''' show is "" or "0" (what the validations return when all is well).
+    ''' </summary>
+    Public Sub Mensaje(ByVal texto As String, Optional ByVal popup As WinPopup.WinPopup = Nothing)
+        If texto Is Nothing OrElse texto.Trim = "" OrElse texto.Trim = "0" Then Exit Sub
+        If popup Is Nothing Then
+            MsgBox(texto, MsgBoxStyle.Information, "Préstamos")
+            Exit Sub
+        End If
+        popup.WinPopupTitulo = "Préstamos"
+        popup.WinPopupAutoHide = True
+        popup.WinPopupGosthSpeed = 25
+        popup.WinPopupGosth = True
+        popup.WinPopupMensaje = texto
+        popup.WinPopupAutoShow = True
+        popup.BringToFront()
+    End Sub
+
+    ''' <summary>
+    ''' Gives the direct children of a form or panel the program's fonts and colours by kind of
+    ''' control (ModPrincipal.TAMANO1-3, CONCOLOR1-4). A screen sets its title font afterwards.
+    ''' </summary>
+    Public Sub AsignarEventos(ByVal elControl As Control)
+        For Each ctl As Control In elControl.Controls
+            Select Case ctl.GetType.Name
+                Case "TextBox", "RadioButton", "TxtConta", "ComboBox", "TxtMoneda", "Fecha", "CheckedListBox", "DataGrid"
+                    Letra(ctl, TAMANO1, CONCOLOR1)
+                Case "Label", "GroupBox"
+                    Letra(ctl, TAMANO2, CONCOLOR2)
+                Case "CheckBox"
+                    Letra(ctl, TAMANO1, CONCOLOR4)
+                Case "Button"
+                    Letra(ctl, TAMANO3, CONCOLOR3)
+            End Select
+        Next
+    End Sub
+
+    Private Sub Letra(ByVal ctl As Control, ByVal tamano As String, ByVal color As Long)
+        ctl.Font = New Font("Microsoft Sans Serif", CSng(Val(tamano)) + 0.25!, FontStyle.Regular, GraphicsUnit.Point, CType(0, Byte))
+        ctl.ForeColor = ColorTranslator.FromWin32(CInt(color))
+    End Sub
+
+    ''' <summary>Opens a screen as a child window of the program's MDI window, and brings it forward.</summary>
+    Public Sub AbreForm(ByVal frm As Form)
+        For Each abierto As Form In Application.OpenForms
+            If abierto.IsMdiContainer Then
+                frm.MdiParent = abierto
+                Exit For
+            End If
+        Next
+        frm.Show()
+        frm.Activate()
+    End Sub
+
+    ''' <summary>
+    ''' Sets the session of a signed-in user: company, branch and system from the program's
+    ''' settings (appSettings Empresa, Sucursal, Sistema, DecimalesImporte, DecimalesCantidad,
+    ''' CuentaCliente), their names and the main currency from the database, and this
+    ''' workstation's address.
+    ''' </summary>
+    Public Sub IniciarSesion(ByVal codUsuario As Long, ByVal nivel As Integer)
+        UsuCodigo = codUsuario
+        UsuNivel = nivel
+        EmpCodigo = CLng(Val(Configuracion("Empresa", "1")))
+        SucCodigo = CLng(Val(Configuracion("Sucursal", "1")))
+        NumSistemas = Configuracion("Sistema", "1")
+        CANDECIMALESIMPORTE = CInt(Val(Configuracion("DecimalesImporte", "2")))
+        CANDECIMALESCANTIDAD = CInt(Val(Configuracion("DecimalesCantidad", "2")))
+        CUENTACLIENTE = CLng(Val(Configuracion("CuentaCliente", "0")))
+
+        EmpDescripcion = Consulta("SELECT RTRIM(NOMFANTASIA) FROM EMPRESA WHERE CODEMPRESA = @EMPRESA")
+        SucDescripcion = Consulta("SELECT RTRIM(DESSUCURSAL) FROM SUCURSAL WHERE CODSUCURSAL = @SUCURSAL AND CODEMPRESA = @EMPRESA")
+        NroSucursal = Consulta("SELECT RTRIM(NUMSUCURSAL) FROM SUCURSAL WHERE CODSUCURSAL = @SUCURSAL AND CODEMPRESA = @EMPRESA")
+        MONEDA1 = Consulta("SELECT RTRIM(NUMMONEDA) FROM MONEDA WHERE PRIORIDAD = 1 AND CODEMPRESA = @EMPRESA")
+        IpMaquina = DireccionEstacion()
+
+        informe.empCodigo = EmpCodigo
+        informe.empDescripcion = EmpDescripcion
+    End Sub
+
+    ''' <summary>
+    ''' Checks a user name (USUARIO.DESUSUARIO, any case) and password (PASSUSUARIO, exact) of a
+    ''' company; on a match gives the user's code and level (NIVELCUENTA: 1 administrator,
+    ''' 2 supervisor, 3 operator).
+    ''' </summary>
+    Public Function ValidarUsuario(ByVal usuario As String, ByVal clave As String, ByVal empresa As Long, _
+                                   ByRef codUsuario As Long, ByRef nivel As Integer) As Boolean
+        Dim dt As New DataTable
+        Dim bd As New BD.ABD
+        Dim cn As SqlConnection = bd.Abrir()
+        Try
+            Using cmd As New SqlCommand("SELECT CODUSUARIO, NIVELCUENTA, PASSUSUARIO FROM USUARIO " & _
+                                        "WHERE UPPER(RTRIM(DESUSUARIO)) = @USUARIO AND CODEMPRESA = @EMPRESA", cn)
+                cmd.Parameters.AddWithValue("@USUARIO", usuario.Trim.ToUpper)
+                cmd.Parameters.AddWithValue("@EMPRESA", empresa)
+                Using da As New SqlDataAdapter(cmd)
+                    da.Fill(dt)
+                End Using
+            End Using
+        Finally
+            bd.Cerrar(cn)
+        End Try
+        For Each fila As DataRow In dt.Rows
+            If Not IsDBNull(fila("PASSUSUARIO")) AndAlso RTrim(CStr(fila("PASSUSUARIO"))) = clave Then
+                codUsuario = CLng(fila("CODUSUARIO"))
+                nivel = If(IsDBNull(fila("NIVELCUENTA")), 0, CInt(fila("NIVELCUENTA")))
+                Return True
+            End If
+        Next
+        Return False
+    End Function
+
+    ''' <summary>A value of appSettings in the program's .config file, or the default when it is missing.</summary>
+    Public Function Configuracion(ByVal clave As String, ByVal predeterminado As String) As String
+        Dim valor As String = ConfigurationManager.AppSettings(clave)
+        If valor Is Nothing OrElse valor.Trim = "" Then Return predeterminado
+        Return valor.Trim
+    End Function
+
+    ' The first column of the first row, as text ("" when there is none), for the session's company and branch.
+    Private Function Consulta(ByVal sql As String) As String
+        Dim bd As New BD.ABD
+        Dim cn As SqlConnection = bd.Abrir()
+        Try
+            Using cmd As New SqlCommand(sql, cn)
+                cmd.Parameters.AddWithValue("@EMPRESA", EmpCodigo)
+                cmd.Parameters.AddWithValue("@SUCURSAL", SucCodigo)
+                Dim valor As Object = cmd.ExecuteScalar()
+                If valor Is Nothing OrElse IsDBNull(valor) Then Return ""
+                Return CStr(valor)
+            End Using
+        Finally
+            bd.Cerrar(cn)
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' This workstation's address as the database server sees it: the local address of a route
+    ''' to the server of the connection string (127.0.0.1 when the server is this machine); the
+    ''' machine's first IPv4 address when the server cannot be resolved.
+    ''' </summary>
+    Public Function DireccionEstacion() As String
+        Try
+            Dim datos As New SqlConnectionStringBuilder(ConfigurationManager.ConnectionStrings(BD.ABD.NombreConexion).ConnectionString)
+            Dim servidor As String = datos.DataSource.Split(","c)(0).Replace("tcp:", "").Split("\"c)(0).Trim
+            If servidor = "." OrElse servidor = "" OrElse servidor.ToLower = "(local)" Then servidor = "127.0.0.1"
+            Dim destino As IPAddress = Array.Find(Dns.GetHostAddresses(servidor), Function(d) d.AddressFamily = AddressFamily.InterNetwork)
+            Using s As New Socket(AddressFamily.InterNetwork, SocketType.Dgram, ProtocolType.Udp)
+                s.Connect(destino, 1433)
+                Return CType(s.LocalEndPoint, IPEndPoint).Address.ToString
+            End Using
+        Catch
+            For Each d As IPAddress In Dns.GetHostAddresses(Dns.GetHostName())
+                If d.AddressFamily = AddressFamily.InterNetwork Then Return d.ToString
+            Next
+            Return "127.0.0.1"
+        End Try
+    End Function
+
+End Module
+
+''' <summary>
+''' The font sizes (points, as text) and colours (Win32 RGB codes) of the screens' controls:
+''' 1 input fields, 2 labels, 3 buttons, 4 check boxes. AsignarEventos (Principal and Paganzas1)
+''' apply them.
+''' </summary>
+Public Module ModPrincipal
+    Public TAMANO1 As String = "8"
+    Public TAMANO2 As String = "8"
+    Public TAMANO3 As String = "8"
+    Public TAMANO4 As String = "8"
+    Public CONCOLOR1 As Long = 0
+    Public CONCOLOR2 As Long = 0
+    Public CONCOLOR3 As Long = 0
+    Public CONCOLOR4 As Long = 0
+End Module
+End Namespace

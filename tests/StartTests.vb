@@ -1,0 +1,112 @@
+Imports System.Reflection
+Imports Prestamos
+
+''' <summary>
+''' The start: the sign-in against USUARIO (right password, wrong one, empty fields), the access
+''' check of a menu handler, and AbreForm making an MDI child. A user of its own (9101, level 2)
+''' signs in to the seeded company 1, branch 1 and system "1" (the defaults of the settings).
+''' </summary>
+Public Class StartTests
+    Implements IDisposable
+
+    Private Const Usuario As Long = 9101
+
+    Public Sub New()
+        Limpiar()
+        Ejecutar("INSERT INTO USUARIO (CODUSUARIO, DESUSUARIO, PASSUSUARIO, NIVELCUENTA, CODEMPRESA) VALUES (@U, 'PRUEBA INICIO', 'Clave9', 2, 1)", "@U", Usuario)
+        Ejecutar("INSERT INTO MODULOUSUARIO (CODUSUARIO, CODMODULO, CODEMPRESA, [SELECT], [INSERT], [UPDATE], [DELETE], [PRINT]) " &
+                 "SELECT @U, CODMODULO, 1, 1, 1, 1, 1, 1 FROM MODULOS WHERE DESMODULO = 'Rubro' AND CODEMPRESA = 1", "@U", Usuario)
+        Principal.UsuCodigo = 0
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Limpiar()
+    End Sub
+
+    Private Shared Sub Limpiar()
+        Ejecutar("DELETE FROM MODULOUSUARIO WHERE CODUSUARIO = @U", "@U", Usuario)
+        Ejecutar("DELETE FROM USUARIO WHERE CODUSUARIO = @U", "@U", Usuario)
+    End Sub
+
+    ' The text the screen's popup shows.
+    Private Shared Function Aviso(ByVal frm As Form) As String
+        Return CObj(frm.Controls("WinPopup1")).WinPopupMensaje
+    End Function
+
+    <Fact>
+    Public Sub RightPasswordOpensTheSession()
+        Using acceso As New Acceso
+            ' The name is matched in any case, the password exactly.
+            Assert.True(acceso.Entrar("prueba inicio", "Clave9"))
+        End Using
+        Assert.Equal(Usuario, Principal.UsuCodigo)
+        Assert.Equal(2, Principal.UsuNivel)
+        Assert.Equal(1L, Principal.EmpCodigo)
+        Assert.Equal(1L, Principal.SucCodigo)
+        Assert.Equal("1", Principal.NumSistemas)
+        Assert.Equal(CStr(Filas("SELECT RTRIM(NOMFANTASIA) FROM EMPRESA WHERE CODEMPRESA = 1").Rows(0)(0)), Principal.EmpDescripcion)
+        Assert.Equal(CStr(Filas("SELECT RTRIM(DESSUCURSAL) FROM SUCURSAL WHERE CODSUCURSAL = 1").Rows(0)(0)), Principal.SucDescripcion)
+        Assert.Equal(CStr(Filas("SELECT RTRIM(NUMMONEDA) FROM MONEDA WHERE PRIORIDAD = 1 AND CODEMPRESA = 1").Rows(0)(0)), Principal.MONEDA1)
+        ' The stand-in runs on this machine, so the server sees the loopback address.
+        Assert.Equal("127.0.0.1", Principal.IpMaquina)
+    End Sub
+
+    <Fact>
+    Public Sub WrongPasswordAndEmptyFieldsAreRefused()
+        Using acceso As New Acceso
+            Assert.False(acceso.Entrar("PRUEBA INICIO", "clave9"))
+            Assert.Equal("Usuario o contraseña incorrectos", Aviso(acceso))
+            Assert.False(acceso.Entrar("  ", "Clave9"))
+            Assert.Equal("Ingrese el usuario", Aviso(acceso))
+            Assert.False(acceso.Entrar("PRUEBA INICIO", ""))
+            Assert.Equal("Ingrese la contraseña", Aviso(acceso))
+        End Using
+        Assert.Equal(0L, Principal.UsuCodigo)
+    End Sub
+
+    <Fact>
+    Public Sub AbreFormMakesAChildOfTheMdiWindow()
+        Using mdi As New Form With {.IsMdiContainer = True}
+            mdi.Show()
+            Dim hijo As New Form
+            Principal.AbreForm(hijo)
+            Assert.Same(mdi, hijo.MdiParent)
+            Assert.Contains(hijo, mdi.MdiChildren)
+            Assert.True(hijo.Visible)
+        End Using
+    End Sub
+
+    <Fact(Skip:="waits for MDIPrestamos.vb, .2-.5 and its Designer in the build")>
+    Public Sub MenuRefusesAModuleTheUserLacks()
+        Using acceso As New Acceso
+            Assert.True(acceso.Entrar("PRUEBA INICIO", "Clave9"))
+        End Using
+        Dim tipo As Type = GetType(Acceso).Assembly.GetType("Prestamos.MDIPrestamos", True)
+        Using mdi As Form = CType(Activator.CreateInstance(tipo), Form)
+            mdi.WindowState = FormWindowState.Normal
+            mdi.Show()
+            ' Informes > Clientes > Registro de Clientes checks "Registro de Clientes", which the user lacks.
+            Dim item As MenuItem = CType(tipo.GetProperty("MenuItem189", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(mdi), MenuItem)
+            Assert.Equal("Registro de Clientes", item.Text)
+            Dim avisos As New List(Of String)
+            Using reloj As New System.Windows.Forms.Timer With {.Interval = 200}
+                ' The refusal is a modal message box ("Acceso Denegado"): note its caption, then close it.
+                AddHandler reloj.Tick, Sub()
+                                           For Each f As Form In Application.OpenForms
+                                               If f IsNot mdi AndAlso f.Modal Then
+                                                   avisos.Add(f.Text)
+                                                   f.Close()
+                                                   Exit For
+                                               End If
+                                           Next
+                                       End Sub
+                reloj.Start()
+                item.PerformClick()
+                reloj.Stop()
+            End Using
+            Assert.Equal({"Control de Acceso"}, avisos)
+            Assert.Empty(mdi.MdiChildren)
+        End Using
+    End Sub
+
+End Class

@@ -5,9 +5,8 @@
 set -euo pipefail
 cd "$(dirname "$0")"
 export MONO_IOMAP=all
-# The program's dates and amounts are day-first Spanish, as on the association's Windows machines.
-export LANG=es_PY.UTF-8
 bash scripts/services.sh start
 dotnet build 021_Prestamos/src/App.vbproj -nologo -v q -clp:ErrorsOnly
+# The program runs with day-first Spanish dates and amounts, as on the association's Windows machines.
 exe=021_Prestamos/src/bin/Debug/net48/Prestamos.exe
-if [ -n "${DISPLAY:-}" ]; then exec mono "$exe"; else exec xvfb-run -a mono "$exe"; fi
+if [ -n "${DISPLAY:-}" ]; then exec env LANG=es_PY.UTF-8 mono "$exe"; else exec env LANG=es_PY.UTF-8 xvfb-run -a mono "$exe"; fi

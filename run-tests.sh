@@ -14,7 +14,7 @@ dotnet stubs/SqlServer/bin/Debug/net10.0/SqlServer.dll --database prestamos_test
 runner="${NUGET_PACKAGES:-$HOME/.nuget/packages}/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"
 log=$(mktemp)
 status=0
-LANG=es_PY.UTF-8 xvfb-run -a mono "$runner" tests/bin/Debug/net48/Tests.dll -noshadow 2>&1 | tee "$log" || status=$?
+LANG=es_PY.UTF-8 timeout 2400 xvfb-run -a mono "$runner" tests/bin/Debug/net48/Tests.dll -noshadow -parallel none 2>&1 | tee "$log" || status=$?
 summary=$(grep -E 'Total: [0-9]+, Errors: [0-9]+, Failed: [0-9]+, Skipped: [0-9]+' "$log" | tail -1)
 rm -f "$log"
 [ -n "$summary" ] || { echo "0 passed, 1 failed"; exit 1; }

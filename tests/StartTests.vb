@@ -76,7 +76,7 @@ Public Class StartTests
         End Using
     End Sub
 
-    <Fact(Skip:="waits for MDIPrestamos.vb, .2-.5 and its Designer in the build")>
+    <Fact>
     Public Sub MenuRefusesAModuleTheUserLacks()
         Using acceso As New Acceso
             Assert.True(acceso.Entrar("PRUEBA INICIO", "Clave9"))

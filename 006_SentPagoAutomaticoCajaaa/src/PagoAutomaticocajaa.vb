@@ -440,7 +440,10 @@ Public Class PagoAutomaticocajaa
                             "', 0, GETDATE(), 0) " & vbCrLf
 
                     'Add Cuenta Corriente
+                    ' CobroAporte writes its UPDATEs into sql; they go into this batch.
+                    sql = ""
                     CobroAporte(CLng(auxCodClienteAux), auxCoutaImporte, fechamovimiento)
+                    auxSql = auxSql & sql
 
                     auxSql = auxSql & " UPDATE PRESTAMOCLIENTE " & vbCrLf
                     auxSql = auxSql & " SET TOTALAPORTE = TOTALAPORTE + " & auxCoutaImporte.ToString.Replace(",", ".") & " " & vbCrLf

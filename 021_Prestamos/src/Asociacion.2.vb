@@ -508,7 +508,7 @@ Partial Public Class Asociacion
         Panel3.Visible = True
     End Sub
 
-    Private Sub cmdUbicacion_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub cmdUbicacion_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdUbicacion.Click
         Panel0.Visible = False
         Panel1.Visible = False
         Panel2.Visible = True

@@ -13,7 +13,7 @@ Partial Public Class Asociacion
 
     ''''''''''' Datos Generales ''''''''''''''''''''
     
-    Private Sub TextBox9_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub TextBox9_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox9.KeyDown
         ' Setting Handled keeps the arrow key from also reaching the control's default handling
         ' once focus has been moved.
         Select Case e.KeyCode
@@ -24,7 +24,7 @@ Partial Public Class Asociacion
         End Select
     End Sub
 
-    Private Sub TextBox10_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub TextBox10_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox10.KeyDown
         Select Case e.KeyCode
             Case Keys.Up
                 TextBox9.Focus() : e.Handled = True
@@ -33,7 +33,7 @@ Partial Public Class Asociacion
         End Select
     End Sub
 
-    Private Sub TextBox11_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub TextBox11_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox11.KeyDown
         Select Case e.KeyCode
             Case Keys.Up
                 TextBox10.Focus() : e.Handled = True
@@ -46,7 +46,7 @@ Partial Public Class Asociacion
     ''' <summary>
     ''' Up from the first date and Down from the third both lead to TextBox5.
     ''' </summary>
-    Private Sub Fecha1_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub Fecha1_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Fecha1.KeyDown
         Select Case e.KeyCode
             Case Keys.Up
                 TextBox5.Focus() : e.Handled = True
@@ -55,7 +55,7 @@ Partial Public Class Asociacion
         End Select
     End Sub
 
-    Private Sub Fecha2_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub Fecha2_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Fecha2.KeyDown
         Select Case e.KeyCode
             Case Keys.Up
                 Fecha1.Focus() : e.Handled = True
@@ -65,7 +65,7 @@ Partial Public Class Asociacion
     End Sub
 
 
-    Private Sub Fecha3_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub Fecha3_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Fecha3.KeyDown
         Select Case e.KeyCode
             Case Keys.Up
                 Fecha2.Focus() : e.Handled = True
@@ -78,7 +78,7 @@ Partial Public Class Asociacion
     ''' <summary>
     ''' This sits between TextBox4 above and TextBox6 below, leading into the location codes.
     ''' </summary>
-    Private Sub TextBox17_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub TextBox17_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox17.KeyDown
         Select Case e.KeyCode
             Case Keys.Up
                 TextBox4.Focus() : e.Handled = True
@@ -92,7 +92,7 @@ Partial Public Class Asociacion
     ''' This field sits between TextBox8 and TextBox9 in the vertical order, so the chain runs
     ''' TextBox8, TextBox12, TextBox9, TextBox10, TextBox11, TextBox4.
     ''' </summary>
-    Private Sub TextBox12_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub TextBox12_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox12.KeyDown
         Select Case e.KeyCode
             Case Keys.Up
                 TextBox8.Focus() : e.Handled = True
@@ -188,7 +188,7 @@ Partial Public Class Asociacion
     ''' The six account fields form a closed ring. Down from TxtConta7 returns to TxtConta2, and Up
     ''' from TxtConta2 goes to TxtConta7.
     ''' </summary>
-    Private Sub TxtConta2_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub TxtConta2_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TxtConta2.KeyDown
         Select Case e.KeyCode
             Case Keys.Up
                 TxtConta7.Focus() : e.Handled = True
@@ -197,7 +197,7 @@ Partial Public Class Asociacion
         End Select
     End Sub
 
-    Private Sub TxtConta3_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub TxtConta3_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TxtConta3.KeyDown
         Select Case e.KeyCode
             Case Keys.Up
                 TxtConta2.Focus() : e.Handled = True
@@ -245,7 +245,7 @@ Partial Public Class Asociacion
     ''' <summary>
     ''' Down from here jumps back to the association code box, TextBox1.
     ''' </summary>
-    Private Sub TextBox20_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub TextBox20_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox20.KeyDown
         Select Case e.KeyCode
             Case Keys.Up
                 TxtConta7.Focus() : e.Handled = True
@@ -291,7 +291,7 @@ Partial Public Class Asociacion
         Principal.Mensaje(Principal.funcion.validacion_codigo_tabla_dependiente(Me.cmdGrabar, Me.TextBox8, Me.Label54, "CODZONA", "ZONA", "DESZONA", "NUMZONA", Principal.EmpCodigo), Nothing)
     End Sub
 
-    Private Sub Fecha1_Validated(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub Fecha1_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Fecha1.Validated
 
         ' The control's own message is shown before any default is applied.
         Principal.Mensaje(Fecha1.Mensaje, Nothing)
@@ -305,11 +305,11 @@ Partial Public Class Asociacion
     ''' <summary>
     ''' Only the control's message is passed on. No default date is set here.
     ''' </summary>
-    Private Sub Fecha2_Validated(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub Fecha2_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Fecha2.Validated
         Principal.Mensaje(Fecha2.Mensaje, Nothing)
     End Sub
 
-    Private Sub Fecha3_Validated(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub Fecha3_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Fecha3.Validated
         Principal.Mensaje(Fecha3.Mensaje, Nothing)
     End Sub
 
@@ -335,7 +335,7 @@ Partial Public Class Asociacion
 
 #Region "PLAN DE CUENTAS"
 
-    Private Sub TxtConta2_Validated(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub TxtConta2_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles TxtConta2.Validated
         ' Tag keeps the key that Validar_Tabla returns for the typed account number in this
         ' company. The description lookup below searches CODPLANCUENTA with that key, not with the
         ' number that was typed.
@@ -357,7 +357,7 @@ Partial Public Class Asociacion
         End If
     End Sub
 
-    Private Sub TxtConta3_Validated(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub TxtConta3_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles TxtConta3.Validated
         TxtConta3.Tag = Principal.funcion.Validar_Tabla("CODPLANCUENTA", "PLANCUENTAS", "NUMPLANCUENTA", TxtConta3.Cuenta, Principal.EmpCodigo)
         If cmdGrabar.Enabled Then
             If TxtConta3.Tag = 0 Then

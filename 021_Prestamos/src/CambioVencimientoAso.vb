@@ -383,7 +383,8 @@ Public Class CambioVencimientoAso
 
                 ' Indexing by fila works only because the table was cleared above, so the row just
                 ' added has index fila.
-                dtDetalle.Rows(fila)("VENCIMIENTO") = dtCuota.Rows(fila)("VENCIMIENTO")
+                ' With the new first due date typed, instalment n falls due n - 1 months after it.
+                dtDetalle.Rows(fila)("VENCIMIENTO") = If(Fecha3.FechaCadena = "", dtCuota.Rows(fila)("VENCIMIENTO"), Fecha3.FechaDate.AddMonths(CInt(dtCuota.Rows(fila)("LIN")) - 1).ToString("dd/MM/yyyy"))
                 dtDetalle.Rows(fila)("AMORTIZACION") = TxtMoneda7.Text
                 dtDetalle.Rows(fila)("INTERES") = TxtMoneda8.Text
                 dtDetalle.Rows(fila)("CUOTA") = TxtMoneda9.Text

@@ -40,13 +40,13 @@ Partial Public Class CancelacionporCuota
         ' passed through TextoSQL.
         DecimalMoneda()
 
-        TxtMoneda1.DataBindings.Add(New Binding("Text", dtDescripcion, "AMORTI"))
+        TxtMoneda1.DataBindings.Add(New Binding("Text", dtDescripcion, "SALDOCAPITAL"))
         TxtMoneda2.DataBindings.Add(New Binding("Text", dtDescripcion, "INTERESMENSUAL"))
-        TxtMoneda3.DataBindings.Add(New Binding("Text", dtDescripcion, "CUOTA"))
+        TxtMoneda3.DataBindings.Add(New Binding("Text", dtDescripcion, "IMPORTECUOTA"))
         TxtMoneda5.DataBindings.Add(New Binding("Text", dtDescripcion, "SALDOINTERES"))
-        ' TxtMoneda3 and TxtMoneda6 both show CUOTA; TxtMoneda18 and TxtMoneda20 both start from
-        ' NUMCUOTA.
-        TxtMoneda6.DataBindings.Add(New Binding("Text", dtDescripcion, "CUOTA"))
+        ' The saved cancellation has no AMORTI/CUOTA/NUMCUOTA columns: capital, the loan's instalment and
+        ' the total are shown; TxtMoneda18/TxtMoneda20 get the instalment range from CargarDetalle.
+        TxtMoneda6.DataBindings.Add(New Binding("Text", dtDescripcion, "SALDOTOTAL"))
         TxtMoneda7.DataBindings.Add(New Binding("Text", dtDescripcion, "INTERESDEVENGADO"))
         TxtMoneda8.DataBindings.Add(New Binding("Text", dtDescripcion, "GASTOS"))
         TxtMoneda9.DataBindings.Add(New Binding("Text", dtDescripcion, "DESCUENTO"))
@@ -56,8 +56,6 @@ Partial Public Class CancelacionporCuota
         TxtMoneda12.DataBindings.Add(New Binding("Text", dtDescripcion, "COTIZACION2"))
         Fecha4.DataBindings.Add(New Binding("Text", dtDescripcion, "FECHAULTPLANILLA"))
         TxtMoneda17.DataBindings.Add(New Binding("Text", dtDescripcion, "PLAZO"))
-        TxtMoneda18.DataBindings.Add(New Binding("Text", dtDescripcion, "NUMCUOTA"))
-        TxtMoneda20.DataBindings.Add(New Binding("Text", dtDescripcion, "NUMCUOTA"))
 
         TxtMoneda1.TextoSQL(TxtMoneda1.Text)
         TxtMoneda2.TextoSQL(TxtMoneda2.Text)
@@ -230,10 +228,11 @@ Partial Public Class CancelacionporCuota
             ' Only TxtMoneda13 is cleared; TxtMoneda14 to TxtMoneda16 keep the last row's amounts.
             TxtMoneda13.Text = "" 'limpia
             ' Overwrites the NUMCUOTA bound earlier, so TxtMoneda18 and TxtMoneda20 end up holding
-            ' the first detail row's MINCUOTA and MAXCUOTA.
-            TxtMoneda18.Text = dataTable.Rows(0).Item("MINCUOTA")
+            ' the lowest and highest instalment number of the detail.
+            If dataTable.Rows.Count = 0 Then Exit Try
+            TxtMoneda18.Text = dataTable.Rows.Cast(Of DataRow).Min(Function(r) CInt(Val(r("NUMCUOTA"))))
             TxtMoneda18.TextoSQL(TxtMoneda18.Text)
-            TxtMoneda20.Text = dataTable.Rows(0).Item("MAXCUOTA")
+            TxtMoneda20.Text = dataTable.Rows.Cast(Of DataRow).Max(Function(r) CInt(Val(r("NUMCUOTA"))))
             TxtMoneda20.TextoSQL(TxtMoneda20.Text)
         Catch ex As Exception
             MsgBox(ex.ToString)

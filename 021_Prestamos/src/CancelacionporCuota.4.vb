@@ -282,14 +282,14 @@ Partial Public Class CancelacionporCuota
         ' in that place.
         DecimalMoneda()
 
-        TxtMoneda1.DataBindings.Add(New Binding("Text", dtDescripcion, "AMORTI"))
+        TxtMoneda1.DataBindings.Add(New Binding("Text", dtDescripcion, "SALDOCAPITAL"))
         TxtMoneda2.DataBindings.Add(New Binding("Text", dtDescripcion, "INTERESMENSUAL"))
-        TxtMoneda3.DataBindings.Add(New Binding("Text", dtDescripcion, "CUOTA"))
+        TxtMoneda3.DataBindings.Add(New Binding("Text", dtDescripcion, "IMPORTECUOTA"))
 
         TxtMoneda5.DataBindings.Add(New Binding("Text", dtDescripcion, "SALDOINTERES"))
-        ' TxtMoneda3 and TxtMoneda6 both show CUOTA, and TxtMoneda18 and TxtMoneda20 both show
-        ' NUMCUOTA.
-        TxtMoneda6.DataBindings.Add(New Binding("Text", dtDescripcion, "CUOTA"))
+        ' The saved cancellation has no AMORTI/CUOTA/NUMCUOTA columns: capital, the loan's instalment and
+        ' the total are shown; TxtMoneda18/TxtMoneda20 get the instalment range from CargarDetalle.
+        TxtMoneda6.DataBindings.Add(New Binding("Text", dtDescripcion, "SALDOTOTAL"))
         TxtMoneda7.DataBindings.Add(New Binding("Text", dtDescripcion, "INTERESDEVENGADO"))
         TxtMoneda8.DataBindings.Add(New Binding("Text", dtDescripcion, "GASTOS"))
         TxtMoneda9.DataBindings.Add(New Binding("Text", dtDescripcion, "DESCUENTO"))
@@ -299,8 +299,6 @@ Partial Public Class CancelacionporCuota
         TxtMoneda12.DataBindings.Add(New Binding("Text", dtDescripcion, "COTIZACION2"))
 
         TxtMoneda17.DataBindings.Add(New Binding("Text", dtDescripcion, "PLAZO"))
-        TxtMoneda18.DataBindings.Add(New Binding("Text", dtDescripcion, "NUMCUOTA"))
-        TxtMoneda20.DataBindings.Add(New Binding("Text", dtDescripcion, "NUMCUOTA"))
 
         ' Every amount bound above is passed through TextoSQL, so a new TxtMoneda binding needs a
         ' matching line here.

@@ -351,5 +351,133 @@ Partial Public Class CancelacionporCuota
         Me.TxtMoneda11.TextoSQL(Me.TxtMoneda11.Text)
 
     End Sub
+    ''' <summary>Quita los enlaces que datosPrestamo y datosPrestamo2 ponen sobre los datos del préstamo.</summary>
+    Private Sub LimpiarDatabindsDatos()
+        Fecha2.DataBindings.Clear()
+        Fecha3.DataBindings.Clear()
+        Fecha4.DataBindings.Clear()
+        TextBox5.DataBindings.Clear()
+        Label13.DataBindings.Clear()
+        TxtMoneda1.DataBindings.Clear()
+        TxtMoneda2.DataBindings.Clear()
+        TxtMoneda3.DataBindings.Clear()
+        TxtMoneda5.DataBindings.Clear()
+        TxtMoneda6.DataBindings.Clear()
+        TxtMoneda17.DataBindings.Clear()
+    End Sub
+
+    ''' <summary>Borra los datos del préstamo elegido y sus cuotas.</summary>
+    Private Sub LimpiarDatosPrestamo()
+        LimpiarDatabindsDatos()
+        Fecha2.ResetText()
+        Fecha3.ResetText()
+        Fecha4.ResetText()
+        TextBox5.Tag = 0
+        TextBox5.Text = ""
+        Label13.Text = ""
+        TxtMoneda1.Text = ""
+        TxtMoneda2.Text = ""
+        TxtMoneda3.Text = ""
+        TxtMoneda5.Text = ""
+        TxtMoneda6.Text = ""
+        TxtMoneda7.Text = ""
+        TxtMoneda10.Text = ""
+        TxtMoneda11.Text = ""
+        TxtMoneda17.Text = ""
+        TxtMoneda18.Text = ""
+        TxtMoneda20.Text = ""
+        If Not dtDetalle Is Nothing Then dtDetalle.Rows.Clear()
+    End Sub
+
+    ''' <summary>Carga en el detalle las cuotas pendientes del préstamo (TextBox8.Tag).</summary>
+    Private Sub cargarCuotas()
+        LlenarCuotas(sentPrestamo.DsDatosDetPrestamoSocio(Val(TextBox8.Tag), " ORDER BY PD.NUMCUOTA"))
+    End Sub
+
+    ''' <summary>Carga en el detalle las cuotas pendientes del préstamo desde la cuota TxtMoneda18 hasta TxtMoneda20.</summary>
+    Private Sub cargarCuotas1()
+        LlenarCuotas(sentPrestamo.DsDatosDetPrestamoSocio(Val(TextBox8.Tag), " AND PD.NUMCUOTA BETWEEN " & CLng(Val(TxtMoneda18.TxtMonedaBase)) & " AND " & CLng(Val(TxtMoneda20.TxtMonedaBase)) & " ORDER BY PD.NUMCUOTA"))
+    End Sub
+
+    Private Sub LlenarCuotas(ByVal cuotas As DataTable)
+        MakeTableDetalle()
+        For Index As Integer = 0 To cuotas.Rows.Count - 1
+            newRow1 = dtDetalle.NewRow()
+            newRow1("LIN") = dtDetalle.Rows.Count + 1
+            For Each columna As String In New String() {"CODPRESTAMO", "NUMPRESTAMO", "NUMCUOTA", "VENCIMIENTO", "ORDENCOMPRANRO", "NUMSOCIO", "SOCIO"}
+                newRow1(columna) = cuotas.Rows(Index).Item(columna)
+            Next
+            TxtMoneda13.Text = cuotas.Rows(Index).Item("AMORTIZACION")
+            TxtMoneda13.TextoSQL(TxtMoneda13.Text)
+            newRow1("AMORTIZACION") = TxtMoneda13.Text
+            TxtMoneda14.Text = cuotas.Rows(Index).Item("INTERES")
+            TxtMoneda14.TextoSQL(TxtMoneda14.Text)
+            newRow1("INTERES") = TxtMoneda14.Text
+            TxtMoneda15.Text = cuotas.Rows(Index).Item("CUOTA")
+            TxtMoneda15.TextoSQL(TxtMoneda15.Text)
+            newRow1("CUOTA") = TxtMoneda15.Text
+            TxtMoneda16.Text = "0"
+            TxtMoneda16.TextoSQL(TxtMoneda16.Text)
+            newRow1("DESCUENTO") = TxtMoneda16.Text
+            dtDetalle.Rows.Add(newRow1)
+        Next
+        TxtMoneda13.Text = ""
+        dgDetalle.DataSource = dtDetalle
+    End Sub
+
+    ''' <summary>Muestra u oculta el panel con las cuotas que se cancelan.</summary>
+    Private Sub cmdCuotas_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdCuotas.Click
+        Panel1.Visible = Not Panel1.Visible
+    End Sub
+
+    ' "Nuevo" y "Ultimo" (lo que se hace después de grabar) se excluyen: siempre queda uno marcado.
+    Private Sub CheckBox1_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles CheckBox1.CheckedChanged
+        CheckBox2.Checked = Not CheckBox1.Checked
+    End Sub
+
+    Private Sub CheckBox2_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles CheckBox2.CheckedChanged
+        CheckBox1.Checked = Not CheckBox2.Checked
+    End Sub
+
+    Private Sub Cuotas_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TxtMoneda18.KeyPress, TxtMoneda20.KeyPress
+        If e.KeyChar = Chr(13) Then
+            e.Handled = True
+            If sender Is TxtMoneda18 Then TxtMoneda20.Focus() Else TxtMoneda8.Focus()
+        ElseIf Not Char.IsDigit(e.KeyChar) And Not Char.IsControl(e.KeyChar) Then
+            e.Handled = True
+        End If
+    End Sub
+
+    Private Sub Cuotas_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TxtMoneda18.KeyDown, TxtMoneda20.KeyDown
+        Select Case e.KeyCode
+            Case Keys.Up
+                If sender Is TxtMoneda18 Then TextBox8.Focus() Else TxtMoneda18.Focus()
+            Case Keys.Down
+                If sender Is TxtMoneda18 Then TxtMoneda20.Focus() Else TxtMoneda8.Focus()
+        End Select
+    End Sub
+
+    ''' <summary>Con el rango de cuotas completo, carga los saldos y las cuotas de ese rango del préstamo.</summary>
+    Private Sub TxtMoneda20_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles TxtMoneda20.Validated
+        If cmdGrabar.Enabled = False Or Val(TextBox8.Tag) = 0 Or TextBox8.Text.Trim = "" Then Exit Sub
+        Dim desde As Integer = CInt(Val(TxtMoneda18.TxtMonedaBase))
+        Dim hasta As Integer = CInt(Val(TxtMoneda20.TxtMonedaBase))
+        If desde = 0 Or hasta = 0 Then Exit Sub
+        If hasta < desde Then
+            Mensaje("La cuota hasta no puede ser menor a la cuota desde", Nothing)
+            TxtMoneda20.Focus()
+            Exit Sub
+        End If
+        datosPrestamo2(Val(TextBox8.Tag), desde, hasta)
+    End Sub
+
+    ''' <summary>Un cambio en saldos o en la fecha de la última planilla rehace los totales del préstamo cargado.</summary>
+    Private Sub Saldos_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles TxtMoneda1.Validated, TxtMoneda5.Validated, Fecha4.Validated
+        If sender Is Fecha4 Then Mensaje(Fecha4.Mensaje, Nothing)
+        If cmdGrabar.Enabled = True And Val(TextBox8.Tag) <> 0 And TextBox8.Text.Trim <> "" Then
+            totales(Val(TextBox8.Tag))
+        End If
+    End Sub
+
 End Class
 End Namespace

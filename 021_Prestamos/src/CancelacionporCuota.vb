@@ -36,7 +36,8 @@ Partial Public Class CancelacionporCuota
     Friend WithEvents Label16 As System.Windows.Forms.Label
     Friend WithEvents TopLeftColor As LaMarvin.Windows.Forms.ColorPicker
 
-    Dim sentCobro As New SentCobroporCuota.CobroCuota
+    Dim sentCobro As New SentCobro.Cobro
+    Dim nomImpresora As String = ""
     Dim sentPrestamo As New SentPrestamo.Prestamo
     Dim CargarDatos As Boolean = True
     ''' <summary>

@@ -1,6 +1,6 @@
 Imports System.Data.SqlClient
 
-Imports Interop.MSComctlLib
+
 Imports Reportes
 
 Imports sentCliente

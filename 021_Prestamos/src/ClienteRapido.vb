@@ -1562,7 +1562,8 @@ Partial Public Class ClienteRapido
         Me.Controls.Add(Me.Panel4)
         Me.Controls.Add(Me.Panel5)
         Me.Controls.Add(Me.Panel1)
-        Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
+        ' The sources hold no resources of this form (no .resx), so the window's icon is left out:
+        ' Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
         Me.KeyPreview = True
         Me.Name = "ClienteRapido"
         Me.ShowInTaskbar = False

@@ -19,7 +19,7 @@ Partial Public Class Codeudor
         ' dtDescripcion must already hold a table here, because its rows are cleared before the
         ' variable is pointed at the new table.
         dtDescripcion.Rows.Clear()
-        dtDescripcion = DsRecorrerDescripcion(parametro)
+        dtDescripcion = sentCodeudor.DsRecorrerDescripcion(parametro)
         ' When TextBox1.Tag is 0 nothing is bound and Panel6 and its labels keep whatever they
         ' showed before.
         If Not TextBox1.Tag = 0 Then
@@ -40,7 +40,9 @@ Partial Public Class Codeudor
             TextBox9.DataBindings.Add(New Binding("Text", dtDescripcion, "NUMCIVIL"))
             Label22.DataBindings.Add(New Binding("Text", dtDescripcion, "DESCIVIL"))
 
-            CheckBox1.DataBindings.Add(New Binding("Checked", dtDescripcion, "ACTIVO"))
+            CheckBox1.DataBindings.Add(New Binding("Tag", dtDescripcion, "ACTIVO"))
+            ' ACTIVO is text here and blank when NULL, which a Checked binding cannot read.
+            CheckBox1.Checked = CStr(CheckBox1.Tag).Trim = "True" Or CStr(CheckBox1.Tag).Trim = "1"
 
             TextBox17.DataBindings.Add(New Binding("Text", dtDescripcion, "DIRECCION"))
             TextBox7.DataBindings.Add(New Binding("Text", dtDescripcion, "TELEFONO"))
@@ -169,7 +171,7 @@ Partial Public Class Codeudor
         End If
     End Sub
 
-    Private Sub Fecha1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub Fecha1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles Fecha1.KeyPress
         Dim KeyAscii As Short = CShort(Asc(e.KeyChar))
         If InStr(StringCadena, Chr(KeyAscii)) = 0 Then
             KeyAscii = 0
@@ -309,7 +311,7 @@ Partial Public Class Codeudor
         End If
     End Sub
 
-    Private Sub TextBox17_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub TextBox17_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextBox17.KeyPress
         Dim KeyAscii As Short = CShort(Asc(e.KeyChar))
         If InStr(StringCadena, Chr(KeyAscii)) = 0 Then
             KeyAscii = 0
@@ -427,7 +429,7 @@ Partial Public Class Codeudor
         End If
     End Sub
 
-    Private Sub TxtMoneda1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub TxtMoneda1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TxtMoneda1.KeyPress
         Dim KeyAscii As Short = CShort(Asc(e.KeyChar))
         If InStr(StringCadena, Chr(KeyAscii)) = 0 Then
             KeyAscii = 0

@@ -1574,7 +1574,8 @@ Partial Public Class Codeudor
         Me.Controls.Add(Me.Panel5)
         Me.Controls.Add(Me.Panel1)
         Me.Controls.Add(Me.Panel0)
-        Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
+        ' The sources hold no resources of this form (no .resx), so the window's icon is left out:
+        ' Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
         Me.KeyPreview = True
         Me.Name = "Codeudor"
         Me.ShowInTaskbar = False

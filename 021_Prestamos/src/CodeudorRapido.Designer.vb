@@ -1511,7 +1511,8 @@ Partial Public Class CodeudorRapido
         Me.Controls.Add(Me.Panel2)
         Me.Controls.Add(Me.Panel1)
         Me.Controls.Add(Me.Panel5)
-        Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
+        ' The sources hold no resources of this form (no .resx), so the window's icon is left out:
+        ' Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
         Me.KeyPreview = True
         Me.Name = "CodeudorRapido"
         Me.ShowInTaskbar = False

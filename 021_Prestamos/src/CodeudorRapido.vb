@@ -33,7 +33,9 @@ Partial Public Class CodeudorRapido
             TextBox9.DataBindings.Add(New Binding("Tag", dtDescripcion, "CODCIVIL"))
             TextBox9.DataBindings.Add(New Binding("Text", dtDescripcion, "NUMCIVIL"))
             Label22.DataBindings.Add(New Binding("Text", dtDescripcion, "DESCIVIL"))
-            CheckBox1.DataBindings.Add(New Binding("Checked", dtDescripcion, "ACTIVO"))
+            CheckBox1.DataBindings.Add(New Binding("Tag", dtDescripcion, "ACTIVO"))
+            ' ACTIVO is text here and blank when NULL, which a Checked binding cannot read.
+            CheckBox1.Checked = CStr(CheckBox1.Tag).Trim = "True" Or CStr(CheckBox1.Tag).Trim = "1"
             TextBox17.DataBindings.Add(New Binding("Text", dtDescripcion, "DIRECCION"))
             TextBox7.DataBindings.Add(New Binding("Text", dtDescripcion, "TELEFONO"))
             TextBox13.DataBindings.Add(New Binding("Text", dtDescripcion, "TITULO"))

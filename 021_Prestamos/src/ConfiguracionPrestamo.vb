@@ -122,6 +122,19 @@ Partial Public Class ConfiguracionPrestamo
     Private dtCargarCiudad As DataTable
     Private Color1 As String
     Private Color2 As String
+    Private nomImpresora As String = ""
+
+    ''' <summary>
+    ''' Quita los enlaces que AsignarDataBinds pone en el formulario y en sus campos.
+    ''' </summary>
+    Private Sub LimpiarDatabinds()
+        Me.DataBindings.Clear()
+        For Each c As Control In New Control() {TxtMoneda1, TxtMoneda2, TextBox1, TxtConta1, TxtConta2, TxtConta3, TxtConta4, TxtConta5, TxtConta6, TxtConta7, TxtConta8, _
+                TextBox2, TextBox3, TextBox4, TextBox5, TextBox6, TextBox7, TextBox8, TextBox9, TextBox10, Fecha1, _
+                Label6, Label8, Label10, Label12, Label14, Label16, Label18, Label20, Label22, Label25, Label27, Label29, Label31, Label33, Label35, Label37, Label40}
+            c.DataBindings.Clear()
+        Next
+    End Sub
 
 End Class
 End Namespace

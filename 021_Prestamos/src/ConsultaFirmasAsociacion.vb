@@ -298,7 +298,7 @@ Public Class ConsultaFirmasAsociacion
                 If Not PictureBox1.Image Is Nothing Then
                     ' The file name is nombre plus the 0-based row index. Loading again with the
                     ' same nombre overwrites the earlier files.
-                    Me.direccionImagen = "C:\WINDOWS\Temp\" & nombre & "" & CStr(i) & ".jpg"
+                    Me.direccionImagen = IO.Path.GetTempPath() & nombre & "" & CStr(i) & ".jpg"
                     Me.direccionTemporal = direccionImagen
                     PictureBox1.Image.Save(direccionImagen)
                 End If

@@ -32,7 +32,7 @@ Partial Public Class ConsultaPrestamosPersonales
         Dim dt As New DataTable
         ' This is the number of grace days before late interest and penalty start.
         dMor = funcion.Validar_Tabla("DIASDEGRACIA", "PRESTAMOCONFIGURACION", "CODEMPRESA = " & EmpCodigo & "--", "", "")
-        Pun = funcion.Descripcion_Tabla("''), (PORMORATORIO", "PRESTAMOCABECERA", "CODPRESTAMO", Val(TextBox6.Tag), EmpCodigo)
+        Pun = Val(funcion.Descripcion_Tabla("ISNULL(PORMORATORIO, 0)", "PRESTAMOCABECERA", "CODPRESTAMO", Val(TextBox6.Tag), EmpCodigo))
         ' The rate is stored as a percentage and is turned into a fraction here, so 6 becomes
         ' 0.06. A zero or negative rate is left as it is and gives no positive penalty.
         If Pun > 0 Then Pun = Pun / 100

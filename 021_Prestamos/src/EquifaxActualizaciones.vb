@@ -647,7 +647,7 @@ Public Class EquifaxActualizaciones
             Label3.Visible = True
 
             'Pongo el contador de la tabla en cero
-            Cont = 0
+            Cont = filas
 
             Me.DataGrid1.DataSource = dt
 

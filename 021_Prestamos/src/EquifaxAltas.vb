@@ -680,7 +680,7 @@ Public Class EquifaxAltas
             oExcel.Visible = True
             Label3.Text = "0"
             Label3.Visible = True
-            Cont = 0
+            Cont = rows
 
             DataGrid1.DataSource = dt
             Cursor = Cursors.WaitCursor

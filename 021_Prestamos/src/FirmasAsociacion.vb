@@ -955,6 +955,24 @@ Public Class FirmasAsociacion
     End Sub
 
     ''' <summary>
+    ''' Pide el archivo de la imagen de la firma de la asociación (código y descripción en el título).
+    ''' Al elegirlo deja la imagen en imagen y su ruta en direccion (de donde MakeDataset lee los bytes);
+    ''' la imagen se lee por copia para no bloquear el archivo.
+    ''' </summary>
+    Private Sub MostrarImagen(ByVal colorArriba As Color, ByVal colorAbajo As Color, ByVal tituloCodigo As String, ByVal tituloDescripcion As String, _
+            ByVal codigo As String, ByVal descripcion As String, ByRef imagen As Image, ByRef direccion As String)
+        Using dlg As New OpenFileDialog
+            dlg.Title = tituloCodigo & ": " & codigo & "   " & tituloDescripcion & ": " & descripcion
+            dlg.Filter = "Imágenes|*.jpg;*.jpeg;*.bmp;*.gif;*.png|Todos|*.*"
+            If direccion <> "" Then dlg.FileName = direccion
+            If dlg.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
+                imagen = Image.FromStream(New MemoryStream(File.ReadAllBytes(dlg.FileName)))
+                direccion = dlg.FileName
+            End If
+        End Using
+    End Sub
+
+    ''' <summary>
     ''' Rebuilds dtDetalle from the stored detail of the code in TextBox4.Tag. Each image is
     ''' decoded, saved to a temporary file and appended through MakeDataset, which relies on linea
     ''' being -1. Finally always shows the grid and clears the entry fields, even after an error.
@@ -984,8 +1002,8 @@ Public Class FirmasAsociacion
 
                 If Not PictureBox1.Image Is Nothing Then
                     ' The name joins the association number and the row index: number "15" and row
-                    ' 2 give "C:\WINDOWS\Temp\152.jpg".
-                    direccionImagen = "C:\WINDOWS\Temp\" & TextBox1.Text & "" & i & ".jpg"
+                    ' 2 give "152.jpg" in the temporary folder.
+                    direccionImagen = IO.Path.GetTempPath() & TextBox1.Text & "" & i & ".jpg"
                     direccionTemporal = direccionImagen
                     PictureBox1.Image.Save(direccionImagen)
                 End If
@@ -1096,6 +1114,8 @@ Public Class FirmasAsociacion
         MakeStyle()
 
         If dtDetalle.Rows.Count <> 0 Then
+            ' Binding again after MakeStyle replaced the style, so the grid lays out the rows anew.
+            dgDetalle.DataSource = Nothing
             dgDetalle.DataSource = dtDetalle
             Dim y As Integer = dtDetalle.Rows.Count - 1
             Dim x As New DataGridCell(y, 0)
@@ -1133,7 +1153,7 @@ Public Class FirmasAsociacion
                     If Not PictureBox1.Image Is Nothing Then
                         ' This temporary name comes from the association description, unlike the
                         ' one in CargarDetalle, and is not added to graficos.
-                        direccionImagen = "C:\WINDOWS\Temp\" & Label2.Text.Trim & ".jpg"
+                        direccionImagen = IO.Path.GetTempPath() & Label2.Text.Trim & ".jpg"
                         direccionTemporal = direccionImagen
                         PictureBox1.Image.Save(direccionImagen)
                     End If

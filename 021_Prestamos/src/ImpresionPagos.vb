@@ -13,6 +13,7 @@ Public Class ImpresionPagos
     Dim canDecimales As Long
     Dim Color1, Color2 As String
     Dim comprobanteFactura As String
+    Dim nomImpresora As String = ""
 
     Public Sub New()
         MyBase.New()

@@ -505,7 +505,7 @@ Partial Public Class IngresoASO
 
     End Sub
 
-    Private Sub TextBox7_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub TextBox7_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox7.TextChanged
 
     End Sub
 

@@ -6,7 +6,7 @@ Partial Public Class IngresoASO
 
 #End Region
 
-    Private objFuncion As Funcion.Funcion
+    Private objFuncion As New Funcion.Funcion
 
     Private Sub TextBox12_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox12.KeyDown
         Select Case e.KeyCode
@@ -100,7 +100,7 @@ Partial Public Class IngresoASO
         ' a number was typed.
         If TextBox14.Text <> "" Then Call DatosSeguro(CLng(TextBox14.Tag), Fecha1.FechaCadena, CStr(TextBox2.Tag))
     End Sub
-    Private Sub TextBox15_Validated(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub TextBox15_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox15.Validated
         TextBox15.Tag = objFuncion.ExecuteScalar("SELECT ISNULL(CODEVENTO, 0) AS CODEVENTO FROM EVENTOSOCIAL WHERE NUMEVENTO = '" & Replace(TextBox15.Text.Trim, "'", "''") & "' ")
         If TextBox15.Text <> "" Then Call DatosEvento(CLng(TextBox15.Tag), CStr(TextBox2.Tag))
     End Sub
@@ -118,7 +118,7 @@ Partial Public Class IngresoASO
 
         End Select
     End Sub
-    Private Sub TextBox15_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub TextBox15_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox15.KeyDown
         Select Case e.KeyCode
 
             Case Keys.Up
@@ -166,7 +166,7 @@ Partial Public Class IngresoASO
 
     End Sub
 
-    Private Sub TextBox15_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub TextBox15_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextBox15.KeyPress
         Dim KeyAscii As Short = CShort(Asc(e.KeyChar))
         Dim sInValidChars As String
         sInValidChars = "0123456789" & Chr(8) & Chr(13) & "*"
@@ -195,7 +195,7 @@ Partial Public Class IngresoASO
         If KeyAscii = 0 Then e.Handled = True
     End Sub
 
-    Private Sub Button2_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub Button2_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdaceptarSeguro.Click
         TxtMoneda5.Text = TxtMoneda14.Text
         ' The insurance code is looked up again from the text, not taken from TextBox14.Tag.
         CODSEGURO = objFuncion.ExecuteScalar("SELECT ISNULL(CODSEGURO, 0) AS CODSEGURO FROM SEGURO WHERE NUMSEGURO = '" & Replace(TextBox14.Text.Trim, "'", "''") & "' ")
@@ -207,7 +207,7 @@ Partial Public Class IngresoASO
         Panel5.Visible = False
     End Sub
 
-    Private Sub Button4_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub Button4_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdaceptarEvento.Click
         TxtMoneda5.Text = TxtMoneda15.Text
         ' CODEVENTO comes from the Tag, which is set by the validation lookup or the '*' search,
         ' so one of those must run first.
@@ -219,14 +219,14 @@ Partial Public Class IngresoASO
         Panel6.Visible = False
     End Sub
 
-    Private Sub Button1_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub Button1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdCancelarSeguro.Click
         Call Mensaje("Registro no fue actualizado", WinPopup1)
         TextBox14.Text = ""
         TxtMoneda14.Text = ""
         Panel5.Visible = False
     End Sub
 
-    Private Sub Button3_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub Button3_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdCancelarEvento.Click
         Call Mensaje("Registro no fue actualizado", WinPopup1)
         TextBox15.Text = ""
         TxtMoneda15.Text = ""
@@ -245,7 +245,7 @@ Partial Public Class IngresoASO
 
         End Select
     End Sub
-    Private Sub TxtMoneda15_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub TxtMoneda15_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TxtMoneda15.KeyDown
         Select Case e.KeyCode
 
             Case Keys.Up
@@ -268,7 +268,7 @@ Partial Public Class IngresoASO
             e.Handled = True
         End If
     End Sub
-    Private Sub TxtMoneda15_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub TxtMoneda15_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TxtMoneda15.KeyPress
         Dim KeyAscii As Short = CShort(Asc(e.KeyChar))
         If KeyAscii = 13 Then
             ' Enter jumps straight to the event accept button.
@@ -291,7 +291,7 @@ Partial Public Class IngresoASO
         cmdCheque.Focus()
     End Sub
 
-    Private Sub TxtMoneda17_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub TxtMoneda17_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TxtMoneda17.KeyPress
         Dim KeyAscii As Short = CShort(Asc(e.KeyChar))
         If KeyAscii = 13 Then
             cmdaceptar.Focus()
@@ -301,7 +301,7 @@ Partial Public Class IngresoASO
         End If
     End Sub
 
-    Private Sub TxtMoneda17_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub TxtMoneda17_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TxtMoneda17.KeyDown
         Select Case e.KeyCode
 
             Case Keys.Up
@@ -314,7 +314,7 @@ Partial Public Class IngresoASO
         End Select
     End Sub
 
-    Private Sub TxtMoneda17_Validated(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub TxtMoneda17_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles TxtMoneda17.Validated
         ' Equal values pass, so a range of a single instalment is accepted. CDec needs both boxes
         ' to hold a number.
         If CDec(TxtMoneda17.Text.Trim) < CDec(TxtMoneda16.Text.Trim) Then
@@ -324,7 +324,7 @@ Partial Public Class IngresoASO
         End If
     End Sub
 
-    Private Sub TxtMoneda16_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub TxtMoneda16_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TxtMoneda16.KeyDown
         Select Case e.KeyCode
 
             Case Keys.Up
@@ -337,7 +337,7 @@ Partial Public Class IngresoASO
         End Select
     End Sub
 
-    Private Sub TxtMoneda16_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub TxtMoneda16_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TxtMoneda16.KeyPress
         Dim KeyAscii As Short = CShort(Asc(e.KeyChar))
         ' Enter moves from "Desde" to "Hasta".
         If KeyAscii = 13 Then
@@ -348,7 +348,7 @@ Partial Public Class IngresoASO
         End If
     End Sub
 
-    Private Sub TxtMoneda16_Validated(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub TxtMoneda16_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles TxtMoneda16.Validated
         ' This is the same rule checked from the "Desde" side, so whichever box is left last still
         ' sees the comparison.
         If CDec(TxtMoneda16.Text.Trim) > CDec(TxtMoneda17.Text.Trim) Then
@@ -357,7 +357,7 @@ Partial Public Class IngresoASO
         End If
     End Sub
 
-    Private Sub TxtMoneda17_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub TxtMoneda17_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TxtMoneda17.TextChanged
 
     End Sub
 End Class

@@ -371,7 +371,7 @@ Public Class IngresoCheque
 
     Private Sub TextBox1_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox1.Validated
         Call Mensaje(funcion.validacion_codigo_tabla_dependiente_Usuario(Me.cmdAceptar, Me.TextBox1, Me.Label4, "CODBANCO", "BANCO", "DESBANCO", "NUMBANCO", EmpCodigo, _
-                                                               CodUsuario), WinPopup1)
+                                                               UsuCodigo), WinPopup1)
         Me.TextBox2.Text = ""
         Me.TextBox2.Tag = 0
         Me.Fecha1.Text = Today.ToShortDateString

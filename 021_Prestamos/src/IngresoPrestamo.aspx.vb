@@ -121,6 +121,7 @@ Partial Public Class IngresoPrestamo
     Public modificar As Integer
     Public codCliente As Long
     Public codMoneda As Long
+    Public codcomprobante, codconcepto As Long
     Public canDecimales As Integer
     ''' <summary>
     ''' These tables start as Nothing and stay that way until the caller assigns them.

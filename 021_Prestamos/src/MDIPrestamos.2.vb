@@ -87,6 +87,84 @@ Partial Public Class MDIPrestamos
         End If
     End Sub
 
+    Private Sub MenuItem113_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem113.Click
+        Dim frmAsociacion As New Asociacion
+        ModuloCodigo = "Asociación" 'tabla de modulos 
+        If sentFuncion.Entrar_OpciondeMenu(UsuCodigo, ModuloCodigo, EmpCodigo, NumSistemas) = 0 Then
+            MsgBox("Acceso Denegado", MsgBoxStyle.Critical, "Control de Acceso")
+        Else
+            AbreForm(frmAsociacion)
+            If sentFuncion.Otorgarpermisos_sin_reporte(ModuloCodigo, NumSistemas, UsuCodigo, "MODULOS", "USUARIO", "SISTEMAS", "MODULOUSUARIO", frmAsociacion.cmdAnterior, frmAsociacion.cmdPrimero, frmAsociacion.cmdSiguiente, frmAsociacion.cmdUltimo, frmAsociacion.cmdEliminar, frmAsociacion.cmdBuscar, frmAsociacion.cmdNuevo, frmAsociacion.cmdModificar, EmpCodigo) = False Then
+                MsgBox("Usuario no tiene Permiso", MsgBoxStyle.Information, "Error")
+            End If
+        End If
+    End Sub
+
+    Private Sub MenuItem114_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem114.Click
+        Dim frmFirmas As New FirmasAsociacion
+        ModuloCodigo = "Firmas de Asociación" 'tabla de modulos 
+        If sentFuncion.Entrar_OpciondeMenu(UsuCodigo, ModuloCodigo, EmpCodigo, NumSistemas) = 0 Then
+            MsgBox("Acceso Denegado", MsgBoxStyle.Critical, "Control de Acceso")
+        Else
+            AbreForm(frmFirmas)
+            If sentFuncion.Otorgarpermisos_sin_reporte(ModuloCodigo, NumSistemas, UsuCodigo, "MODULOS", "USUARIO", "SISTEMAS", "MODULOUSUARIO", frmFirmas.cmdAnterior, frmFirmas.cmdPrimero, frmFirmas.cmdSiguiente, frmFirmas.cmdUltimo, frmFirmas.cmdEliminar, frmFirmas.cmdBuscar, frmFirmas.cmdNuevo, frmFirmas.cmdModificar, EmpCodigo) = False Then
+                MsgBox("Usuario no tiene Permiso", MsgBoxStyle.Information, "Error")
+            End If
+        End If
+    End Sub
+
+    Private Sub MenuItem115_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem115.Click
+        Dim frmContrato As New Contrato
+        ModuloCodigo = "Contrato" 'tabla de modulos 
+        If sentFuncion.Entrar_OpciondeMenu(UsuCodigo, ModuloCodigo, EmpCodigo, NumSistemas) = 0 Then
+            MsgBox("Acceso Denegado", MsgBoxStyle.Critical, "Control de Acceso")
+        Else
+            AbreForm(frmContrato)
+            If sentFuncion.Otorgarpermisos_sin_reporte(ModuloCodigo, NumSistemas, UsuCodigo, "MODULOS", "USUARIO", "SISTEMAS", "MODULOUSUARIO", frmContrato.cmdAnterior, frmContrato.cmdPrimero, frmContrato.cmdSiguiente, frmContrato.cmdUltimo, frmContrato.cmdEliminar, frmContrato.cmdBuscar, frmContrato.cmdNuevo, frmContrato.cmdModificar, EmpCodigo) = False Then
+                MsgBox("Usuario no tiene Permiso", MsgBoxStyle.Information, "Error")
+            End If
+        End If
+    End Sub
+
+    Private Sub MenuItem116_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem116.Click
+        Dim frmTipoCredito As New TipoCredito
+        ModuloCodigo = "Tipo de Crédito" 'tabla de modulos 
+        If sentFuncion.Entrar_OpciondeMenu(UsuCodigo, ModuloCodigo, EmpCodigo, NumSistemas) = 0 Then
+            MsgBox("Acceso Denegado", MsgBoxStyle.Critical, "Control de Acceso")
+        Else
+            AbreForm(frmTipoCredito)
+            If sentFuncion.Otorgarpermisos_sin_reporte(ModuloCodigo, NumSistemas, UsuCodigo, "MODULOS", "USUARIO", "SISTEMAS", "MODULOUSUARIO", frmTipoCredito.cmdAnterior, frmTipoCredito.cmdPrimero, frmTipoCredito.cmdSiguiente, frmTipoCredito.cmdUltimo, frmTipoCredito.cmdEliminar, frmTipoCredito.cmdBuscar, frmTipoCredito.cmdNuevo, frmTipoCredito.cmdModificar, EmpCodigo) = False Then
+                MsgBox("Usuario no tiene Permiso", MsgBoxStyle.Information, "Error")
+            End If
+        End If
+    End Sub
+
+    Private Sub MenuItem40_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem40.Click
+        Dim frmCliente As New Cliente
+        ModuloCodigo = "Socios" 'tabla de modulos 
+        If sentFuncion.Entrar_OpciondeMenu(UsuCodigo, ModuloCodigo, EmpCodigo, NumSistemas) = 0 Then
+            MsgBox("Acceso Denegado", MsgBoxStyle.Critical, "Control de Acceso")
+        Else
+            AbreForm(frmCliente)
+            If sentFuncion.Otorgarpermisos_sin_reporte(ModuloCodigo, NumSistemas, UsuCodigo, "MODULOS", "USUARIO", "SISTEMAS", "MODULOUSUARIO", frmCliente.cmdAnterior, frmCliente.cmdPrimero, frmCliente.cmdSiguiente, frmCliente.cmdUltimo, frmCliente.cmdEliminar, frmCliente.cmdBuscar, frmCliente.cmdNuevo, frmCliente.cmdModificar, EmpCodigo) = False Then
+                MsgBox("Usuario no tiene Permiso", MsgBoxStyle.Information, "Error")
+            End If
+        End If
+    End Sub
+
+    Private Sub MenuItem41_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem41.Click
+        Dim frmCodeudor As New Codeudor
+        ModuloCodigo = "Codeudor" 'tabla de modulos 
+        If sentFuncion.Entrar_OpciondeMenu(UsuCodigo, ModuloCodigo, EmpCodigo, NumSistemas) = 0 Then
+            MsgBox("Acceso Denegado", MsgBoxStyle.Critical, "Control de Acceso")
+        Else
+            AbreForm(frmCodeudor)
+            If sentFuncion.Otorgarpermisos_sin_reporte(ModuloCodigo, NumSistemas, UsuCodigo, "MODULOS", "USUARIO", "SISTEMAS", "MODULOUSUARIO", frmCodeudor.cmdAnterior, frmCodeudor.cmdPrimero, frmCodeudor.cmdSiguiente, frmCodeudor.cmdUltimo, frmCodeudor.cmdEliminar, frmCodeudor.cmdBuscar, frmCodeudor.cmdNuevo, frmCodeudor.cmdModificar, EmpCodigo) = False Then
+                MsgBox("Usuario no tiene Permiso", MsgBoxStyle.Information, "Error")
+            End If
+        End If
+    End Sub
+
     Private Sub MenuItem123_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem1.Click
         Dim frm As New Aporte
 

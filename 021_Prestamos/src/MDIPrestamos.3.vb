@@ -279,6 +279,40 @@ Partial Public Class MDIPrestamos
         End If
     End Sub
 
+    Private Sub MenuItem119_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem119.Click
+        Dim nAquiPago As New LevantaAquiPago
+        ModuloCodigo = "Levantar Aqui Pago"
+        If sentFuncion.Entrar_OpciondeMenu(UsuCodigo, ModuloCodigo, EmpCodigo, NumSistemas) = False Then
+            MsgBox("Acceso Denegado", MsgBoxStyle.Critical + MsgBoxStyle.OKOnly, "Control de Acceso")
+        Else
+            AbreForm(nAquiPago)
+            If sentFuncion.Otorgarpermisos_reportes _
+                (ModuloCodigo, NumSistemas, UsuCodigo, _
+                         "MODULOS", "USUARIO", "SISTEMAS", "MODULOUSUARIO", _
+                      nAquiPago.cmdMostrar, EmpCodigo) = False Then
+                MsgBox("Usuario no tiene Permiso", MsgBoxStyle.Information + MsgBoxStyle.OKOnly, "Error")
+                Exit Sub
+            End If
+        End If
+    End Sub
+
+    Private Sub MenuItem120_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem120.Click
+        Dim nAquiPagoMov As New LevantaAquiPagoMovimiento
+        ModuloCodigo = "Levantar Aqui Pago Movimiento"
+        If sentFuncion.Entrar_OpciondeMenu(UsuCodigo, ModuloCodigo, EmpCodigo, NumSistemas) = False Then
+            MsgBox("Acceso Denegado", MsgBoxStyle.Critical + MsgBoxStyle.OKOnly, "Control de Acceso")
+        Else
+            AbreForm(nAquiPagoMov)
+            If sentFuncion.Otorgarpermisos_reportes _
+                (ModuloCodigo, NumSistemas, UsuCodigo, _
+                         "MODULOS", "USUARIO", "SISTEMAS", "MODULOUSUARIO", _
+                      nAquiPagoMov.cmdMostrar, EmpCodigo) = False Then
+                MsgBox("Usuario no tiene Permiso", MsgBoxStyle.Information + MsgBoxStyle.OKOnly, "Error")
+                Exit Sub
+            End If
+        End If
+    End Sub
+
     Private Sub MenuItem156_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem156.Click
 
     End Sub

@@ -334,5 +334,85 @@ Partial Public Class MDIPrestamos
         End If
     End Sub
 
+    ' Loan screens: association and client loans, cancellations, promissory notes and loan queries.
+    Private Sub MenuItem90_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem90.Click
+        AbreMantenimiento(New Prestamo, "Préstamo")
+    End Sub
+
+    Private Sub MenuItem91_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem91.Click
+        AbreMantenimiento(New PrestamoCliente, "Préstamo - Socio")
+    End Sub
+
+    Private Sub MenuItem92_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem92.Click
+        AbreMantenimiento(New PrestamoCliente_ALLAVEX, "Préstamo - Cliente")
+    End Sub
+
+    Private Sub MenuItem93_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem93.Click
+        AbreMantenimiento(New PrestamoCancelacion, "Cancelación de Préstamos Personales")
+    End Sub
+
+    Private Sub MenuItem94_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem94.Click
+        AbreMantenimiento(New CancelacionporCuota, "Cancelacion por Cuota")
+    End Sub
+
+    Private Sub MenuItem95_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem95.Click
+        Dim frm As New EliminarCancelacionAnticipada
+        AbreConBoton(frm, "Eliminar Cancelación Anticipada", frm.cmdMostrar)
+    End Sub
+
+    Private Sub MenuItem96_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem96.Click
+        ' The discount is authorised by the signed-in user, whose rights the menu checks.
+        Dim frm As New DescuentoInteres With {.CodUsuarioAuto = UsuCodigo, _
+            .DesUsuarioAuto = funcion.Descripcion_Tabla("DESUSUARIO", "USUARIO", "CODUSUARIO", UsuCodigo, EmpCodigo)}
+        AbreConBoton(frm, "Descuento de Intereses", frm.cmdGrabar)
+    End Sub
+
+    Private Sub MenuItem97_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem97.Click
+        AbreMantenimiento(New Pagares, "Mantenimiento de Pagarés")
+    End Sub
+
+    Private Sub MenuItem98_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem98.Click
+        Dim frm As New frmConsultarPagare
+        AbreConBoton(frm, "Consultar Pagaré", frm.cmdMostrar)
+    End Sub
+
+    Private Sub MenuItem99_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem99.Click
+        Dim frm As New ConsultaPrestamoAso
+        AbreConBoton(frm, "Consulta de Préstamos - Asociación", frm.cmdCuotas)
+    End Sub
+
+    Private Sub MenuItem100_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem100.Click
+        Dim frm As New ConsultaPrestamosPersonales
+        AbreConBoton(frm, "Consulta de Préstamos Personales", frm.cmdCuotas)
+    End Sub
+
+    ''' <summary>The access check, then the form, then its standard buttons by the user's rights (modify falls back to new where the screen has none).</summary>
+    Private Sub AbreMantenimiento(ByVal frm As Form, ByVal modulo As String)
+        ModuloCodigo = modulo
+        If sentFuncion.Entrar_OpciondeMenu(UsuCodigo, ModuloCodigo, EmpCodigo, NumSistemas) = 0 Then
+            MsgBox("Acceso Denegado", MsgBoxStyle.Critical, "Control de Acceso")
+            Exit Sub
+        End If
+        AbreForm(frm)
+        Dim b As Func(Of String, Control) = Function(nombre As String) If(frm.Controls.Find(nombre, True).FirstOrDefault(), frm.Controls.Find("cmdNuevo", True).FirstOrDefault())
+        If sentFuncion.Otorgarpermisos_sin_reporte(ModuloCodigo, NumSistemas, UsuCodigo, "MODULOS", "USUARIO", "SISTEMAS", "MODULOUSUARIO", b("cmdAnterior"), b("cmdPrimero"), _
+                b("cmdSiguiente"), b("cmdUltimo"), b("cmdEliminar"), b("cmdBuscar"), b("cmdNuevo"), b("cmdModificar"), EmpCodigo) = False Then
+            MsgBox("Usuario no tiene Permiso", MsgBoxStyle.Information, "Error")
+        End If
+    End Sub
+
+    ''' <summary>The access check, then the form, then its one action button by the user's print right.</summary>
+    Private Sub AbreConBoton(ByVal frm As Form, ByVal modulo As String, ByVal boton As Control)
+        ModuloCodigo = modulo
+        If sentFuncion.Entrar_OpciondeMenu(UsuCodigo, ModuloCodigo, EmpCodigo, NumSistemas) = 0 Then
+            MsgBox("Acceso Denegado", MsgBoxStyle.Critical, "Control de Acceso")
+            Exit Sub
+        End If
+        AbreForm(frm)
+        If sentFuncion.Otorgarpermisos_reportes(ModuloCodigo, NumSistemas, UsuCodigo, "MODULOS", "USUARIO", "SISTEMAS", "MODULOUSUARIO", boton, EmpCodigo) = False Then
+            MsgBox("Usuario no tiene Permiso", MsgBoxStyle.Information, "Error")
+        End If
+    End Sub
+
  End Class
 End Namespace

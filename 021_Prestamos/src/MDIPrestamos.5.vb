@@ -71,6 +71,32 @@ Partial Public Class MDIPrestamos
         End If
     End Sub
 
+    Private Sub MenuItem117_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem117.Click
+        Dim frmMetodo As New MetodoAmortizacion
+        ModuloCodigo = "Método de Amortización" 'tabla de modulos 
+        If sentFuncion.Entrar_OpciondeMenu(UsuCodigo, ModuloCodigo, EmpCodigo, NumSistemas) = 0 Then
+            MsgBox("Acceso Denegado", MsgBoxStyle.Critical, "Control de Acceso")
+        Else
+            AbreForm(frmMetodo)
+            If sentFuncion.Otorgarpermisos_sin_reporte(ModuloCodigo, NumSistemas, UsuCodigo, "MODULOS", "USUARIO", "SISTEMAS", "MODULOUSUARIO", frmMetodo.cmdAnterior, frmMetodo.cmdPrimero, frmMetodo.cmdSiguiente, frmMetodo.cmdUltimo, frmMetodo.cmdEliminar, frmMetodo.cmdBuscar, frmMetodo.cmdNuevo, frmMetodo.cmdModificar, EmpCodigo) = False Then
+                MsgBox("Usuario no tiene Permiso", MsgBoxStyle.Information, "Error")
+            End If
+        End If
+    End Sub
+
+    Private Sub MenuItem118_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem118.Click
+        Dim frmConfiguracion As New ConfiguracionPrestamo
+        ModuloCodigo = "Configuración de Préstamos" 'tabla de modulos 
+        If sentFuncion.Entrar_OpciondeMenu(UsuCodigo, ModuloCodigo, EmpCodigo, NumSistemas) = 0 Then
+            MsgBox("Acceso Denegado", MsgBoxStyle.Critical, "Control de Acceso")
+        Else
+            AbreForm(frmConfiguracion)
+            If sentFuncion.Otorgarpermisos_sin_reporte(ModuloCodigo, NumSistemas, UsuCodigo, "MODULOS", "USUARIO", "SISTEMAS", "MODULOUSUARIO", Nothing, Nothing, Nothing, Nothing, frmConfiguracion.cmdEliminar, Nothing, frmConfiguracion.cmdNuevo, frmConfiguracion.cmdModificar, EmpCodigo) = False Then
+                MsgBox("Usuario no tiene Permiso", MsgBoxStyle.Information, "Error")
+            End If
+        End If
+    End Sub
+
     Private Sub MenuItem180_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem180.Click
         Dim fcobro As New Paganzas1
         ' Same module name as the cashier payment order, but this option asks for no cashier
@@ -253,6 +279,267 @@ Partial Public Class MDIPrestamos
             AbreForm(frango)
             If sentFuncion.Otorgarpermisos_reportes(ModuloCodigo, NumSistemas, UsuCodigo, "MODULOS", _
                                       "USUARIO", "SISTEMAS", "MODULOUSUARIO", frango.cmdMostrar, EmpCodigo) = False Then
+                MsgBox("Usuario no tiene Permiso", MsgBoxStyle.Information, "Error")
+            End If
+        End If
+    End Sub
+
+    Private Sub MenuItem50_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem50.Click
+        Dim frango As New RangoAsociacion
+        ModuloCodigo = "Registro de Asociaciones"
+        If sentFuncion.Entrar_OpciondeMenu(UsuCodigo, ModuloCodigo, EmpCodigo, NumSistemas) = 0 Then
+            MsgBox("Acceso Denegado", MsgBoxStyle.Critical, "Control de Acceso")
+        Else
+            AbreForm(frango)
+            If sentFuncion.Otorgarpermisos_reportes(ModuloCodigo, NumSistemas, UsuCodigo, "MODULOS", _
+                                      "USUARIO", "SISTEMAS", "MODULOUSUARIO", frango.cmdMostrar, EmpCodigo) = False Then
+                MsgBox("Usuario no tiene Permiso", MsgBoxStyle.Information, "Error")
+            End If
+        End If
+    End Sub
+
+    Private Sub MenuItem51_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem51.Click
+        Dim frango As New RangoContrato
+        ModuloCodigo = "Registro de Contratos"
+        If sentFuncion.Entrar_OpciondeMenu(UsuCodigo, ModuloCodigo, EmpCodigo, NumSistemas) = 0 Then
+            MsgBox("Acceso Denegado", MsgBoxStyle.Critical, "Control de Acceso")
+        Else
+            AbreForm(frango)
+            If sentFuncion.Otorgarpermisos_reportes(ModuloCodigo, NumSistemas, UsuCodigo, "MODULOS", _
+                                      "USUARIO", "SISTEMAS", "MODULOUSUARIO", frango.cmdMostrar, EmpCodigo) = False Then
+                MsgBox("Usuario no tiene Permiso", MsgBoxStyle.Information, "Error")
+            End If
+        End If
+    End Sub
+
+    Private Sub MenuItem52_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem52.Click
+        Dim frango As New RangoFirmasAsociacion
+        ModuloCodigo = "Registro de Firmas"
+        If sentFuncion.Entrar_OpciondeMenu(UsuCodigo, ModuloCodigo, EmpCodigo, NumSistemas) = 0 Then
+            MsgBox("Acceso Denegado", MsgBoxStyle.Critical, "Control de Acceso")
+        Else
+            AbreForm(frango)
+            If sentFuncion.Otorgarpermisos_reportes(ModuloCodigo, NumSistemas, UsuCodigo, "MODULOS", _
+                                      "USUARIO", "SISTEMAS", "MODULOUSUARIO", frango.cmdMostrar, EmpCodigo) = False Then
+                MsgBox("Usuario no tiene Permiso", MsgBoxStyle.Information, "Error")
+            End If
+        End If
+    End Sub
+
+    Private Sub MenuItem53_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem53.Click
+        Dim frango As New RangoExtractoCuentaSocio
+        ModuloCodigo = "Extracto de Cuenta Socio"
+        If sentFuncion.Entrar_OpciondeMenu(UsuCodigo, ModuloCodigo, EmpCodigo, NumSistemas) = 0 Then
+            MsgBox("Acceso Denegado", MsgBoxStyle.Critical, "Control de Acceso")
+        Else
+            AbreForm(frango)
+            If sentFuncion.Otorgarpermisos_reportes(ModuloCodigo, NumSistemas, UsuCodigo, "MODULOS", _
+                                      "USUARIO", "SISTEMAS", "MODULOUSUARIO", frango.cmdMostrar, EmpCodigo) = False Then
+                MsgBox("Usuario no tiene Permiso", MsgBoxStyle.Information, "Error")
+            End If
+        End If
+    End Sub
+
+    Private Sub MenuItem54_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem54.Click
+        Dim frango As New RangoPagare
+        ModuloCodigo = "Inventario de Pagares"
+        If sentFuncion.Entrar_OpciondeMenu(UsuCodigo, ModuloCodigo, EmpCodigo, NumSistemas) = 0 Then
+            MsgBox("Acceso Denegado", MsgBoxStyle.Critical, "Control de Acceso")
+        Else
+            AbreForm(frango)
+            If sentFuncion.Otorgarpermisos_reportes(ModuloCodigo, NumSistemas, UsuCodigo, "MODULOS", _
+                                      "USUARIO", "SISTEMAS", "MODULOUSUARIO", frango.cmdMostrar, EmpCodigo) = False Then
+                MsgBox("Usuario no tiene Permiso", MsgBoxStyle.Information, "Error")
+            End If
+        End If
+    End Sub
+
+    Private Sub MenuItem55_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem55.Click
+        Dim frango As New RangoPrestamosPendientes
+        ModuloCodigo = "Rango de Préstamos Pendientes"
+        If sentFuncion.Entrar_OpciondeMenu(UsuCodigo, ModuloCodigo, EmpCodigo, NumSistemas) = 0 Then
+            MsgBox("Acceso Denegado", MsgBoxStyle.Critical, "Control de Acceso")
+        Else
+            AbreForm(frango)
+            If sentFuncion.Otorgarpermisos_reportes(ModuloCodigo, NumSistemas, UsuCodigo, "MODULOS", _
+                                      "USUARIO", "SISTEMAS", "MODULOUSUARIO", frango.cmdMostrar, EmpCodigo) = False Then
+                MsgBox("Usuario no tiene Permiso", MsgBoxStyle.Information, "Error")
+            End If
+        End If
+    End Sub
+
+    Private Sub MenuItem56_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem56.Click
+        Dim frango As New ResumenCancelacionAnticipadaAso
+        ModuloCodigo = "Resumen de Cancelación Anticipada por Asociación"
+        If sentFuncion.Entrar_OpciondeMenu(UsuCodigo, ModuloCodigo, EmpCodigo, NumSistemas) = 0 Then
+            MsgBox("Acceso Denegado", MsgBoxStyle.Critical, "Control de Acceso")
+        Else
+            AbreForm(frango)
+            If sentFuncion.Otorgarpermisos_reportes(ModuloCodigo, NumSistemas, UsuCodigo, "MODULOS", _
+                                      "USUARIO", "SISTEMAS", "MODULOUSUARIO", frango.cmdMostrar, EmpCodigo) = False Then
+                MsgBox("Usuario no tiene Permiso", MsgBoxStyle.Information, "Error")
+            End If
+        End If
+    End Sub
+
+    Private Sub MenuItem57_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem57.Click
+        Dim frango As New RangoPlanillaDescuento
+        ModuloCodigo = "Registro de Planilla de Descuentos - Asociación"
+        If sentFuncion.Entrar_OpciondeMenu(UsuCodigo, ModuloCodigo, EmpCodigo, NumSistemas) = 0 Then
+            MsgBox("Acceso Denegado", MsgBoxStyle.Critical, "Control de Acceso")
+        Else
+            AbreForm(frango)
+            If sentFuncion.Otorgarpermisos_reportes(ModuloCodigo, NumSistemas, UsuCodigo, "MODULOS", _
+                                      "USUARIO", "SISTEMAS", "MODULOUSUARIO", frango.cmdMostrar, EmpCodigo) = False Then
+                MsgBox("Usuario no tiene Permiso", MsgBoxStyle.Information, "Error")
+            End If
+        End If
+    End Sub
+
+    Private Sub MenuItem58_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem58.Click
+        Dim frango As New RangoPlanillasCobradas
+        ModuloCodigo = "Planillas de Descuentos Cobradas"
+        If sentFuncion.Entrar_OpciondeMenu(UsuCodigo, ModuloCodigo, EmpCodigo, NumSistemas) = 0 Then
+            MsgBox("Acceso Denegado", MsgBoxStyle.Critical, "Control de Acceso")
+        Else
+            AbreForm(frango)
+            If sentFuncion.Otorgarpermisos_reportes(ModuloCodigo, NumSistemas, UsuCodigo, "MODULOS", _
+                                      "USUARIO", "SISTEMAS", "MODULOUSUARIO", frango.cmdMostrar, EmpCodigo) = False Then
+                MsgBox("Usuario no tiene Permiso", MsgBoxStyle.Information, "Error")
+            End If
+        End If
+    End Sub
+
+    Private Sub MenuItem59_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem59.Click
+        Dim frango As New RangoDesgloseCuotaPlanilla
+        ModuloCodigo = "Devengado de Cuotas de Planilla"
+        If sentFuncion.Entrar_OpciondeMenu(UsuCodigo, ModuloCodigo, EmpCodigo, NumSistemas) = 0 Then
+            MsgBox("Acceso Denegado", MsgBoxStyle.Critical, "Control de Acceso")
+        Else
+            AbreForm(frango)
+            If sentFuncion.Otorgarpermisos_reportes(ModuloCodigo, NumSistemas, UsuCodigo, "MODULOS", _
+                                      "USUARIO", "SISTEMAS", "MODULOUSUARIO", frango.cmdMostrar, EmpCodigo) = False Then
+                MsgBox("Usuario no tiene Permiso", MsgBoxStyle.Information, "Error")
+            End If
+        End If
+    End Sub
+
+    Private Sub MenuItem60_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem60.Click
+        Dim frango As New RangoDesgloseCuotasCobradas
+        ModuloCodigo = "Devengado de Cuotas de Planilla Cobrada"
+        If sentFuncion.Entrar_OpciondeMenu(UsuCodigo, ModuloCodigo, EmpCodigo, NumSistemas) = 0 Then
+            MsgBox("Acceso Denegado", MsgBoxStyle.Critical, "Control de Acceso")
+        Else
+            AbreForm(frango)
+            If sentFuncion.Otorgarpermisos_reportes(ModuloCodigo, NumSistemas, UsuCodigo, "MODULOS", _
+                                      "USUARIO", "SISTEMAS", "MODULOUSUARIO", frango.cmdMostrar, EmpCodigo) = False Then
+                MsgBox("Usuario no tiene Permiso", MsgBoxStyle.Information, "Error")
+            End If
+        End If
+    End Sub
+
+    Private Sub MenuItem61_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem61.Click
+        Dim frango As New EquifaxAltas
+        ModuloCodigo = "Equifax Altas"
+        If sentFuncion.Entrar_OpciondeMenu(UsuCodigo, ModuloCodigo, EmpCodigo, NumSistemas) = 0 Then
+            MsgBox("Acceso Denegado", MsgBoxStyle.Critical, "Control de Acceso")
+        Else
+            AbreForm(frango)
+            If sentFuncion.Otorgarpermisos_reportes(ModuloCodigo, NumSistemas, UsuCodigo, "MODULOS", _
+                                      "USUARIO", "SISTEMAS", "MODULOUSUARIO", frango.cmdMostrar, EmpCodigo) = False Then
+                MsgBox("Usuario no tiene Permiso", MsgBoxStyle.Information, "Error")
+            End If
+        End If
+    End Sub
+
+    Private Sub MenuItem62_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem62.Click
+        Dim frango As New EquifaxActualizaciones
+        ModuloCodigo = "Equifax Movimientos"
+        If sentFuncion.Entrar_OpciondeMenu(UsuCodigo, ModuloCodigo, EmpCodigo, NumSistemas) = 0 Then
+            MsgBox("Acceso Denegado", MsgBoxStyle.Critical, "Control de Acceso")
+        Else
+            AbreForm(frango)
+            If sentFuncion.Otorgarpermisos_reportes(ModuloCodigo, NumSistemas, UsuCodigo, "MODULOS", _
+                                      "USUARIO", "SISTEMAS", "MODULOUSUARIO", frango.cmdMostrar, EmpCodigo) = False Then
+                MsgBox("Usuario no tiene Permiso", MsgBoxStyle.Information, "Error")
+            End If
+        End If
+    End Sub
+
+    ' Loan requests (association, member, client, new request) and their authorisation.
+    Private Sub MenuItem20_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem20.Click
+        Dim frm As New SolicitudPrestamo
+        ModuloCodigo = "Solicitud de Préstamo - Asociación"
+        If sentFuncion.Entrar_OpciondeMenu(UsuCodigo, ModuloCodigo, EmpCodigo, NumSistemas) = 0 Then
+            MsgBox("Acceso Denegado", MsgBoxStyle.Critical, "Control de Acceso")
+        Else
+            AbreForm(frm)
+            If sentFuncion.Otorgarpermisos_sin_reporte(ModuloCodigo, NumSistemas, UsuCodigo, "MODULOS", "USUARIO", "SISTEMAS", "MODULOUSUARIO", frm.cmdAnterior, frm.cmdPrimero, frm.cmdSiguiente, frm.cmdUltimo, frm.cmdEliminar, frm.cmdBuscar, frm.cmdNuevo, frm.cmdModificar, EmpCodigo) = False Then
+                MsgBox("Usuario no tiene Permiso", MsgBoxStyle.Information, "Error")
+            End If
+        End If
+    End Sub
+
+    Private Sub MenuItem21_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem21.Click
+        Dim frm As New SolicitudPrestamoCliente
+        ModuloCodigo = "Solicitud de Préstamo - Socio"
+        If sentFuncion.Entrar_OpciondeMenu(UsuCodigo, ModuloCodigo, EmpCodigo, NumSistemas) = 0 Then
+            MsgBox("Acceso Denegado", MsgBoxStyle.Critical, "Control de Acceso")
+        Else
+            AbreForm(frm)
+            If sentFuncion.Otorgarpermisos_sin_reporte(ModuloCodigo, NumSistemas, UsuCodigo, "MODULOS", "USUARIO", "SISTEMAS", "MODULOUSUARIO", frm.cmdAnterior, frm.cmdPrimero, frm.cmdSiguiente, frm.cmdUltimo, frm.cmdEliminar, frm.cmdBuscar, frm.cmdNuevo, frm.cmdModificar, EmpCodigo) = False Then
+                MsgBox("Usuario no tiene Permiso", MsgBoxStyle.Information, "Error")
+            End If
+        End If
+    End Sub
+
+    Private Sub MenuItem22_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem22.Click
+        Dim frm As New SolicitudPrestamoCliente2
+        ModuloCodigo = "Solicitud de Préstamo - Cliente"
+        If sentFuncion.Entrar_OpciondeMenu(UsuCodigo, ModuloCodigo, EmpCodigo, NumSistemas) = 0 Then
+            MsgBox("Acceso Denegado", MsgBoxStyle.Critical, "Control de Acceso")
+        Else
+            AbreForm(frm)
+            If sentFuncion.Otorgarpermisos_sin_reporte(ModuloCodigo, NumSistemas, UsuCodigo, "MODULOS", "USUARIO", "SISTEMAS", "MODULOUSUARIO", frm.cmdAnterior, frm.cmdPrimero, frm.cmdSiguiente, frm.cmdUltimo, frm.cmdEliminar, frm.cmdBuscar, frm.cmdNuevo, frm.cmdModificar, EmpCodigo) = False Then
+                MsgBox("Usuario no tiene Permiso", MsgBoxStyle.Information, "Error")
+            End If
+        End If
+    End Sub
+
+    Private Sub MenuItem23_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem23.Click
+        Dim frm As New SolicitudPrestamoCliente_ALLAVEX
+        ModuloCodigo = "Solicitud de Préstamo - Cliente ALLAVEX"
+        If sentFuncion.Entrar_OpciondeMenu(UsuCodigo, ModuloCodigo, EmpCodigo, NumSistemas) = 0 Then
+            MsgBox("Acceso Denegado", MsgBoxStyle.Critical, "Control de Acceso")
+        Else
+            AbreForm(frm)
+            If sentFuncion.Otorgarpermisos_sin_reporte(ModuloCodigo, NumSistemas, UsuCodigo, "MODULOS", "USUARIO", "SISTEMAS", "MODULOUSUARIO", frm.cmdAnterior, frm.cmdPrimero, frm.cmdSiguiente, frm.cmdUltimo, frm.cmdEliminar, frm.cmdBuscar, frm.cmdNuevo, frm.cmdModificar, EmpCodigo) = False Then
+                MsgBox("Usuario no tiene Permiso", MsgBoxStyle.Information, "Error")
+            End If
+        End If
+    End Sub
+
+    Private Sub MenuItem24_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem24.Click
+        Dim frm As New SolicitudPrestamoNuevo
+        ModuloCodigo = "Solicitud de Préstamo"
+        If sentFuncion.Entrar_OpciondeMenu(UsuCodigo, ModuloCodigo, EmpCodigo, NumSistemas) = 0 Then
+            MsgBox("Acceso Denegado", MsgBoxStyle.Critical, "Control de Acceso")
+        Else
+            AbreForm(frm)
+            If sentFuncion.Otorgarpermisos_sin_reporte(ModuloCodigo, NumSistemas, UsuCodigo, "MODULOS", "USUARIO", "SISTEMAS", "MODULOUSUARIO", frm.cmdAnterior, frm.cmdPrimero, frm.cmdSiguiente, frm.cmdUltimo, frm.cmdEliminar, frm.cmdBuscar, frm.cmdNuevo, frm.cmdModificar, EmpCodigo) = False Then
+                MsgBox("Usuario no tiene Permiso", MsgBoxStyle.Information, "Error")
+            End If
+        End If
+    End Sub
+
+    Private Sub MenuItem25_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem25.Click
+        Dim frm As New AutorizacionPrestamosPersonales
+        ModuloCodigo = "Autorización de Solicitudes de Préstamo"
+        If sentFuncion.Entrar_OpciondeMenu(UsuCodigo, ModuloCodigo, EmpCodigo, NumSistemas) = 0 Then
+            MsgBox("Acceso Denegado", MsgBoxStyle.Critical, "Control de Acceso")
+        Else
+            AbreForm(frm)
+            If sentFuncion.Otorgarpermisos_reportes(ModuloCodigo, NumSistemas, UsuCodigo, "MODULOS", "USUARIO", "SISTEMAS", "MODULOUSUARIO", frm.cmdProcesar, EmpCodigo) = False Then
                 MsgBox("Usuario no tiene Permiso", MsgBoxStyle.Information, "Error")
             End If
         End If

@@ -46,6 +46,12 @@ Partial Public Class MDIPrestamos
         Me.MenuItem129 = New System.Windows.Forms.MenuItem("-")
         Me.MenuItem125 = New System.Windows.Forms.MenuItem("Seguros")
         Me.MenuItem124 = New System.Windows.Forms.MenuItem("Evento Social")
+        Me.MenuItem113 = New System.Windows.Forms.MenuItem("Asociación")
+        Me.MenuItem40 = New System.Windows.Forms.MenuItem("Socios")
+        Me.MenuItem41 = New System.Windows.Forms.MenuItem("Codeudor")
+        Me.MenuItem114 = New System.Windows.Forms.MenuItem("Firmas de Asociación")
+        Me.MenuItem115 = New System.Windows.Forms.MenuItem("Contrato")
+        Me.MenuItem116 = New System.Windows.Forms.MenuItem("Tipo de Crédito")
         Me.MenuMovimientos = New System.Windows.Forms.MenuItem("&Movimientos")
         Me.MenuItem132 = New System.Windows.Forms.MenuItem("Ingreso")
         Me.MenuItem158 = New System.Windows.Forms.MenuItem("Ingreso ASO")
@@ -72,6 +78,8 @@ Partial Public Class MDIPrestamos
         Me.MenuItem187 = New System.Windows.Forms.MenuItem("Desautorización de Préstamos Personales")
         Me.MenuItem5 = New System.Windows.Forms.MenuItem("Cambio de Vencimiento Especial")
         Me.MenuItem1 = New System.Windows.Forms.MenuItem("Generar Cuota de Aportes") With {.Visible = False}
+        Me.MenuItem119 = New System.Windows.Forms.MenuItem("Levantar Aqui Pago")
+        Me.MenuItem120 = New System.Windows.Forms.MenuItem("Levantar Aqui Pago Movimiento")
         Me.MenuInformes = New System.Windows.Forms.MenuItem("&Informes")
         Me.MenuItem123 = New System.Windows.Forms.MenuItem("Préstamos")
         Me.MenuItem141 = New System.Windows.Forms.MenuItem("Préstamos Entregados")
@@ -120,6 +128,8 @@ Partial Public Class MDIPrestamos
         Me.MenuItem188 = New System.Windows.Forms.MenuItem("-")
         Me.MenuItem49 = New System.Windows.Forms.MenuItem("Concepto de Caja")
         Me.MenuItem179 = New System.Windows.Forms.MenuItem("Tipo de Forma de Cobro")
+        Me.MenuItem117 = New System.Windows.Forms.MenuItem("Método de Amortización")
+        Me.MenuItem118 = New System.Windows.Forms.MenuItem("Configuración de Préstamos")
         Me.MenuVentana = New System.Windows.Forms.MenuItem("&Ventana")
         Me.MenuCascada = New System.Windows.Forms.MenuItem("&Cascada")
         Me.MenuMosaico = New System.Windows.Forms.MenuItem("&Mosaico")
@@ -130,25 +140,36 @@ Partial Public Class MDIPrestamos
         Me.MenuAyuda = New System.Windows.Forms.MenuItem("A&yuda")
         Me.MenuAcercaDe = New System.Windows.Forms.MenuItem("&Acerca de...")
         Me.MenuSalir = New System.Windows.Forms.MenuItem("&Salir")
+        Me.MenuItem50 = New System.Windows.Forms.MenuItem("Registro de Asociaciones")
+        Me.MenuItem51 = New System.Windows.Forms.MenuItem("Registro de Contratos")
+        Me.MenuItem52 = New System.Windows.Forms.MenuItem("Registro de Firmas")
+        Me.MenuItem53 = New System.Windows.Forms.MenuItem("Extracto de Cuenta Socio")
+        Me.MenuItem54 = New System.Windows.Forms.MenuItem("Inventario de Pagares")
+        Me.MenuItem55 = New System.Windows.Forms.MenuItem("Rango de Préstamos Pendientes")
+        Me.MenuItem56 = New System.Windows.Forms.MenuItem("Resumen de Cancelación Anticipada por Asociación")
+        Me.MenuItem57 = New System.Windows.Forms.MenuItem("Registro de Planilla de Descuentos - Asociación")
+        Me.MenuItem58 = New System.Windows.Forms.MenuItem("Planillas de Descuentos Cobradas")
+        Me.MenuItem59 = New System.Windows.Forms.MenuItem("Devengado de Cuotas de Planilla")
+        Me.MenuItem60 = New System.Windows.Forms.MenuItem("Devengado de Cuotas de Planilla Cobrada")
+        Me.MenuItem61 = New System.Windows.Forms.MenuItem("Equifax Altas")
+        Me.MenuItem62 = New System.Windows.Forms.MenuItem("Equifax Movimientos")
         Me.MenuItem6 = Oculta() : Me.MenuItem7 = Oculta() : Me.MenuItem8 = Oculta() : Me.MenuItem9 = Oculta() : Me.MenuItem10 = Oculta() : Me.MenuItem11 = Oculta()
         Me.MenuItem12 = Oculta() : Me.MenuItem13 = Oculta() : Me.MenuItem14 = Oculta() : Me.MenuItem15 = Oculta() : Me.MenuItem16 = Oculta() : Me.MenuItem17 = Oculta()
-        Me.MenuItem18 = Oculta() : Me.MenuItem19 = Oculta() : Me.MenuItem20 = Oculta() : Me.MenuItem21 = Oculta() : Me.MenuItem22 = Oculta() : Me.MenuItem23 = Oculta()
-        Me.MenuItem24 = Oculta() : Me.MenuItem25 = Oculta() : Me.MenuItem26 = Oculta() : Me.MenuItem27 = Oculta() : Me.MenuItem28 = Oculta() : Me.MenuItem29 = Oculta()
+        Me.MenuItem18 = Oculta() : Me.MenuItem19 = Oculta() : Me.MenuItem20 = New System.Windows.Forms.MenuItem("Solicitud de Préstamo - Asociación") : Me.MenuItem21 = New System.Windows.Forms.MenuItem("Solicitud de Préstamo - Socio") : Me.MenuItem22 = New System.Windows.Forms.MenuItem("Solicitud de Préstamo - Cliente") : Me.MenuItem23 = New System.Windows.Forms.MenuItem("Solicitud de Préstamo - Cliente ALLAVEX")
+        Me.MenuItem24 = New System.Windows.Forms.MenuItem("Solicitud de Préstamo") : Me.MenuItem25 = New System.Windows.Forms.MenuItem("Autorización de Solicitudes de Préstamo") : Me.MenuItem26 = Oculta() : Me.MenuItem27 = Oculta() : Me.MenuItem28 = Oculta() : Me.MenuItem29 = Oculta()
         Me.MenuItem30 = Oculta() : Me.MenuItem31 = Oculta() : Me.MenuItem32 = Oculta() : Me.MenuItem33 = Oculta() : Me.MenuItem34 = Oculta() : Me.MenuItem35 = Oculta()
-        Me.MenuItem36 = Oculta() : Me.MenuItem37 = Oculta() : Me.MenuItem38 = Oculta() : Me.MenuItem39 = Oculta() : Me.MenuItem40 = Oculta() : Me.MenuItem41 = Oculta()
+        Me.MenuItem36 = Oculta() : Me.MenuItem37 = Oculta() : Me.MenuItem38 = Oculta() : Me.MenuItem39 = Oculta()
         Me.MenuItem42 = Oculta() : Me.MenuItem43 = Oculta() : Me.MenuItem44 = Oculta() : Me.MenuItem45 = Oculta() : Me.MenuItem46 = Oculta() : Me.MenuItem47 = Oculta()
-        Me.MenuItem48 = Oculta() : Me.MenuItem50 = Oculta() : Me.MenuItem51 = Oculta() : Me.MenuItem52 = Oculta() : Me.MenuItem53 = Oculta() : Me.MenuItem54 = Oculta()
-        Me.MenuItem55 = Oculta() : Me.MenuItem56 = Oculta() : Me.MenuItem57 = Oculta() : Me.MenuItem58 = Oculta() : Me.MenuItem59 = Oculta() : Me.MenuItem60 = Oculta()
-        Me.MenuItem61 = Oculta() : Me.MenuItem62 = Oculta() : Me.MenuItem63 = Oculta() : Me.MenuItem64 = Oculta() : Me.MenuItem65 = Oculta() : Me.MenuItem66 = Oculta()
+        Me.MenuItem48 = Oculta()
+        Me.MenuItem63 = Oculta() : Me.MenuItem64 = Oculta() : Me.MenuItem65 = Oculta() : Me.MenuItem66 = Oculta()
         Me.MenuItem67 = Oculta() : Me.MenuItem68 = Oculta() : Me.MenuItem69 = Oculta() : Me.MenuItem70 = Oculta() : Me.MenuItem71 = Oculta() : Me.MenuItem72 = Oculta()
         Me.MenuItem73 = Oculta() : Me.MenuItem74 = Oculta() : Me.MenuItem75 = Oculta() : Me.MenuItem76 = Oculta() : Me.MenuItem77 = Oculta() : Me.MenuItem78 = Oculta()
         Me.MenuItem79 = Oculta() : Me.MenuItem80 = Oculta() : Me.MenuItem81 = Oculta() : Me.MenuItem82 = Oculta() : Me.MenuItem83 = Oculta() : Me.MenuItem84 = Oculta()
-        Me.MenuItem85 = Oculta() : Me.MenuItem86 = Oculta() : Me.MenuItem87 = Oculta() : Me.MenuItem88 = Oculta() : Me.MenuItem89 = Oculta() : Me.MenuItem90 = Oculta()
-        Me.MenuItem91 = Oculta() : Me.MenuItem92 = Oculta() : Me.MenuItem93 = Oculta() : Me.MenuItem94 = Oculta() : Me.MenuItem95 = Oculta() : Me.MenuItem96 = Oculta()
-        Me.MenuItem97 = Oculta() : Me.MenuItem98 = Oculta() : Me.MenuItem99 = Oculta() : Me.MenuItem100 = Oculta() : Me.MenuItem101 = Oculta() : Me.MenuItem102 = Oculta()
+        Me.MenuItem85 = Oculta() : Me.MenuItem86 = Oculta() : Me.MenuItem87 = Oculta() : Me.MenuItem88 = Oculta() : Me.MenuItem89 = Oculta() : Me.MenuItem90 = New System.Windows.Forms.MenuItem("Préstamo")
+        Me.MenuItem91 = New System.Windows.Forms.MenuItem("Préstamo - Socio") : Me.MenuItem92 = New System.Windows.Forms.MenuItem("Préstamo - Cliente") : Me.MenuItem93 = New System.Windows.Forms.MenuItem("Cancelación de Préstamos Personales") : Me.MenuItem94 = New System.Windows.Forms.MenuItem("Cancelación por Cuota") : Me.MenuItem95 = New System.Windows.Forms.MenuItem("Eliminar Cancelación Anticipada") : Me.MenuItem96 = New System.Windows.Forms.MenuItem("Descuento de Intereses")
+        Me.MenuItem97 = New System.Windows.Forms.MenuItem("Mantenimiento de Pagarés") : Me.MenuItem98 = New System.Windows.Forms.MenuItem("Consultar Pagaré") : Me.MenuItem99 = New System.Windows.Forms.MenuItem("Consulta de Préstamos - Asociación") : Me.MenuItem100 = New System.Windows.Forms.MenuItem("Consulta de Préstamos Personales") : Me.MenuItem101 = Oculta() : Me.MenuItem102 = Oculta()
         Me.MenuItem103 = Oculta() : Me.MenuItem104 = Oculta() : Me.MenuItem105 = Oculta() : Me.MenuItem106 = Oculta() : Me.MenuItem107 = Oculta() : Me.MenuItem108 = Oculta()
-        Me.MenuItem109 = Oculta() : Me.MenuItem110 = Oculta() : Me.MenuItem111 = Oculta() : Me.MenuItem112 = Oculta() : Me.MenuItem113 = Oculta() : Me.MenuItem114 = Oculta()
-        Me.MenuItem115 = Oculta() : Me.MenuItem116 = Oculta() : Me.MenuItem117 = Oculta() : Me.MenuItem118 = Oculta() : Me.MenuItem119 = Oculta() : Me.MenuItem120 = Oculta()
+        Me.MenuItem109 = Oculta() : Me.MenuItem110 = Oculta() : Me.MenuItem111 = Oculta() : Me.MenuItem112 = Oculta()
         Me.MenuItem167 = Oculta() : Me.MenuItem176 = Oculta() : Me.MenuItem191 = Oculta() : Me.MenuEmp = Oculta() : Me.MenuEmpresa = Oculta() : Me.MenuMadre = Oculta()
         Me.MenuModulos = Oculta() : Me.MenuMonedas = Oculta() : Me.MenuContenido = Oculta()
         Me.MenuPrincipalSueldos.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.MenuArchivos, Me.MenuMovimientos, _
@@ -158,26 +179,25 @@ Partial Public Class MDIPrestamos
             Me.MenuCerrar})
         Me.MenuMosaico.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.MenuHorizontal, Me.MenuVertical})
         Me.MenuConfiguracion.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.MenuItem134, Me.MenuItem135, Me.MenuItem136, _
-            Me.MenuItem188, Me.MenuItem49, Me.MenuItem179, Me.MenuItem6, Me.MenuItem7, Me.MenuItem8, Me.MenuItem9, Me.MenuItem10, _
+            Me.MenuItem188, Me.MenuItem49, Me.MenuItem179, Me.MenuItem117, Me.MenuItem118, Me.MenuItem6, Me.MenuItem7, Me.MenuItem8, Me.MenuItem9, Me.MenuItem10, _
             Me.MenuItem11, Me.MenuItem12, Me.MenuItem13, Me.MenuItem14, Me.MenuItem15, Me.MenuItem16, Me.MenuItem17, Me.MenuItem18, _
-            Me.MenuItem19, Me.MenuItem20, Me.MenuItem21, Me.MenuItem22, Me.MenuItem23, Me.MenuItem24, Me.MenuItem25, Me.MenuItem26, _
+            Me.MenuItem19, Me.MenuItem26, _
             Me.MenuItem27, Me.MenuItem28, Me.MenuItem29, Me.MenuItem30, Me.MenuItem31, Me.MenuItem32, Me.MenuItem33, Me.MenuItem34, _
-            Me.MenuItem35, Me.MenuItem36, Me.MenuItem37, Me.MenuItem38, Me.MenuItem39, Me.MenuItem40, Me.MenuItem41, Me.MenuItem42, _
-            Me.MenuItem43, Me.MenuItem44, Me.MenuItem45, Me.MenuItem46, Me.MenuItem47, Me.MenuItem48, Me.MenuItem50, Me.MenuItem51, _
-            Me.MenuItem52, Me.MenuItem53, Me.MenuItem54, Me.MenuItem55, Me.MenuItem56, Me.MenuItem57, Me.MenuItem58, Me.MenuItem59, _
-            Me.MenuItem60, Me.MenuItem61, Me.MenuItem62, Me.MenuItem63, Me.MenuItem64, Me.MenuItem65, Me.MenuItem66, Me.MenuItem67, _
+            Me.MenuItem35, Me.MenuItem36, Me.MenuItem37, Me.MenuItem38, Me.MenuItem39, Me.MenuItem42, _
+            Me.MenuItem43, Me.MenuItem44, Me.MenuItem45, Me.MenuItem46, Me.MenuItem47, Me.MenuItem48, _
+            Me.MenuItem63, Me.MenuItem64, Me.MenuItem65, Me.MenuItem66, Me.MenuItem67, _
             Me.MenuItem68, Me.MenuItem69, Me.MenuItem70, Me.MenuItem71, Me.MenuItem72, Me.MenuItem73, Me.MenuItem74, Me.MenuItem75, _
             Me.MenuItem76, Me.MenuItem77, Me.MenuItem78, Me.MenuItem79, Me.MenuItem80, Me.MenuItem81, Me.MenuItem82, Me.MenuItem83, _
-            Me.MenuItem84, Me.MenuItem85, Me.MenuItem86, Me.MenuItem87, Me.MenuItem88, Me.MenuItem89, Me.MenuItem90, Me.MenuItem91, _
-            Me.MenuItem92, Me.MenuItem93, Me.MenuItem94, Me.MenuItem95, Me.MenuItem96, Me.MenuItem97, Me.MenuItem98, Me.MenuItem99, _
-            Me.MenuItem100, Me.MenuItem101, Me.MenuItem102, Me.MenuItem103, Me.MenuItem104, Me.MenuItem105, Me.MenuItem106, Me.MenuItem107, _
-            Me.MenuItem108, Me.MenuItem109, Me.MenuItem110, Me.MenuItem111, Me.MenuItem112, Me.MenuItem113, Me.MenuItem114, Me.MenuItem115, _
-            Me.MenuItem116, Me.MenuItem117, Me.MenuItem118, Me.MenuItem119, Me.MenuItem120, Me.MenuItem167, Me.MenuItem176, Me.MenuItem191, _
+            Me.MenuItem84, Me.MenuItem85, Me.MenuItem86, Me.MenuItem87, Me.MenuItem88, Me.MenuItem89, _
+            _
+            Me.MenuItem101, Me.MenuItem102, Me.MenuItem103, Me.MenuItem104, Me.MenuItem105, Me.MenuItem106, Me.MenuItem107, _
+            Me.MenuItem108, Me.MenuItem109, Me.MenuItem110, Me.MenuItem111, Me.MenuItem112, _
+            Me.MenuItem167, Me.MenuItem176, Me.MenuItem191, _
             Me.MenuEmp, Me.MenuEmpresa, Me.MenuMadre, Me.MenuModulos, Me.MenuMonedas})
         Me.MenuInformes.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.MenuItem123, Me.MenuItem139, Me.MenuItem143, _
             Me.MenuItem145, Me.MenuItem156, Me.MenuItem159, Me.MenuItem164, Me.MenuSueldos, Me.MenuItem186})
-        Me.MenuItem186.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.MenuItem189, Me.MenuItem190})
-        Me.MenuSueldos.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.MenuItem151, Me.MenuItem152, Me.MenuItem181})
+        Me.MenuItem186.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.MenuItem189, Me.MenuItem190, Me.MenuItem50, Me.MenuItem51, Me.MenuItem52, Me.MenuItem53})
+        Me.MenuSueldos.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.MenuItem151, Me.MenuItem152, Me.MenuItem181, Me.MenuItem57, Me.MenuItem58, Me.MenuItem59, Me.MenuItem60})
         Me.MenuItem164.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.MenuItem168, Me.MenuItem169, Me.MenuItem170, _
             Me.MenuItem171, Me.MenuItem172})
         Me.MenuItem159.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.MenuItem148})
@@ -187,14 +207,16 @@ Partial Public Class MDIPrestamos
         Me.MenuItem139.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.MenuItem130, Me.MenuItem131, Me.MenuItem142, _
             Me.MenuItem175, Me.MenuItem140, Me.MenuItem3, Me.MenuItem162})
         Me.MenuItem123.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.MenuItem141, Me.MenuItem192, Me.MenuItem127, _
-            Me.MenuItem4, Me.MenuItem163, Me.MenuItem182})
+            Me.MenuItem4, Me.MenuItem163, Me.MenuItem182, Me.MenuItem98, Me.MenuItem99, Me.MenuItem100, Me.MenuItem54, Me.MenuItem55, Me.MenuItem56})
         Me.MenuProcesos.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.MenuItem146, Me.MenuItem154, Me.MenuItem155, _
-            Me.MenuItem157, Me.MenuItem177, Me.MenuItem187, Me.MenuItem5, Me.MenuItem1})
+            Me.MenuItem157, Me.MenuItem177, Me.MenuItem25, Me.MenuItem187, Me.MenuItem5, Me.MenuItem1, Me.MenuItem119, Me.MenuItem120, Me.MenuItem61, Me.MenuItem62})
         Me.MenuMovimientos.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.MenuItem132, Me.MenuItem158, Me.MenuItem133, _
             Me.MenuItem137, Me.MenuItem173, Me.MenuItem174, Me.MenuItem144, Me.MenuItem178, Me.MenuItem180, Me.MenuItem150, Me.MenuItem2, _
-            Me.MenuItem138, Me.MenuItem153, Me.MenuItem147, Me.MenuItem160, Me.MenuItem161})
+            Me.MenuItem138, Me.MenuItem153, Me.MenuItem147, Me.MenuItem160, Me.MenuItem161, _
+            Me.MenuItem90, Me.MenuItem91, Me.MenuItem92, Me.MenuItem93, Me.MenuItem94, Me.MenuItem95, Me.MenuItem96, Me.MenuItem97, _
+            Me.MenuItem20, Me.MenuItem21, Me.MenuItem22, Me.MenuItem23, Me.MenuItem24})
         Me.MenuArchivos.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.MenuItem121, Me.MenuItem122, Me.MenuItem126, _
-            Me.MenuItem129, Me.MenuItem125, Me.MenuItem124})
+            Me.MenuItem129, Me.MenuItem125, Me.MenuItem124, Me.MenuItem113, Me.MenuItem114, Me.MenuItem115, Me.MenuItem116, Me.MenuItem40, Me.MenuItem41})
         Me.MenuVentana.MdiList = True
         Me.SuspendLayout()
         '

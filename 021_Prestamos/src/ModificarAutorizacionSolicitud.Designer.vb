@@ -327,7 +327,8 @@ Partial Public Class ModificarAutorizacionSolicitud
         Me.Controls.Add(Me.Label20)
         Me.Controls.Add(Me.Label3)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedToolWindow
-        Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
+        ' The sources hold no resources of this form (no .resx), so the window's icon is left out:
+        ' Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
         Me.KeyPreview = True
         Me.Name = "ModificarAutorizacionSolicitud"
         Me.ShowInTaskbar = False

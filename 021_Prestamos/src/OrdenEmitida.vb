@@ -19,6 +19,7 @@ Partial Public Class OrdenEmitida
     Dim Color2 As String
     Dim tipo As Byte
     Dim comprobanteFactura As String
+    Dim nomImpresora As String = ""
     Private Sub ColorChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TopLeftColor.ColorChanged, BottomRightColor.ColorChanged
         Me.Refresh()
         ' The color names are kept so _Closing can write them to the settings file.

@@ -23,6 +23,22 @@ Imports SentProiveedor
 Namespace Prestamos
 Partial Public Class OrdenPago
     Inherits System.Windows.Forms.Form
+    Private sentOrdenPago As New Global.SentOrdenPago.SentOrdenPago
+    Dim sentFuncion As New Funcion.Funcion
+    Dim dtOrden As DataTable
+    Dim dsMoverVentas As New DataSet
+    Dim ultimoo As String = ""
+    Dim Timbrado As String = ""
+    Dim numVenta As String = ""
+    Dim ultimoNro As String = ""
+
+    Private Sub OrdenPago_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        ' The designer leaves each box's name as its text: the screen opens with the boxes empty.
+        For Each ctl As Control In Me.Controls
+            If TypeOf ctl Is TextBox Then ctl.Text = ""
+        Next
+        AsignarEventos(Me)
+    End Sub
 
     Private Sub TextBox2_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox2.KeyDown
         Select Case e.KeyCode
@@ -145,6 +161,7 @@ Partial Public Class OrdenPago
         TxtMoneda3.DataBindings.Clear()
         dsMoverVentas.Dispose()
         dsMoverVentas.Clear()
+        dsMoverVentas = CompraComprobante(existeCompro)
         TextBox8.DataBindings.Add(New Binding("Text", dsMoverVentas, "Table.NUMMONEDA"))
         TextBox8.DataBindings.Add(New Binding("Tag", dsMoverVentas, "Table.CODMONEDA"))
         Label15.DataBindings.Add(New Binding("Text", dsMoverVentas, "Table.DESMONEDA"))
@@ -271,6 +288,67 @@ Partial Public Class OrdenPago
             End If
         End Try
     End Sub
+    ''' <summary>The purchase a payment order is made for: its currency, date, rates and total, as table "Table".</summary>
+    Private Function CompraComprobante(ByVal codCompra As Long) As DataSet
+        Dim ser As New BD.ABD
+        Dim cnn As SqlConnection = ser.Abrir()
+        Dim ds As New DataSet
+        Try
+            Dim cmd As New SqlCommand("SELECT C.CODCOMPRA, C.CODMONEDA, RTRIM(M.NUMMONEDA) AS NUMMONEDA, RTRIM(M.DESMONEDA) AS DESMONEDA, " &
+                "CONVERT(VARCHAR(10), C.FECHACOMPRA, 103) AS FECHACOMPRA, C.COTIZACION1, C.COTIZACION2, C.TOTALCOMPRA " &
+                "FROM COMPRAS C INNER JOIN MONEDA M ON C.CODMONEDA = M.CODMONEDA WHERE C.CODCOMPRA = @CODCOMPRA", cnn)
+            cmd.Parameters.AddWithValue("@CODCOMPRA", codCompra)
+            Dim da As New SqlDataAdapter(cmd)
+            da.Fill(ds, "Table")
+        Finally
+            ser.Cerrar(cnn)
+        End Try
+        Return ds
+    End Function
+
+    ''' <summary>Shows the payment order: the number in TextBox1, else the order made for the sheet in TextBox11.</summary>
+    Private Sub ImprimirOrdenPago()
+        Dim condicion As String
+        If Val(TextBox1.Text) <> 0 Then
+            condicion = " AND O.NROORDEN = " & Val(TextBox1.Text)
+        ElseIf Val(TextBox11.Tag) <> 0 Then
+            condicion = " AND O.CODPLANILLA = " & Val(TextBox11.Tag)
+        Else
+            Mensaje("Ingrese el Número de Orden", Nothing)
+            Exit Sub
+        End If
+        Dim sistema As New Funcion.Sistema
+        Dim ubicacion As String = sistema.AppPath(False)
+        If ubicacion.EndsWith("bin") Then ubicacion = ubicacion.Substring(0, ubicacion.Length - 4)
+        Ver = New VerInformes
+        reporte = New CrystalDecisions.CrystalReports.Engine.ReportDocument
+        reporte.SetDataSource(informe.InfOrdenPago(ubicacion & "\DsBalance.xsd", EmpCodigo, EmpDescripcion, SucCodigo, SucDescripcion, condicion))
+        Ver.MyCrystalReportViewer1.ReportSource = reporte
+        Ver.WindowState = FormWindowState.Maximized
+        Ver.Show()
+    End Sub
+    ''' <summary>
+    ''' Saves the order for the sheet taken in TextBox11, with its receipt and sale (SentOrdenPago.Insertar):
+    ''' the receipt number (ultimoo) and sale number (TextBox12) that TextBox11_Validated proposed, the
+    ''' cash desk and cashier of the labels the menu filled. The order number comes back in TextBox1.
+    ''' </summary>
+    Private Sub cmdGrabar_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdGrabar.Click
+        If Val(TextBox11.Tag) = 0 Then
+            Mensaje("Ingrese la Planilla", Nothing)
+            TextBox11.Focus()
+            Exit Sub
+        End If
+        Dim nro As Long = sentOrdenPago.Insertar(UsuCodigo, SucCodigo, EmpCodigo, CLng(Val(TextBox11.Tag)), CLng(Val(TextBox3.Tag)), CLng(Val(TextBox8.Tag)),
+            TxtMoneda1.TxtMonedaBase, TxtMoneda2.TxtMonedaBase, Fecha1.FechaCadena, TxtMoneda3.Text, CStr(Val(TextBox6.Tag)), TextBox9.Text,
+            CLng(Val(Label6.Tag)), CLng(Val(Label7.Tag)), IpMaquina, TextBox12.Text, TxtMoneda4.Text, ultimoo, TextBox13.Text)
+        If nro = 0 Then
+            Mensaje("El registro no se ha guardado", Nothing)
+            Exit Sub
+        End If
+        TextBox1.Text = CStr(nro)
+        Mensaje("Registro guardado correctamente", Nothing)
+    End Sub
+
     Private Sub DatosOrdenPago(ByVal CODPLANILLA As Long)
         dtOrden = sentOrdenPago.DsRecorrerOrdenPago(CODPLANILLA)
         If dtOrden.Rows.Count <> 0 Then

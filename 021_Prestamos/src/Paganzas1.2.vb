@@ -452,9 +452,9 @@ Partial Public Class Paganzas1
         Configuraciones()
         HabilitarBotones()
 
-        ' This reads the DECIMALES column of the MONEDA row whose NUMMONEDA is MONEDA1. CLng
-        ' throws if that lookup comes back empty or non-numeric.
-        codMonedaPrincipal = CLng(sentFuncion.Descripcion_Tabla("DECIMALES", "MONEDA", "NUMMONEDA", MONEDA1, EmpCodigo))
+        ' This reads the CODMONEDA of the MONEDA row whose NUMMONEDA is MONEDA1 (it read DECIMALES, a
+        ' slip: that is no currency code). CLng throws if that lookup comes back empty or non-numeric.
+        codMonedaPrincipal = CLng(sentFuncion.Descripcion_Tabla("CODMONEDA", "MONEDA", "NUMMONEDA", MONEDA1, EmpCodigo))
         candecimalMonedaPrincipal = CInt(DecimalMoneda(codMonedaPrincipal))
         ' The main currency values above are set before Nuevo runs.
         Nuevo()

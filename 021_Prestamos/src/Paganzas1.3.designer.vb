@@ -207,7 +207,8 @@ Partial Public Class Paganzas1
         '
         Me.CmdGrabar1.BackColor = System.Drawing.Color.WhiteSmoke
         Me.CmdGrabar1.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
-        Me.CmdGrabar1.Image = CType(resources.GetObject("CmdGrabar1.Image"), System.Drawing.Image)
+        ' The sources hold no resources of this form (no .resx), so the button's image is left out:
+        ' Me.CmdGrabar1.Image = CType(resources.GetObject("CmdGrabar1.Image"), System.Drawing.Image)
         Me.CmdGrabar1.Location = New System.Drawing.Point(744, 184)
         Me.CmdGrabar1.Name = "CmdGrabar1"
         Me.CmdGrabar1.Size = New System.Drawing.Size(25, 25)
@@ -219,7 +220,8 @@ Partial Public Class Paganzas1
         '
         Me.CmdBorrar2.BackColor = System.Drawing.Color.WhiteSmoke
         Me.CmdBorrar2.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
-        Me.CmdBorrar2.Image = CType(resources.GetObject("CmdBorrar2.Image"), System.Drawing.Image)
+        ' The sources hold no resources of this form (no .resx), so the button's image is left out:
+        ' Me.CmdBorrar2.Image = CType(resources.GetObject("CmdBorrar2.Image"), System.Drawing.Image)
         Me.CmdBorrar2.Location = New System.Drawing.Point(744, 152)
         Me.CmdBorrar2.Name = "CmdBorrar2"
         Me.CmdBorrar2.Size = New System.Drawing.Size(25, 25)
@@ -231,7 +233,8 @@ Partial Public Class Paganzas1
         '
         Me.CmdBorrar1.BackColor = System.Drawing.Color.WhiteSmoke
         Me.CmdBorrar1.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
-        Me.CmdBorrar1.Image = CType(resources.GetObject("CmdBorrar1.Image"), System.Drawing.Image)
+        ' The sources hold no resources of this form (no .resx), so the button's image is left out:
+        ' Me.CmdBorrar1.Image = CType(resources.GetObject("CmdBorrar1.Image"), System.Drawing.Image)
         Me.CmdBorrar1.Location = New System.Drawing.Point(744, 120)
         Me.CmdBorrar1.Name = "CmdBorrar1"
         Me.CmdBorrar1.Size = New System.Drawing.Size(25, 25)
@@ -243,7 +246,8 @@ Partial Public Class Paganzas1
         '
         Me.CmdNuevo1.BackColor = System.Drawing.Color.WhiteSmoke
         Me.CmdNuevo1.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
-        Me.CmdNuevo1.Image = CType(resources.GetObject("CmdNuevo1.Image"), System.Drawing.Image)
+        ' The sources hold no resources of this form (no .resx), so the button's image is left out:
+        ' Me.CmdNuevo1.Image = CType(resources.GetObject("CmdNuevo1.Image"), System.Drawing.Image)
         Me.CmdNuevo1.Location = New System.Drawing.Point(744, 88)
         Me.CmdNuevo1.Name = "CmdNuevo1"
         Me.CmdNuevo1.Size = New System.Drawing.Size(25, 25)
@@ -1202,7 +1206,8 @@ Partial Public Class Paganzas1
         '
         Me.CmdNuevo2.BackColor = System.Drawing.Color.WhiteSmoke
         Me.CmdNuevo2.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
-        Me.CmdNuevo2.Image = CType(resources.GetObject("CmdNuevo2.Image"), System.Drawing.Image)
+        ' The sources hold no resources of this form (no .resx), so the button's image is left out:
+        ' Me.CmdNuevo2.Image = CType(resources.GetObject("CmdNuevo2.Image"), System.Drawing.Image)
         Me.CmdNuevo2.Location = New System.Drawing.Point(736, 104)
         Me.CmdNuevo2.Name = "CmdNuevo2"
         Me.CmdNuevo2.Size = New System.Drawing.Size(25, 25)
@@ -1404,7 +1409,8 @@ Partial Public Class Paganzas1
         'cmdGrabar2
         '
         Me.cmdGrabar2.FlatStyle = System.Windows.Forms.FlatStyle.Popup
-        Me.cmdGrabar2.Image = CType(resources.GetObject("cmdGrabar2.Image"), System.Drawing.Image)
+        ' The sources hold no resources of this form (no .resx), so the button's image is left out:
+        ' Me.cmdGrabar2.Image = CType(resources.GetObject("cmdGrabar2.Image"), System.Drawing.Image)
         Me.cmdGrabar2.Location = New System.Drawing.Point(736, 80)
         Me.cmdGrabar2.Name = "cmdGrabar2"
         Me.cmdGrabar2.Size = New System.Drawing.Size(25, 25)

@@ -3,7 +3,7 @@ Partial Public Class Planilla
     Inherits System.Windows.Forms.Form
 
     '-------------------------------------------- Mantenimiento--------------------------------------------
-    Private Sub FECHA1_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub FECHA1_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Fecha1.KeyDown
         Select Case e.KeyCode
             Case Keys.Up
                 TextBox3.Focus()
@@ -13,7 +13,7 @@ Partial Public Class Planilla
     End Sub
 
 
-    Private Sub TextBox17_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub TextBox17_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox17.KeyDown
         Select Case e.KeyCode
             Case Keys.Up
                 TxtMoneda2.Focus()
@@ -23,7 +23,7 @@ Partial Public Class Planilla
 
     End Sub
 
-    Private Sub TextBox3_Validated(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub TextBox3_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox3.Validated
 
         Mensajes(Funcion.validacion_codigo_tabla_dependiente(cmdGrabar, TextBox3, Label20, "CODCOMPROBANTE", "TIPOCOMPROBANTE", "DESCOMPROBANTE", "NUMTIPOCOMPRO", EmpCodigo))
         ' A blank voucher resets Tag to 0, so the range lookup below is skipped.
@@ -104,7 +104,7 @@ Partial Public Class Planilla
         End If
     End Sub
 
-    Private Sub TextBox6_Validated(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub TextBox6_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox6.Validated
         Mensajes(Funcion.validacion_codigo_tabla_dependiente(cmdGrabar, TextBox6, Label21, "CODMONEDA", "MONEDA", "DESMONEDA", "NUMMONEDA", EmpCodigo))
 
         If cmdGrabar.Enabled = True Then
@@ -126,7 +126,7 @@ Partial Public Class Planilla
             TxtMoneda2.Text = TxtMoneda1.Text
         End If
     End Sub
-    Private Sub TextBox17_Validated(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub TextBox17_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox17.Validated
         Mensajes(Funcion.validacion_codigo_tabla_dependiente(cmdGrabar, TextBox17, Label31, "CODSUCURSAL", "SUCURSAL", "DESSUCURSAL", "NUMSUCURSAL", EmpCodigo))
     End Sub
     Private Sub MonedaPredeterminada()
@@ -225,7 +225,7 @@ Partial Public Class Planilla
     End Sub
 
 
-    Private Sub dgDetalle_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub dgDetalle_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles dgDetalle.MouseUp
         ' Outside edit mode, clicking the grid only sends focus to cmdNuevo.
         If cmdGrabar.Enabled = False Then
             cmdNuevo.Focus()
@@ -316,17 +316,17 @@ Partial Public Class Planilla
 
     End Sub
 
-    Private Sub dgDetalle_Scroll(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub dgDetalle_Scroll(ByVal sender As Object, ByVal e As System.EventArgs) Handles dgDetalle.Scroll
         If cmdGrabar.Enabled = False Then
             cmdNuevo.Focus()
             Exit Sub
         End If
     End Sub
 
-    Private Sub TxtMoneda2_Validated(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub TxtMoneda2_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles TxtMoneda2.Validated
     End Sub
 
-    Private Sub TxtMoneda7_Validated(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub TxtMoneda7_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles TxtMoneda7.Validated
         ' The blank check applies only when EstadoDetalle is 2.
         If EstadoDetalle = 2 Then
 
@@ -339,7 +339,7 @@ Partial Public Class Planilla
         End If
     End Sub
 
-    Private Sub Volcar2_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub Volcar2_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles Volcar2.GotFocus
         AgregarDetalle()
 
     End Sub
@@ -434,7 +434,7 @@ Partial Public Class Planilla
     End Function
 
 
-    Private Sub TextBox5_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub TextBox5_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextBox5.KeyPress
         Dim KeyAscii As Short = Asc(e.KeyChar)
         ' Keys not in StringCadena are discarded. Enter moves on, and "*" opens the supplier
         ' search without being typed.
@@ -464,7 +464,7 @@ Partial Public Class Planilla
         End If
     End Sub
 
-    Private Sub TextBox5_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub TextBox5_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox5.KeyDown
         Select Case e.KeyCode
             Case Keys.Up
                 TxtMoneda1.Focus()
@@ -476,7 +476,7 @@ Partial Public Class Planilla
         End Select
     End Sub
 
-    Private Sub TextBox5_Validated(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub TextBox5_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox5.Validated
         If TextBox5.Text.Trim.Length = 0 Then
             Mensajes("Ingrese Casa Comercial")
             TextBox5.Focus()
@@ -488,11 +488,11 @@ Partial Public Class Planilla
 
     End Sub
 
-    Private Sub Fecha4_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub Fecha4_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Fecha4.TextChanged
 
     End Sub
 
-    Private Sub Fecha4_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub Fecha4_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles Fecha4.KeyPress
         Dim KeyAscii As Short = Asc(e.KeyChar)
 
         If InStr(StringCadena, Chr(KeyAscii)) = 0 Then
@@ -508,7 +508,7 @@ Partial Public Class Planilla
         End If
     End Sub
 
-    Private Sub Fecha4_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub Fecha4_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Fecha4.KeyDown
         If e.KeyCode = Keys.Up Then
             TextBox5.Focus()
 

@@ -7,7 +7,7 @@ Partial Public Class Planilla
     Inherits System.Windows.Forms.Form
 
 
-    Private Sub Fecha5_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub Fecha5_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles Fecha5.KeyPress
         Dim KeyAscii As Short = CShort(Asc(e.KeyChar))
         ' Only characters listed in StringCadena are accepted. Enter also moves focus to the
         ' generate button.
@@ -28,7 +28,7 @@ Partial Public Class Planilla
         End If
     End Sub
 
-    Private Sub Fecha5_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub Fecha5_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Fecha5.KeyDown
         ' Up keeps focus on the date, and Down jumps straight to the save button.
         If e.KeyCode = Keys.Up Then
             Fecha5.Focus()
@@ -37,7 +37,7 @@ Partial Public Class Planilla
         End If
     End Sub
 
-    Private Sub cmdGenerar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdGenerar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdGenerar.Click
         If Validaciones() Then
 
             ArmarCondicion()
@@ -56,47 +56,47 @@ Partial Public Class Planilla
         End If
     End Sub
 
-    Private Sub Fecha1_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Fecha1_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Fecha1.TextChanged
 
     End Sub
 
-    Private Sub TxtMoneda2_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub TxtMoneda2_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TxtMoneda2.TextChanged
 
     End Sub
 
-    Private Sub Label7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Label7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Label7.Click
 
     End Sub
 
-    Private Sub Label4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Label4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Label4.Click
 
     End Sub
 
-    Private Sub TextBox5_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub TextBox5_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox5.TextChanged
 
     End Sub
 
-    Private Sub TxtMoneda1_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub TxtMoneda1_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TxtMoneda1.TextChanged
 
     End Sub
 
-    Private Sub TextBox3_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub TextBox3_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox3.TextChanged
 
     End Sub
 
-    Private Sub Fecha5_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Fecha5_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Fecha5.TextChanged
 
     End Sub
 
-    Private Sub Textbox4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Textbox4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Textbox4.Click
 
     End Sub
 
-    Private Sub TextBox6_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub TextBox6_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox6.TextChanged
 
     End Sub
 
-    Private Sub Fecha5_Validated(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub Fecha5_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Fecha5.Validated
         If Fecha5.FechaCadena.Trim.Length = 0 Then
             Mensajes("Ingrese una Fecha")
             Fecha5.Focus()
@@ -156,7 +156,7 @@ Partial Public Class Planilla
 
 
     End Sub
-    Private Sub cmdimprimir_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdimprimir_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdimprimir.Click
 
         ImprimirPlanilla()
 

@@ -986,7 +986,7 @@ Partial Public Class Planilla
 		Me.TxtMoneda10.TabIndex = 597
 		Me.TxtMoneda10.Text = "TxtMoneda10"
 		Me.TxtMoneda10.TxtMonedaBase = "0"
-		Me.TxtMoneda10.TxtMonedaDecimales = ""
+		Me.TxtMoneda10.TxtMonedaDecimales = 0
 		'
 		'Label35
 		'

@@ -13,6 +13,15 @@ Public Class PrestamoCancelacion
     Dim Color1 As String, Color2 As String, titulo As String
     Dim porcDescuento As Decimal
     Dim comprobanteFactura As String
+    Dim nomImpresora As String = ""
+
+    Public Sub New()
+        MyBase.New()
+
+        'This call is required by the Windows Form Designer.
+        InitializeComponent()
+
+    End Sub
 
     Private Sub ColorChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TopLeftColor.ColorChanged, _
                                                                                           BottomRightColor.ColorChanged

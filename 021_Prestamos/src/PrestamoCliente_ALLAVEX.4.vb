@@ -203,7 +203,7 @@ Partial Public Class PrestamoCliente_ALLAVEX
             frm.lblMensaje.Text = "¿Está seguro de eliminar este registro?"
             frm.ShowDialog()
             If frm.DialogResult = Windows.Forms.DialogResult.Yes Then
-                If SentPrestamo.Eliminar(Val(TextBox6.Tag), RTrim(TextBox6.Text), Fecha2.FechaCadena, Val(TextBox3.Tag), Val(TextBox1.Tag), Val(TextBox7.Tag), TxtMoneda5.TxtMonedaBase, TxtMoneda6.TxtMonedaBase, RTrim(TextBox4.Text), TxtMoneda1.TxtMonedaBase, "", TxtMoneda3.TxtMonedaBase, TxtMoneda12.TxtMonedaBase, TxtMoneda2.TxtMonedaBase, Fecha3.FechaCadena, SucCodigo, UsuCodigo, EmpCodigo) Then
+                If SentPrestamo.Eliminar(Val(TextBox6.Tag), RTrim(TextBox6.Text), Fecha2.FechaCadena, Val(TextBox3.Tag), Val(TextBox1.Tag), Val(TextBox7.Tag), TxtMoneda5.TxtMonedaBase, TxtMoneda6.TxtMonedaBase, RTrim(TextBox4.Text), TxtMoneda1.TxtMonedaBase, "", TxtMoneda3.TxtMonedaBase, TxtMoneda12.TxtMonedaBase, TxtMoneda2.TxtMonedaBase, Fecha3.FechaCadena, "0", SucCodigo, UsuCodigo, EmpCodigo) Then
 
                     Limpiar()
 

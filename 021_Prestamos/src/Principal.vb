@@ -30,8 +30,10 @@ Public Module Principal
     Public CodCobrador As Long
     Public DesCobrador As String = ""
 
-    ''' <summary>The keys that the code fields let through: letters, digits, space, - . * and Backspace, Enter.</summary>
-    Public StringCadena As String = "0123456789ABCDEFGHIJKLMNÑOPQRSTUVWXYZabcdefghijklmnñopqrstuvwxyz -.*" & Chr(8) & Chr(13)
+    ''' <summary>The keys that the code fields let through: letters, digits, space, - . * + and Backspace, Enter ('*' searches and '+' adds in the lookup fields).</summary>
+    Public StringCadena As String = "0123456789ABCDEFGHIJKLMNÑOPQRSTUVWXYZabcdefghijklmnñopqrstuvwxyz -.*+" & Chr(8) & Chr(13)
+    ''' <summary>The keys that a number-only field (the client number) lets through: digits and Backspace, Enter.</summary>
+    Public StringCadena1 As String = "0123456789" & Chr(8) & Chr(13)
     Public CANDECIMALESIMPORTE As Integer = 2
     Public CANDECIMALESCANTIDAD As Integer = 2
     ''' <summary>NUMMONEDA of the company's main currency (MONEDA.PRIORIDAD = 1).</summary>
@@ -106,6 +108,14 @@ Public Module Principal
         frm.Activate()
     End Sub
 
+    ''' <summary>The search dialog that takes the same columns as MdBuscador.Buscar_Tabla (table, description, key, number, caption, condition, then the extra columns), leaving the choice in Campo_clave_tablas / Campo_numero_tablas / Campo_descripcion_tablas.</summary>
+    Public Sub Buscar_TablaCopia(ByVal tabla As String, ByVal descripcion As String, ByVal clave As String, ByVal numero As String, ByVal titulo As String,
+                                 ByVal condicion As String, ByVal agrupar As String, ByVal orden As String,
+                                 ByVal campo1 As String, ByVal titulo1 As String, ByVal campo2 As String, ByVal titulo2 As String,
+                                 ByVal campo3 As String, ByVal titulo3 As String, ByVal campo4 As String, ByVal titulo4 As String, ByVal reservado As String)
+        MdBuscador.Buscar_Tabla(tabla, descripcion, clave, numero, titulo, condicion, agrupar, orden, campo1, titulo1, campo2, titulo2, campo3, titulo3, campo4, titulo4, reservado)
+    End Sub
+
     ''' <summary>
     ''' Sets the session of a signed-in user: company, branch and system from the program's
     ''' settings (appSettings Empresa, Sucursal, Sistema, DecimalesImporte, DecimalesCantidad,
@@ -116,6 +126,7 @@ Public Module Principal
         UsuCodigo = codUsuario
         UsuNivel = nivel
         EmpCodigo = CLng(Val(Configuracion("Empresa", "1")))
+        MdBuscador.CodigoEmpresa = EmpCodigo
         SucCodigo = CLng(Val(Configuracion("Sucursal", "1")))
         NumSistemas = Configuracion("Sistema", "1")
         CANDECIMALESIMPORTE = CInt(Val(Configuracion("DecimalesImporte", "2")))

@@ -182,7 +182,7 @@ Public Class SolicitudFirmasAsociacion
                     ' One file per row, built from nombre and the row counter. With nombre "A",
                     ' row 2 is saved as A2.jpg. MakeDatasetFirmas reads this file back, so the
                     ' save must happen first.
-                    direccionImagen = "C:\WINDOWS\Temp\" & nombre & "" & cont & ".jpg"
+                    direccionImagen = IO.Path.GetTempPath() & nombre & "" & cont & ".jpg"
                     direccionTemporal = direccionImagen
                     PictureBox1.Image.Save(direccionImagen)
                 End If

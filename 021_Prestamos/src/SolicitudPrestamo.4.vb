@@ -354,7 +354,7 @@ Partial Public Class SolicitudPrestamo
         If KeyAscii = 13 Then TxtMoneda6.Focus()
         If KeyAscii = 0 Then e.Handled = True
     End Sub
-    Private Sub TextBox9_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub TextBox9_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextBox9.KeyPress
         Dim KeyAscii As Long = Asc(e.KeyChar)
         If KeyAscii = 13 Then Fecha3.Focus()
         If KeyAscii = 0 Then e.Handled = True

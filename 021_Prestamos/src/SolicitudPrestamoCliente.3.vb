@@ -130,7 +130,7 @@ Partial Public Class SolicitudPrestamoCliente
         TxtMoneda4.DataBindings.Add(New Binding("Text", dtDescripcion, "PORSEGURO"))
         TxtMoneda5.DataBindings.Add(New Binding("Text", dtDescripcion, "PORMORATORIO"))
 
-        If Not ComboBox1.Tag = "" Then
+        If Not Convert.ToString(ComboBox1.Tag) = "" Then
             ComboBox1.SelectedValue = ComboBox1.Tag
         Else
             ComboBox1.SelectedIndex = 0
@@ -177,7 +177,7 @@ Partial Public Class SolicitudPrestamoCliente
         TxtMoneda4.DataBindings.Add(New Binding("Text", dtDescripcion, "PORSEGURO"))
         TxtMoneda5.DataBindings.Add(New Binding("Text", dtDescripcion, "PORMORATORIO"))
 
-        If Not ComboBox1.Tag = "" Then
+        If Not Convert.ToString(ComboBox1.Tag) = "" Then
             ComboBox1.SelectedValue = ComboBox1.Tag
         Else
             ComboBox1.SelectedIndex = 0

@@ -25,7 +25,7 @@ Partial Public Class SolicitudPrestamoCliente2
 
         ' Throws if dtDescripcion is Nothing, so the table has to exist before the first load.
         dtDescripcion.Rows.Clear()
-        dtDescripcion = sentSolicitud.DsRecorrerDescripcion(Val(TextBox1.Tag))
+        dtDescripcion = sentSolicitud.DsRecorrerDescripcion_ALLAVEX(Val(TextBox1.Tag))
 
         TextBox1.DataBindings.Add(New Binding("Text", dtDescripcion, "NUMSOLICITUD"))
         Fecha1.DataBindings.Add(New Binding("Text", dtDescripcion, "FECHASOLICITUD"))
@@ -82,7 +82,7 @@ Partial Public Class SolicitudPrestamoCliente2
     Private Sub AsignarDataBindsBuscar(ByVal parametro As Long)
         LimpiarDatabinds()
         dtDescripcion.Clear()
-        dtDescripcion = sentSolicitud.DsRecorrerDescripcion(parametro)
+        dtDescripcion = sentSolicitud.DsRecorrerDescripcion_ALLAVEX(parametro)
 
         TextBox1.DataBindings.Add(New Binding("Text", dtDescripcion, "NUMSOLICITUD"))
         Fecha1.DataBindings.Add(New Binding("Text", dtDescripcion, "FECHASOLICITUD"))

@@ -658,7 +658,7 @@ Partial Public Class SolicitudPrestamoNuevo
                       Val(TextBox6.Tag), _
                      Val(TextBox7.Text), _
                      ComboBox1.SelectedValue, _
-                     Val(TxtMoneda4.Text), _
+                     Val(Replace(TxtMoneda4.Text, ".", "")), _
                      dtDetalle, _
                      TextBox9.Tag, _
        TextBox10.Tag _

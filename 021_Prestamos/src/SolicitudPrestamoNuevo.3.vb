@@ -125,7 +125,7 @@ Partial Public Class SolicitudPrestamoNuevo
         ' lookup below, or the lookup would still use the earlier code.
         TextBox1.DataBindings.Add(New Binding("Tag", dtCodigo, "CODSOLICITUD"))
         dtDescripcion.Rows.Clear()
-        dtDescripcion = sentSolicitud.DsRecorrerDescripcion(Val(TextBox1.Tag))
+        dtDescripcion = sentSolicitud.DsRecorrerDescripcionNuevo(Val(TextBox1.Tag))
         TextBox1.DataBindings.Add(New Binding("Text", dtDescripcion, "NUMSOLICITUD"))
         Fecha1.DataBindings.Add(New Binding("Text", dtDescripcion, "FECHASOLICITUD"))
         TextBox3.DataBindings.Add(New Binding("Tag", dtDescripcion, "CODCLIENTE"))
@@ -189,7 +189,7 @@ Partial Public Class SolicitudPrestamoNuevo
     Private Sub AsignarDataBindsBuscar(ByVal parametro As Long)
         LimpiarDatabinds()
         dtDescripcion.Clear()
-        dtDescripcion = sentSolicitud.DsRecorrerDescripcion(parametro)
+        dtDescripcion = sentSolicitud.DsRecorrerDescripcionNuevo(parametro)
         TextBox1.DataBindings.Add(New Binding("Text", dtDescripcion, "NUMSOLICITUD"))
         Fecha1.DataBindings.Add(New Binding("Text", dtDescripcion, "FECHASOLICITUD"))
         TextBox3.DataBindings.Add(New Binding("Tag", dtDescripcion, "CODCLIENTE"))

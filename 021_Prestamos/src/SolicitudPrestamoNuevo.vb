@@ -35,7 +35,7 @@ Namespace Prestamos
 Partial Public Class SolicitudPrestamoNuevo
     Inherits MetroFramework.Forms.MetroForm
 
-    Private sentSolicitud As SolicitudPrestamoCliente
+    Private sentSolicitud As SentSolicitudPrestamoCliente.SolicitudPrestamoCliente
     ''' <summary>
     ''' A Boolean field starts as False until code on this form assigns it.
     ''' </summary>

@@ -641,7 +641,7 @@ Public Class TipoFormaCobro
             Me.No.Checked = True
         End If
         ' Cuenta 0 means the row has no account, and the masked field is then reset.
-        If Me.TxtConta1.Cuenta = 0 Then
+        If Val(Me.TxtConta1.Cuenta) = 0 Then
             Me.TxtConta1.Reset = True
         Else
             Me.TxtConta1.SetText(Me.TxtConta1.Text)
@@ -696,7 +696,7 @@ Public Class TipoFormaCobro
         Else
             Me.CheckBox2.Checked = False
         End If
-        If Me.TxtConta1.Cuenta = 0 Then
+        If Val(Me.TxtConta1.Cuenta) = 0 Then
             Me.TxtConta1.Reset = True
         Else
             Me.TxtConta1.SetText(Me.TxtConta1.Text)

@@ -25,6 +25,7 @@ Public Class frmPagoAutomatico
     ''' Set in Generar and read in ImprimirComprobante.
     ''' </summary>
     Dim comprobanteFactura As String
+    Dim nomImpresora As String = ""
 
 #Region " Configuracion Inicial "
 

@@ -20,6 +20,7 @@ Public Class frmPagoAutomaticoCaja
     Dim newRow As DataRow
     Dim comprobanteFactura As String
     Dim comprobanteRecibo As String
+    Dim nomImpresora As String = ""
 
     Private Sub ColorChanged(ByVal sender As Object, ByVal e As EventArgs) Handles BottomRightColor.ColorChanged, TopLeftColor.ColorChanged
         Refresh()

@@ -91,6 +91,8 @@ namespace Funcion
 				conEmpresa = false;
 			}
 			else valor = v;
+			// "NULL" is the callers' text for no code (e.g. a loan that a voucher does not have): it matches no row.
+			if (v.Trim().ToUpperInvariant() == "NULL") valor = DBNull.Value;
 			string donde = " WHERE " + clave + " = @VALOR";
 			string e = Texto(empresa).Trim();
 			if (conEmpresa && e != "") donde += " AND CODEMPRESA = " + e;

@@ -18,6 +18,9 @@ namespace Funcion
 		public static string Campo_clave_tablas = "0";
 		public static string Campo_numero_tablas = "";
 		public static string Campo_descripcion_tablas = "";
+		/// <summary>The chosen row's first and second extra columns (campo1, campo2), as text; "" when none.</summary>
+		public static string Campo1_clave = "";
+		public static string Campo2_clave = "";
 
 		/// <summary>The signed-in company; the program's start sets it. It completes a condition that ends in "=" (e.g. "ELIMINADO = 0 AND CODEMPRESA = ").</summary>
 		public static long CodigoEmpresa;
@@ -36,13 +39,15 @@ namespace Funcion
 			Campo_clave_tablas = "0";
 			Campo_numero_tablas = "";
 			Campo_descripcion_tablas = "";
+			Campo1_clave = "";
+			Campo2_clave = "";
 			string[] campos = { campo1, campo2, campo3, campo4 };
 			string[] titulos = { titulo1, titulo2, titulo3, titulo4 };
 			string sql = "SELECT " + clave + " AS CODIGO, RTRIM(" + numero + ") AS NUMCODIGO, " + descripcion + " AS DESCRIPCION";
 			for (int i = 0; i < campos.Length; i++)
 				if (!string.IsNullOrEmpty(campos[i])) sql += ", " + campos[i] + " AS CAMPO" + (i + 1);
 			string donde = (condicion ?? "").Trim();
-			if (donde == "") donde = "CODEMPRESA = ";
+			if (donde == "") donde = "CODEMPRESA =";
 			if (donde.EndsWith("=")) donde += " " + CodigoEmpresa;
 			sql += " FROM " + tabla + " WHERE " + donde;
 			if (!string.IsNullOrEmpty(agrupar)) sql += " GROUP BY " + agrupar;
@@ -96,6 +101,8 @@ namespace Funcion
 					Campo_clave_tablas = Convert.ToString(fila["CODIGO"]);
 					Campo_numero_tablas = Convert.ToString(fila["NUMCODIGO"]).Trim();
 					Campo_descripcion_tablas = Convert.ToString(fila["DESCRIPCION"]).Trim();
+					if (filas.Columns.Contains("CAMPO1")) Campo1_clave = Convert.ToString(fila["CAMPO1"]).Trim();
+					if (filas.Columns.Contains("CAMPO2")) Campo2_clave = Convert.ToString(fila["CAMPO2"]).Trim();
 					dialogo.DialogResult = DialogResult.OK;
 				};
 				grilla.CellDoubleClick += (s, e) => { if (e.RowIndex >= 0) elegir(); };

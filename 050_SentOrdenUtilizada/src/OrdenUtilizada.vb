@@ -99,7 +99,7 @@ Public Class OrdenUtilizada
             '************** INSERTAR EN ORDEN UTILIZADO DETALLE Y FACTURA A PAGAR *************************
             For i = 1 To cantCuota
 
-                CuotaVal = Str(Importeutilizado / cantCuota)
+                CuotaVal = Str(Val(Importeutilizado) / cantCuota)
                 '------Variables utilizadas para tomar decimales----------------
                 CuotaVal.Replace(",", ".")
                 ' Math.Round with no mode rounds halves to even, so 2.5 becomes 2 and 3.5 becomes
@@ -117,13 +117,13 @@ Public Class OrdenUtilizada
                     ' VarControl), so the instalments always add up to Importeutilizado.
                     If RestoVal > Importeutilizado Then
 
-                        a = VarControl - Importeutilizado
+                        a = VarControl - Val(Importeutilizado)
                         CuotaVal = CDec(CuotaVal) - CDec(a)
                     Else
 
                         If RestoVal < Importeutilizado Then
 
-                            a = Importeutilizado - VarControl
+                            a = Val(Importeutilizado) - VarControl
                             CuotaVal = CDec(CuotaVal) + CDec(a)
 
                         End If

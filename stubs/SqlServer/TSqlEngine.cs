@@ -13,7 +13,7 @@ namespace SqlServerStandIn
 {
     public sealed partial class EngineSession : IEngineSession
     {
-        const int FunctionsVersion = 5;
+        const int FunctionsVersion = 6;
         static readonly CultureInfo Inv = CultureInfo.InvariantCulture;
 
         readonly NpgsqlConnection cn;

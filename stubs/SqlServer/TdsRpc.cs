@@ -117,6 +117,13 @@ namespace SqlServerStandIn
                     int max = r.U16();
                     return new Parameter(name, max == 0xFFFF ? r.Plp() : r.VarBytes(), typeof(byte[]));
                 }
+                case 0x63: case 0x23:                             // NTEXT, TEXT
+                {
+                    r.I32();
+                    r.Bytes(5);                                   // collation
+                    int n = r.I32();
+                    return new Parameter(name, n == -1 ? null : (type == 0x63 ? Encoding.Unicode : Cp1252).GetString(r.Bytes(n)), typeof(string));
+                }
                 case 0x22:                                        // IMAGE
                 {
                     r.I32();

@@ -64,6 +64,7 @@ CREATE OR REPLACE FUNCTION tsql_convert(numeric, integer) RETURNS text LANGUAGE 
 -- CAST/CONVERT(DATETIME, x [, style]): text is read day first ('dd/mm/yyyy hh:mi:ss'), '' is 1900-01-01.
 CREATE OR REPLACE FUNCTION tsql_todatetime(text) RETURNS timestamp(3) LANGUAGE sql STABLE AS $$
   SELECT CASE WHEN btrim($1) = '' THEN timestamp '1900-01-01'
+    WHEN btrim($1) ~ '^\d{4}$' THEN make_timestamp(btrim($1)::int, 1, 1, 0, 0, 0)
     ELSE regexp_replace(btrim($1) COLLATE "C", '(\d+:\d+):(\d{3})$', '\1:00.\2')::timestamp(3) END $$;
 CREATE OR REPLACE FUNCTION tsql_todatetime(timestamp) RETURNS timestamp(3) LANGUAGE sql IMMUTABLE AS 'SELECT $1::timestamp(3)';
 CREATE OR REPLACE FUNCTION tsql_todatetime(date) RETURNS timestamp(3) LANGUAGE sql IMMUTABLE AS 'SELECT $1::timestamp(3)';
@@ -110,6 +111,10 @@ CREATE OR REPLACE FUNCTION round(double precision, integer) RETURNS double preci
 CREATE OR REPLACE FUNCTION tsql_year(timestamp) RETURNS integer LANGUAGE sql IMMUTABLE AS 'SELECT extract(year FROM $1)::integer';
 CREATE OR REPLACE FUNCTION tsql_month(timestamp) RETURNS integer LANGUAGE sql IMMUTABLE AS 'SELECT extract(month FROM $1)::integer';
 CREATE OR REPLACE FUNCTION tsql_day(timestamp) RETURNS integer LANGUAGE sql IMMUTABLE AS 'SELECT extract(day FROM $1)::integer';
+-- Text goes through CAST(... AS DATETIME) first, as T-SQL does ('2026' is 01/01/2026).
+CREATE OR REPLACE FUNCTION tsql_year(text) RETURNS integer LANGUAGE sql STABLE AS 'SELECT tsql_year(tsql_todatetime($1))';
+CREATE OR REPLACE FUNCTION tsql_month(text) RETURNS integer LANGUAGE sql STABLE AS 'SELECT tsql_month(tsql_todatetime($1))';
+CREATE OR REPLACE FUNCTION tsql_day(text) RETURNS integer LANGUAGE sql STABLE AS 'SELECT tsql_day(tsql_todatetime($1))';
 CREATE OR REPLACE FUNCTION tsql_unit(text) RETURNS text LANGUAGE sql IMMUTABLE AS $$
   SELECT CASE lower($1) WHEN 'yy' THEN 'year' WHEN 'yyyy' THEN 'year' WHEN 'year' THEN 'year'
     WHEN 'mm' THEN 'month' WHEN 'm' THEN 'month' WHEN 'month' THEN 'month'
@@ -211,4 +216,12 @@ DO $$ BEGIN
   END IF;
 END $$;
 
-CREATE OR REPLACE FUNCTION tsql_functions_version() RETURNS integer LANGUAGE sql IMMUTABLE AS 'SELECT 5';
+-- Unary + on text (e.g. '+RTRIM(APELLIDO)') leaves it as it is.
+CREATE OR REPLACE FUNCTION tsql_uplus(text) RETURNS text LANGUAGE sql IMMUTABLE AS 'SELECT $1';
+DO $$ BEGIN
+  IF NOT EXISTS (SELECT 1 FROM pg_operator WHERE oprname = '+' AND oprleft = 0 AND oprright = 'text'::regtype) THEN
+    CREATE OPERATOR + (RIGHTARG = text, FUNCTION = tsql_uplus);
+  END IF;
+END $$;
+
+CREATE OR REPLACE FUNCTION tsql_functions_version() RETURNS integer LANGUAGE sql IMMUTABLE AS 'SELECT 6';

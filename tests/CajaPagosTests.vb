@@ -1,0 +1,418 @@
+Imports System.Reflection
+Imports Prestamos
+
+''' <summary>
+''' Cash-desk screens, part 2, driven through their own handlers: the contribution, event and
+''' insurance runs (Aporte, Evento, SeguroMedico), the payroll payments (frmPagoAutomatico,
+''' frmPagoAutomaticoCaja), the payment order (OrdenPago), the issued orders (OrdenEmitida), the
+''' contribution withdrawal (AporteRetiro), Paganzas1, the AquíPago exports and the frmCajero
+''' prompt. Rows of their own: clients 97001-97003 (97003 inactive), cargo 97, supplier, sheet,
+''' loan 97001, insurance and event 97.
+''' </summary>
+Public Class CajaPagosTests
+    Implements IDisposable
+
+    ' The voucher counters the screens advance, put back afterwards.
+    Private ReadOnly contadores As DataTable = Filas("SELECT IP, CODCOMPROBANTE, ULTIMO FROM DETPC")
+
+    Public Sub New()
+        Principal.EmpCodigo = 1 : Principal.SucCodigo = 1 : Principal.UsuCodigo = 1 : Principal.IpMaquina = "127.0.0.1"
+        Limpiar()
+        For Each cod In {97001, 97002, 97003}
+            Ejecutar("INSERT INTO PRESTAMOCLIENTE (CODCLIENTE, NUMCLIENTE, NOMBRE, APELLIDO, APORTE, CODCARGO, ACTIVO, ELIMINADO, CODEMPRESA) " &
+                     "VALUES (@C, @N, 'ANA', 'PRUEBA', @A, 97, @ACT, 0, 1)", "@C", cod, "@N", CStr(cod), "@A", cod - 96000, "@ACT", If(cod = 97003, 0, 1))
+        Next
+        Ejecutar("INSERT INTO PROVEEDOR (CODPROVEEDOR, NUMPROVEEDOR, NOMBRE, APELLIDO, CODEMPRESA) VALUES (97001, '97001', 'CASA', 'COMERCIAL S7', 1)")
+        Ejecutar("UPDATE PRESTAMOCLIENTE SET FECHAINGRESO = '2001-02-03' WHERE CODCLIENTE BETWEEN 97001 AND 97003")
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Limpiar()
+        For Each r As DataRow In contadores.Rows
+            Ejecutar("UPDATE DETPC SET ULTIMO = @U WHERE IP = @IP AND CODCOMPROBANTE = @C", "@U", r("ULTIMO"), "@IP", r("IP"), "@C", r("CODCOMPROBANTE"))
+        Next
+    End Sub
+
+    Private Shared Sub Limpiar()
+        Ejecutar("DELETE FROM APORTE WHERE CODCLIENTE BETWEEN 97001 AND 97003")
+        Ejecutar("DELETE FROM PRESTAMOCLIENTE WHERE CODCLIENTE BETWEEN 97001 AND 97003")
+        Ejecutar("DELETE FROM ORDENEMITIDA WHERE CODCLIENTE BETWEEN 97001 AND 97003")
+        Ejecutar("DELETE FROM PROVEEDOR WHERE CODPROVEEDOR = 97001")
+        Ejecutar("DELETE FROM PLANILLA WHERE CODPLANILLA = 97001")
+        Ejecutar("DELETE FROM EVENTOSOCIALCOBRO WHERE CODCLIENTE BETWEEN 97001 AND 97003")
+        Ejecutar("DELETE FROM SEGUROCOBRO WHERE CODCLIENTE BETWEEN 97001 AND 97003")
+        Ejecutar("DELETE FROM SEGURO WHERE CODSEGURO = 97")
+        Ejecutar("DELETE FROM APORTERETIRO WHERE CODCLIENTE BETWEEN 97001 AND 97003")
+        Ejecutar("DELETE FROM PRESTAMODETALLE WHERE CODPRESTAMO = 97001")
+        Ejecutar("DELETE FROM PRESTAMOCABECERA WHERE CODPRESTAMO = 97001")
+        For Each tabla In {"PRESTAMOCAJAINGRESODET", "PRESTAMOCAJAINGFORCOB"}
+            Ejecutar("DELETE FROM " & tabla & " WHERE CODINGRESO IN (SELECT CODINGRESO FROM PRESTAMOCAJAINGRESOCAB WHERE CODCLIENTE BETWEEN 97001 AND 97003)")
+        Next
+        Ejecutar("DELETE FROM PRESTAMOVENTASDETALLE WHERE CODVENTA IN (SELECT CODVENTA FROM PRESTAMOVENTAS WHERE CODCLIENTE BETWEEN 97001 AND 97003)")
+        For Each tabla In {"PRESTAMOCAJAINGRESOCAB", "PRESTAMOVENTAS", "PAGOASO"}
+            Ejecutar("DELETE FROM " & tabla & " WHERE CODCLIENTE BETWEEN 97001 AND 97003")
+        Next
+        Ejecutar("DELETE FROM EVENTOSOCIAL WHERE CODEVENTO = 97")
+        Ejecutar("DELETE FROM ORDENPAGO WHERE CODPLANILLA = 97001")
+        Ejecutar("DELETE FROM PRESTAMOCAJAINGRESODET WHERE CODINGRESO IN (SELECT CODINGRESO FROM PRESTAMOCAJAINGRESOCAB WHERE CODPROVEEDOR = 97001)")
+        Ejecutar("DELETE FROM PRESTAMOCAJAINGFORCOB WHERE CODINGRESO IN (SELECT CODINGRESO FROM PRESTAMOCAJAINGRESOCAB WHERE CODPROVEEDOR = 97001)")
+        Ejecutar("DELETE FROM PRESTAMOVENTASDETALLE WHERE CODVENTA IN (SELECT CODVENTA FROM PRESTAMOVENTAS WHERE CODPROVEEDOR = 97001)")
+        Ejecutar("DELETE FROM PRESTAMOVENTAS WHERE CODPROVEEDOR = 97001")
+        Ejecutar("DELETE FROM PRESTAMOCAJAINGRESOCAB WHERE CODPROVEEDOR = 97001")
+    End Sub
+
+    ' Runs a screen action, answering every message box it opens (Yes where asked) and
+    ' returning their texts.
+    Private Shared Function Responder(ByVal accion As Action, Optional ByVal respuesta As DialogResult = DialogResult.Yes) As List(Of String)
+        Dim textos As New List(Of String)
+        Using reloj As New Timer With {.Interval = 50}
+            AddHandler reloj.Tick, Sub()
+                                       For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                                           If f.GetType().Name = "frmMensaje" Then f.DialogResult = DialogResult.Yes
+                                           If f.GetType().Name.Contains("MessageBox") Then
+                                               Dim campo = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
+                                               textos.Add(If(campo Is Nothing, f.Text, CStr(campo.GetValue(f))))
+                                               f.DialogResult = respuesta
+                                           End If
+                                       Next
+                                   End Sub
+            reloj.Start()
+            accion()
+        End Using
+        Return textos
+    End Function
+
+    Private Shared Function Ctl(ByVal frm As Form, ByVal nombre As String) As Control
+        Return frm.Controls.Find(nombre, True)(0)
+    End Function
+
+    Private Shared Sub Llamar(ByVal frm As Form, ByVal metodo As String, ParamArray args() As Object)
+        frm.GetType().GetMethod(metodo, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).Invoke(frm, args)
+    End Sub
+
+    <Fact(Skip:="stand-in: INSERT ... year(@ANNOPROCESO) with the text '2026' fails (invalid input syntax for type timestamp); SQL Server converts it")>
+    Public Sub GenerarAportesChargesEachActiveClientOnce()
+        Using frm As New Aporte
+            frm.Show()
+            Ctl(frm, "TextBox1").Text = "97001" : Ctl(frm, "TextBox2").Text = "97003"
+            Ctl(frm, "TextBox3").Text = "97" : Ctl(frm, "TextBox4").Text = "97"
+            Ctl(frm, "TextBox5").Text = "S7AP" : Ctl(frm, "TextBox6").Text = "3" : Ctl(frm, "TextBox7").Text = "2026"
+            Ctl(frm, "Fecha3").Text = "01/03/2026"
+            Dim avisos = Responder(Sub() CType(Ctl(frm, "cmdGenerar"), Button).PerformClick())
+            Assert.Contains(avisos, Function(t) t.Contains("2 aportes"))
+            Dim dt = Filas("SELECT CODCLIENTE, IMPORTE, SALDO, MES, ANNO, OBSERVACION FROM APORTE WHERE CODCLIENTE BETWEEN 97001 AND 97003 ORDER BY CODCLIENTE")
+            Assert.Equal(2, dt.Rows.Count)
+            Assert.Equal(1001D, CDec(dt.Rows(0)("IMPORTE")))
+            Assert.Equal(1002D, CDec(dt.Rows(1)("SALDO")))
+            Assert.Equal(3, CInt(dt.Rows(0)("MES")))
+            Assert.Equal(2026, CInt(dt.Rows(0)("ANNO")))
+            Assert.Equal("APORTE 03/2026", CStr(dt.Rows(0)("OBSERVACION")))
+            ' A second run for the same month finds nobody left to charge.
+            avisos = Responder(Sub() CType(Ctl(frm, "cmdGenerar"), Button).PerformClick())
+            Assert.Contains(avisos, Function(t) t.Contains("No Existen aportes"))
+            Assert.Equal(2, Contar("SELECT COUNT(*) FROM APORTE WHERE CODCLIENTE BETWEEN 97001 AND 97003"))
+        End Using
+    End Sub
+    <Fact>
+    Public Sub GenerarAportesRefusesABackwardRangeAndAMonthOver12()
+        Using frm As New Aporte
+            frm.Show()
+            Ctl(frm, "TextBox1").Text = "97003" : Ctl(frm, "TextBox2").Text = "97001"
+            Ctl(frm, "TextBox5").Text = "S7AP" : Ctl(frm, "TextBox6").Text = "3"
+            Dim avisos = Responder(Sub() CType(Ctl(frm, "cmdGenerar"), Button).PerformClick())
+            Assert.Equal({"El Hasta no puede ser menor al desde. Favor Verifique...."}, avisos)
+            Ctl(frm, "TextBox1").Text = "97001" : Ctl(frm, "TextBox2").Text = "97003" : Ctl(frm, "TextBox6").Text = "13"
+            avisos = Responder(Sub() CType(Ctl(frm, "cmdGenerar"), Button).PerformClick())
+            Assert.Equal({"El Mes no puede ser mayor a 12"}, avisos)
+        End Using
+        Assert.Equal(0, Contar("SELECT COUNT(*) FROM APORTE WHERE CODCLIENTE BETWEEN 97001 AND 97003"))
+    End Sub
+
+    <Fact>
+    Public Sub LevantaAquiPagoExportsTheClientsOfTheDateRange()
+        Dim carpeta = IO.Path.Combine(IO.Path.GetTempPath(), "s7aquipago")
+        If IO.Directory.Exists(carpeta) Then IO.Directory.Delete(carpeta, True)
+        IO.Directory.CreateDirectory(carpeta)
+        Using frm As New LevantaAquiPago
+            frm.Show()
+            Ctl(frm, "TextBox1").Text = "001" : Ctl(frm, "TextBox2").Text = "001"
+            Ctl(frm, "Fecha1").Text = "03/02/2001" : Ctl(frm, "Fecha2").Text = "03/02/2001"
+            Dim avisos = Responder(Sub() CType(Ctl(frm, "Button1"), Button).PerformClick())
+            Assert.Contains(avisos, Function(t) t.Contains("Se ha cargado 3 registro(s)"))
+            Ctl(frm, "TextBox3").Text = carpeta
+            avisos = Responder(Sub() CType(Ctl(frm, "cmdMostrar"), Button).PerformClick())
+            Assert.Contains(avisos, Function(t) t.Contains("Se han exportado los 3"))
+        End Using
+        Dim archivo = IO.Directory.GetFiles(carpeta, "Clientes_*.txt").Single()
+        Dim lineas = IO.File.ReadAllLines(archivo)
+        Assert.Equal(Date.Today.ToString("yyyyMMdd") & ";3;", lineas(0))
+        Assert.Equal({"97001';'ANA PRUEBA';'S'", "97002';'ANA PRUEBA';'S'", "97003';'ANA PRUEBA';'N'"}, lineas.Skip(1).OrderBy(Function(l) l).ToArray())
+    End Sub
+    <Fact>
+    Public Sub OrdenEmitidaIssuesAnOrderAndDeletesIt()
+        Using frm As New OrdenEmitida
+            frm.Show()
+            CType(Ctl(frm, "cmdNuevo"), Button).PerformClick()
+            Dim numero = Ctl(frm, "TextBox1").Text
+            Assert.True(Val(numero) > 0)
+            Ctl(frm, "TextBox3").Tag = 97001 : Ctl(frm, "TextBox3").Text = "97001"
+            Ctl(frm, "TextBox6").Tag = 97001 : Ctl(frm, "TextBox6").Text = "97001"
+            Ctl(frm, "Fecha1").Text = "10/03/2026" : Ctl(frm, "Fecha3").Text = "10/04/2026"
+            CType(Ctl(frm, "TxtMoneda1"), TxtMoneda.TxtMoneda).TextoSQL("150000")
+            Dim avisos = Responder(Sub() CType(Ctl(frm, "cmdGrabar"), Button).PerformClick(), DialogResult.No)
+            Assert.Contains(avisos, Function(t) t.Contains("Registro guardado correctamente"))
+            Dim dt = Filas("SELECT NROORDEN, IMPORTE, CODPROVEEDOR, FECHAEMI FROM ORDENEMITIDA WHERE CODCLIENTE = 97001")
+            Assert.Equal(1, dt.Rows.Count)
+            Assert.Equal(CInt(numero), CInt(dt.Rows(0)("NROORDEN")))
+            Assert.Equal(150000D, CDec(dt.Rows(0)("IMPORTE")))
+            Assert.Equal(New Date(2026, 3, 10), CDate(dt.Rows(0)("FECHAEMI")))
+            ' After the insert the screen shows the new order; Eliminar removes it.
+            Assert.Equal(numero, Ctl(frm, "TextBox1").Text.Trim)
+            ' Reporte shows the voucher of the order on screen.
+            CType(Ctl(frm, "cmdReporte"), Button).PerformClick()
+            Dim detalle = CType(Principal.Ver.Controls.Find("Detalle", True).Single(), DataGridView)
+            Assert.Equal(1, detalle.Rows.Count)
+            Assert.Contains(detalle.Rows(0).Cells.Cast(Of DataGridViewCell)(), Function(c) CStr(c.Value).Contains("COMERCIAL S7"))
+            Principal.Ver.Close()
+            avisos = Responder(Sub() CType(Ctl(frm, "cmdEliminar"), Button).PerformClick())
+            Assert.Equal(0, Contar("SELECT COUNT(*) FROM ORDENEMITIDA WHERE CODCLIENTE = 97001"))
+        End Using
+    End Sub
+    <Fact>
+    Public Sub OrdenPagoTakesTheSheetRefusesASecondOrderAndShowsIt()
+        Ejecutar("INSERT INTO PLANILLA (CODPLANILLA, CODCOMPROBANTE, CODPROVEEDOR, NUMPLANILLA, FECHAPLANILLA, CODMONEDA, CODSUCURSAL, COTIZACION1, COTIZACION2, TOTALFACTURAS, TOTALCOMISION, TOTALPLANILLA, CODEMPRESA) " &
+                 "VALUES (97001, 6, 97001, 97001, '2026-03-10', 1, 1, 1, 1, 500000, 25000, 475000, 1)")
+        Dim ultimo = CLng(Filas("SELECT ULTIMO FROM DETPC WHERE IP = '002' AND CODCOMPROBANTE = 6 AND CODSUCURSAL = 1").Rows(0)(0))
+        Using frm As New OrdenPago
+            frm.Show()
+            Ctl(frm, "TextBox11").Tag = 97001 : Ctl(frm, "TextBox11").Text = "97001"
+            Llamar(frm, "TextBox11_Validated", frm, EventArgs.Empty)
+            Assert.Equal("97001", Ctl(frm, "TextBox3").Text)
+            Assert.Equal("COMERCIAL S7", Ctl(frm, "Label9").Text.Trim)
+            Assert.Equal("10/03/2026", Ctl(frm, "Fecha1").Text)
+            Assert.Equal(500000D, CDec(CType(Ctl(frm, "TxtMoneda3"), TxtMoneda.TxtMoneda).TxtMonedaBase))
+            Assert.Equal("001002" & CStr(ultimo + 1).PadLeft(7, "0"c), Ctl(frm, "TextBox12").Text)
+            Assert.Equal("PAGOS A CASAS COMERCIALES", Ctl(frm, "TextBox9").Text)
+
+            ' Once an order exists for the sheet, the sheet is refused and cleared.
+            Ejecutar("INSERT INTO ORDENPAGO (NROORDEN, CODMONEDA, CODPROVEEDOR, CODSUCURSAL, FECORDEN, CONCEPTO, IMPORTE, CODEMPRESA, ESTADO, CODPLANILLA) " &
+                     "VALUES (97001, 1, 97001, 1, '2026-03-11', 'PAGOS A CASAS COMERCIALES', 25000, 1, 1, 97001)")
+            Dim avisos = Responder(Sub() Llamar(frm, "TextBox11_Validated", frm, EventArgs.Empty))
+            Assert.Contains(avisos, Function(t) t.Contains("Ya se genero una orden de pago"))
+            Assert.Equal("", Ctl(frm, "TextBox11").Text)
+
+            ' The report shows the order of the number typed.
+            Ctl(frm, "TextBox1").Text = "97001"
+            CType(Ctl(frm, "cmdReporte"), Button).PerformClick()
+            Dim detalle = CType(Principal.Ver.Controls.Find("Detalle", True).Single(), DataGridView)
+            Assert.Equal(1, detalle.Rows.Count)
+            Assert.Equal("97001", CStr(detalle.Rows(0).Cells(0).Value))
+            Principal.Ver.Close()
+        End Using
+    End Sub
+    <Fact(Skip:="stand-in: the audit look-up SELECT +RTRIM(APELLIDO) (unary plus on text) fails: operator does not exist: + text")>
+    Public Sub OrdenPagoGrabarSavesTheOrderForTheSheet()
+        Ejecutar("INSERT INTO PLANILLA (CODPLANILLA, CODCOMPROBANTE, CODPROVEEDOR, NUMPLANILLA, FECHAPLANILLA, CODMONEDA, CODSUCURSAL, COTIZACION1, COTIZACION2, TOTALFACTURAS, TOTALCOMISION, TOTALPLANILLA, CODEMPRESA) " &
+                 "VALUES (97001, 6, 97001, 97001, '2026-03-10', 1, 1, 1, 1, 500000, 25000, 475000, 1)")
+        Using frm As New OrdenPago
+            frm.Show()
+            Ctl(frm, "Label6").Tag = 1 : Ctl(frm, "Label7").Tag = 1
+            Ctl(frm, "TextBox11").Tag = 97001 : Ctl(frm, "TextBox11").Text = "97001"
+            Llamar(frm, "TextBox11_Validated", frm, EventArgs.Empty)
+            Dim avisos = Responder(Sub() CType(Ctl(frm, "cmdGrabar"), Button).PerformClick())
+            Assert.Contains("Registro guardado correctamente", avisos)
+            Dim orden = Filas("SELECT NROORDEN, IMPORTE FROM ORDENPAGO WHERE CODPLANILLA = 97001")
+            Assert.Equal(CStr(orden.Rows(0)("NROORDEN")), Ctl(frm, "TextBox1").Text)
+            ' The commission is what the cash desk receives from the supplier.
+            Assert.Equal(25000D, CDec(Filas("SELECT IMPORTE FROM PRESTAMOCAJAINGRESOCAB WHERE CODPROVEEDOR = 97001").Rows(0)(0)))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub GenerarCuotaDeEventosChargesTheActiveClientsOfTheRange()
+        Using frm As New Evento
+            frm.Show()
+            Ctl(frm, "TextBox1").Text = "97001" : Ctl(frm, "TextBox2").Text = "97003"
+            Ctl(frm, "TextBox5").Text = "97" : Ctl(frm, "TextBox6").Text = "50000"
+            Ctl(frm, "TextBox7").Tag = 97 : Ctl(frm, "TextBox7").Text = "97"
+            Ctl(frm, "Fecha3").Text = "01/03/2026"
+            Dim avisos = Responder(Sub() CType(Ctl(frm, "cmdGenerar"), Button).PerformClick())
+            Assert.Contains(avisos, Function(t) t.Contains("Registro Genero Correctamente"))
+        End Using
+        Dim dt = Filas("SELECT CODCLIENTE, CODEVENTO, NUMERO, IMPORTE, SALDO FROM EVENTOSOCIALCOBRO WHERE CODCLIENTE BETWEEN 97001 AND 97003 ORDER BY CODCLIENTE")
+        Assert.Equal({97001L, 97002L}, dt.Rows.Cast(Of DataRow)().Select(Function(r) CLng(r("CODCLIENTE"))))
+        Assert.All(dt.Rows.Cast(Of DataRow)(), Sub(r)
+                                                  Assert.Equal(97L, CLng(r("CODEVENTO")))
+                                                  Assert.Equal(50000D, CDec(r("IMPORTE")))
+                                                  Assert.Equal(50000D, CDec(r("SALDO")))
+                                              End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub CargarSegurosEnrolsTheClientAndRefusesAnEmptyClient()
+        Using frm As New SeguroMedico
+            frm.Show()
+            Dim avisos = Responder(Sub() CType(Ctl(frm, "cmdGenerar"), Button).PerformClick())
+            Assert.Contains(avisos, Function(t) t.Contains("Ingrese un Socio"))
+            Ctl(frm, "TextBox1").Tag = 97001 : Ctl(frm, "TextBox1").Text = "97001"
+            Ctl(frm, "TextBox2").Tag = 97 : Ctl(frm, "TextBox2").Text = "97"
+            CType(Ctl(frm, "TxtMoneda1"), TxtMoneda.TxtMoneda).TextoSQL("30000")
+            CType(Ctl(frm, "TxtMoneda2"), TxtMoneda.TxtMoneda).TextoSQL("5000")
+            CType(Ctl(frm, "CheckBox1"), CheckBox).Checked = True
+            Ctl(frm, "Fecha1").Text = "01/03/2026" : Ctl(frm, "Fecha3").Text = "01/03/2027"
+            avisos = Responder(Sub() CType(Ctl(frm, "cmdGenerar"), Button).PerformClick())
+            Assert.Contains(avisos, Function(t) t.Contains("Registro Genero Correctamente"))
+        End Using
+        Dim dt = Filas("SELECT CODSEGURO, MONCUO, BONIFI, ACTIVO, FECVEN FROM SEGUROCOBRO WHERE CODCLIENTE = 97001")
+        Assert.Equal(1, dt.Rows.Count)
+        Assert.Equal(97L, CLng(dt.Rows(0)("CODSEGURO")))
+        Assert.Equal(30000D, CDec(dt.Rows(0)("MONCUO")))
+        Assert.Equal(5000D, CDec(dt.Rows(0)("BONIFI")))
+        Assert.True(CBool(dt.Rows(0)("ACTIVO")))
+        Assert.Equal(New Date(2027, 3, 1), CDate(dt.Rows(0)("FECVEN")))
+    End Sub
+    <Fact>
+    Public Sub PagoAutomaticoProcesaAndGrabaOneReceiptPerClient()
+        Ejecutar("UPDATE PRESTAMOCLIENTE SET CUOTASOCIAL = 10000 WHERE CODCLIENTE BETWEEN 97001 AND 97003")
+        Ejecutar("INSERT INTO SEGURO (CODSEGURO, NUMSEGURO, DESSEGURO, CODEMPRESA) VALUES (97, '97', 'SEGURO S7', 1)")
+        Ejecutar("INSERT INTO SEGUROCOBRO (CODCLIENTE, CODSEGURO, MONCUO, BONIFI, ACTIVO, FECENT, FECVEN, CODEMPRESA) VALUES (97001, 97, 30000, 0, 1, '2026-01-01', '2026-12-31', 1)")
+        Ejecutar("INSERT INTO EVENTOSOCIAL (CODEVENTO, NUMEVENTO, DESEVENTO, CODEMPRESA) VALUES (97, '97', 'EVENTO S7', 1)")
+        Ejecutar("INSERT INTO EVENTOSOCIALCOBRO (CODCLIENTE, CODEVENTO, NUMERO, IMPORTE, SALDO, FECHAMOVIMIENTO, CODEMPRESA) VALUES (97002, 97, 97, 50000, 50000, '2026-03-05', 1)")
+        Using frm As New frmPagoAutomatico
+            frm.Show()
+            Ctl(frm, "txtDesdeSocio").Text = "97001" : Ctl(frm, "txtHastaSocio").Text = "97003"
+            Ctl(frm, "txtDesdeNivel").Text = "97" : Ctl(frm, "txtDesdeNivel").Tag = 97
+            Ctl(frm, "txtHastaNivel").Text = "97" : Ctl(frm, "txtHastaNivel").Tag = 97
+            Ctl(frm, "txtFecha").Text = "01/03/2026" : Ctl(frm, "txtfechaproceso").Text = "01/03/2026"
+            Ctl(frm, "txtPrimerNroRecibo").Text = "5001"
+            Dim avisos = Responder(Sub() CType(Ctl(frm, "btnProcesar"), Button).PerformClick())
+            Assert.Contains(avisos, Function(t) t.Contains("Factura Procesadas"))
+            Dim dt = CType(GetType(frmPagoAutomatico).GetField("dtDetalle", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(frm), DataTable)
+            Dim lineas = dt.Rows.Cast(Of DataRow)().Select(Function(r) String.Format("{0} {1} {2} {3}", r("SOCIO"), r("CONCEPTO"), CDec(r("IMPORTE")), r("NROFACTURA"))).ToArray()
+            Assert.Equal({"97001 5 30000 5001", "97001 6 10000 5001", "97002 6 10000 5002", "97002 7 50000 5002"}, lineas)
+            Assert.Equal(100000D, CDec(CType(Ctl(frm, "TxtMoneda18"), TxtMoneda.TxtMoneda).TxtMonedaBase))
+            Ctl(frm, "Label19").Tag = 1 : Ctl(frm, "Label20").Tag = 1
+            avisos = Responder(Sub() CType(Ctl(frm, "btnGrabarImprimir"), Button).PerformClick(), DialogResult.No)
+            Assert.Contains(avisos, Function(t) t.Contains("Registro Genero Correctamente"))
+            ' One receipt per client with the sum of its lines; the event is paid off.
+            Dim recibos = Filas("SELECT CODCLIENTE, NUMINGRESO, IMPORTE FROM PRESTAMOCAJAINGRESOCAB WHERE CODCLIENTE BETWEEN 97001 AND 97003 ORDER BY CODCLIENTE")
+            Assert.Equal({"97001 5001 40000", "97002 5002 60000"}, recibos.Rows.Cast(Of DataRow)().Select(Function(r) String.Format("{0} {1} {2:0}", r(0), r(1), CDec(r(2)))).ToArray())
+            Assert.Equal(0D, CDec(Filas("SELECT SALDO FROM EVENTOSOCIALCOBRO WHERE CODCLIENTE = 97002").Rows(0)(0)))
+            Assert.Equal(4, Contar("SELECT COUNT(*) FROM PAGOASO WHERE CODCLIENTE BETWEEN 97001 AND 97003"))
+        End Using
+    End Sub
+    <Fact>
+    Public Sub PagoAutomaticoCajaProcesaAndGraba()
+        Ejecutar("UPDATE PRESTAMOCLIENTE SET CUOTASOCIAL = 10000 WHERE CODCLIENTE BETWEEN 97001 AND 97003")
+        Ejecutar("INSERT INTO EVENTOSOCIAL (CODEVENTO, NUMEVENTO, DESEVENTO, CODEMPRESA) VALUES (97, '97', 'EVENTO S7', 1)")
+        Ejecutar("INSERT INTO EVENTOSOCIALCOBRO (CODCLIENTE, CODEVENTO, NUMERO, IMPORTE, SALDO, FECHAMOVIMIENTO, CODEMPRESA) VALUES (97002, 97, 97, 50000, 50000, '2026-03-05', 1)")
+        Ejecutar("INSERT INTO APORTE (CODAPORTE, NUMAPORTE, CODCLIENTE, IMPORTE, SALDO, MES, ANNO, FECHAMOVIMIENTO, CODEMPRESA) VALUES (97001, 'S7', 97001, 1001, 1001, 3, 2026, '2026-03-01', 1)")
+        Using frm As New frmPagoAutomaticoCaja
+            frm.Show()
+            Ctl(frm, "txtDesdeSocio").Text = "97001" : Ctl(frm, "txtHastaSocio").Text = "97003"
+            Ctl(frm, "txtDesdeNivel").Text = "97" : Ctl(frm, "txtDesdeNivel").Tag = 97
+            Ctl(frm, "txtHastaNivel").Text = "97" : Ctl(frm, "txtHastaNivel").Tag = 97
+            Ctl(frm, "txtFecha").Text = "01/03/2026" : Ctl(frm, "txtfechaproceso").Text = "01/03/2026" : Ctl(frm, "Fecha3").Text = "01/03/2026"
+            Ctl(frm, "txtPrimerNroRecibo").Text = "5001" : Ctl(frm, "TextBox1").Text = "7001"
+            Dim avisos = Responder(Sub() CType(Ctl(frm, "btnProcesar"), Button).PerformClick())
+            Dim dt = CType(GetType(frmPagoAutomaticoCaja).GetField("dtDetalle", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(frm), DataTable)
+            ' Only the client with a contribution due gets a line, on the first receipt number.
+            Assert.Equal({"97001 APORTE 1001 7001"}, dt.Rows.Cast(Of DataRow)().Select(Function(r) String.Format("{0} {1} {2:0} {3}", r("SOCIO"), r("DESCRIPCION"), CDec(r("IMPORTE")), r("NRORECIBO"))).ToArray())
+            Ctl(frm, "Label19").Tag = 1 : Ctl(frm, "Label20").Tag = 1
+            avisos = Responder(Sub() CType(Ctl(frm, "btnGrabarImprimir"), Button).PerformClick(), DialogResult.Yes)
+            Assert.Contains(avisos, Function(t) t.StartsWith("Registro Gener"))
+        End Using
+        Dim recibo = Filas("SELECT NUMINGRESO, IMPORTE FROM PRESTAMOCAJAINGRESOCAB WHERE CODCLIENTE = 97001 AND CODCOMPROBANTE = 1")
+        Assert.Equal(1, recibo.Rows.Count)
+        Assert.Equal("7001 1001", String.Format("{0} {1:0}", recibo.Rows(0)(0), CDec(recibo.Rows(0)(1))))
+        Assert.Equal(0D, CDec(Filas("SELECT SALDO FROM APORTE WHERE CODCLIENTE = 97001").Rows(0)(0)))
+    End Sub
+    <Fact>
+    Public Sub RetiroDeAporteRefusesMoreThanTheBalanceAndSavesTheWithdrawal()
+        Using frm As New AporteRetiro
+            frm.Show()
+            CType(Ctl(frm, "cmdNuevo"), Button).PerformClick()
+            Ctl(frm, "TextBox6").Text = "97001"
+            Ctl(frm, "TextBox1").Tag = 1 : Ctl(frm, "TextBox1").Text = "1"
+            Ctl(frm, "TextBox3").Tag = 97001 : Ctl(frm, "TextBox3").Text = "97001"
+            Ctl(frm, "Fecha1").Text = "15/03/2026"
+            CType(Ctl(frm, "TxtMoneda1"), TxtMoneda.TxtMoneda).TextoSQL("5000")
+            CType(Ctl(frm, "TxtMoneda2"), TxtMoneda.TxtMoneda).TextoSQL("0")
+            CType(Ctl(frm, "TxtMoneda3"), TxtMoneda.TxtMoneda).TextoSQL("6000")
+            Dim avisos = Responder(Sub() CType(Ctl(frm, "cmdGrabar"), Button).PerformClick(), DialogResult.No)
+            Assert.Contains(avisos, Function(t) t.Contains("no puede ser mayor al saldo"))
+            Assert.Equal(0, Contar("SELECT COUNT(*) FROM APORTERETIRO WHERE CODCLIENTE = 97001"))
+            CType(Ctl(frm, "TxtMoneda3"), TxtMoneda.TxtMoneda).TextoSQL("2000")
+            avisos = Responder(Sub() CType(Ctl(frm, "cmdGrabar"), Button).PerformClick(), DialogResult.No)
+            Assert.Contains(avisos, Function(t) t.Contains("Registro guardado correctamente"))
+        End Using
+        Dim dt = Filas("SELECT NUMCOMPROBANTE, IMPORTE, RETIRO, TIPORETIRO, FECHAMOVIMIENTO FROM APORTERETIRO WHERE CODCLIENTE = 97001")
+        Assert.Equal(1, dt.Rows.Count)
+        Assert.Equal("2000 P", String.Format("{0:0} {1}", CDec(dt.Rows(0)("IMPORTE")), dt.Rows(0)("TIPORETIRO")))
+        Assert.Equal(New Date(2026, 3, 15), CDate(dt.Rows(0)("FECHAMOVIMIENTO")))
+    End Sub
+
+    <Fact>
+    Public Sub CajeroPromptTakesOnlyDigitsAndReturnsTheValue()
+        Using frm As New frmCajero("Cantidad de cuotas", "Descuento", Nothing)
+            frm.Show()
+            Dim tecla As New KeyPressEventArgs("a"c)
+            Llamar(frm, "txtResultado_KeyPress", frm, tecla)
+            Assert.True(tecla.Handled)
+            tecla = New KeyPressEventArgs("7"c)
+            Llamar(frm, "txtResultado_KeyPress", frm, tecla)
+            Assert.False(tecla.Handled)
+            Ctl(frm, "txtResultado").Text = " 12 "
+            Responder(Sub() CType(Ctl(frm, "btnAceptar"), Button).PerformClick())
+            Assert.Equal("12", frm.resultado)
+        End Using
+        Using frm As New frmCajero("Cantidad de cuotas", "Descuento", Nothing)
+            frm.Show()
+            Responder(Sub() CType(Ctl(frm, "btnCancelar"), Button).PerformClick())
+            Assert.Equal("0", frm.resultado)
+        End Using
+    End Sub
+    <Fact>
+    Public Sub LevantaAquiPagoMovimientoExportsTheInstalmentsStillOwed()
+        Ejecutar("INSERT INTO PRESTAMOCABECERA (CODPRESTAMO, NUMPRESTAMO, CODCLIENTE, FECHAENTREGA, CODMONEDA, CODSUCURSAL, PORMORATORIO, ELIMINADO, CODEMPRESA) " &
+                 "VALUES (97001, 97001, 97001, '2001-02-03', 1, 1, 2, 0, 1)")
+        For Each cuota In {1, 2}
+            Ejecutar("INSERT INTO PRESTAMODETALLE (CODPRESTAMO, NUMCUOTA, FECHAVCTO, CUOTA, SALDOAMORTI, SALDOINTERES) VALUES (97001, @N, @F, 110, 100, @I)",
+                     "@N", cuota, "@F", New Date(2001, 2 + cuota, 3), "@I", If(cuota = 1, 10, 0))
+        Next
+        Dim carpeta = IO.Path.Combine(IO.Path.GetTempPath(), "s7aquipagomov")
+        If IO.Directory.Exists(carpeta) Then IO.Directory.Delete(carpeta, True)
+        IO.Directory.CreateDirectory(carpeta)
+        Using frm As New LevantaAquiPagoMovimiento
+            frm.Show()
+            Ctl(frm, "TextBox1").Text = "001" : Ctl(frm, "TextBox2").Text = "001"
+            Ctl(frm, "Fecha1").Text = "03/02/2001" : Ctl(frm, "Fecha2").Text = "03/02/2001"
+            ' The second instalment has its interest paid: it is left out.
+            Dim avisos = Responder(Sub() CType(Ctl(frm, "Button1"), Button).PerformClick())
+            Assert.Contains("Se ha cargado 1 registro(s) para exportar", avisos)
+            Ctl(frm, "TextBox3").Text = carpeta
+            avisos = Responder(Sub() CType(Ctl(frm, "cmdMostrar"), Button).PerformClick())
+            Assert.Contains("Se ha exportado el registro cargado", avisos)
+        End Using
+        Dim lineas = IO.File.ReadAllLines(IO.Directory.GetFiles(carpeta, "Cuotas_*.txt").Single())
+        Dim importe = (110D).ToString("0.00")
+        Assert.Equal(Date.Today.ToString("yyyyMMdd") & "';1;" & importe & ";", lineas(0))
+        ' Mora is PORMORATORIO * 1.5 * 12 = 36; the month is the instalment's due month by name.
+        Assert.StartsWith("97001';'97001';'Cuota ", lineas(1))
+        Assert.EndsWith(" 2001';20010203;20010303;1;" & importe & ";36;'P';5;0;'N';1", lineas(1))
+        Assert.Equal(2, lineas.Length)
+    End Sub
+    <Fact>
+    Public Sub PaganzasOpensOnANewPaymentInTheMainCurrency()
+        Principal.MONEDA1 = "1"
+        Using frm As New Paganzas1
+            Dim avisos = Responder(Sub() frm.Show())
+            Assert.Empty(avisos)
+            Assert.Equal("1", Ctl(frm, "TextBox6").Text.Trim)
+            Assert.Equal("GUARANIES", Ctl(frm, "Label12").Text.Trim)
+            Assert.Equal("&Grabar", Ctl(frm, "cmdGrabar").Text)
+            Assert.True(Ctl(frm, "cmdGrabar").Enabled)
+            Assert.False(Ctl(frm, "cmdNuevo").Enabled)
+        End Using
+    End Sub
+End Class

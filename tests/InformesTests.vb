@@ -1,0 +1,328 @@
+Imports System.Data
+Imports CrystalDecisions.Windows.Forms
+Imports Prestamos
+
+''' <summary>
+''' Report screens: for the range typed on the screen, the report window shows the rows of that range
+''' (the Detalle table the screen's informe handed to the viewer). Members 98001-98003 (codes 9801-9803)
+''' with positions 9801/9802, and their loans, payments, withdrawals and event instalments, in 2031.
+''' </summary>
+Public Class InformesTests
+    Implements IDisposable
+
+    Public Sub New()
+        Limpiar()
+        Principal.IniciarSesion(1, 1)
+        Ejecutar("INSERT INTO CARGO (CODCARGO, NUMCARGO, DESCARGO, CODEMPRESA) VALUES (9801, 'C9801', 'CARGO UNO', 1), (9802, 'C9802', 'CARGO DOS', 1)")
+        Dim socios = {"ALFA", "BETA", "GAMA"}
+        For i = 1 To 3
+            Ejecutar("INSERT INTO PRESTAMOCLIENTE (CODCLIENTE, NUMCLIENTE, APELLIDO, NOMBRE, CODCARGO, FECHAINGRESO, ACTIVO, ELIMINADO, CODEMPRESA) " &
+                     "VALUES (@C, @N, @A, 'SOCIO', @CARGO, @F, 1, 0, 1)", "@C", 9800 + i, "@N", "9800" & i, "@A", socios(i - 1),
+                     "@CARGO", If(i = 2, 9802, 9801), "@F", New Date(2031, 2 * i, 10))
+        Next
+        ' A loan of ALFA (request 9801) with two instalments: the first paid on 15/06/2031, the second on 15/08/2031.
+        Ejecutar("INSERT INTO PRESTAMOSOLICITUD (CODSOLICITUD, NUMSOLICITUD, FECHASOLICITUD, CODCLIENTE, IMPORTE, CODMONEDA, COTIZACION1, CUOTAS, CODEMPRESA, ELIMINADO) " &
+                 "VALUES (9801, 9801, @F, 9801, 200000, 1, 1, 2, 1, 0)", "@F", New Date(2031, 5, 2))
+        Ejecutar("INSERT INTO PRESTAMOCABECERA (CODPRESTAMO, NUMPRESTAMO, FECHAENTREGA, CODCLIENTE, CODMONEDA, COTIZACION1, CAPITAL, INTERES, SALDOCAPITAL, SALDOINTERES, CODSOLICITUD, CODEMPRESA, ELIMINADO, CODTIPOPRESTAMO) " &
+                 "VALUES (9801, 9801, @F, 9801, 1, 1, 200000, 10000, 100000, 5000, 9801, 1, 0, 1)", "@F", New Date(2031, 5, 5))
+        For c = 1 To 2
+            Ejecutar("INSERT INTO PRESTAMODETALLE (CODPRESTAMO, NUMCUOTA, FECHAVCTO, AMORTIZACION, INTERES, SEGURO, SALDOAMORTI, SALDOINTERES, SALDOSEGURO, MORACOBRADA, ELIMINADO) " &
+                     "VALUES (9801, @C, @F, 100000, 5000, 0, @S, 0, 0, 0, 0)", "@C", c, "@F", New Date(2031, 4 + 2 * c, 5), "@S", If(c = 1, 0, 100000))
+            Ejecutar("INSERT INTO PRESTAMOCAJAINGRESOCAB (CODINGRESO, CODCOMPROBANTE, NUMINGRESO, CODCLIENTE, FECHAINGRESO, CODMONEDA, COTIZACION1, IMPORTE, CODEMPRESA, ELIMINADO) " &
+                     "VALUES (@I, 1, @N, 9801, @F, 1, 1, 105000, 1, 0)", "@I", 9800 + c, "@N", 9800 + c, "@F", New Date(2031, 4 + 2 * c, 15))
+            Ejecutar("INSERT INTO PRESTAMOCOBRO (CODCOBRO, CODINGRESO, CODPRESTAMO, NUMCUOTA, AMORTIZACION, INTERES, MORA, SEGURO, ELIMINADO) " &
+                     "VALUES (@I, @I, 9801, @C, 100000, 5000, 0, 0, 0)", "@I", 9800 + c, "@C", c)
+        Next
+        ' Association payments, contribution withdrawals and event instalments: one per member, in February, April and June.
+        Ejecutar("INSERT INTO EVENTOSOCIAL (CODEVENTO, NUMEVENTO, DESEVENTO, CODEMPRESA) VALUES (9801, '9801', 'FIESTA', 1)")
+        For i = 1 To 3
+            Dim f = New Date(2031, 2 * i, 20)
+            Ejecutar("INSERT INTO PAGOASO (CODPAGOASO, CODCOMPROBANTE, NUMCOMPROBANTE, FECHAMOVIMIENTO, CODCONCEPTO, DESCRIPCION, CODCLIENTE, IMPORTE, SEGEVE, CODEMPRESA) " &
+                     "VALUES (@C, 1, @C, @F, 1, 'APORTE', @C, @I, 0, 1)", "@C", 9800 + i, "@F", f, "@I", 1000 * i)
+            Ejecutar("INSERT INTO APORTERETIRO (CODRETIRO, CODCLIENTE, CODCOMPROBANTE, NUMCOMPROBANTE, FECHAMOVIMIENTO, IMPORTE, OBSERVACION, CODEMPRESA) " &
+                     "VALUES (@C, @C, 1, @C, @F, @I, 'RETIRO', 1)", "@C", 9800 + i, "@F", f, "@I", 2000 * i)
+            Ejecutar("INSERT INTO EVENTOSOCIALCOBRO (CODCLIENTE, CODEVENTO, NUMERO, IMPORTE, SALDO, FECHAMOVIMIENTO, CODEMPRESA) " &
+                     "VALUES (@C, 9801, @C, 5000, @S, @F, 1)", "@C", 9800 + i, "@F", f, "@S", If(i = 3, 0, 5000))
+        Next
+        ' ALFA's payment of the event (concept 7) on 01/03/2031.
+        Ejecutar("INSERT INTO PAGOASO (CODPAGOASO, CODCOMPROBANTE, NUMCOMPROBANTE, FECHAMOVIMIENTO, CODCONCEPTO, DESCRIPCION, CODCLIENTE, IMPORTE, SEGEVE, CODEMPRESA) " &
+                 "VALUES (9804, 1, 9804, @F, 7, 'EVENTO', 9801, 5000, 9801, 1)", "@F", New Date(2031, 3, 1))
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Limpiar()
+    End Sub
+
+    Private Shared Sub Limpiar()
+        For Each tabla In {"PRESTAMOCOBRO WHERE CODCOBRO", "PRESTAMOCAJAINGRESOCAB WHERE CODINGRESO", "PRESTAMODETALLE WHERE CODPRESTAMO", "PRESTAMOCABECERA WHERE CODPRESTAMO",
+                           "PRESTAMOSOLICITUD WHERE CODSOLICITUD", "PAGOASO WHERE CODPAGOASO", "APORTERETIRO WHERE CODRETIRO", "EVENTOSOCIALCOBRO WHERE CODCLIENTE",
+                           "EVENTOSOCIAL WHERE CODEVENTO", "PRESTAMOCLIENTE WHERE CODCLIENTE", "CARGO WHERE CODCARGO"}
+            Ejecutar("DELETE FROM " & tabla & " BETWEEN 9801 AND 9809")
+        Next
+    End Sub
+
+    ''' <summary>Opens the screen, types the values (text boxes are validated as on leaving them), clicks Mostrar and gives the report window's detail grid.</summary>
+    Private Shared Function Mostrar(ByVal frm As Form, ParamArray campos() As String) As DataGridView
+        Principal.Ver = Nothing
+        frm.Show()
+        For i = 0 To campos.Length - 2 Step 2
+            frm.Controls.Find(campos(i), True)(0).Text = campos(i + 1)
+            Dim validar = frm.GetType.GetMethod(campos(i) & "_Validated", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+            If validar IsNot Nothing Then validar.Invoke(frm, {frm, EventArgs.Empty})
+        Next
+        CType(frm.Controls.Find("cmdMostrar", True)(0), Button).PerformClick()
+        frm.Close()
+        Assert.NotNull(Principal.Ver)
+        Dim visor = Principal.Ver.Controls.OfType(Of CrystalReportViewer)().Single()
+        Return Grillas(visor).Single(Function(g) g.Name = "Detalle")
+    End Function
+
+    ' The values of a column of the report's detail ("" when no row has one, the viewer hides it).
+    Private Shared Function Columna(ByVal detalle As DataGridView, ByVal campo As String) As String()
+        Dim col = detalle.Columns.Cast(Of DataGridViewColumn)().FirstOrDefault(Function(c) c.HeaderText = campo)
+        Return detalle.Rows.Cast(Of DataGridViewRow)().Select(Function(r) If(col Is Nothing, "", CStr(r.Cells(col.Index).Value))).ToArray()
+    End Function
+
+    Private Shared Function Grillas(padre As Control) As IEnumerable(Of DataGridView)
+        Return padre.Controls.OfType(Of DataGridView)().Concat(padre.Controls.Cast(Of Control)().SelectMany(Function(c) Grillas(c)))
+    End Function
+
+    <Fact>
+    Public Sub SociosPorCargoShowsTheMembersOfTheRangeAndPosition()
+        Dim detalle = Mostrar(New RangoSocioPorCargo, "TextBox1", "98001", "TextBox2", "98003", "TextBox3", "C9801", "TextBox4", "C9801")
+        Assert.Equal({"98001", "98003"}, Columna(detalle, "Campo1"))
+        Assert.Equal({"CARGO UNO", "CARGO UNO"}, Columna(detalle, "Campo19"))
+        ' Entered from 01/03 to 31/05/2031: BETA (April) only, whatever the position.
+        detalle = Mostrar(New RangoSocioPorCargo, "TextBox1", "98001", "TextBox2", "98003", "Fecha1", "01/03/2031", "Fecha2", "31/05/2031")
+        Assert.Equal({"98002"}, Columna(detalle, "Campo1"))
+    End Sub
+
+    <Fact>
+    Public Sub CobrosPorFechaShowsTheInstalmentsCollectedInTheDates()
+        Dim detalle = Mostrar(New RangoPagosPorFecha, "Fecha1", "01/06/2031", "Fecha2", "30/06/2031", "TextBox1", "98001", "TextBox2", "98003")
+        Assert.Equal({"15/06/2031"}, Columna(detalle, "Campo1"))
+        Assert.Equal({"1/2"}, Columna(detalle, "Campo3"))
+        Assert.Equal({(100000D).ToString("#,##0.##")}, Columna(detalle, "Numero1"))
+        ' A position with no members gives no rows.
+        Assert.Empty(Columna(Mostrar(New RangoPagosPorFecha, "Fecha1", "01/06/2031", "Fecha2", "31/08/2031", "TextBox1", "98001", "TextBox2", "98003", "TextBox3", "C9802", "TextBox4", "C9802"), "Campo1"))
+    End Sub
+
+    <Fact>
+    Public Sub CobrosPorClienteShowsEachInstalmentWithItsLastPaymentInTheDates()
+        Dim detalle = Mostrar(New RangoPagosPorCliente, "TextBox1", "98001", "TextBox2", "98003", "Fecha1", "01/06/2031", "Fecha2", "30/06/2031")
+        Assert.Equal({"1", "2"}, Columna(detalle, "Campo4"))
+        ' The second instalment was paid in August, outside the dates.
+        Assert.Equal({"15/06/2031", ""}, Columna(detalle, "Campo6"))
+        Assert.Equal({(0D).ToString("#,##0.##"), (100000D).ToString("#,##0.##")}, Columna(detalle, "Numero3"))
+    End Sub
+
+    <Fact>
+    Public Sub PagosPorClienteAsoShowsTheAssociationPaymentsInTheRange()
+        Dim detalle = Mostrar(New RangoPagosPorClienteASO, "TextBox1", "98001", "TextBox2", "98003", "Fecha1", "01/04/2031", "Fecha2", "30/06/2031")
+        Assert.Equal({"98002", "98003"}, Columna(detalle, "Campo1"))
+        Assert.Equal({(2000D).ToString("#,##0.##"), (3000D).ToString("#,##0.##")}, Columna(detalle, "Numero1"))
+    End Sub
+
+    <Fact>
+    Public Sub RetirosDeAporteShowsTheWithdrawalsInTheRange()
+        Dim detalle = Mostrar(New AporteRetiroInf, "TextBox1", "98002", "TextBox2", "98003", "Fecha1", "01/01/2031", "Fecha2", "31/12/2031")
+        Assert.Equal({"98002", "98003"}, Columna(detalle, "Campo8"))
+        Assert.Equal({(4000D).ToString("#,##0.##"), (6000D).ToString("#,##0.##")}, Columna(detalle, "Numero3"))
+    End Sub
+
+    <Fact>
+    Public Sub CuotasDeEventoShowsTheUnpaidInstalmentsInTheDates()
+        ' GAMA's instalment (June) has no balance left.
+        Dim detalle = Mostrar(New Evento_Cuotas, "Fecha1", "01/01/2031", "Fecha2", "31/12/2031")
+        Assert.Equal({"98001", "98002"}, Columna(detalle, "Campo2"))
+        Assert.Equal({"98002"}, Columna(Mostrar(New Evento_Cuotas, "Fecha1", "01/03/2031", "Fecha2", "31/12/2031"), "Campo2"))
+    End Sub
+
+    <Fact>
+    Public Sub SolicitudesAprobadasShowsTheRequestsThatBecameLoans()
+        Dim detalle = Mostrar(New RangoSolicitudPrestamosAprobados, "Fecha1", "01/05/2031", "Fecha2", "31/05/2031", "TextBox1", "98001", "TextBox2", "98003")
+        Assert.Equal({"9801"}, Columna(detalle, "Campo1"))
+        Assert.Equal({"98001 - ALFA SOCIO"}, Columna(detalle, "Campo3"))
+        Assert.Empty(Columna(Mostrar(New RangoSolicitudPrestamosAprobados, "Fecha1", "01/06/2031", "Fecha2", "30/06/2031", "TextBox1", "98001", "TextBox2", "98003"), "Campo1"))
+    End Sub
+
+    <Fact>
+    Public Sub ShippedScreensShowTheRowsOfTheirRange()
+        ' Registro de Clientes: entered from 01/03 to 30/06/2031.
+        Assert.Equal({"98002", "98003"}, Columna(Mostrar(New RangoCliente, "TextBox1", "98001", "TextBox2", "98003", "Fecha1", "01/03/2031", "Fecha2", "30/06/2031"), "Campo1"))
+        ' Préstamos Entregados in May 2031: lent 200.000 + 10.000, collected 100.000 + 5.000.
+        Dim detalle = Mostrar(New Rangodeprestamo, "Fecha1", "01/05/2031", "Fecha2", "31/05/2031")
+        Assert.Equal({"9801"}, Columna(detalle, "Campo3"))
+        Assert.Equal({(105000D).ToString("#,##0.##")}, Columna(detalle, "Numero3"))
+        ' Evento Pagos in March 2031: ALFA's payment of the event.
+        detalle = Mostrar(New Evento_Pagos, "Fecha1", "01/03/2031", "Fecha2", "31/03/2031")
+        Assert.Equal({"98001"}, Columna(detalle, "Campo2"))
+        Assert.Equal({"FIESTA"}, Columna(detalle, "Campo6"))
+    End Sub
+
+    <Fact>
+    Public Sub EquifaxExportsWriteTheRowsOfTheDatesToTheWorkbook()
+        Dim carpeta = IO.Path.Combine(IO.Path.GetTempPath(), IO.Path.GetRandomFileName())
+        IO.Directory.CreateDirectory(carpeta)
+        Try
+            ' Altas: the members who entered from 01/04 to 30/06/2031; Movimientos: the loans delivered in May 2031.
+            Dim avisos = ConAvisos(Sub() Exportar(New EquifaxAltas, "01/04/2031", "30/06/2031", carpeta))
+            Assert.Equal({"Se ha cargado 2 registro(s) para exportar", "Se han exportado los 2 Registros cargados "}, avisos)
+            Using libro As New ClosedXML.Excel.XLWorkbook(IO.Path.Combine(carpeta, "6354_ALTA_042031.xlsx"))
+                Dim hoja = libro.Worksheet(1)
+                Assert.Equal("DOCUMENTO", hoja.Cell(1, 1).GetString())
+                Assert.Equal({"98002", "98003"}, {hoja.Cell(2, 1).GetString(), hoja.Cell(3, 1).GetString()})
+                Assert.True(hoja.Cell(4, 1).IsEmpty())
+            End Using
+            ConAvisos(Sub() Exportar(New EquifaxActualizaciones, "01/05/2031", "31/05/2031", carpeta))
+            Dim archivo = IO.Directory.GetFiles(carpeta, "6354_ACTUALIZACION*").Single()
+            Using libro As New ClosedXML.Excel.XLWorkbook(archivo)
+                Assert.Equal("98001", libro.Worksheet(1).Cell(2, 1).GetString())
+                Assert.True(libro.Worksheet(1).Cell(3, 1).IsEmpty())
+            End Using
+        Finally
+            IO.Directory.Delete(carpeta, True)
+        End Try
+    End Sub
+
+    ' Cargar with the dates, then Exportar to the folder.
+    Private Shared Sub Exportar(ByVal frm As Form, ByVal desde As String, ByVal hasta As String, ByVal carpeta As String)
+        frm.Show()
+        frm.Controls.Find("Fecha1", True)(0).Text = desde
+        frm.Controls.Find("Fecha2", True)(0).Text = hasta
+        CType(frm.Controls.Find("Button1", True)(0), Button).PerformClick()
+        frm.Controls.Find("TextBox3", True)(0).Text = carpeta
+        CType(frm.Controls.Find("cmdMostrar", True)(0), Button).PerformClick()
+        frm.Close()
+    End Sub
+
+    ' Runs a screen's action, closing the message boxes it shows; gives their texts.
+    Private Shared Function ConAvisos(ByVal accion As Action) As List(Of String)
+        Dim avisos As New List(Of String)
+        Using reloj As New Timer With {.Interval = 200}
+            AddHandler reloj.Tick, Sub()
+                                       For Each f In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.GetType.Name.Contains("MessageBox")).ToList()
+                                           avisos.AddRange(f.GetType.GetFields(Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance) _
+                                               .Where(Function(x) x.FieldType Is GetType(String)).Select(Function(x) CStr(x.GetValue(f))).Where(Function(t) t <> ""))
+                                           f.Close()
+                                       Next
+                                   End Sub
+            reloj.Start()
+            accion()
+        End Using
+        Return avisos
+    End Function
+
+    <Fact>
+    Public Sub ExtractoDeProveedorShowsItsInstalmentsAndAdvancesUpToTheDate()
+        ' Supplier 9801: a purchase of 30/01/2031 in two instalments (one still owed) taken in planilla 9801 and
+        ' its payment order, and an advance of 05/03/2031 with 40.000 left.
+        Try
+            Ejecutar("INSERT INTO PROVEEDOR (CODPROVEEDOR, NUMPROVEEDOR, APELLIDO, CODEMPRESA, ELIMINADO) VALUES (9801, 'PRV9801', 'CASA COMERCIAL', 1, 0)")
+            Ejecutar("INSERT INTO COMPRAS (CODCOMPRA, CODMONEDA, CODEMPRESA, CODPROVEEDOR, CODCOMPROBANTE, NUMCOMPRA, FECHACOMPRA, COTIZACION1, TOTALCOMPRA) " &
+                     "VALUES (9801, 1, 1, 9801, 6, '9801', @F, 1, 200000)", "@F", New Date(2031, 1, 30))
+            Ejecutar("INSERT INTO PLANILLA (CODPLANILLA, CODPROVEEDOR, NUMPLANILLA, CODEMPRESA) VALUES (9801, 9801, '9801', 1)")
+            Ejecutar("INSERT INTO ORDENPAGO (NROORDEN, CODPROVEEDOR, CODEMPRESA, CODPLANILLA) VALUES (9801, 9801, 1, 9801)")
+            For c = 1 To 2
+                Ejecutar("INSERT INTO FACTURAPAGAR (CODCOMPRA, NUMEROCUOTA, CODEMPRESA, FECHAVCTO, IMPORTECUOTA, SALDOCUOTA) VALUES (9801, @C, 1, @F, 100000, @S)",
+                         "@C", c, "@F", New Date(2031, 1 + c, 28), "@S", If(c = 1, 0, 100000))
+                Ejecutar("INSERT INTO PLANILLADETALLE (CODPLANILLADET, CODPLANILLA, CODCOMPRA, NUMEROCUOTA) VALUES (@D, 9801, 9801, @C)", "@D", 9800 + c, "@C", c)
+            Next
+            Ejecutar("INSERT INTO PAGANZAS (CODPAGANZAS, CODEMPRESA, CODPROVEEDOR, CODMONEDA, CODCOMPROBANTE, NUMCOMPROBANTE, TIPPAGO, FECHAPAGO, COTIZACION1MR, IMPORTE, IMPORTERECIBO, SALDORECIBO) " &
+                     "VALUES (9801, 1, 9801, 1, 1, '9801', 0, @F, 1, 50000, 50000, 40000)", "@F", New Date(2031, 3, 5))
+            ' Up to 28/02/2031, only the instalments still owed: the second one; the advance comes later.
+            Dim detalle = Mostrar(New RangoExtractoCuentasProveedor, "TextBox1", "PRV9801", "TextBox2", "PRV9801", "Fecha1", "28/02/2031")
+            Assert.Equal({"2"}, Columna(detalle, "Campo12"))
+            Assert.Equal({(100000D).ToString("#,##0.##")}, Columna(detalle, "Numero3"))
+            ' Every instalment, and the advance, up to 31/03/2031.
+            Dim frm As New RangoExtractoCuentasProveedor
+            frm.Show()
+            CType(frm.Controls.Find("CheckBox1", True)(0), CheckBox).Checked = False
+            detalle = Mostrar(frm, "TextBox1", "PRV9801", "TextBox2", "PRV9801", "Fecha1", "31/03/2031")
+            ' The two instalments share date and number, so their order is the server's.
+            Assert.Equal({"", "1", "2"}, Columna(detalle, "Campo12").OrderBy(Function(c) c))
+            Assert.Equal({"", "", (40000D).ToString("#,##0.##")}, Columna(detalle, "Numero4"))
+        Finally
+            For Each tabla In {"PAGANZAS WHERE CODPAGANZAS", "PLANILLADETALLE WHERE CODPLANILLADET", "FACTURAPAGAR WHERE CODCOMPRA", "ORDENPAGO WHERE NROORDEN",
+                               "PLANILLA WHERE CODPLANILLA", "COMPRAS WHERE CODCOMPRA", "PROVEEDOR WHERE CODPROVEEDOR"}
+                Ejecutar("DELETE FROM " & tabla & " BETWEEN 9801 AND 9809")
+            Next
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub EachReportScreenOpensFromItsMenu()
+        Dim pantallas As New Dictionary(Of String, String) From {
+            {"MenuItem50", "RangoAsociacion"}, {"MenuItem51", "RangoContrato"}, {"MenuItem52", "RangoFirmasAsociacion"}, {"MenuItem53", "RangoExtractoCuentaSocio"},
+            {"MenuItem54", "RangoPagare"}, {"MenuItem55", "RangoPrestamosPendientes"}, {"MenuItem56", "ResumenCancelacionAnticipadaAso"},
+            {"MenuItem57", "RangoPlanillaDescuento"}, {"MenuItem58", "RangoPlanillasCobradas"}, {"MenuItem59", "RangoDesgloseCuotaPlanilla"},
+            {"MenuItem60", "RangoDesgloseCuotasCobradas"}, {"MenuItem61", "EquifaxAltas"}, {"MenuItem62", "EquifaxActualizaciones"},
+            {"MenuItem127", "ExtractodeCuentaAso"}, {"MenuItem141", "Rangodeprestamo"}, {"MenuItem130", "RangoPagosPorCliente"}, {"MenuItem131", "RangoPagosPorClienteASO"},
+            {"MenuItem142", "RangoPagosPorFecha"}, {"MenuItem149", "AporteRetiroInf"}, {"MenuItem165", "Evento_Cuotas"}, {"MenuItem166", "Evento_Pagos"},
+            {"MenuItem181", "RangoExtractoCuentasProveedor"}, {"MenuItem190", "RangoSocioPorCargo"}, {"MenuItem192", "RangoSolicitudPrestamosAprobados"},
+            {"MenuItem151", "PlanillaDescuentocaja"}, {"MenuItem183", "DetalleAporte"}, {"MenuItem168", "LiquidacionDeCasaComercial"}}
+        Principal.IniciarSesion(1, 1)
+        Dim tipo As Type = GetType(RangoCliente).Assembly.GetType("Prestamos.MDIPrestamos", True)
+        Using mdi As Form = CType(Activator.CreateInstance(tipo), Form)
+            mdi.WindowState = FormWindowState.Normal
+            mdi.Show()
+            For Each p In pantallas
+                Dim item = CType(tipo.GetProperty(p.Key, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(mdi), MenuItem)
+                Assert.Empty(ConAvisos(Sub() item.PerformClick()))
+                Dim hijo = mdi.MdiChildren.Single()
+                Assert.Equal(p.Value, hijo.GetType.Name)
+                ' The user's rights leave the screen's Mostrar enabled.
+                Assert.True(hijo.Controls.Find("cmdMostrar", True)(0).Enabled, p.Value)
+                hijo.Close()
+            Next
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TmpAislado()
+        Dim salida As New List(Of String)
+        For Each nombre In {"ExtractodeCuentaAso", "RangoPlanillaDescuento", "RangoPlanillasCobradas", "RangoDesgloseCuotaPlanilla", "RangoDesgloseCuotasCobradas", "RangoAsociacion"}
+            Dim tipo = GetType(RangoCliente).Assembly.GetType("Prestamos." & nombre)
+            Dim linea = nombre & ": "
+            Principal.informe = New TalnoTec.Informes
+            Principal.IniciarSesion(1, 1)
+            Dim av = ConAvisos(Sub()
+                                   Try
+                                       Principal.Ver = Nothing
+                                       Dim frm As Form = Activator.CreateInstance(tipo)
+                                       frm.Show()
+                                       For Each c In {"TextBox1", "TextBox2"}
+                                           Dim x = frm.Controls.Find(c, True)
+                                           If x.Length > 0 Then x(0).Text = "1"
+                                       Next
+                                       CType(frm.Controls.Find("cmdMostrar", True)(0), Button).PerformClick()
+                                       linea &= If(Principal.Ver Is Nothing, "no viewer", "viewer")
+                                       IO.File.WriteAllText("/work/tmp/s8/sql_" & nombre & ".sql", CStr(GetType(TalnoTec.Informes).GetField("sql", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Principal.informe)))
+                                       frm.Close()
+                                   Catch ex As Exception
+                                       linea &= "EXC " & ex.Message
+                                   End Try
+                               End Sub)
+            salida.Add(linea & " AVISOS: " & String.Join(" // ", av.Select(Function(a) a.Split(vbLf)(0))))
+        Next
+        IO.File.WriteAllLines("/work/tmp/s8/aislado.txt", salida)
+    End Sub
+
+    <Fact>
+    Public Sub RangeChecksRefuseAnEndBeforeTheStart()
+        Using frm As New RangoSocioPorCargo
+            frm.Show()
+            frm.Controls.Find("TextBox1", True)(0).Text = "98003"
+            frm.Controls.Find("TextBox2", True)(0).Text = "98001"
+            Assert.False(frm.Validaciones())
+            Assert.Equal("El Hasta no puede ser menor al Desde. Favor Verifique...", CObj(frm.Controls("WinPopup1")).WinPopupMensaje)
+            frm.Controls.Find("TextBox2", True)(0).Text = "98003"
+            frm.Controls.Find("Fecha1", True)(0).Text = "02/02/2031"
+            frm.Controls.Find("Fecha2", True)(0).Text = "01/02/2031"
+            Assert.False(frm.Validaciones())
+            frm.Controls.Find("Fecha2", True)(0).Text = "02/02/2031"
+            Assert.True(frm.Validaciones())
+        End Using
+    End Sub
+
+End Class

@@ -260,4 +260,56 @@ Public Class CajaIngresosTests
             Assert.NotEqual(DialogResult.OK, frm.DialogResult)
         End Using
     End Sub
+    <Fact>
+    Public Sub IngresoNoGrabaSiElCobroNoCubreElIngreso()
+        Using frm As New Ingreso
+            Responder(Sub() frm.Show())
+            Responder(Sub() CType(Ctl(frm, "cmdNuevo"), Button).PerformClick())
+            Escribir(frm, "TextBox8", "1")
+            Escribir(frm, "TextBox2", "96001")
+            Ctl(frm, "Fecha1").Text = "14/02/2026" : Ctl(frm, "Fecha2").Text = "14/02/2026"
+            Escribir(frm, "TextBox4", "3")
+            CType(Ctl(frm, "TxtMoneda5"), TxtMoneda.TxtMoneda).TextoSQL(50000)
+            Llamar(frm, "LinkAgregarDetalle_LinkClicked", Nothing, Nothing)
+            CType(Ctl(frm, "cmdFormaCobro"), Button).PerformClick()
+            Escribir(frm, "TextBox6", "1")
+            Escribir(frm, "TextBox7", "1")
+            CType(Ctl(frm, "TxtMoneda8"), TxtMoneda.TxtMoneda).TextoSQL(40000)
+            Llamar(frm, "LinkAgregarFormaCobro_LinkClicked", Nothing, Nothing)
+            ' Change is negative: 10.000 still owed.
+            Assert.Equal("-10.000", Ctl(frm, "Label9").Text)
+            Responder(Sub() CType(Ctl(frm, "cmdGrabar"), Button).PerformClick())
+            Assert.Equal("El Cobro no cubre el Ingreso", CType(Ctl(frm, "WinPopup1"), WinPopup.WinPopup).WinPopupMensaje)
+            Assert.True(CType(Ctl(frm, "cmdGrabar"), Button).Enabled)
+        End Using
+        Assert.Equal(0, Contar("SELECT COUNT(*) FROM PRESTAMOCAJAINGRESOCAB WHERE CODCLIENTE = 96001"))
+    End Sub
+    ' Each cash screen opens from its menu item: past the cashier sign-in (cash box 1, cashier 1,
+    ' key admin) where it asks for one, and past the access check of the seed's administrator.
+    <Fact>
+    Public Sub LosMenusAbrenLasPantallasDeCaja()
+        Principal.NumSistemas = "1"
+        Dim abiertas As New List(Of String)
+        Using mdi As New MDIPrestamos, reloj As New Timer With {.Interval = 100}
+            mdi.Show()
+            AddHandler reloj.Tick, Sub()
+                                       For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                                           If TypeOf f Is AccesoCajero Then
+                                               Ctl(f, "TextBox1").Text = "1" : Ctl(f, "TextBox2").Text = "1" : Ctl(f, "TextBox3").Text = "admin"
+                                               CType(Ctl(f, "cmdAceptar"), Button).PerformClick()
+                                           ElseIf TypeOf f Is Ingreso OrElse TypeOf f Is IngresoASO OrElse TypeOf f Is CajaEgreso Then
+                                               abiertas.Add(f.GetType().Name & " " & CStr(CType(f.Controls.Find("Label19", True)(0), Label).Tag))
+                                               f.Close()
+                                           End If
+                                       Next
+                                   End Sub
+            reloj.Start()
+            For Each item In {132, 133, 158}
+                Llamar(mdi, "MenuItem" & item & "_Click", Nothing, EventArgs.Empty)
+            Next
+            Llamar(mdi, "MenuItem175_Click", Nothing, EventArgs.Empty)
+            Assert.Contains("ImpresionPagos", mdi.MdiChildren.Select(Function(f) f.GetType().Name))
+        End Using
+        Assert.Equal({"Ingreso 1", "CajaEgreso 1", "IngresoASO 1"}, abiertas.ToArray())
+    End Sub
 End Class

@@ -90,7 +90,7 @@ Public Class CajaPagosTests
         frm.GetType().GetMethod(metodo, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).Invoke(frm, args)
     End Sub
 
-    <Fact(Skip:="stand-in: INSERT ... year(@ANNOPROCESO) with the text '2026' fails (invalid input syntax for type timestamp); SQL Server converts it")>
+    <Fact>
     Public Sub GenerarAportesChargesEachActiveClientOnce()
         Using frm As New Aporte
             frm.Show()
@@ -210,7 +210,7 @@ Public Class CajaPagosTests
             Principal.Ver.Close()
         End Using
     End Sub
-    <Fact(Skip:="stand-in: the audit look-up SELECT +RTRIM(APELLIDO) (unary plus on text) fails: operator does not exist: + text")>
+    <Fact>
     Public Sub OrdenPagoGrabarSavesTheOrderForTheSheet()
         Ejecutar("INSERT INTO PLANILLA (CODPLANILLA, CODCOMPROBANTE, CODPROVEEDOR, NUMPLANILLA, FECHAPLANILLA, CODMONEDA, CODSUCURSAL, COTIZACION1, COTIZACION2, TOTALFACTURAS, TOTALCOMISION, TOTALPLANILLA, CODEMPRESA) " &
                  "VALUES (97001, 6, 97001, 97001, '2026-03-10', 1, 1, 1, 1, 500000, 25000, 475000, 1)")

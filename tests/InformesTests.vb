@@ -12,6 +12,8 @@ Public Class InformesTests
 
     Public Sub New()
         Limpiar()
+        ' A report object of its own: the program's informes keep the last command's parameters.
+        Principal.informe = New TalnoTec.Informes
         Principal.IniciarSesion(1, 1)
         Ejecutar("INSERT INTO CARGO (CODCARGO, NUMCARGO, DESCARGO, CODEMPRESA) VALUES (9801, 'C9801', 'CARGO UNO', 1), (9802, 'C9802', 'CARGO DOS', 1)")
         Dim socios = {"ALFA", "BETA", "GAMA"}
@@ -279,33 +281,12 @@ Public Class InformesTests
     End Sub
 
     <Fact>
-    Public Sub TmpAislado()
-        Dim salida As New List(Of String)
-        For Each nombre In {"ExtractodeCuentaAso", "RangoPlanillaDescuento", "RangoPlanillasCobradas", "RangoDesgloseCuotaPlanilla", "RangoDesgloseCuotasCobradas", "RangoAsociacion"}
-            Dim tipo = GetType(RangoCliente).Assembly.GetType("Prestamos." & nombre)
-            Dim linea = nombre & ": "
-            Principal.informe = New TalnoTec.Informes
-            Principal.IniciarSesion(1, 1)
-            Dim av = ConAvisos(Sub()
-                                   Try
-                                       Principal.Ver = Nothing
-                                       Dim frm As Form = Activator.CreateInstance(tipo)
-                                       frm.Show()
-                                       For Each c In {"TextBox1", "TextBox2"}
-                                           Dim x = frm.Controls.Find(c, True)
-                                           If x.Length > 0 Then x(0).Text = "1"
-                                       Next
-                                       CType(frm.Controls.Find("cmdMostrar", True)(0), Button).PerformClick()
-                                       linea &= If(Principal.Ver Is Nothing, "no viewer", "viewer")
-                                       IO.File.WriteAllText("/work/tmp/s8/sql_" & nombre & ".sql", CStr(GetType(TalnoTec.Informes).GetField("sql", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Principal.informe)))
-                                       frm.Close()
-                                   Catch ex As Exception
-                                       linea &= "EXC " & ex.Message
-                                   End Try
-                               End Sub)
-            salida.Add(linea & " AVISOS: " & String.Join(" // ", av.Select(Function(a) a.Split(vbLf)(0))))
-        Next
-        IO.File.WriteAllLines("/work/tmp/s8/aislado.txt", salida)
+    Public Sub ExtractoDeCuentaShowsWhatTheMembersOweInTheDates()
+        ' ALFA and BETA owe their instalment of the event; GAMA (outside the members typed) is not listed.
+        Dim detalle = Mostrar(New ExtractodeCuentaAso, "TextBox1", "98001", "TextBox2", "98002", "Fecha1", "01/01/2031", "Fecha2", "31/12/2031")
+        Assert.Equal({"98001", "98002"}, Columna(detalle, "Campo8"))
+        Assert.Equal({"EVENTO SOCIAL", "EVENTO SOCIAL"}, Columna(detalle, "Campo3"))
+        Assert.Equal({(5000D).ToString("#,##0.##"), (5000D).ToString("#,##0.##")}, Columna(detalle, "Numero5"))
     End Sub
 
     <Fact>

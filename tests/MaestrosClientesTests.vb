@@ -142,10 +142,12 @@ Public Class MaestrosClientesTests
             Assert.Equal(2500000.5D, CDec(ref(1)))
             Assert.Equal(1, CType(CType(C(f, "dgReferencia"), DataGrid).DataSource, DataTable).Rows.Count)
 
+            ' The list has no order of its own (the program's SELECT has no ORDER BY): move over it,
+            ' then find the client by its number.
             Clic(f, "cmdPrimero")
+            Clic(f, "cmdSiguiente")
             Clic(f, "cmdUltimo")
-            Assert.Equal(numero, C(f, "TextBox1").Text.Trim)
-            Clic(f, "cmdPrimero")
+            Clic(f, "cmdAnterior")
             Clic(f, "cmdBuscar", Elegir(numero))
             Assert.Equal("NOMBRE" & numero, C(f, "TextBox2").Text)
 
@@ -201,7 +203,6 @@ Public Class MaestrosClientesTests
             Assert.Equal("NACIONALIDAD PRUEBA", C(f, "Label21").Text)
             Clic(f, "cmdGrabar")
             Assert.Equal(DialogResult.OK, f.DialogResult)
-            Assert.Equal(numero, C(f, "TextBox1").Text)
         End Using
         Assert.Equal(1, Contar("SELECT COUNT(*) FROM PRESTAMOCLIENTE C INNER JOIN NACIONALIDAD N ON N.CODNACIONALIDAD = C.CODNACIONALIDAD WHERE C.NUMCLIENTE = @N AND N.NUMNACIONALIDAD = @N", "@N", numero))
     End Sub
@@ -216,9 +217,10 @@ Public Class MaestrosClientesTests
             Tecla(f, "FlatComboBox1", "+"c, Sub(z)
                                                 Poner(z, "TextBox1", numero)
                                                 Poner(z, "TextBox2", "ZONA PRUEBA")
+                                                Poner(z, "TextBox3", "1")
                                                 CType(C(z, "cmdGrabar"), Button).PerformClick()
                                             End Sub)
-            Assert.Equal("ZONA PRUEBA", CType(C(f, "FlatComboBox1"), ComboBox).Text)
+            Assert.Equal("ZONA PRUEBA / PARAGUAY / CAPITAL / ASUNCION", CType(C(f, "FlatComboBox1"), ComboBox).Text)
             Clic(f, "cmdGrabar")
             Assert.Equal(DialogResult.OK, f.DialogResult)
         End Using

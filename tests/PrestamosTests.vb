@@ -301,7 +301,7 @@ Public Class PrestamosTests
         End Using
     End Sub
     ' Cancelling a member's loan: its 12 pending instalments are cancelled and the loan balance drops to 0.
-    <Fact(Skip:="The SQL Server stand-in drops the connection on the NTEXT parameters that SentPrestamoCancelacion.Insertar sends (TDS type 0x63)")>
+    <Fact>
     Public Sub CancelacionDePrestamoPersonal()
         Solicitud()
         Dim numero As String

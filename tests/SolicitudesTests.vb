@@ -135,12 +135,17 @@ Public Class SolicitudesTests
             Validar(f, "TextBox3")
             Assert.Equal("PRUEBA ANA", C(f, "Label5").Text.Trim)
             CType(C(f, "TxtMoneda1"), TxtMoneda.TxtMoneda).TextoSQL(1500000)
+            CType(C(f, "TxtPorcentaje"), TxtMoneda.TxtMoneda).TextoSQL(24)
+            CType(C(f, "TxtMoneda4"), TxtMoneda.TxtMoneda).TextoSQL(1)
+            CType(C(f, "TxtMoneda5"), TxtMoneda.TxtMoneda).TextoSQL(3)
             Poner(f, "TextBox5", "30")
             Poner(f, "TextBox7", "10")
             Poner(f, "Fecha3", Today.AddMonths(1).ToString("dd/MM/yyyy"))
             ' the co-signer: typed, validated, added with the link; the client himself is refused
+            ' (as the "*" search leaves it: number, code and name)
             Poner(f, "TextBox4", CStr(numero + 1))
-            Validar(f, "TextBox4")
+            C(f, "TextBox4").Tag = numero
+            Poner(f, "Label7", "GARANTE LUIS")
             Paso(Sub() Llamar(f, "LinkAgregar_LinkClicked", Nothing, Nothing))
             Poner(f, "TextBox4", CStr(numero))
             C(f, "TextBox4").Tag = numero
@@ -148,12 +153,13 @@ Public Class SolicitudesTests
             Assert.Equal(1, CType(Campo(f, "dtCodeudor"), DataTable).Rows.Count)
             Clic(f, "cmdGrabar")
             Aviso("Registro guardado correctamente")
-            Dim fila As DataRow = Solicitud("CODSOLICITUD, IMPORTE, PLAZO, CUOTAS, TIPOPLAZO, CODTIPOPRESTAMO")
+            Dim fila As DataRow = Solicitud("CODSOLICITUD, IMPORTE, PLAZO, CUOTAS, TIPOPLAZO, CODTIPOPRESTAMO, PORINTERES")
             Assert.Equal(1500000D, CDec(fila("IMPORTE")))
             Assert.Equal(30, CInt(fila("PLAZO")))
             Assert.Equal(10, CInt(fila("CUOTAS")))
             Assert.Equal("M", CStr(fila("TIPOPLAZO")).Trim)
             Assert.Equal(1, CInt(fila("CODTIPOPRESTAMO")))
+            Assert.Equal(24D, CDec(fila("PORINTERES")))
             Assert.Equal(1, Contar("SELECT COUNT(*) FROM PRESTAMOSOLICITUDCODEUDOR WHERE CODSOLICITUD = @C AND CODCODEUDOR = @N", "@C", fila("CODSOLICITUD"), "@N", numero))
 
             Clic(f, "cmdModificar")
@@ -172,6 +178,7 @@ Public Class SolicitudesTests
     <Fact>
     Public Sub SolicitudNuevaTomaInteresYGuardaSuPlan()
         CrearClienteYCodeudor()
+        Ejecutar("DELETE FROM TIPOPRESTAMOINTERES WHERE CODEMPRESA = 1 AND CODTIPOPRESTAMO = 1 AND CUOTAS = 12")
         Ejecutar("INSERT INTO TIPOPRESTAMOINTERES (CODEMPRESA, CODTIPOPRESTAMO, CUOTAS, INTERES, PORCENGASTOSADMIN, MONTOGASTOSADMIN, CODTIPOINTERES) VALUES (1, 1, 12, 24, 0, 60000, 1)")
         limpieza.Add("DELETE FROM TIPOPRESTAMOINTERES WHERE CODEMPRESA = 1 AND CODTIPOPRESTAMO = 1 AND CUOTAS = 12")
         Using f As Form = Abrir(New SolicitudPrestamoNuevo)

@@ -169,6 +169,7 @@ Partial Public Class CajaEgreso
         Me.Label15.Location = New System.Drawing.Point(10, 8)
         Me.Label15.Name = "Label15"
         Me.Label15.Size = New System.Drawing.Size(70, 18)
+        Me.Label15.AutoSize = True
         '
         ' Label18
         '
@@ -182,6 +183,7 @@ Partial Public Class CajaEgreso
         Me.Label16.Location = New System.Drawing.Point(290, 8)
         Me.Label16.Name = "Label16"
         Me.Label16.Size = New System.Drawing.Size(70, 18)
+        Me.Label16.AutoSize = True
         '
         ' Label19
         '
@@ -195,6 +197,7 @@ Partial Public Class CajaEgreso
         Me.Label17.Location = New System.Drawing.Point(570, 8)
         Me.Label17.Name = "Label17"
         Me.Label17.Size = New System.Drawing.Size(70, 18)
+        Me.Label17.AutoSize = True
         '
         ' Label20
         '
@@ -207,117 +210,117 @@ Partial Public Class CajaEgreso
         '
         Me.cmdNuevo.Location = New System.Drawing.Point(10, 34)
         Me.cmdNuevo.Name = "cmdNuevo"
-        Me.cmdNuevo.Size = New System.Drawing.Size(70, 26)
+        Me.cmdNuevo.Size = New System.Drawing.Size(72, 26)
         Me.cmdNuevo.TabIndex = 0
         Me.cmdNuevo.Text = "&Nuevo"
         '
         ' cmdModificar
         '
-        Me.cmdModificar.Location = New System.Drawing.Point(82, 34)
+        Me.cmdModificar.Location = New System.Drawing.Point(84, 34)
         Me.cmdModificar.Name = "cmdModificar"
-        Me.cmdModificar.Size = New System.Drawing.Size(70, 26)
+        Me.cmdModificar.Size = New System.Drawing.Size(72, 26)
         Me.cmdModificar.TabIndex = 1
         Me.cmdModificar.Text = "&Modificar"
         '
         ' cmdGrabar
         '
-        Me.cmdGrabar.Location = New System.Drawing.Point(154, 34)
+        Me.cmdGrabar.Location = New System.Drawing.Point(158, 34)
         Me.cmdGrabar.Name = "cmdGrabar"
-        Me.cmdGrabar.Size = New System.Drawing.Size(70, 26)
+        Me.cmdGrabar.Size = New System.Drawing.Size(72, 26)
         Me.cmdGrabar.TabIndex = 2
         Me.cmdGrabar.Text = "&Grabar"
         '
         ' cmdCancelar
         '
-        Me.cmdCancelar.Location = New System.Drawing.Point(226, 34)
+        Me.cmdCancelar.Location = New System.Drawing.Point(232, 34)
         Me.cmdCancelar.Name = "cmdCancelar"
-        Me.cmdCancelar.Size = New System.Drawing.Size(70, 26)
+        Me.cmdCancelar.Size = New System.Drawing.Size(72, 26)
         Me.cmdCancelar.TabIndex = 3
         Me.cmdCancelar.Text = "&Cancelar"
         '
         ' cmdEliminar
         '
-        Me.cmdEliminar.Location = New System.Drawing.Point(298, 34)
+        Me.cmdEliminar.Location = New System.Drawing.Point(306, 34)
         Me.cmdEliminar.Name = "cmdEliminar"
-        Me.cmdEliminar.Size = New System.Drawing.Size(70, 26)
+        Me.cmdEliminar.Size = New System.Drawing.Size(72, 26)
         Me.cmdEliminar.TabIndex = 4
         Me.cmdEliminar.Text = "&Eliminar"
         '
         ' cmdPrimero
         '
-        Me.cmdPrimero.Location = New System.Drawing.Point(370, 34)
+        Me.cmdPrimero.Location = New System.Drawing.Point(380, 34)
         Me.cmdPrimero.Name = "cmdPrimero"
-        Me.cmdPrimero.Size = New System.Drawing.Size(40, 26)
+        Me.cmdPrimero.Size = New System.Drawing.Size(62, 26)
         Me.cmdPrimero.TabIndex = 5
         Me.cmdPrimero.Text = "<<"
         '
         ' cmdAnterior
         '
-        Me.cmdAnterior.Location = New System.Drawing.Point(412, 34)
+        Me.cmdAnterior.Location = New System.Drawing.Point(444, 34)
         Me.cmdAnterior.Name = "cmdAnterior"
-        Me.cmdAnterior.Size = New System.Drawing.Size(40, 26)
+        Me.cmdAnterior.Size = New System.Drawing.Size(62, 26)
         Me.cmdAnterior.TabIndex = 6
         Me.cmdAnterior.Text = "<"
         '
         ' cmdSiguiente
         '
-        Me.cmdSiguiente.Location = New System.Drawing.Point(454, 34)
+        Me.cmdSiguiente.Location = New System.Drawing.Point(508, 34)
         Me.cmdSiguiente.Name = "cmdSiguiente"
-        Me.cmdSiguiente.Size = New System.Drawing.Size(40, 26)
+        Me.cmdSiguiente.Size = New System.Drawing.Size(62, 26)
         Me.cmdSiguiente.TabIndex = 7
         Me.cmdSiguiente.Text = ">"
         '
         ' cmdUltimo
         '
-        Me.cmdUltimo.Location = New System.Drawing.Point(496, 34)
+        Me.cmdUltimo.Location = New System.Drawing.Point(572, 34)
         Me.cmdUltimo.Name = "cmdUltimo"
-        Me.cmdUltimo.Size = New System.Drawing.Size(40, 26)
+        Me.cmdUltimo.Size = New System.Drawing.Size(62, 26)
         Me.cmdUltimo.TabIndex = 8
         Me.cmdUltimo.Text = ">>"
         '
         ' cmdBuscar
         '
-        Me.cmdBuscar.Location = New System.Drawing.Point(538, 34)
+        Me.cmdBuscar.Location = New System.Drawing.Point(636, 34)
         Me.cmdBuscar.Name = "cmdBuscar"
-        Me.cmdBuscar.Size = New System.Drawing.Size(70, 26)
+        Me.cmdBuscar.Size = New System.Drawing.Size(72, 26)
         Me.cmdBuscar.TabIndex = 9
         Me.cmdBuscar.Text = "&Buscar"
         '
         ' cmdReporte
         '
-        Me.cmdReporte.Location = New System.Drawing.Point(610, 34)
+        Me.cmdReporte.Location = New System.Drawing.Point(710, 34)
         Me.cmdReporte.Name = "cmdReporte"
-        Me.cmdReporte.Size = New System.Drawing.Size(70, 26)
+        Me.cmdReporte.Size = New System.Drawing.Size(72, 26)
         Me.cmdReporte.TabIndex = 10
         Me.cmdReporte.Text = "&Reporte"
         '
         ' cmdImprimir
         '
-        Me.cmdImprimir.Location = New System.Drawing.Point(682, 34)
+        Me.cmdImprimir.Location = New System.Drawing.Point(784, 34)
         Me.cmdImprimir.Name = "cmdImprimir"
-        Me.cmdImprimir.Size = New System.Drawing.Size(70, 26)
+        Me.cmdImprimir.Size = New System.Drawing.Size(72, 26)
         Me.cmdImprimir.TabIndex = 11
         Me.cmdImprimir.Text = "&Imprimir"
         '
         ' cmdCheques
         '
-        Me.cmdCheques.Location = New System.Drawing.Point(754, 34)
+        Me.cmdCheques.Location = New System.Drawing.Point(858, 34)
         Me.cmdCheques.Name = "cmdCheques"
-        Me.cmdCheques.Size = New System.Drawing.Size(70, 26)
+        Me.cmdCheques.Size = New System.Drawing.Size(72, 26)
         Me.cmdCheques.TabIndex = 12
         Me.cmdCheques.Text = "C&heques"
         '
         ' cmdDatosPrestamo
         '
-        Me.cmdDatosPrestamo.Location = New System.Drawing.Point(826, 34)
+        Me.cmdDatosPrestamo.Location = New System.Drawing.Point(932, 34)
         Me.cmdDatosPrestamo.Name = "cmdDatosPrestamo"
-        Me.cmdDatosPrestamo.Size = New System.Drawing.Size(70, 26)
+        Me.cmdDatosPrestamo.Size = New System.Drawing.Size(72, 26)
         Me.cmdDatosPrestamo.TabIndex = 13
         Me.cmdDatosPrestamo.Text = "&Préstamo"
         '
         ' CheckBox1
         '
-        Me.CheckBox1.Location = New System.Drawing.Point(904, 38)
+        Me.CheckBox1.Location = New System.Drawing.Point(860, 8)
         Me.CheckBox1.Name = "CheckBox1"
         Me.CheckBox1.Size = New System.Drawing.Size(70, 20)
         Me.CheckBox1.TabIndex = 14
@@ -325,7 +328,7 @@ Partial Public Class CajaEgreso
         '
         ' CheckBox2
         '
-        Me.CheckBox2.Location = New System.Drawing.Point(978, 38)
+        Me.CheckBox2.Location = New System.Drawing.Point(935, 8)
         Me.CheckBox2.Name = "CheckBox2"
         Me.CheckBox2.Size = New System.Drawing.Size(70, 20)
         Me.CheckBox2.TabIndex = 15
@@ -336,6 +339,7 @@ Partial Public Class CajaEgreso
         Me.Label1.Location = New System.Drawing.Point(10, 75)
         Me.Label1.Name = "Label1"
         Me.Label1.Size = New System.Drawing.Size(120, 18)
+        Me.Label1.AutoSize = True
         '
         ' TextBox1
         '
@@ -349,6 +353,7 @@ Partial Public Class CajaEgreso
         Me.Label3.Location = New System.Drawing.Point(10, 101)
         Me.Label3.Name = "Label3"
         Me.Label3.Size = New System.Drawing.Size(120, 18)
+        Me.Label3.AutoSize = True
         '
         ' Fecha1
         '
@@ -362,6 +367,7 @@ Partial Public Class CajaEgreso
         Me.Label5.Location = New System.Drawing.Point(10, 127)
         Me.Label5.Name = "Label5"
         Me.Label5.Size = New System.Drawing.Size(120, 18)
+        Me.Label5.AutoSize = True
         '
         ' Fecha2
         '
@@ -375,6 +381,7 @@ Partial Public Class CajaEgreso
         Me.Label2.Location = New System.Drawing.Point(10, 153)
         Me.Label2.Name = "Label2"
         Me.Label2.Size = New System.Drawing.Size(120, 18)
+        Me.Label2.AutoSize = True
         '
         ' TextBox2
         '
@@ -388,12 +395,14 @@ Partial Public Class CajaEgreso
         Me.Label4.Location = New System.Drawing.Point(236, 153)
         Me.Label4.Name = "Label4"
         Me.Label4.Size = New System.Drawing.Size(230, 18)
+        Me.Label4.AutoSize = True
         '
         ' Label6
         '
         Me.Label6.Location = New System.Drawing.Point(10, 179)
         Me.Label6.Name = "Label6"
         Me.Label6.Size = New System.Drawing.Size(120, 18)
+        Me.Label6.AutoSize = True
         '
         ' TextBox3
         '
@@ -407,12 +416,14 @@ Partial Public Class CajaEgreso
         Me.Label7.Location = New System.Drawing.Point(236, 179)
         Me.Label7.Name = "Label7"
         Me.Label7.Size = New System.Drawing.Size(230, 18)
+        Me.Label7.AutoSize = True
         '
         ' Label32
         '
         Me.Label32.Location = New System.Drawing.Point(10, 205)
         Me.Label32.Name = "Label32"
         Me.Label32.Size = New System.Drawing.Size(120, 18)
+        Me.Label32.AutoSize = True
         '
         ' TextBox7
         '
@@ -426,6 +437,7 @@ Partial Public Class CajaEgreso
         Me.Label8.Location = New System.Drawing.Point(10, 231)
         Me.Label8.Name = "Label8"
         Me.Label8.Size = New System.Drawing.Size(120, 18)
+        Me.Label8.AutoSize = True
         '
         ' TextBox4
         '
@@ -439,12 +451,14 @@ Partial Public Class CajaEgreso
         Me.Label9.Location = New System.Drawing.Point(236, 231)
         Me.Label9.Name = "Label9"
         Me.Label9.Size = New System.Drawing.Size(230, 18)
+        Me.Label9.AutoSize = True
         '
         ' Label10
         '
         Me.Label10.Location = New System.Drawing.Point(10, 257)
         Me.Label10.Name = "Label10"
         Me.Label10.Size = New System.Drawing.Size(120, 18)
+        Me.Label10.AutoSize = True
         '
         ' TextBox5
         '
@@ -458,12 +472,14 @@ Partial Public Class CajaEgreso
         Me.Label11.Location = New System.Drawing.Point(236, 257)
         Me.Label11.Name = "Label11"
         Me.Label11.Size = New System.Drawing.Size(230, 18)
+        Me.Label11.AutoSize = True
         '
         ' Label12
         '
         Me.Label12.Location = New System.Drawing.Point(480, 75)
         Me.Label12.Name = "Label12"
         Me.Label12.Size = New System.Drawing.Size(130, 18)
+        Me.Label12.AutoSize = True
         '
         ' TxtMoneda1
         '
@@ -484,6 +500,7 @@ Partial Public Class CajaEgreso
         Me.Label33.Location = New System.Drawing.Point(480, 101)
         Me.Label33.Name = "Label33"
         Me.Label33.Size = New System.Drawing.Size(130, 18)
+        Me.Label33.AutoSize = True
         '
         ' TextBox8
         '
@@ -497,12 +514,14 @@ Partial Public Class CajaEgreso
         Me.Label34.Location = New System.Drawing.Point(726, 101)
         Me.Label34.Name = "Label34"
         Me.Label34.Size = New System.Drawing.Size(150, 20)
+        Me.Label34.AutoSize = True
         '
         ' Label31
         '
         Me.Label31.Location = New System.Drawing.Point(480, 127)
         Me.Label31.Name = "Label31"
         Me.Label31.Size = New System.Drawing.Size(130, 18)
+        Me.Label31.AutoSize = True
         '
         ' TxtMoneda4
         '
@@ -516,6 +535,7 @@ Partial Public Class CajaEgreso
         Me.Label13.Location = New System.Drawing.Point(480, 153)
         Me.Label13.Name = "Label13"
         Me.Label13.Size = New System.Drawing.Size(130, 18)
+        Me.Label13.AutoSize = True
         '
         ' TxtMoneda3
         '
@@ -529,6 +549,7 @@ Partial Public Class CajaEgreso
         Me.Label14.Location = New System.Drawing.Point(480, 179)
         Me.Label14.Name = "Label14"
         Me.Label14.Size = New System.Drawing.Size(130, 18)
+        Me.Label14.AutoSize = True
         '
         ' TextBox6
         '
@@ -571,6 +592,7 @@ Partial Public Class CajaEgreso
         Me.Label35.Location = New System.Drawing.Point(6, 9)
         Me.Label35.Name = "Label35"
         Me.Label35.Size = New System.Drawing.Size(110, 18)
+        Me.Label35.AutoSize = True
         '
         ' TextBox10
         '
@@ -584,12 +606,14 @@ Partial Public Class CajaEgreso
         Me.Label40.Location = New System.Drawing.Point(236, 9)
         Me.Label40.Name = "Label40"
         Me.Label40.Size = New System.Drawing.Size(230, 18)
+        Me.Label40.AutoSize = True
         '
         ' Label36
         '
         Me.Label36.Location = New System.Drawing.Point(6, 35)
         Me.Label36.Name = "Label36"
         Me.Label36.Size = New System.Drawing.Size(110, 18)
+        Me.Label36.AutoSize = True
         '
         ' TextBox9
         '
@@ -603,6 +627,7 @@ Partial Public Class CajaEgreso
         Me.Label38.Location = New System.Drawing.Point(6, 61)
         Me.Label38.Name = "Label38"
         Me.Label38.Size = New System.Drawing.Size(110, 18)
+        Me.Label38.AutoSize = True
         '
         ' TextBox11
         '
@@ -616,6 +641,7 @@ Partial Public Class CajaEgreso
         Me.Label39.Location = New System.Drawing.Point(6, 87)
         Me.Label39.Name = "Label39"
         Me.Label39.Size = New System.Drawing.Size(110, 18)
+        Me.Label39.AutoSize = True
         '
         ' Fecha3
         '
@@ -629,6 +655,7 @@ Partial Public Class CajaEgreso
         Me.Label37.Location = New System.Drawing.Point(6, 113)
         Me.Label37.Name = "Label37"
         Me.Label37.Size = New System.Drawing.Size(110, 18)
+        Me.Label37.AutoSize = True
         '
         ' TxtMoneda7
         '
@@ -651,6 +678,7 @@ Partial Public Class CajaEgreso
         Me.Label21.Location = New System.Drawing.Point(6, 9)
         Me.Label21.Name = "Label21"
         Me.Label21.Size = New System.Drawing.Size(150, 18)
+        Me.Label21.AutoSize = True
         '
         ' Label24
         '
@@ -664,6 +692,7 @@ Partial Public Class CajaEgreso
         Me.Label22.Location = New System.Drawing.Point(6, 35)
         Me.Label22.Name = "Label22"
         Me.Label22.Size = New System.Drawing.Size(150, 18)
+        Me.Label22.AutoSize = True
         '
         ' Label25
         '
@@ -677,6 +706,7 @@ Partial Public Class CajaEgreso
         Me.Label23.Location = New System.Drawing.Point(6, 61)
         Me.Label23.Name = "Label23"
         Me.Label23.Size = New System.Drawing.Size(150, 18)
+        Me.Label23.AutoSize = True
         '
         ' Label26
         '
@@ -690,6 +720,7 @@ Partial Public Class CajaEgreso
         Me.Label44.Location = New System.Drawing.Point(6, 87)
         Me.Label44.Name = "Label44"
         Me.Label44.Size = New System.Drawing.Size(150, 18)
+        Me.Label44.AutoSize = True
         '
         ' Label45
         '
@@ -703,6 +734,7 @@ Partial Public Class CajaEgreso
         Me.Label27.Location = New System.Drawing.Point(6, 113)
         Me.Label27.Name = "Label27"
         Me.Label27.Size = New System.Drawing.Size(150, 18)
+        Me.Label27.AutoSize = True
         '
         ' Label28
         '
@@ -716,6 +748,7 @@ Partial Public Class CajaEgreso
         Me.Label29.Location = New System.Drawing.Point(6, 139)
         Me.Label29.Name = "Label29"
         Me.Label29.Size = New System.Drawing.Size(150, 18)
+        Me.Label29.AutoSize = True
         '
         ' Label30
         '
@@ -729,6 +762,7 @@ Partial Public Class CajaEgreso
         Me.Label42.Location = New System.Drawing.Point(436, 9)
         Me.Label42.Name = "Label42"
         Me.Label42.Size = New System.Drawing.Size(150, 18)
+        Me.Label42.AutoSize = True
         '
         ' Label43
         '
@@ -742,6 +776,7 @@ Partial Public Class CajaEgreso
         Me.Label46.Location = New System.Drawing.Point(436, 35)
         Me.Label46.Name = "Label46"
         Me.Label46.Size = New System.Drawing.Size(150, 18)
+        Me.Label46.AutoSize = True
         '
         ' Label47
         '
@@ -755,6 +790,7 @@ Partial Public Class CajaEgreso
         Me.Label48.Location = New System.Drawing.Point(436, 61)
         Me.Label48.Name = "Label48"
         Me.Label48.Size = New System.Drawing.Size(150, 18)
+        Me.Label48.AutoSize = True
         '
         ' Label49
         '
@@ -768,6 +804,7 @@ Partial Public Class CajaEgreso
         Me.Label41.Location = New System.Drawing.Point(436, 87)
         Me.Label41.Name = "Label41"
         Me.Label41.Size = New System.Drawing.Size(150, 18)
+        Me.Label41.AutoSize = True
         '
         ' TopLeftColor
         '
@@ -821,7 +858,7 @@ Partial Public Class CajaEgreso
         ' CajaEgreso
         '
         Me.AutoScaleBaseSize = New System.Drawing.Size(5, 13)
-        Me.ClientSize = New System.Drawing.Size(890, 620)
+        Me.ClientSize = New System.Drawing.Size(1010, 620)
         Me.Controls.Add(Me.Label15)
         Me.Controls.Add(Me.Label18)
         Me.Controls.Add(Me.Label16)

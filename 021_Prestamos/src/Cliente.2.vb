@@ -127,9 +127,9 @@ Partial Public Class Cliente
             Label63.Text = Fecha1.Text
             Label65.Text = Fecha2.Text
             With CheckBox1
-                ' An ACTIVO value of 2 means inactive; every other value, including 0, shows the
+                ' An ACTIVO of 2 or False (the BIT column) means inactive; any other value shows the
                 ' client as active with "Sí".
-                If .Tag = 2 Then
+                If .Tag.ToString = "2" Or .Tag.ToString = "False" Then
                     .Checked = False
                     Label67.Text = "NO"
                 Else
@@ -176,7 +176,8 @@ Partial Public Class Cliente
 
             ' Checked is bound to ACTIVO here, but the Tag test below sets Checked again, so Tag
             ' decides the box's final state.
-            CheckBox1.DataBindings.Add(New Binding("Checked", dtDescripcion, "ACTIVO"))
+            ' A NULL ACTIVO cannot be bound to Checked, and the Tag test below decides the box anyway:
+            ' CheckBox1.DataBindings.Add(New Binding("Checked", dtDescripcion, "ACTIVO"))
             CheckBox1.DataBindings.Add(New Binding("Tag", dtDescripcion, "ACTIVO"))
 
             TextBox17.DataBindings.Add(New Binding("Text", dtDescripcion, "DIRECCION"))
@@ -257,9 +258,9 @@ Partial Public Class Cliente
             Label63.Text = Fecha1.Text
             Label65.Text = Fecha2.Text
             With CheckBox1
-                ' An ACTIVO value of 2 means inactive; every other value, including 0, shows the
+                ' An ACTIVO of 2 or False (the BIT column) means inactive; any other value shows the
                 ' client as active with "Sí".
-                If .Tag = 2 Then
+                If .Tag.ToString = "2" Or .Tag.ToString = "False" Then
                     .Checked = False
                     Label67.Text = "NO"
                 Else

@@ -297,16 +297,20 @@ Partial Public Class Cliente
         End If
         Mensaje(IIf(cmdGrabar.Text = "&Grabar", "Registro guardado correctamente", "Registro Modificado"), Nothing)
         Dim modificado As Boolean = cmdGrabar.Text = "&Grabar Mod."
+        ' The record just saved is shown again afterwards; the list has no order to find it at its end.
+        Dim nuevo As Long = funcion.Validar_Tabla("CODCLIENTE", "PRESTAMOCLIENTE", "ISNULL(ELIMINADO, 0) = 0 AND NUMCLIENTE", TextBox1.Text.Trim, EmpCodigo)
         TextBox1.ReadOnly = False
         cmdGrabar.Text = "&Grabar"
         HabilitarBotones()
+        Dim codigo As Long = Val(TextBox1.Tag)
         CargarDatos = True
         VerificarDatos()
         If modificado Then
-            AsignarDataBindsBuscar(Val(TextBox1.Tag))
+            TextBox1.Tag = codigo
+            AsignarDataBindsBuscar(codigo)
         Else
-            Me.BindingContext(dtCodigo).Position = Me.BindingContext(dtCodigo).Count - 1
-            AsignarDataBinds()
+            TextBox1.Tag = nuevo
+            AsignarDataBindsBuscar(nuevo)
         End If
         cmdNuevo.Focus()
     End Sub

@@ -57,7 +57,7 @@ Partial Public Class ClienteRapido
                 ' counts as a duplicate when another customer holds it. A customer saved with the
                 ' same number is not rejected. An empty Tag gives Val = 0, so the number is
                 ' checked against every customer.
-                If funcion.Validar_Tabla_cod_string("CODCLIENTE", "CLIENTES", "CODCLIENTE <> " & Val(TextBox1.Tag) & " AND RUC", TextBox5.Text, EmpCodigo) Then
+                If funcion.Validar_Tabla_cod_string("CODCLIENTE", "PRESTAMOCLIENTE", "CODCLIENTE <> " & Val(TextBox1.Tag) & " AND RUC", TextBox5.Text, EmpCodigo) Then
                     Mensaje("Este numero pertenece a otro Cliente", Nothing)
                     TextBox5.Text = ""
                     TextBox5.Focus()

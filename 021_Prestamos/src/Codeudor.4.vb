@@ -295,6 +295,8 @@ Partial Public Class Codeudor
         End If
         Mensaje(IIf(cmdGrabar.Text = "&Grabar", "Registro guardado correctamente", "Registro Modificado"), Nothing)
         Dim modificado As Boolean = cmdGrabar.Text = "&Grabar Mod."
+        ' The record just saved is shown again afterwards; the list has no order to find it at its end.
+        Dim nuevo As Long = funcion.Validar_Tabla("CODCODEUDOR", "PRESTAMOCODEUDOR", "ISNULL(ELIMINADO, 0) = 0 AND NUMCODEUDOR", TextBox1.Text.Trim, EmpCodigo)
         TextBox1.ReadOnly = False
         cmdGrabar.Text = "&Grabar"
         HabilitarBotones()
@@ -306,8 +308,8 @@ Partial Public Class Codeudor
             AsignarDataBindsBuscar(codigo)
         Else
             VerificarDatos()
-            Me.BindingContext(dtCodigo).Position = Me.BindingContext(dtCodigo).Count - 1
-            AsignarDataBinds()
+            TextBox1.Tag = nuevo
+            AsignarDataBindsBuscar(nuevo)
         End If
         cmdNuevo.Focus()
     End Sub

@@ -679,6 +679,8 @@ Partial Public Class Ingreso
     Private Sub TextBox8_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox8.Validated
         Mensaje(funcion.validacion_codigo_tabla_dependiente(cmdGrabar, TextBox8, Label31, "CODCOMPROBANTE", "TIPOCOMPROBANTE", "DESCOMPROBANTE", "NUMTIPOCOMPRO", CStr(EmpCodigo)), WinPopup1)
         Label31.Text = "Comprobante"
+        ' TextBox4_Validated compares this Tag with a number: no voucher type is 0.
+        If Val(TextBox8.Tag) = 0 Then TextBox8.Tag = 0
         If cmdGrabar.Enabled = False OrElse Val(TextBox8.Tag) = 0 OrElse cmdGrabar.Text <> "&Grabar" Then Exit Sub
         TextBox1.Text = CStr(Val(sentCajaIngreso.UltimoNumero(SucCodigo, IpMaquina, Val(TextBox8.Tag), EmpCodigo)) + 1)
         serieRecibo = funcion.Descripcion_Tabla("SERIECOMPROBANTE", "DETPC", "CODSUCURSAL = " & SucCodigo & " AND CODCOMPROBANTE = " & Val(TextBox8.Tag) & " AND IP", IpMaquina, EmpCodigo)

@@ -13,11 +13,22 @@ runuser -u postgres -- createdb prestamos_test
 dotnet stubs/SqlServer/bin/Debug/net10.0/SqlServer.dll --database prestamos_test --load db/schema.sql db/seed.sql >/dev/null
 runner="${NUGET_PACKAGES:-$HOME/.nuget/packages}/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"
 log=$(mktemp)
-status=0
-LANG=es_PY.UTF-8 timeout 2400 xvfb-run -a mono "$runner" tests/bin/Debug/net48/Tests.dll -noshadow -parallel none 2>&1 | tee "$log" || status=$?
-summary=$(grep -E 'Total: [0-9]+, Errors: [0-9]+, Failed: [0-9]+, Skipped: [0-9]+' "$log" | tail -1)
+total=0; failed=0; skipped=0
+# One Mono process per test class, each under its own time limit. Mono's drawing library (libgdiplus) can
+# abort the process with a native "double free" while fonts are freed; a class whose process ends without
+# xunit's summary line is run once more, and counts as failed if it ends so again.
+for cls in $(grep -ho '^Public Class [A-Za-z]*Tests' tests/*.vb | awk '{print $3}'); do
+  for try in 1 2; do
+    LANG=es_PY.UTF-8 xvfb-run -a timeout -k 10 300 mono "$runner" tests/bin/Debug/net48/Tests.dll \
+      -noshadow -parallel none -class "Tests.$cls" >"$log" 2>&1 || true
+    cat "$log"
+    summary=$(grep -E 'Total: [0-9]+, Errors: [0-9]+, Failed: [0-9]+, Skipped: [0-9]+' "$log" | tail -1)
+    [ -n "$summary" ] && break
+  done
+  if [ -z "$summary" ]; then echo "$cls: the test process ended without a summary"; failed=$((failed + 1)); continue; fi
+  read -r t e f k < <(echo "$summary" | sed -E 's/.*Total: ([0-9]+), Errors: ([0-9]+), Failed: ([0-9]+), Skipped: ([0-9]+).*/\1 \2 \3 \4/')
+  total=$((total + t)); failed=$((failed + e + f)); skipped=$((skipped + k))
+done
 rm -f "$log"
-[ -n "$summary" ] || { echo "0 passed, 1 failed"; exit 1; }
-read -r total errors failed skipped < <(echo "$summary" | sed -E 's/.*Total: ([0-9]+), Errors: ([0-9]+), Failed: ([0-9]+), Skipped: ([0-9]+).*/\1 \2 \3 \4/')
-echo "$((total - failed - skipped)) passed, $((failed + errors)) failed, $skipped skipped"
-[ "$status" -eq 0 ] && [ "$failed" -eq 0 ] && [ "$errors" -eq 0 ]
+echo "$((total - failed - skipped)) passed, $failed failed, $skipped skipped"
+[ "$total" -gt 0 ] && [ "$failed" -eq 0 ]

@@ -5,9 +5,9 @@ Imports Prestamos
 ''' Cash-desk screens, part 2, driven through their own handlers: the contribution, event and
 ''' insurance runs (Aporte, Evento, SeguroMedico), the payroll payments (frmPagoAutomatico,
 ''' frmPagoAutomaticoCaja), the payment order (OrdenPago), the issued orders (OrdenEmitida), the
-''' contribution withdrawal (AporteRetiro), Paganzas1, the AquíPago exports and the frmCajero
-''' prompt. Rows of their own: clients 97001-97003 (97003 inactive), cargo 97, supplier, sheet,
-''' loan 97001, insurance and event 97.
+''' contribution withdrawal (AporteRetiro), Paganzas1, the AquíPago exports, the frmCajero
+''' prompt and the cashier's menu items. Rows of their own: clients 97001-97003 (97003 inactive),
+''' cargo 97, supplier, sheet, loan and purchase 97001, insurance, event and form of payment 97.
 ''' </summary>
 Public Class CajaPagosTests
     Implements IDisposable
@@ -16,6 +16,7 @@ Public Class CajaPagosTests
     Private ReadOnly contadores As DataTable = Filas("SELECT IP, CODCOMPROBANTE, ULTIMO FROM DETPC")
 
     Public Sub New()
+        Funcion.MdBuscador.CodigoEmpresa = 1
         Principal.EmpCodigo = 1 : Principal.SucCodigo = 1 : Principal.UsuCodigo = 1 : Principal.IpMaquina = "127.0.0.1"
         Limpiar()
         For Each cod In {97001, 97002, 97003}
@@ -53,6 +54,12 @@ Public Class CajaPagosTests
             Ejecutar("DELETE FROM " & tabla & " WHERE CODCLIENTE BETWEEN 97001 AND 97003")
         Next
         Ejecutar("DELETE FROM EVENTOSOCIAL WHERE CODEVENTO = 97")
+        Ejecutar("DELETE FROM MOVIASIENTOMOVI WHERE CODPAGANZAS IN (SELECT CODPAGANZAS FROM PAGANZAS WHERE CODPROVEEDOR = 97001)")
+        Ejecutar("DELETE FROM FACTURAPAGOAFECTADA WHERE CODCOMPRA = 97001")
+        Ejecutar("DELETE FROM FACTURAPAGAR WHERE CODCOMPRA = 97001")
+        Ejecutar("DELETE FROM COMPRAS WHERE CODCOMPRA = 97001")
+        Ejecutar("DELETE FROM PAGANZAS WHERE CODPROVEEDOR = 97001")
+        Ejecutar("DELETE FROM TIPOPAGO WHERE CODTIPOPAGO = 97")
         Ejecutar("DELETE FROM ORDENPAGO WHERE CODPLANILLA = 97001")
         Ejecutar("DELETE FROM PRESTAMOCAJAINGRESODET WHERE CODINGRESO IN (SELECT CODINGRESO FROM PRESTAMOCAJAINGRESOCAB WHERE CODPROVEEDOR = 97001)")
         Ejecutar("DELETE FROM PRESTAMOCAJAINGFORCOB WHERE CODINGRESO IN (SELECT CODINGRESO FROM PRESTAMOCAJAINGRESOCAB WHERE CODPROVEEDOR = 97001)")
@@ -81,6 +88,24 @@ Public Class CajaPagosTests
         End Using
         Return textos
     End Function
+
+    ' Runs a screen action that opens the search dialog titled "titulo" and picks in it the row
+    ' that the filter "texto" leaves first.
+    Private Shared Sub Elegir(ByVal titulo As String, ByVal texto As String, ByVal accion As Action)
+        Using reloj As New Timer With {.Interval = 50}
+            AddHandler reloj.Tick, Sub()
+                                       For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                                           If f.Text = titulo AndAlso f.Visible Then
+                                               reloj.Stop()
+                                               f.Controls.OfType(Of TextBox)().Single().Text = texto
+                                               f.GetType().GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, {New KeyEventArgs(Keys.Enter)})
+                                           End If
+                                       Next
+                                   End Sub
+            reloj.Start()
+            accion()
+        End Using
+    End Sub
 
     Private Shared Function Ctl(ByVal frm As Form, ByVal nombre As String) As Control
         Return frm.Controls.Find(nombre, True)(0)
@@ -414,5 +439,197 @@ Public Class CajaPagosTests
             Assert.True(Ctl(frm, "cmdGrabar").Enabled)
             Assert.False(Ctl(frm, "cmdNuevo").Enabled)
         End Using
+    End Sub
+    ' Paganzas1 on a new payment of 150.000 to supplier 97001 (receipt type 1, number 97001,
+    ' 10/03/2026), entered through its fields' own checks; tipo 0 is the advance ("a cuenta")
+    ' payment, 1 the one that pays invoices. Cash (EFE) is form of payment 97.
+    Private Shared Function NuevoPago(ByVal tipo As Integer) As Paganzas1
+        Principal.MONEDA1 = "1"
+        Ejecutar("INSERT INTO TIPOPAGO (CODEMPRESA, CODTIPOPAGO, NUMTIPOPAGO, DESTIPOPAGO) SELECT 1, 97, 'EFE', 'EFECTIVO S7' WHERE NOT EXISTS (SELECT 1 FROM TIPOPAGO WHERE CODTIPOPAGO = 97)")
+        Dim frm As New Paganzas1
+        Responder(Sub() frm.Show())
+        For Each campo In {"TextBox3", "TextBox4", "TextBox5"}
+            Ctl(frm, campo).Text = If(campo = "TextBox4", "1", "97001")
+            Llamar(frm, campo & "_Validated", frm, EventArgs.Empty)
+        Next
+        Ctl(frm, "TextBox9").Text = "10/03/2026"
+        CType(Ctl(frm, "TxtMoneda1"), TxtMoneda.TxtMoneda).TextoSQL("150000")
+        CType(Ctl(frm, "CheckedListBox1"), CheckedListBox).SelectedIndex = 1 - tipo
+        Return frm
+    End Function
+
+    ' Types a form of payment in cash in the main currency: the amount proposed is what the receipt
+    ' still lacks; "importe" replaces it when given.
+    Private Shared Function FormaDePago(ByVal frm As Paganzas1, Optional ByVal importe As String = Nothing) As String
+        Ctl(frm, "TextBox51").Text = "EFE" : Llamar(frm, "TextBox51_Validated", frm, EventArgs.Empty)
+        Ctl(frm, "TextBox50").Text = "1" : Llamar(frm, "TextBox50_Validated", frm, EventArgs.Empty)
+        Dim propuesto = Ctl(frm, "TxtMoneda4").Text
+        If importe IsNot Nothing Then CType(Ctl(frm, "TxtMoneda4"), TxtMoneda.TxtMoneda).TextoSQL(importe)
+        CType(Ctl(frm, "cmdGrabar2"), Button).PerformClick()
+        Return propuesto
+    End Function
+
+    Private Shared Function Aviso(ByVal frm As Form) As String
+        Return CStr(CObj(Ctl(frm, "WinPopup1")).WinPopupMensaje)
+    End Function
+
+    <Fact>
+    Public Sub PaganzasGrabarSavesAnAdvancePaymentInCash()
+        Using frm = NuevoPago(0)
+            Assert.Equal((150000D).ToString("N2"), FormaDePago(frm))
+            Assert.Equal((150000D).ToString("N2"), Ctl(frm, "TxtMoneda7").Text)
+            Assert.Equal((0D).ToString("N2"), Ctl(frm, "TxtMoneda8").Text)
+            CType(Ctl(frm, "cmdGrabar"), Button).PerformClick()
+            Assert.Equal("Registro guardado correctamente", Aviso(frm))
+            Assert.True(Ctl(frm, "cmdNuevo").Enabled)
+        End Using
+        Dim dt = Filas("SELECT CODTIPOPAGO, MON_CODMONEDA, CODMONEDA, CODSUCURSAL, CODCOMPROBANTE, NUMCOMPROBANTE, TIPPAGO, IMPORTE, SALDO, " &
+                       "IMPORTERECIBO, SALDORECIBO, FECHAPAGO, CODUSUARIO FROM PAGANZAS WHERE CODPROVEEDOR = 97001")
+        Assert.Equal(1, dt.Rows.Count)
+        Assert.Equal("97 1 1 1 1 97001 0 150000 150000 150000 150000 1", String.Join(" ", dt.Rows(0).ItemArray.Where(Function(v) Not TypeOf v Is Date).Select(Function(v) If(TypeOf v Is Decimal, CDec(v).ToString("0"), CStr(v).Trim))))
+        Assert.Equal(New Date(2026, 3, 10), CDate(dt.Rows(0)("FECHAPAGO")))
+    End Sub
+
+    <Fact>
+    Public Sub PaganzasGrabarRefusesAPaymentWithoutItsFormOfPaymentOrInvoices()
+        Using frm = NuevoPago(0)
+            CType(Ctl(frm, "cmdGrabar"), Button).PerformClick()
+            Assert.Equal("Ingrese la Forma de Pago", Aviso(frm))
+            ' Paying less than the receipt leaves a negative balance.
+            FormaDePago(frm, "100000")
+            Assert.Equal((-50000D).ToString("N2"), Ctl(frm, "TxtMoneda8").Text)
+            CType(Ctl(frm, "cmdGrabar"), Button).PerformClick()
+            Assert.Equal("Verifique Forma de Pago menor al del recibo", Aviso(frm))
+        End Using
+        Using frm = NuevoPago(1)
+            FormaDePago(frm)
+            CType(Ctl(frm, "cmdGrabar"), Button).PerformClick()
+            Assert.Equal("Ingrese las Facturas a Pagar", Aviso(frm))
+            Ctl(frm, "TextBox3").Text = ""
+            CType(Ctl(frm, "cmdGrabar"), Button).PerformClick()
+            Assert.Equal("Ingrese código de Proveedor", Aviso(frm))
+        End Using
+        Assert.Equal(0, Contar("SELECT COUNT(*) FROM PAGANZAS WHERE CODPROVEEDOR = 97001"))
+    End Sub
+
+    <Fact>
+    Public Sub PaganzasEliminarRefusesAPostedOrAppliedPaymentAndDeletesTheFoundOne()
+        Principal.MONEDA1 = "1"
+        Dim codigo = Contar("SELECT COALESCE(MAX(CODPAGANZAS), 0) + 1 FROM PAGANZAS")
+        Ejecutar("INSERT INTO PAGANZAS (CODPAGANZAS, CODUSUARIO, CODEMPRESA, CODTIPOPAGO, CODPROVEEDOR, MON_CODMONEDA, CODSUCURSAL, CODMONEDA, CODCOMPROBANTE, NUMCOMPROBANTE, " &
+                 "TOTALDESCUENTO, TIPPAGO, IMPORTE, SALDO, FECHAPAGO, COTIZACION1, COTIZACION2, COTIZACION1MR, COTIZACION2MR, VUELTOMR, IMPORTERECIBO, SALDORECIBO) " &
+                 "VALUES (@C, 1, 1, 97, 97001, 1, 1, 1, 1, '97001', 0, 0, 80000, 80000, '2026-03-10', 1, 1, 1, 1, 0, 80000, 80000)", "@C", codigo)
+        Ejecutar("INSERT INTO MOVIASIENTOMOVI (CODPAGANZAS) VALUES (@C)", "@C", codigo)
+        ' The advance has also been applied to an instalment of purchase 97001.
+        Ejecutar("INSERT INTO COMPRAS (CODCOMPRA, CODPROVEEDOR, CODCOMPROBANTE, NUMCOMPRA, CODMONEDA, COTIZACION1, COTIZACION2, CODEMPRESA) VALUES (97001, 97001, 6, '97001', 1, 1, 1, 1)")
+        Ejecutar("INSERT INTO FACTURAPAGOAFECTADA (CODPAGOAFECTADA, CODPAGANZAS, CODCOMPRA, NUMEROCUOTA, CODMONEDA, IMPORTE, CODEMPRESA) VALUES (@C, @C, 97001, 1, 1, 80000, 1)", "@C", codigo)
+        Using frm As New Paganzas1
+            Responder(Sub() frm.Show())
+            ' The screen opens on a new payment: Cancelar leaves it for browsing.
+            CType(Ctl(frm, "cmdCancelar"), Button).PerformClick()
+            Dim buscar = Sub() Elegir("Buscar Paganzas", "97001", Sub() CType(Ctl(frm, "cmdBuscar"), Button).PerformClick())
+            buscar()
+            Assert.Equal(CStr(codigo), Ctl(frm, "TextBox1").Text)
+            Assert.Equal((80000D).ToString("N2"), Ctl(frm, "TxtMoneda7").Text)
+            Responder(Sub() CType(Ctl(frm, "cmdEliminar"), Button).PerformClick())
+            Assert.Equal("Este comprobante no se puede eliminar porque ya fue generado como Propuesta de Asiento", Aviso(frm))
+            Ejecutar("DELETE FROM MOVIASIENTOMOVI WHERE CODPAGANZAS = @C", "@C", codigo)
+            Responder(Sub() CType(Ctl(frm, "cmdEliminar"), Button).PerformClick())
+            Assert.Equal("Comprobante no se puede Eliminar-Pago en Avance Aplicado", Aviso(frm))
+            Assert.Equal(1, Contar("SELECT COUNT(*) FROM PAGANZAS WHERE CODPROVEEDOR = 97001"))
+            Ejecutar("DELETE FROM FACTURAPAGOAFECTADA WHERE CODPAGANZAS = @C", "@C", codigo)
+            buscar()
+            Responder(Sub() CType(Ctl(frm, "cmdEliminar"), Button).PerformClick())
+            Assert.Equal("Registro Eliminado", Aviso(frm))
+            Assert.Equal("", Ctl(frm, "TextBox1").Text)
+        End Using
+        Assert.Equal(0, Contar("SELECT COUNT(*) FROM PAGANZAS WHERE CODPROVEEDOR = 97001"))
+    End Sub
+    ' The cashier's jobs open from the menu only past the cashier sign-in (cash box 1, cashier 1,
+    ' key admin of the seed), which hands the cashier to the screen; a wrong key is refused and the
+    ' screen stays closed. Ordenes Emitidas and Retiro de Aporte ask for no sign-in.
+    <Fact>
+    Public Sub CashierMenusOpenTheirScreensOnlyPastTheCashierSignIn()
+        Principal.NumSistemas = "1" : Principal.NumCaja = 0 : Principal.CodCobrador = 0
+        Dim clave = "nope"
+        Dim vistas As New List(Of String)
+        Using mdi As New MDIPrestamos, reloj As New Timer With {.Interval = 100}
+            mdi.Show()
+            AddHandler reloj.Tick, Sub()
+                                       For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                                           If Not f.Visible Then Continue For
+                                           If TypeOf f Is AccesoCajero Then
+                                               Ctl(f, "TextBox1").Text = "1" : Ctl(f, "TextBox2").Text = "1" : Ctl(f, "TextBox3").Text = clave
+                                               CType(Ctl(f, "cmdAceptar"), Button).PerformClick()
+                                               If f.Visible Then
+                                                   vistas.Add(Aviso(f))
+                                                   CType(Ctl(f, "cmdCancelar"), Button).PerformClick()
+                                               End If
+                                           ElseIf TypeOf f Is frmPagoAutomatico OrElse TypeOf f Is frmPagoAutomaticoCaja Then
+                                               vistas.Add(f.GetType().Name & " " & CStr(Ctl(f, "Label19").Tag) & " " & CStr(Ctl(f, "Label20").Tag))
+                                               f.Close()
+                                           ElseIf TypeOf f Is OrdenEmitida OrElse TypeOf f Is AporteRetiro OrElse f.GetType().Name.Contains("MessageBox") Then
+                                               vistas.Add(f.GetType().Name)
+                                               f.Close()
+                                           End If
+                                       Next
+                                   End Sub
+            reloj.Start()
+            For Each item In {173, 174, 178}
+                Llamar(mdi, "MenuItem" & item & "_Click", Nothing, EventArgs.Empty)
+            Next
+            Assert.Equal(Enumerable.Repeat("Caja, cajero o clave incorrectos", 3), vistas)
+            Assert.Empty(mdi.MdiChildren)
+            vistas.Clear()
+            clave = "admin"
+            For Each item In {173, 174, 178}
+                Llamar(mdi, "MenuItem" & item & "_Click", Nothing, EventArgs.Empty)
+            Next
+            Llamar(mdi, "MenuItem130_Click_1", Nothing, EventArgs.Empty)
+            Llamar(mdi, "MenuItem147_Click", Nothing, EventArgs.Empty)
+            Assert.Equal({"frmPagoAutomatico 1 1", "frmPagoAutomaticoCaja 1 1", "OrdenEmitida", "AporteRetiro"}, vistas)
+            Dim orden = mdi.MdiChildren.OfType(Of OrdenPago)().Single()
+            Assert.Equal("1 1", CStr(Ctl(orden, "Label6").Tag) & " " & CStr(Ctl(orden, "Label7").Tag))
+        End Using
+    End Sub
+    ' A payment that applies 150.000 to instalment 1 (200.000 owed) of the supplier's invoice 97001
+    ' lowers what the instalment owes; deleting the payment gives the balance back.
+    <Fact>
+    Public Sub PaganzasPaysAnInvoiceInstalmentAndEliminarGivesItsBalanceBack()
+        Ejecutar("INSERT INTO COMPRAS (CODCOMPRA, CODPROVEEDOR, CODCOMPROBANTE, NUMCOMPRA, FECHACOMPRA, CODMONEDA, COTIZACION1, COTIZACION2, TOTALCOMPRA, CODEMPRESA) " &
+                 "VALUES (97001, 97001, 6, '97001', '2026-02-10', 1, 1, 1, 200000, 1)")
+        Ejecutar("INSERT INTO FACTURAPAGAR (CODCOMPRA, NUMEROCUOTA, FECHAVCTO, IMPORTECUOTA, SALDOCUOTA, CODEMPRESA) VALUES (97001, 1, '2026-03-10', 200000, 200000, 1)")
+        Dim saldo = Function() CDec(Filas("SELECT SALDOCUOTA FROM FACTURAPAGAR WHERE CODCOMPRA = 97001").Rows(0)(0))
+        Using frm = NuevoPago(1)
+            CType(Ctl(frm, "cmdDebitos"), Button).PerformClick()
+            For Each campo In {"TextBox17", "TextBox18", "TextBox19"}
+                Ctl(frm, campo).Text = If(campo = "TextBox17", "6", If(campo = "TextBox18", "97001", "1"))
+                Llamar(frm, campo & "_Validated", frm, EventArgs.Empty)
+            Next
+            Assert.Equal((200000D).ToString("N2"), Ctl(frm, "TxtMoneda9").Text)
+            ' Neither more than the instalment owes nor more than the receipt is taken.
+            For Each importe In {"250000", "180000", "150000"}
+                CType(Ctl(frm, "TxtMoneda9"), TxtMoneda.TxtMoneda).TextoSQL(importe)
+                Llamar(frm, "TxtMoneda9_KeyPress", frm, New KeyPressEventArgs(ChrW(13)))
+                If importe = "250000" Then Assert.Equal("Importe Supera al Saldo de la Cuota", Aviso(frm))
+                If importe = "180000" Then Assert.Equal("Importe Supera al Total del Recibo", Aviso(frm))
+            Next
+            Assert.Equal((150000D).ToString("N2"), Ctl(frm, "TxtMoneda14").Text)
+            Assert.Equal((0D).ToString("N2"), Ctl(frm, "TxtMoneda15").Text)
+            CType(Ctl(frm, "cmdFormaPago"), Button).PerformClick()
+            FormaDePago(frm)
+            CType(Ctl(frm, "cmdGrabar"), Button).PerformClick()
+            Assert.Equal("Registro guardado correctamente", Aviso(frm))
+            Assert.Equal(50000D, saldo())
+            Dim afectada = Filas("SELECT F.NUMEROCUOTA, F.IMPORTE, P.TIPPAGO FROM FACTURAPAGOAFECTADA F INNER JOIN PAGANZAS P ON P.CODPAGANZAS = F.CODPAGANZAS WHERE F.CODCOMPRA = 97001")
+            Assert.Equal("1 150000 1", String.Format("{0} {1:0} {2}", afectada.Rows(0)(0), CDec(afectada.Rows(0)(1)), afectada.Rows(0)(2)))
+            Elegir("Buscar Paganzas", "97001", Sub() CType(Ctl(frm, "cmdBuscar"), Button).PerformClick())
+            Assert.Equal((150000D).ToString("N2"), Ctl(frm, "TxtMoneda14").Text)
+            Responder(Sub() CType(Ctl(frm, "cmdEliminar"), Button).PerformClick())
+            Assert.Equal("Registro Eliminado", Aviso(frm))
+        End Using
+        Assert.Equal(200000D, saldo())
+        Assert.Equal(0, Contar("SELECT COUNT(*) FROM FACTURAPAGOAFECTADA WHERE CODCOMPRA = 97001"))
+        Assert.Equal(0, Contar("SELECT COUNT(*) FROM PAGANZAS WHERE CODPROVEEDOR = 97001"))
     End Sub
 End Class

@@ -501,7 +501,7 @@ Public Class DetalleAporte
     '#                             TEXTBOX ingreso DESDE                                             #
     '###############################################################################################
     Private Sub TextBox4_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox4.Validated
-        Mensaje(funcion.Descripcion_Tabla("NUMINGRESO", "PRESTAMOCAJAINGRESOCAB", "NUMINGRESO", TextBox4.Text, EmpCodigo), Nothing)
+        Mensaje(funcion.descripcion_rango(TextBox4, Label11, "NUMINGRESO", "PRESTAMOCAJAINGRESOCAB", "NUMINGRESO", EmpCodigo), Nothing)
     End Sub
 
     Private Sub TextBox4_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox4.KeyDown
@@ -537,7 +537,7 @@ Public Class DetalleAporte
     '#                             TEXTBOX ingreso HASTA                                             #
     '###############################################################################################
     Private Sub TextBox3_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox3.Validated
-        Mensaje(funcion.Descripcion_Tabla("NUMINGRESO", "PRESTAMOCAJAINGRESOCAB", "NUMINGRESO", TextBox3.Text, EmpCodigo), Nothing)
+        Mensaje(funcion.descripcion_rango(TextBox3, Label10, "NUMINGRESO", "PRESTAMOCAJAINGRESOCAB", "NUMINGRESO", EmpCodigo), Nothing)
     End Sub
 
     Private Sub TextBox3_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox3.KeyDown

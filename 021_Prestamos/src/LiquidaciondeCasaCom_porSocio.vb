@@ -213,7 +213,7 @@ Public Class LiquidaciondeCasaCom_porSocio
         End If
 
         If TextBox1.Text.Length <> 0 And TextBox2.Text.Length <> 0 Then
-            If TextBox2.Text < TextBox1.Text Then
+            If Val(TextBox2.Text) < Val(TextBox1.Text) Then
                 Principal.Mensaje("El Hasta no puede ser menor al desde. Favor Verifique....", Nothing)
                 TextBox2.Focus()
                 Return False

@@ -330,7 +330,8 @@ Public Class OrdenesUtilizadasInf
 
         End If
         If CheckBox2.Checked = False And CheckBox3.Checked = True Then
-            condicion = condicion + "AND CL.ACTIVO = 2"
+            ' The client screen saves an inactive member with ACTIVO = 0 (a BIT).
+            condicion = condicion + "AND CL.ACTIVO = 0"
 
         End If
 

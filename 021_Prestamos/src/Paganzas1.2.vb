@@ -186,8 +186,9 @@ Partial Public Class Paganzas1
         If KeyAscii = 27 Then Me.Close()
     End Sub
     Sub Mensaje(ByVal mensaje_desplegar As String)
-        ' "0" is taken to mean there is nothing to show.
-        If mensaje_desplegar = "0" Then Exit Sub
+        ' "0" or an empty text (what the field checks return when all is well) mean there is nothing
+        ' to show; an empty text would otherwise blank the warning on screen.
+        If mensaje_desplegar = "0" Or mensaje_desplegar = "" Then Exit Sub
         Me.WinPopup1.WinPopupTitulo = "ElriVo"
         Me.WinPopup1.WinPopupMensaje = mensaje_desplegar
         Me.WinPopup1.WinPopupAutoHide = True

@@ -1415,8 +1415,9 @@ Partial Public Class Paganzas1
         Me.cmdGrabar2.Name = "cmdGrabar2"
         Me.cmdGrabar2.Size = New System.Drawing.Size(25, 25)
         Me.cmdGrabar2.TabIndex = 483
-        Me.cmdGrabar2.Text = "Button1"
-        Me.cmdGrabar2.Visible = False
+        ' The button adds the typed form of payment to the grid (Enter on the amount goes to it), so
+        ' it stays visible: hidden, no payment could be entered.
+        Me.cmdGrabar2.Text = "+"
         '
         'Linea3
         '

@@ -601,11 +601,11 @@ Public Class RangoCliente
         If CheckBox2.Checked = False And CheckBox3.Checked = False Then  'Si ambos estado NO estan tildado se los pone tildado
             CheckBox2.Checked = True
         End If
-        ' Active clients are stored as ACTIVO = 1 and inactive ones as ACTIVO = 2.
+        ' Active clients are stored as ACTIVO = 1 and inactive ones as ACTIVO = 0 (the client screen and its delete).
         If CheckBox2.Checked = True And CheckBox3.Checked = False Then 'tildado activos
             condicion = condicion & "AND PC.ACTIVO = 1"
         ElseIf CheckBox2.Checked = False And CheckBox3.Checked = True Then 'tildado inactivos
-            condicion = condicion & "AND PC.ACTIVO = 2"
+            condicion = condicion & "AND PC.ACTIVO = 0"
         End If
 
     End Sub

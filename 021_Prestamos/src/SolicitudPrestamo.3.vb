@@ -524,7 +524,7 @@ Partial Public Class SolicitudPrestamo
     ''' </summary>
     Private Sub Modificar()
         Dim numero As Long
-        numero = Principal.funcion.Descripcion_Tabla("ISNULL(CODPRESTAMO,0)", "ASOCIACIONPRESTAMOCAB", " ELIMINADO = 0  AND CODSOLICITUD", " " & Val(TextBox1.Tag) & " ", Principal.EmpCodigo)
+        numero = Val(Principal.funcion.Descripcion_Tabla("ISNULL(CODPRESTAMO,0)", "ASOCIACIONPRESTAMOCAB", " ELIMINADO = 0  AND CODSOLICITUD", " " & Val(TextBox1.Tag) & " ", Principal.EmpCodigo))
         If numero <> 0 Then
             Principal.Mensaje("Esta solicitud forma parte de un préstamo y no puede ser modificado!", Nothing)
             cmdNuevo.Focus()

@@ -435,7 +435,7 @@ Tool1.SetToolTip(cmdBuscar, "Busca registros")
         Dim CodPrestamo As Long
         ' A request used by a loan that is not deleted cannot be edited. Any nonzero loan code
         ' returned here blocks the edit.
-        CodPrestamo = Principal.funcion.Descripcion_Tabla("ISNULL(CODPRESTAMO,0)", "PRESTAMOCABECERA", " ELIMINADO = 0  AND CODSOLICITUD", " " & Val(TextBox1.Tag) & " ", Principal.EmpCodigo)
+        CodPrestamo = Val(Principal.funcion.Descripcion_Tabla("ISNULL(CODPRESTAMO,0)", "PRESTAMOCABECERA", " ELIMINADO = 0  AND CODSOLICITUD", " " & Val(TextBox1.Tag) & " ", Principal.EmpCodigo))
 
         If Val(CodPrestamo) Then
             Call Principal.Mensaje("Esta solicitud forma parte de un préstamo y no puede ser modificado!", Nothing)
@@ -505,7 +505,7 @@ Tool1.SetToolTip(cmdBuscar, "Busca registros")
         ' any other caption, such as "&Grabar Mod." set by Modificar, updates the record keyed by
         ' TextBox1.Tag. Changing these captions changes which branch runs.
         If Me.cmdGrabar.Text = "&Grabar" Then
-            If Me.sentSolicitud.Insertar(Val(TextBox1.Text), Fecha1.FechaCadena, TextBox3.Tag, TxtMoneda1.TxtMonedaBase, TxtPorcentaje.TxtMonedaBase, TextBox5.Text, TextBox2.Text, Principal.SucCodigo, Principal.UsuCodigo, Principal.EmpCodigo, TextBox8.Tag, TxtMoneda6.TxtMonedaBase, TxtMoneda3.TxtMonedaBase, dtCodeudor, Val(TextBox6.Tag), TxtPorcentaje.Text, TxtMoneda4.Text, Val(TextBox7.Text), Fecha3.FechaCadena, ComboBox1.SelectedValue, TxtMoneda5.TxtMonedaBase) Then
+            If Me.sentSolicitud.Insertar(Val(TextBox1.Text), Fecha1.FechaCadena, TextBox3.Tag, TxtMoneda1.TxtMonedaBase, TxtPorcentaje.TxtMonedaBase, TextBox5.Text, TextBox2.Text, Principal.SucCodigo, Principal.UsuCodigo, Principal.EmpCodigo, TextBox8.Tag, TxtMoneda6.TxtMonedaBase, TxtMoneda3.TxtMonedaBase, dtCodeudor, Val(TextBox6.Tag), TxtPorcentaje.Text, TxtMoneda4.Text, Val(TextBox7.Text), Fecha3.FechaCadena, ComboBox1.SelectedValue, TxtMoneda5.Text) Then
                 Principal.Mensaje("Registro guardado correctamente", Nothing)
                 ' Flag the list for reload so the new request becomes reachable by navigation.
                 CargarDatos = True

@@ -403,7 +403,7 @@ Partial Public Class SolicitudPrestamoCliente2
     Private Sub Modificar()
         Dim Result As Long
 
-        Result = funcion.Descripcion_Tabla("ISNULL(CODPRESTAMO,0)", "PRESTAMOCABECERA", " ELIMINADO = 0  AND CODSOLICITUD", " " & Val(TextBox1.Tag) & " ", EmpCodigo)
+        Result = Val(funcion.Descripcion_Tabla("ISNULL(CODPRESTAMO,0)", "PRESTAMOCABECERA", " ELIMINADO = 0  AND CODSOLICITUD", " " & Val(TextBox1.Tag) & " ", EmpCodigo))
 
         ' An application referenced by a non-deleted loan header cannot be edited.
         If Val(Result) <> 0 Then

@@ -48,11 +48,10 @@ Partial Public Class SolicitudPrestamoCliente2
         Label17.DataBindings.Add(New Binding("Text", dtDescripcion, "DESTIPOPRESTAMO"))
         TextBox7.DataBindings.Add(New Binding("Text", dtDescripcion, "CUOTAS"))
         ComboBox1.DataBindings.Add(New Binding("Tag", dtDescripcion, "TIPOPLAZO"))
-        ' When lblPorcentaje holds a rate, it overrides the porinteres value just bound. The
-        ' label's figure is multiplied by 12, so 1.5 becomes 18.0. CDec throws if the label holds
-        ' text that isn't a number in the current culture.
+        ' The rate kept is the monthly one (lblPorcentaje when saved): the yearly box shows it
+        ' times 12, so a stored 1.5 shows 18.0.
         If lblPorcentaje.Text <> "" Then
-            txtPorcentaje.Text = (CDec(lblPorcentaje.Text) * 12)
+            txtPorcentaje.Text = (CDec(txtPorcentaje.Text) * 12)
         End If
 
         ' Under Option Strict Off a Tag of Nothing also compares equal to "", so a row without
@@ -106,7 +105,7 @@ Partial Public Class SolicitudPrestamoCliente2
         TextBox7.DataBindings.Add(New Binding("Text", dtDescripcion, "CUOTAS"))
         ComboBox1.DataBindings.Add(New Binding("Tag", dtDescripcion, "TIPOPLAZO"))
         If lblPorcentaje.Text <> "" Then
-            txtPorcentaje.Text = (CDec(lblPorcentaje.Text) * 12)
+            txtPorcentaje.Text = (CDec(txtPorcentaje.Text) * 12)
         End If
 
         If Not (ComboBox1.Tag = "") Then

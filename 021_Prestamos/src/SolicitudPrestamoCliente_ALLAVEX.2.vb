@@ -268,6 +268,8 @@ Partial Public Class SolicitudPrestamoCliente_ALLAVEX
         Label17.DataBindings.Add(New Binding("Text", dtDescripcion, "DESTIPOPRESTAMO"))
         TextBox7.DataBindings.Add(New Binding("Text", dtDescripcion, "CUOTAS"))
         ComboBox1.DataBindings.Add(New Binding("Tag", dtDescripcion, "TIPOPLAZO"))
+        ' The rate kept is the monthly one: the yearly box shows it times 12.
+        If txtPorcentaje.Text <> "" Then txtPorcentaje.Text = (CDec(txtPorcentaje.Text) * 12)
         ' A null Tag compares equal to "" in Visual Basic, so a missing TIPOPLAZO falls back to
         ' the first item.
         If ComboBox1.Tag <> "" Then
@@ -314,6 +316,8 @@ Partial Public Class SolicitudPrestamoCliente_ALLAVEX
         Label17.DataBindings.Add(New Binding("Text", dtDescripcion, "DESTIPOPRESTAMO"))
         TextBox7.DataBindings.Add(New Binding("Text", dtDescripcion, "CUOTAS"))
         ComboBox1.DataBindings.Add(New Binding("Tag", dtDescripcion, "TIPOPLAZO"))
+        ' The rate kept is the monthly one: the yearly box shows it times 12.
+        If txtPorcentaje.Text <> "" Then txtPorcentaje.Text = (CDec(txtPorcentaje.Text) * 12)
         If ComboBox1.Tag <> "" Then
             ComboBox1.SelectedValue = ComboBox1.Tag
         Else

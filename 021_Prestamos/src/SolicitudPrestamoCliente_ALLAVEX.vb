@@ -458,7 +458,7 @@ Partial Public Class SolicitudPrestamoCliente_ALLAVEX
         ' to it through CODSOLICITUD. ISNULL turns a missing loan code into 0, so any nonzero
         ' result blocks editing. The key compared is TextBox1.Tag, not the number shown in
         ' TextBox1.
-        Dim iCodigo As Long = funcion.Descripcion_Tabla("ISNULL(CODPRESTAMO,0)", "PRESTAMOCABECERA", " ELIMINADO = 0  AND CODSOLICITUD", " " & Val(Me.TextBox1.Tag) & " ", EmpCodigo)
+        Dim iCodigo As Long = Val(funcion.Descripcion_Tabla("ISNULL(CODPRESTAMO,0)", "PRESTAMOCABECERA", " ELIMINADO = 0  AND CODSOLICITUD", " " & Val(Me.TextBox1.Tag) & " ", EmpCodigo))
         If Val(iCodigo) <> 0 Then
             Principal.Mensaje("Esta solicitud forma parte de un préstamo y no puede ser modificado!", Nothing)
             Me.cmdNuevo.Focus()

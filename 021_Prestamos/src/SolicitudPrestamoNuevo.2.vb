@@ -529,7 +529,7 @@ Partial Public Class SolicitudPrestamoNuevo
         Dim numpres As Long
         ' A request linked to a loan header that is not deleted cannot be edited. TextBox1.Tag
         ' holds the stored key, which is separate from the number shown in TextBox1.Text.
-        numpres = Principal.funcion.Descripcion_Tabla("ISNULL(CODPRESTAMO,0)", "PRESTAMOCABECERA", " ELIMINADO = 0  AND CODSOLICITUD", " " & Val(TextBox1.Tag) & " ", Principal.EmpCodigo)
+        numpres = Val(Principal.funcion.Descripcion_Tabla("ISNULL(CODPRESTAMO,0)", "PRESTAMOCABECERA", " ELIMINADO = 0  AND CODSOLICITUD", " " & Val(TextBox1.Tag) & " ", Principal.EmpCodigo))
         If Val(numpres) <> 0 Then
             Principal.Mensaje("Esta solicitud forma parte de un préstamo y no puede ser modificado!", Nothing)
             cmdNuevo.Focus()
@@ -659,7 +659,7 @@ Partial Public Class SolicitudPrestamoNuevo
                      Val(TextBox7.Text), _
                      ComboBox1.SelectedValue, _
                      Val(Replace(TxtMoneda4.Text, ".", "")), _
-                     dtDetalle, _
+                     If(dtDetalleNvo.Rows.Count > 0, dtDetalleNvo, dtDetalle), _
                      TextBox9.Tag, _
        TextBox10.Tag _
                  ) Then

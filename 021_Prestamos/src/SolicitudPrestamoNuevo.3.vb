@@ -233,6 +233,7 @@ Partial Public Class SolicitudPrestamoNuevo
         TxtMoneda1.TextoSQL(TxtMoneda1.Text)
         TxtMoneda2.TextoSQL(TxtMoneda2.Text)
         CargarCodeudor()
+        CargarDetalleSolicitud()
         LimpiarDatabinds()
 
     End Sub

@@ -74,13 +74,15 @@ Partial Public Class SolicitudPrestamoCliente
     End Function
 
     ' codigo 0 inserts (next CODSOLICITUD and, for the company, the next free NUMSOLICITUD);
-    ' otherwise the request is updated and its co-debtors replaced. One transaction with its audit row.
+    ' otherwise the request is updated and its co-debtors replaced. One transaction with its audit row;
+    ' resto, when given, writes the rest of the request (code and command at hand) before the commit.
     Private Function GrabarALLAVEX(ByVal codigo As Long, ByVal numsolicitud As Double, ByVal fechasolicitud As String, ByVal codcliente As Object, ByVal monto As String, _
                                    ByVal porInteres As String, ByVal plazo As String, ByVal observacion As String, _
                                    ByVal succodigo As Long, ByVal usucodigo As Long, ByVal empcodigo As Long, ByVal moneda As Object, _
                                    ByVal cotizacion1 As String, ByVal cotizacion2 As String, ByVal codeudor As DataTable, _
                                    ByVal codTipoPrestamo As Double, ByVal cuotas As Double, ByVal tipoPlazo As Object, _
-                                   ByVal gastosAdministrativos As String, ByVal seguro As String) As Boolean
+                                   ByVal gastosAdministrativos As String, ByVal seguro As String, _
+                                   Optional ByVal resto As Action(Of SqlCommand, Long) = Nothing) As Boolean
         Dim transaccion As String = If(codigo = 0, "InsertarSolicitud", "ModificarSolicitud")
         ser.Abrir(sqlc)
         myTrans = sqlc.BeginTransaction(IsolationLevel.ReadCommitted, transaccion)
@@ -135,6 +137,7 @@ Partial Public Class SolicitudPrestamoCliente
                                          CStr(numsolicitud), funcion.Descripcion_Tabla("DESMONEDA", "MONEDA", "CODMONEDA", moneda, empcodigo), cotizacion1, cotizacion2, _
                                          fechasolicitud, fechasolicitud, "", monto, "Gastos = " & gastosAdministrativos & " Seguro = " & seguro, _
                                          If(transaccion = "InsertarSolicitud", 1, 0), If(transaccion = "InsertarSolicitud", 0, 1), 0, usucodigo, empcodigo, cmd)
+            If resto IsNot Nothing Then resto(cmd, codigo)
             myTrans.Commit()
             Return True
         Catch ex As Exception

@@ -103,8 +103,9 @@ Partial Public Class SolicitudPrestamoCliente
         Return dt
     End Function
 
-    ' Saves the request as GrabarALLAVEX does (no insurance), then keeps its amortisation method,
-    ' credit type and instalment plan, replacing the plan on an update.
+    ' Saves the request as GrabarALLAVEX does (no insurance) and, in the same transaction, its
+    ' amortisation method, credit type and instalment plan (replaced on an update). Due dates come
+    ' as the screen writes them: the short date of the current culture.
     Private Function GrabarNuevo(ByVal codigo As Long, ByVal numsolicitud As Double, ByVal fechasolicitud As String, ByVal codcliente As Object, _
                                  ByVal montoTotal As Decimal, ByVal porInteres As String, ByVal plazo As String, ByVal observacion As String, _
                                  ByVal succodigo As Long, ByVal usucodigo As Long, ByVal empcodigo As Long, ByVal moneda As Object, _
@@ -112,49 +113,35 @@ Partial Public Class SolicitudPrestamoCliente
                                  ByVal codTipoPrestamo As Double, ByVal cuotas As Double, ByVal tipoPlazo As Object, ByVal gastos As Decimal, _
                                  ByVal detalle As DataTable, ByVal codMetodoAmortizacion As Double, ByVal codTipoCredito As Double) As Boolean
         Dim montoPedido As String = (montoTotal - gastos).ToString(Globalization.CultureInfo.InvariantCulture)
-        If Not GrabarALLAVEX(codigo, numsolicitud, fechasolicitud, codcliente, montoPedido, porInteres, plazo, observacion, succodigo, usucodigo, empcodigo, _
+        Return GrabarALLAVEX(codigo, numsolicitud, fechasolicitud, codcliente, montoPedido, porInteres, plazo, observacion, succodigo, usucodigo, empcodigo, _
                              moneda, cotizacion1, cotizacion2, codeudor, codTipoPrestamo, cuotas, tipoPlazo, _
-                             gastos.ToString(Globalization.CultureInfo.InvariantCulture), "0") Then Return False
-        If codigo = 0 Then
-            codigo = CLng(Consultar("SELECT MAX(CODSOLICITUD) FROM PRESTAMOSOLICITUD WHERE CODEMPRESA = @EMPRESA AND CODUSUARIO = @USUARIO", _
-                                    "@EMPRESA", empcodigo, "@USUARIO", usucodigo).Rows(0)(0))
-        End If
-        ser.Abrir(sqlc)
-        Dim trans As SqlTransaction = sqlc.BeginTransaction()
-        Try
-            Using comando As New SqlCommand("UPDATE PRESTAMOSOLICITUD SET CODMETODOAMORTIZACION = @METODO, CODTIPOCREDITO = @TIPOCREDITO WHERE CODSOLICITUD = @CODIGO " & _
-                                            "DELETE FROM PRESTAMOSOLICITUDDETALLE WHERE CODSOLICITUD = @CODIGO", sqlc, trans)
-                comando.Parameters.AddWithValue("@CODIGO", codigo)
+                             gastos.ToString(Globalization.CultureInfo.InvariantCulture), "0", _
+            Sub(comando As SqlCommand, codSolicitud As Long)
+                comando.Parameters.Clear()
+                comando.CommandText = "UPDATE PRESTAMOSOLICITUD SET CODMETODOAMORTIZACION = @METODO, CODTIPOCREDITO = @TIPOCREDITO WHERE CODSOLICITUD = @CODIGO " & _
+                                      "DELETE FROM PRESTAMOSOLICITUDDETALLE WHERE CODSOLICITUD = @CODIGO"
+                comando.Parameters.AddWithValue("@CODIGO", codSolicitud)
                 comando.Parameters.AddWithValue("@METODO", CLng(codMetodoAmortizacion))
                 comando.Parameters.AddWithValue("@TIPOCREDITO", CLng(codTipoCredito))
                 comando.ExecuteNonQuery()
-                If detalle IsNot Nothing AndAlso detalle.Rows.Count > 0 Then
-                    comando.CommandText = "INSERT INTO PRESTAMOSOLICITUDDETALLE(CODSOLICITUD, NUMCUOTA, VENCIMIENTO, CAPITAL, AMORTIZACION, INTERES, IVA, CUOTA, GASTOADMINISTRATIVO) " & _
-                                          "VALUES(@CODIGO, @NUMCUOTA, @VENCIMIENTO, @CAPITAL, @AMORTIZACION, @INTERES, @IVA, @CUOTA, @GASTO)"
-                    For Each fila As DataRow In detalle.Rows
-                        comando.Parameters.Clear()
-                        comando.Parameters.AddWithValue("@CODIGO", codigo)
-                        comando.Parameters.AddWithValue("@NUMCUOTA", CLng(fila("LIN")))
-                        comando.Parameters.AddWithValue("@VENCIMIENTO", Date.ParseExact(CStr(fila("VENCIMIENTO")), "dd/MM/yyyy", Globalization.CultureInfo.InvariantCulture))
-                        comando.Parameters.AddWithValue("@CAPITAL", Cifra(fila, "CAPITAL"))
-                        comando.Parameters.AddWithValue("@AMORTIZACION", Cifra(fila, "AMORTIZACION"))
-                        comando.Parameters.AddWithValue("@INTERES", Cifra(fila, "INTERES"))
-                        comando.Parameters.AddWithValue("@IVA", Cifra(fila, "IVA"))
-                        comando.Parameters.AddWithValue("@CUOTA", Cifra(fila, "CUOTA"))
-                        comando.Parameters.AddWithValue("@GASTO", Cifra(fila, "GASTOS ADMINISTRATIVOS"))
-                        comando.ExecuteNonQuery()
-                    Next
-                End If
-            End Using
-            trans.Commit()
-            Return True
-        Catch ex As Exception
-            trans.Rollback()
-            MsgBox(ex.ToString)
-            Return False
-        Finally
-            ser.Cerrar(sqlc)
-        End Try
+                If detalle Is Nothing Then Return
+                comando.CommandText = "INSERT INTO PRESTAMOSOLICITUDDETALLE(CODSOLICITUD, NUMCUOTA, VENCIMIENTO, CAPITAL, AMORTIZACION, INTERES, IVA, CUOTA, GASTOADMINISTRATIVO) " & _
+                                      "VALUES(@CODIGO, @NUMCUOTA, @VENCIMIENTO, @CAPITAL, @AMORTIZACION, @INTERES, @IVA, @CUOTA, @GASTO)"
+                For Each fila As DataRow In detalle.Rows
+                    comando.Parameters.Clear()
+                    comando.Parameters.AddWithValue("@CODIGO", codSolicitud)
+                    comando.Parameters.AddWithValue("@NUMCUOTA", CLng(fila("LIN")))
+                    comando.Parameters.AddWithValue("@VENCIMIENTO", Date.Parse(CStr(fila("VENCIMIENTO")), Globalization.CultureInfo.CurrentCulture))
+                    comando.Parameters.AddWithValue("@CAPITAL", Cifra(fila, "CAPITAL"))
+                    comando.Parameters.AddWithValue("@AMORTIZACION", Cifra(fila, "AMORTIZACION"))
+                    comando.Parameters.AddWithValue("@INTERES", Cifra(fila, "INTERES"))
+                    comando.Parameters.AddWithValue("@IVA", Cifra(fila, "IVA"))
+                    comando.Parameters.AddWithValue("@CUOTA", Cifra(fila, "CUOTA"))
+                    comando.Parameters.AddWithValue("@GASTO", Cifra(fila, "GASTOS ADMINISTRATIVOS"))
+                    comando.ExecuteNonQuery()
+                Next
+                comando.Parameters.Clear()
+            End Sub)
     End Function
 
     Private Shared Function Cifra(ByVal fila As DataRow, ByVal columna As String) As Decimal

@@ -102,6 +102,9 @@ namespace Funcion
 		object Buscar(string campo, string tabla, string clave, object valor, object empresa, bool conEmpresa)
 		{
 			string donde = Donde(clave, ref valor, empresa, conEmpresa);
+			// "''), (<expresión>" is the callers' way of asking for an aggregate beside an empty
+			// first column (SolicitudPrestamo: the member's debt); the expression is what they want.
+			if (campo.StartsWith("''), (")) campo = campo.Substring(6);
 			return Primero("SELECT " + campo + " FROM " + tabla + donde, "@VALOR", valor);
 		}
 

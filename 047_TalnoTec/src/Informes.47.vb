@@ -273,7 +273,7 @@ Partial Public Class Informes
                         ' The loan code passed here is the one from the last row the loop
                         ' processed, and the instalment number is cuotaNormal, read from the first
                         ' row.
-                        cobrado = funcion.Descripcion_Tabla("CAST(SUM(ISNULL(D.IMPORTE,0)) AS NUMERIC(18,0))", "PRESTAMOCAJAINGRESOCAB M INNER JOIN PRESTAMOCAJAINGRESODET D ON M.CODINGRESO = D.CODINGRESO", "D.CODPRESTAMO = " & codPrestamo & " AND M.CODCLIENTE =  " & dr("CODCLIENTE") & " AND NROCUOTA", cuotaNormal, empCodigo)
+                        cobrado = funcion.Descripcion_Tabla2("CAST(SUM(ISNULL(D.IMPORTE,0)) AS NUMERIC(18,0))", "PRESTAMOCAJAINGRESOCAB M INNER JOIN PRESTAMOCAJAINGRESODET D ON M.CODINGRESO = D.CODINGRESO", "D.CODPRESTAMO = " & codPrestamo & " AND M.CODCLIENTE =  " & dr("CODCLIENTE") & " AND NROCUOTA", cuotaNormal, empCodigo)
                         ' Interest is reported net of what has already been collected, so this
                         ' figure can be negative.
                         row("Numero9") = total_saldoInteresNorAcumu - cobrado

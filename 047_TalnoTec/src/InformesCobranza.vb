@@ -354,7 +354,7 @@ Partial Public Class Informes
                     ' At this point num_cuota holds the CODPRESTAMO of the last row processed, and
                     ' fechamayor the NUMCUOTA of the first row. With an empty table they are 0 and
                     ' "".
-                    RFalta = funcion.Descripcion_Tabla("CAST(SUM(ISNULL(D.IMPORTE,0)) AS NUMERIC(18,0))", "PRESTAMOCAJAINGRESOCAB M" & _
+                    RFalta = funcion.Descripcion_Tabla2("CAST(SUM(ISNULL(D.IMPORTE,0)) AS NUMERIC(18,0))", "PRESTAMOCAJAINGRESOCAB M" & _
                                " INNER JOIN PRESTAMOCAJAINGRESODET D ON M.CODINGRESO = D.CODINGRESO", "D.CODPRESTAMO = " & num_cuota & _
                                " AND M.CODCLIENTE = " & dr.Item("CODCLIENTE") & " AND NROCUOTA", fechamayor, empCodigo)
 

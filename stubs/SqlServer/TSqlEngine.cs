@@ -245,6 +245,7 @@ namespace SqlServerStandIn
             string first = toks[0].Up;
             if (first is "EXEC" or "EXECUTE") throw new TSqlException("EXEC is not supported by this server.", 2812);
             if (first == "SELECT" && AssignSelect(toks, b)) return;
+            if (first == "SELECT") toks = InKeyOrder(toks);
             var ps = new List<NpgsqlParameter>();
             string sql = TSqlTranslator.Translate(toks, k => Bind(k, b, ps));
             if (first is "SELECT" or "WITH")
@@ -263,7 +264,7 @@ namespace SqlServerStandIn
                 rowCount = n;
                 b.Sink.Done(nocount ? null : n);
             }
-            else if (first is "CREATE" or "ALTER" or "DROP") { bitColumns.Clear(); tableColumns.Clear(); }
+            else if (first is "CREATE" or "ALTER" or "DROP") { bitColumns.Clear(); tableColumns.Clear(); primaryKeys.Clear(); }
         }
 
         /// <summary>SELECT @a = expr, @b = expr FROM ...: the last row's values go into the variables.</summary>
@@ -563,6 +564,48 @@ namespace SqlServerStandIn
                         return new(name, typeof(string), MaxLength: m.Success ? int.Parse(m.Groups[1].Value, Inv) : -1);
                     }
             }
+        }
+
+        readonly Dictionary<string, List<string>> primaryKeys = new(StringComparer.OrdinalIgnoreCase);
+
+        /// <summary>A SELECT from one table with no ORDER BY comes back in primary-key order, as SQL Server reads a
+        /// clustered key; PostgreSQL would give storage order, where an updated row moves to the end.</summary>
+        List<Tok> InKeyOrder(List<Tok> toks)
+        {
+            int depth = 0, from = -1;
+            for (int i = 0; i < toks.Count; i++)
+            {
+                var k = toks[i];
+                if (k.Kind == TokKind.LParen) depth++;
+                else if (k.Kind == TokKind.RParen) depth--;
+                else if (k.Kind != TokKind.Word) continue;
+                else if (k.Up is "COUNT" or "SUM" or "MAX" or "MIN" or "AVG") return toks;
+                else if (depth == 0 && k.Up is "ORDER" or "GROUP" or "HAVING" or "UNION" or "EXCEPT" or "INTERSECT" or "JOIN" or "DISTINCT" or "INTO" or "FOR") return toks;
+                else if (depth == 0 && k.Is("FROM")) { if (from >= 0) return toks; from = i; }
+            }
+            if (from < 0 || from + 1 >= toks.Count || toks[from + 1].Kind != TokKind.Word) return toks;
+            string table = toks[from + 1].Text, qualifier = table;
+            int next = from + 2;
+            if (next < toks.Count && toks[next].Is("AS")) next++;
+            if (next < toks.Count && toks[next].Kind == TokKind.Word && !toks[next].Is("WHERE") && !toks[next].Is("WITH")) qualifier = toks[next++].Text;
+            if (next < toks.Count && !toks[next].Is("WHERE")) return toks;
+            if (!primaryKeys.TryGetValue(table, out var key))
+            {
+                key = new List<string>();
+                using var c = new NpgsqlCommand("SELECT a.attname FROM pg_index i JOIN pg_attribute a ON a.attrelid = i.indrelid AND a.attnum = ANY (i.indkey) " +
+                    "WHERE i.indrelid = to_regclass($1) AND i.indisprimary ORDER BY array_position(i.indkey::int2[], a.attnum)", cn);
+                c.Parameters.Add(new NpgsqlParameter { Value = table.ToLowerInvariant() });
+                using (var rd = c.ExecuteReader()) while (rd.Read()) key.Add(rd.GetString(0));
+                primaryKeys[table] = key;
+            }
+            if (key.Count == 0) return toks;
+            var ordered = new List<Tok>(toks) { new(TokKind.Word, "ORDER"), new(TokKind.Word, "BY") };
+            for (int i = 0; i < key.Count; i++)
+            {
+                if (i > 0) ordered.Add(new(TokKind.Comma, ","));
+                ordered.AddRange(new Tok[] { new(TokKind.Word, qualifier), new(TokKind.Dot, "."), new(TokKind.Word, key[i]) });
+            }
+            return ordered;
         }
 
         bool IsBit(uint table, short att)

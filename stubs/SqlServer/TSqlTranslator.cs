@@ -115,7 +115,13 @@ namespace SqlServerStandIn
         string Convert(List<Tok> typeToks, string expr, string? style)
         {
             var ty = TSqlType.From(typeToks);
-            if (ty.IsText) return style != null ? $"tsql_convert(({expr}), {style})" : $"tsql_tostr({expr})";
+            if (ty.IsText)
+            {
+                string text = style != null ? $"tsql_convert(({expr}), {style})" : $"tsql_tostr({expr})";
+                // An explicit length cuts the text, as T-SQL does: CONVERT(VARCHAR(17), date, 113).
+                var length = System.Text.RegularExpressions.Regex.Match(ty.Pg, @"^(?:var)?char\((\d+)\)");
+                return length.Success ? $"left({text}, {length.Groups[1].Value})" : text;
+            }
             if (ty.IsDate)
             {
                 string f = style != null ? $"tsql_todatetime(({expr}), {style})" : $"tsql_todatetime({expr})";

@@ -5,7 +5,8 @@ Imports Prestamos
 ''' <summary>
 ''' Report screens: for the range typed on the screen, the report window shows the rows of that range
 ''' (the Detalle table the screen's informe handed to the viewer). Members 98001-98003 (codes 9801-9803)
-''' with positions 9801/9802, and their loans, payments, withdrawals and event instalments, in 2031.
+''' with positions 9801/9802, and their loans, payments, withdrawals and event instalments, in 2031; associations
+''' 9801-9804 and association member 9801 in the tests that need them.
 ''' </summary>
 Public Class InformesTests
     Implements IDisposable
@@ -58,7 +59,9 @@ Public Class InformesTests
     Private Shared Sub Limpiar()
         For Each tabla In {"PRESTAMOCOBRO WHERE CODCOBRO", "PRESTAMOCAJAINGRESOCAB WHERE CODINGRESO", "PRESTAMODETALLE WHERE CODPRESTAMO", "PRESTAMOCABECERA WHERE CODPRESTAMO",
                            "PRESTAMOSOLICITUD WHERE CODSOLICITUD", "PAGOASO WHERE CODPAGOASO", "APORTERETIRO WHERE CODRETIRO", "EVENTOSOCIALCOBRO WHERE CODCLIENTE",
-                           "EVENTOSOCIAL WHERE CODEVENTO", "PRESTAMOCLIENTE WHERE CODCLIENTE", "CARGO WHERE CODCARGO"}
+                           "EVENTOSOCIAL WHERE CODEVENTO", "PRESTAMOCLIENTE WHERE CODCLIENTE", "CARGO WHERE CODCARGO",
+                           "ASOCIACIONPRESTAMODET WHERE CODPRESTAMO", "ASOCIACIONPRESTAMOCAB WHERE CODPRESTAMO", "ASOCIACIONSOCIOS WHERE CODSOCIO",
+                           "ASOCIACION WHERE CODASOCIACION", "DEPARTAMENTO WHERE CODDEPARTAMENTO"}
             Ejecutar("DELETE FROM " & tabla & " BETWEEN 9801 AND 9809")
         Next
     End Sub
@@ -253,6 +256,69 @@ Public Class InformesTests
     End Sub
 
     <Fact>
+    Public Sub RegistroDeAsociacionesShowsTheAssociationsOfTheRange()
+        ' 9801 (department CENTRAL) entered in January, 9802 deleted, 9803 (no department) in June, 9804 outside the range.
+        Ejecutar("INSERT INTO DEPARTAMENTO (CODDEPARTAMENTO, NUMDEPARTAMENTO, DESDEPARTAMENTO, CODEMPRESA) VALUES (9801, 'D9801', 'CENTRAL', 1)")
+        For i = 1 To 4
+            Ejecutar("INSERT INTO ASOCIACION (CODASOCIACION, NUMASOCIACION, DESCRIPCION, FECHAINGRESO, RUC, CODDEPARTAMENTO, LIMITECREDITO, CODEMPRESA, ELIMINADO) " &
+                     "VALUES (@C, @N, @D, @F, @R, @DEP, @L, 1, @E)", "@C", 9800 + i, "@N", CStr(9800 + i), "@D", "ASOC " & i, "@F", New Date(2031, If(i = 3, 6, 1), 15),
+                     "@R", "8000" & i, "@DEP", If(i = 1, CObj(9801), DBNull.Value), "@L", 1000000 * i, "@E", If(i = 2, 1, 0))
+        Next
+        ' By department, then code: the one with none comes first.
+        Dim detalle = Mostrar(New RangoAsociacion, "TextBox1", "9801", "TextBox2", "9803")
+        Assert.Equal({"9803", "9801"}, Columna(detalle, "Campo1"))
+        Assert.Equal({"", "CENTRAL"}, Columna(detalle, "Campo23"))
+        Assert.Equal({(3000000D).ToString("#,##0.##"), (1000000D).ToString("#,##0.##")}, Columna(detalle, "Numero1"))
+        ' Entered in June 2031.
+        Assert.Equal({"9803"}, Columna(Mostrar(New RangoAsociacion, "TextBox1", "9801", "TextBox2", "9803", "Fecha5", "01/06/2031", "Fecha6", "30/06/2031"), "Campo1"))
+    End Sub
+
+    ' BETA (98002) is also member 98002 of association 9801, with a loan of 300.000 + 30.000 in three instalments delivered on 10/07/2025, the first paid.
+    Private Shared Sub PrestamoDeAsociacion()
+        Ejecutar("INSERT INTO ASOCIACION (CODASOCIACION, NUMASOCIACION, DESCRIPCION, CODEMPRESA, ELIMINADO) VALUES (9801, '9801', 'ASOC EXTRACTO', 1, 0)")
+        Ejecutar("INSERT INTO ASOCIACIONSOCIOS (CODSOCIO, NUMSOCIO, APELLIDO, NOMBRE, CODASOCIACION, ACTIVO, CODEMPRESA, ELIMINADO) VALUES (9801, '98002', 'BETA', 'SOCIO', 9801, 1, 1, 0)")
+        Ejecutar("INSERT INTO ASOCIACIONPRESTAMOCAB (CODPRESTAMO, NUMPRESTAMO, FECHAENTREGA, CODSOCIO, CODASOCIACION, CODMONEDA, COTIZACION1, PLAZO, CAPITAL, INTERES, " &
+                 "SALDOCAPITAL, SALDOINTERES, IMPORTECUOTA, CODEMPRESA, ELIMINADO) VALUES (9801, 9802, @F, 9801, 9801, 1, 1, 3, 300000, 30000, 200000, 20000, 110000, 1, 0)",
+                 "@F", New Date(2025, 7, 10))
+        For c = 1 To 3
+            Ejecutar("INSERT INTO ASOCIACIONPRESTAMODET (CODPRESTAMO, NUMCUOTA, FECHAVCTO, AMORTIZACION, INTERES, SALDOAMORTI, SALDOINTERES, CUOTA, SALDOCUOTA, ELIMINADO) " &
+                     "VALUES (9801, @C, @F, 100000, 10000, @S, @SI, 110000, @SC, 0)", "@C", c, "@F", New Date(2025, 7 + c, 10),
+                     "@S", If(c = 1, 0, 100000), "@SI", If(c = 1, 0, 10000), "@SC", If(c = 1, 0, 110000))
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub ExtractoDeCuentaDelSocioShowsThePersonalAndAssociationLoansOfTheRange()
+        Ejecutar("UPDATE PRESTAMOCABECERA SET PLAZO = 2, IMPORTECUOTA = 105000 WHERE CODPRESTAMO = 9801")
+        PrestamoDeAsociacion()
+        Dim detalle = Mostrar(New RangoExtractoCuentaSocio, "TextBox2", "98001", "TextBox4", "98003", "Fecha1", "01/01/2025", "Fecha2", "31/12/2031")
+        Assert.Equal({"98001", "98002"}, Columna(detalle, "Campo1"))
+        Assert.Equal({"9801", "9802"}, Columna(detalle, "Campo6"))
+        ' What is still owed: capital + interest.
+        Assert.Equal({(105000D).ToString("#,##0.##"), (220000D).ToString("#,##0.##")}, Columna(detalle, "Numero15"))
+        ' Delivered in 2025, detailed: the association loan's three instalments.
+        Dim frm As New RangoExtractoCuentaSocio
+        frm.Show()
+        CType(frm.Controls.Find("FlatCheckBox2", True)(0), CheckBox).Checked = True
+        detalle = Mostrar(frm, "TextBox2", "98001", "TextBox4", "98003", "Fecha1", "01/01/2025", "Fecha2", "31/12/2025")
+        Assert.Equal({"1", "2", "3"}, Columna(detalle, "Campo9"))
+        Assert.Equal({(0D).ToString("#,##0.##"), (110000D).ToString("#,##0.##"), (110000D).ToString("#,##0.##")}, Columna(detalle, "Numero16"))
+    End Sub
+
+    <Fact>
+    Public Sub ExtractoDeCuentaAtrasadosListsTheInstalmentsDueInTheDatesStillOwed()
+        PrestamoDeAsociacion()
+        ' Due from 01/07 to 30/09/2025 (loans delivered in those dates): the 2nd instalment (10/09); the 1st (10/08) is paid, the 3rd falls due in October.
+        Dim frm As New RangoExtractoCuentaSocio
+        frm.Show()
+        CType(frm.Controls.Find("FlatCheckBox4", True)(0), CheckBox).Checked = True
+        Dim detalle = Mostrar(frm, "TextBox2", "98001", "TextBox4", "98003", "Fecha1", "01/07/2025", "Fecha2", "30/09/2025")
+        Assert.Equal({"2"}, Columna(detalle, "Campo9"))
+        Assert.Equal({"10/09/2025"}, Columna(detalle, "Campo11"))
+        Assert.Equal({(110000D).ToString("#,##0.##")}, Columna(detalle, "Numero16"))
+    End Sub
+
+    <Fact>
     Public Sub EachReportScreenOpensFromItsMenu()
         Dim pantallas As New Dictionary(Of String, String) From {
             {"MenuItem50", "RangoAsociacion"}, {"MenuItem51", "RangoContrato"}, {"MenuItem52", "RangoFirmasAsociacion"}, {"MenuItem53", "RangoExtractoCuentaSocio"},
@@ -262,7 +328,8 @@ Public Class InformesTests
             {"MenuItem127", "ExtractodeCuentaAso"}, {"MenuItem141", "Rangodeprestamo"}, {"MenuItem130", "RangoPagosPorCliente"}, {"MenuItem131", "RangoPagosPorClienteASO"},
             {"MenuItem142", "RangoPagosPorFecha"}, {"MenuItem149", "AporteRetiroInf"}, {"MenuItem165", "Evento_Cuotas"}, {"MenuItem166", "Evento_Pagos"},
             {"MenuItem181", "RangoExtractoCuentasProveedor"}, {"MenuItem190", "RangoSocioPorCargo"}, {"MenuItem192", "RangoSolicitudPrestamosAprobados"},
-            {"MenuItem151", "PlanillaDescuentocaja"}, {"MenuItem183", "DetalleAporte"}, {"MenuItem168", "LiquidacionDeCasaComercial"}}
+            {"MenuItem151", "PlanillaDescuentocaja"}, {"MenuItem183", "DetalleAporte"}, {"MenuItem168", "LiquidacionDeCasaComercial"},
+            {"MenuItem128", "ExtractoAporte"}, {"MenuItem185", "ExtractoSeguroMedico"}}
         Principal.IniciarSesion(1, 1)
         Dim tipo As Type = GetType(RangoCliente).Assembly.GetType("Prestamos.MDIPrestamos", True)
         Using mdi As Form = CType(Activator.CreateInstance(tipo), Form)

@@ -267,6 +267,16 @@ Public Class Cancelacion
             cmd.ExecuteNonQuery()
 
 
+            ' The discounts the cancellation gave its instalments and the loan go back too.
+            cmd.CommandText = "UPDATE PRESTAMODETALLE SET DESCUENTOCUOTA = DESCUENTOCUOTA - ISNULL((SELECT CD.DESCUENTOCUOTA FROM PRESTAMOCANCELACIONDETALLE CD " & _
+                "WHERE CD.CODCANCELACION = @CODIGO AND CD.NUMCUOTA = PRESTAMODETALLE.NUMCUOTA), 0) WHERE CODPRESTAMO = @PRESTAMO " & _
+                "UPDATE PRESTAMOCABECERA SET DESCUENTO = DESCUENTO - (SELECT ISNULL(SUM(DESCUENTOCUOTA), 0) FROM PRESTAMOCANCELACIONDETALLE WHERE CODCANCELACION = @CODIGO) WHERE CODPRESTAMO = @PRESTAMO"
+            cmd.Parameters.Clear()
+            cmd.Parameters.AddWithValue("@CODIGO", codigo)
+            cmd.Parameters.AddWithValue("@PRESTAMO", cancelado)
+            cmd.ExecuteNonQuery()
+            cmd.Parameters.Clear()
+
             sql = ""
             sql = "DELETE FROM PRESTAMOVENTASDETALLE WHERE CODVENTA IN (SELECT CODVENTA FROM PRESTAMOVENTAS WHERE CODCANCELACION = " & codigo & ")"
             cmd.CommandText = sql

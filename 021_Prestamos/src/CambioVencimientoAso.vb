@@ -323,7 +323,7 @@ Public Class CambioVencimientoAso
         Mensaje(funcion.validacion_codigo_tabla_dependiente(cmdProcesar, TextBox1, Label, "CODPRESTAMO", "ASOCIACIONPRESTAMOCAB P", "FECHAENTREGA", "ELIMINADO = 0 AND SALDOCAPITAL > 0 AND SALDOINTERES > 0 AND (SELECT COUNT(NUMCUOTA) FROM ASOCIACIONPRESTAMODET WHERE SALDOCUOTA > 0 AND CODPRESTAMO = P.CODPRESTAMO) = P.PLAZO AND CODSOCIO = " & Val(TextBox3.Tag) & " AND ORDENCOMPRANRO", EmpCodigo))
     End Sub
     Private Sub Fecha3_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Fecha3.Validated
-        If Fecha3.FechaCadena <> "" Then
+        If Fecha3.FechaCadena <> "" And Val(TextBox1.Tag) <> 0 Then
             CargarDetalle()
             ' The date returned by Descripcion_Tabla is compared through implicit conversion. A
             ' due date earlier than the delivery date is rejected and cleared.
@@ -338,7 +338,7 @@ Public Class CambioVencimientoAso
         If TextBox3.Text = "" Then
             Mensaje("Ingrese un Socio")
             TextBox3.Focus()
-        ElseIf TextBox1.Text = "" Then
+        ElseIf TextBox1.Text = "" Or Val(TextBox1.Tag) = 0 Then
             Mensaje("Ingrese una Orden de Compra")
             TextBox1.Focus()
         ElseIf Fecha3.FechaCadena = "" Then

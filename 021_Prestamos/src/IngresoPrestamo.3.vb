@@ -23,6 +23,9 @@ Partial Public Class IngresoPrestamo
         dtProponePrestamo = sentIngreso.DsProponePrestamo2(prestamo, numCuota, _
                                                            codCliente, codMoneda, _
                                                            Principal.EmpCodigo, vencimiento, FechaMovimiento)
+        ' The query sets no order: the rows are taken in instalment order.
+        dtProponePrestamo.DefaultView.Sort = "NUMCUOTA"
+        dtProponePrestamo = dtProponePrestamo.DefaultView.ToTable()
 
         If _Ingreso = 0 Then
             If CType(TC, Double) >= 2 Then
@@ -44,6 +47,9 @@ Partial Public Class IngresoPrestamo
                     FechaCorte = CDate(UltimaFecha)
                 End If
             End If
+        ElseIf dtDatosPrestamo IsNot Nothing AndAlso dtDatosPrestamo.Rows.Count > 0 Then
+            ' From Ingreso the interest runs from the loan's last payment, or from its delivery.
+            FechaCorte = CDate(IIf(IsDBNull(dtDatosPrestamo.Rows(0)("ULTIMOPAGO")), dtDatosPrestamo.Rows(0)("FECHAENTREGA"), dtDatosPrestamo.Rows(0)("ULTIMOPAGO")))
         End If
 
         fechainicio = CDate(FechaMovimiento)
@@ -97,16 +103,16 @@ Partial Public Class IngresoPrestamo
                 Tot = Math.Round(Math.Round(reconocimiento, 0) + Math.Round(ValorMora, 0) + Math.Round(Valora, 0), 0)
                 AcobradoMora = CType(dtProponePrestamo.Rows(fila).Item("MORACOBRADA"), Decimal)
 
-                If dias > 0 Then
-                    ' This is charged only when dias is positive. It uses the accumulated
-                    ' amortization, so the value from the last row wins and is rounded to
-                    ' canDecimales.
-                    cntmora = Math.Round((((reconocimiento * porseguro / 100) / 30) * dias), canDecimales)
+                If CDec(dtProponePrestamo.Rows(fila).Item("ATRASO")) > 0 Then
+                    ' Each instalment's late charge runs on its capital for its days overdue past
+                    ' the grace days (ATRASO), as the receipt records it, rounded to canDecimales.
+                    cntmora = cntmora + Math.Round((((CDec(dtProponePrestamo.Rows(fila).Item("AMORTIZACION")) * porseguro / 100) / 30) * CDec(dtProponePrestamo.Rows(fila).Item("ATRASO"))), canDecimales)
                     ' Late charges already collected are summed so they can be deducted from the
                     ' total.
                     saldomora = saldomora + AcobradoMora
                 End If
             Next
+            filaFinal = CInt(dtProponePrestamo.Rows(0).Item("ATRASO"))
 
             decimoInteres = Math.Round(Valora * 10 / 100)
             decimoMora = Math.Round(ValorMora * 10 / 100)
@@ -121,7 +127,7 @@ Partial Public Class IngresoPrestamo
             TxtMoneda9.TextoSQL(CStr(ValorMora))
             TxtMoneda10.TextoSQL(CStr(cntmora))
 
-            TxtMoneda15.TextoSQL(CStr(cntmora))
+            TxtMoneda15.TextoSQL(CStr(cntmora - saldomora))
 
             TxtMoneda23.TextoSQL(CStr(0))
             TxtMoneda22.TextoSQL(CStr(0))
@@ -145,7 +151,7 @@ Partial Public Class IngresoPrestamo
             TxtMoneda21.TextoSQL(CStr(Tmora))
 
             'Y aqui para los Totales
-            Tot = Math.Round(reconocimiento + Valora + ValorMora + cntmora + mora, canDecimales)
+            Tot = Math.Round(reconocimiento + Valora + ValorMora + cntmora - saldomora + mora, canDecimales)
 
             ' The subtotal is rounded to whole units, while Tot above is rounded to canDecimales
             ' and also adds the late charge.

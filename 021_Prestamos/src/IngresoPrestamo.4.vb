@@ -16,18 +16,28 @@ Partial Public Class IngresoPrestamo
         TextBox1.Focus()
     End Sub
 
+    ' The loan and last instalment of the amounts shown ("loan/instalment"). Closing the dialog validates
+    ' every field again: the amounts, which the cashier may have changed, are proposed again only when
+    ' the loan or the range changes.
+    Private propuesta As String = ""
+
+    Private Sub Proponer(ByVal hasta As Integer)
+        ProponerPrestamo2(CLng(Val(TextBox1.Tag)), hasta, 0)
+        propuesta = Val(TextBox1.Tag) & "/" & TextBox4.Text.Trim
+    End Sub
+
     ' The loan (Tag CODPRESTAMO): its data, and the instalments still owed proposed from the first one.
     Private Sub TextBox1_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox1.Validated
         Mensaje(funcion.validacion_codigo_tabla_dependiente(cmdAceptar, TextBox1, New Label, "CODPRESTAMO", "PRESTAMOCABECERA", "NUMPRESTAMO", _
                                                             "ELIMINADO = 0 AND CODCLIENTE = " & codCliente & " AND NUMPRESTAMO", CStr(EmpCodigo)), WinPopup1)
-        If Val(TextBox1.Tag) = 0 Then Exit Sub
+        If Val(TextBox1.Tag) = 0 OrElse propuesta.StartsWith(Val(TextBox1.Tag) & "/") Then Exit Sub
         DatosPrestamo(CLng(Val(TextBox1.Tag)))
         Dim primera As Integer = PrimeraCuota()
         If primera = 0 Then
             Mensaje("El Préstamo no tiene cuotas pendientes", WinPopup1)
             Exit Sub
         End If
-        ProponerPrestamo2(CLng(Val(TextBox1.Tag)), primera, 0)
+        Proponer(primera)
     End Sub
 
     ' The first instalment of the loan that still has a balance (0 when none).
@@ -51,12 +61,12 @@ Partial Public Class IngresoPrestamo
 
     ' The last instalment to pay: the amounts are proposed again for the range.
     Private Sub TextBox4_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox4.Validated
-        If Val(TextBox1.Tag) = 0 OrElse TextBox4.Text.Trim = "" Then Exit Sub
+        If Val(TextBox1.Tag) = 0 OrElse TextBox4.Text.Trim = "" OrElse propuesta = Val(TextBox1.Tag) & "/" & TextBox4.Text.Trim Then Exit Sub
         If Val(TextBox4.Text) < Val(TextBox3.Text) Then
             Mensaje("La cuota 'Hasta' debe ser mayor o igual a la 'Desde'", WinPopup1)
             TextBox4.Text = TextBox3.Text
         End If
-        ProponerPrestamo2(CLng(Val(TextBox1.Tag)), CInt(Val(TextBox4.Text)), 0)
+        Proponer(CInt(Val(TextBox4.Text)))
     End Sub
 
     Private Sub TextBox1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextBox1.KeyPress

@@ -43,7 +43,7 @@ Partial Public Class Planilla
                 New Object() {cmdCancelar, "&Cancelar"}, New Object() {cmdBuscar, "&Buscar"}, New Object() {cmdGenerar, "Ge&nerar"}, New Object() {cmdimprimir, "&Imprimir"}}
             If CType(b(0), Button).Image Is Nothing And CType(b(0), Button).Text = "" Then CType(b(0), Button).Text = b(1)
         Next
-        MakeDataSet()
+        NuevoDetalle()
         MakeDataStyle()
         Limpiar()
         HabilitarBotones()
@@ -270,7 +270,7 @@ Partial Public Class Planilla
         TxtMoneda2.TextoSQL(TxtMoneda2.Text)
 
         ' Detalle guardado de la planilla (solo se muestra: la lectura no trae el código de la compra).
-        MakeDataSet()
+        NuevoDetalle()
         dr = SentPlanilla.CargarDetalle(parametro)
         Try
             While Not dr Is Nothing AndAlso dr.Read()
@@ -299,7 +299,7 @@ Partial Public Class Planilla
     ''' <summary>Llena el detalle con las cuotas pendientes de las facturas de compra que cumplen la condición.</summary>
     Private Sub CargarDetalleFacturas()
         Dim facturas As DataTable = SentPlanilla.DtCargarDetalleComprobante(EmpCodigo, condicion)
-        MakeDataSet()
+        NuevoDetalle()
         For Each f As DataRow In facturas.Rows
             Dim saldo As Decimal = CDec(f("SALDOCUOTA"))
             Dim porcentaje As Decimal = CDec(IIf(IsDBNull(f("COMISION")), 0, f("COMISION")))
@@ -329,7 +329,7 @@ Partial Public Class Planilla
     End Sub
 
     ''' <summary>Crea la tabla vacía del detalle (las columnas que graba SentPlanilla.Insertar y que suma MakeTotales).</summary>
-    Private Sub MakeDataSet()
+    Private Sub NuevoDetalle()
         detPlanilla = New DataTable("detPlanilla")
         For Each nombre As String In New String() {"Codcompra", "codcliente", "NroSocio", "Socio", "NroOrden", "NroCuota", "Vencimiento", "Comision", "ImporteCuota", "TotalComision", "Totalneto"}
             detPlanilla.Columns.Add(nombre, GetType(String))
@@ -374,15 +374,18 @@ Partial Public Class Planilla
         EstadoDetalle = 2
     End Sub
 
-    ''' <summary>Aplica el importe a pagar a la línea cargada, rehace los totales y deja los campos de edición vacíos.</summary>
-    Private Sub agregarNuevoDetalle()
+    ''' <summary>Aplica el importe a pagar (IMPORTEPAGO) a la línea cargada del detalle, con su comisión.</summary>
+    Private Sub MakeDataSet()
         If EstadoDetalle = 2 And Linea >= 1 And Linea <= detPlanilla.Rows.Count Then
             Dim fila As DataRow = detPlanilla.Rows(Linea - 1)
             fila("ImporteCuota") = FormatNumber(IMPORTEPAGO, Candecimales)
             fila("Totalneto") = fila("ImporteCuota")
             fila("TotalComision") = FormatNumber(Math.Round(IMPORTEPAGO * CDec(fila("Comision")) / 100, Candecimales), Candecimales)
-            MakeTotales()
         End If
+    End Sub
+
+    ''' <summary>Deja los campos de edición de la línea vacíos.</summary>
+    Private Sub agregarNuevoDetalle()
         EstadoDetalle = 0
         Linea = 0
         TextBox1.Text = ""
@@ -442,6 +445,13 @@ Partial Public Class Planilla
     End Sub
 
     Private Sub Volcar2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Volcar2.Click
+        ' Sólo con una línea cargada; su importe no pasa en blanco (como en TxtMoneda7_Validated).
+        If EstadoDetalle <> 2 Then Exit Sub
+        If TxtMoneda7.Text.Trim = "" Then
+            Mensaje("Introduzca un valor")
+            TxtMoneda7.Focus()
+            Exit Sub
+        End If
         AgregarDetalle()
     End Sub
 

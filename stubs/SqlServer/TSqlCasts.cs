@@ -215,6 +215,14 @@ namespace SqlServerStandIn
                     continue;
                 }
                 if (!Cmp(t[i])) continue;
+                // CONVERT(VARCHAR, date, 103) op CAST('...' AS DATETIME) (either side): the text takes the date's type.
+                int ls = CallStart(t, i - 1), re = CallEnd(t, i + 1);
+                if (ls >= 0 && re > 0 && CallType(t, ls, i) is { } lt && CallType(t, i + 1, re) is { } rt)
+                {
+                    if (lt.IsText && rt.IsDate) Wrap(t, ls, i, Kind.Date, wraps);
+                    else if (lt.IsDate && rt.IsText) Wrap(t, i + 1, re, Kind.Date, wraps);
+                    continue;
+                }
                 // col op value: the value must stand alone (not the start of value + x)
                 if (Value(t[i + 1]) && (i + 2 >= t.Count || t[i + 2].Kind != TokKind.Op && t[i + 2].Kind != TokKind.Dot))
                 {
@@ -230,6 +238,44 @@ namespace SqlServerStandIn
                         Wrap(t, i - 1, i, KindOf(ty), wraps);
                 }
             }
+        }
+
+        /// <summary>The start of a CAST(...)/CONVERT(...) call whose ')' is at token e, or -1.</summary>
+        static int CallStart(List<Tok> t, int e)
+        {
+            if (e < 1 || t[e].Kind != TokKind.RParen) return -1;
+            for (int d = 0, i = e; i >= 1; i--)
+            {
+                if (t[i].Kind == TokKind.RParen) d++;
+                else if (t[i].Kind == TokKind.LParen && --d == 0) return t[i - 1].Is("CAST") || t[i - 1].Is("CONVERT") ? i - 1 : -1;
+            }
+            return -1;
+        }
+
+        /// <summary>The end (exclusive) of a CAST(...)/CONVERT(...) call starting at token s, or -1.</summary>
+        static int CallEnd(List<Tok> t, int s)
+        {
+            if (s + 1 >= t.Count || !(t[s].Is("CAST") || t[s].Is("CONVERT")) || t[s + 1].Kind != TokKind.LParen) return -1;
+            int e = ExprEnd(t, s + 2);
+            while (e < t.Count && t[e].Kind != TokKind.RParen) e = ExprEnd(t, e + 1);
+            return e < t.Count ? e + 1 : -1;
+        }
+
+        /// <summary>The target type of the CAST/CONVERT call in tokens s..e (exclusive), or null.</summary>
+        static TSqlType? CallType(List<Tok> t, int s, int e)
+        {
+            int from = s + 2, to;
+            if (t[s].Is("CONVERT")) to = ExprEnd(t, from);
+            else
+            {
+                int d = 0;
+                for (from = s + 2; from < e - 1 && !(d == 0 && t[from].Is("AS")); from++)
+                    if (t[from].Kind == TokKind.LParen) d++; else if (t[from].Kind == TokKind.RParen) d--;
+                from++;
+                to = e - 1;
+            }
+            if (from >= to) return null;
+            try { return TSqlType.From(t.GetRange(from, to - from)); } catch (TSqlException) { return null; }
         }
 
         /// <summary>Expression ranges (without aliases) of the select list whose SELECT is at token i.</summary>

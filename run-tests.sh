@@ -4,6 +4,8 @@
 # Prints the closing line "N passed, N failed"; exits non-zero when the build or a test fails.
 set -euo pipefail
 cd "$(dirname "$0")"
+# The whole run goes inside one Xvfb (the tests make forms).
+[ -n "${PRESTAMOS_XVFB:-}" ] || PRESTAMOS_XVFB=1 exec xvfb-run -a bash "$PWD/$(basename "$0")" "$@"
 export MONO_IOMAP=all
 dotnet build Prestamos.sln -nologo -v q -clp:ErrorsOnly
 bash scripts/services.sh start
@@ -19,7 +21,7 @@ total=0; failed=0; skipped=0
 # xunit's summary line is run once more, and counts as failed if it ends so again.
 for cls in $(grep -ho '^Public Class [A-Za-z]*Tests' tests/*.vb | awk '{print $3}'); do
   for try in 1 2; do
-    LANG=es_PY.UTF-8 xvfb-run -a timeout -k 10 300 mono "$runner" tests/bin/Debug/net48/Tests.dll \
+    LANG=es_PY.UTF-8 timeout -k 10 300 mono "$runner" tests/bin/Debug/net48/Tests.dll \
       -noshadow -parallel none -class "Tests.$cls" >"$log" 2>&1 || true
     cat "$log"
     summary=$(grep -E 'Total: [0-9]+, Errors: [0-9]+, Failed: [0-9]+, Skipped: [0-9]+' "$log" | tail -1)

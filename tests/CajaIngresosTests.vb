@@ -4,11 +4,14 @@ Imports Prestamos
 ''' <summary>
 ''' Cash-desk screens, part 1: cash in (Ingreso, Ingreso ASO with its cheque and loan dialogs),
 ''' cash out (CajaEgreso) and the reprint of receipts (ImpresionPagos), driven through their own
-''' handlers at cash box 1 of the seed. Rows of their own: clients 96001-96002, receipts of
-''' cash box 1 dated 2026-02-14.
+''' handlers at cash box 1 of the seed. Rows of their own: clients 96001-96002, their loan 96001,
+''' bank and form of payment 96001, associations 96001-96002 and the receipts of all these; the
+''' station's voucher numbers (DETPC) are put back at the end.
 ''' </summary>
 Public Class CajaIngresosTests
     Implements IDisposable
+
+    Private ReadOnly numeros As DataTable = Filas("SELECT CODCOMPROBANTE, ULTIMO FROM DETPC WHERE IP = '127.0.0.1'")
 
     Public Sub New()
         Principal.EmpCodigo = 1 : Principal.SucCodigo = 1 : Principal.UsuCodigo = 1 : Principal.UsuNivel = 1
@@ -23,23 +26,33 @@ Public Class CajaIngresosTests
 
     Public Sub Dispose() Implements IDisposable.Dispose
         Limpiar()
+        For Each fila As DataRow In numeros.Rows
+            Ejecutar("UPDATE DETPC SET ULTIMO = @U WHERE IP = '127.0.0.1' AND CODCOMPROBANTE = @C", "@U", fila("ULTIMO"), "@C", fila("CODCOMPROBANTE"))
+        Next
     End Sub
 
     Private Shared Sub Limpiar()
-        Dim ingresos As String = "(SELECT CODINGRESO FROM PRESTAMOCAJAINGRESOCAB WHERE CODCLIENTE BETWEEN 96001 AND 96002)"
-        For Each tabla In {"PRESTAMOCAJAINGRESODET", "PRESTAMOCAJAINGFORCOB", "PRESTAMOCAJAINGCHEQUE", "PRESTAMOVENTAS", "PRESTAMOCOBRO"}
+        Dim ingresos As String = "(SELECT CODINGRESO FROM PRESTAMOCAJAINGRESOCAB WHERE CODCLIENTE BETWEEN 96001 AND 96002 OR CODASOCIACION BETWEEN 96001 AND 96002)"
+        Ejecutar("DELETE FROM PRESTAMOVENTASDETALLE WHERE CODVENTA IN (SELECT CODVENTA FROM PRESTAMOVENTAS WHERE CODINGRESO IN " & ingresos & ")")
+        For Each tabla In {"MOVIASIENTOMOVI", "PRESTAMOCAJAINGRESODET", "PRESTAMOCAJAINGFORCOB", "PRESTAMOCAJAINGCHEQUE", "PRESTAMOVENTAS", "PRESTAMOCOBRO"}
             Ejecutar("DELETE FROM " & tabla & " WHERE CODINGRESO IN " & ingresos)
         Next
         Ejecutar("DELETE FROM PRESTAMOVENTASDETALLE WHERE CODVENTA IN (SELECT CODVENTA FROM PRESTAMOVENTAS WHERE CODCLIENTE BETWEEN 96001 AND 96002)")
         Ejecutar("DELETE FROM PRESTAMOVENTAS WHERE CODCLIENTE BETWEEN 96001 AND 96002")
         Ejecutar("DELETE FROM PAGOASO WHERE CODCLIENTE BETWEEN 96001 AND 96002")
-        Ejecutar("DELETE FROM PRESTAMOCAJAINGRESOCAB WHERE CODCLIENTE BETWEEN 96001 AND 96002")
+        Ejecutar("DELETE FROM PRESTAMOCAJAINGRESOCAB WHERE CODCLIENTE BETWEEN 96001 AND 96002 OR CODASOCIACION BETWEEN 96001 AND 96002")
+        Ejecutar("DELETE FROM PRESTAMOCAJAINGCHEQUE WHERE CODBANCO = 96001")
+        Ejecutar("DELETE FROM TIPOFORMACOBRO WHERE CODFORCOBRO = 96001")
+        Ejecutar("DELETE FROM BANCO WHERE CODBANCO = 96001")
+        Ejecutar("DELETE FROM ASOCIACIONSOCIOS WHERE CODSOCIO BETWEEN 96001 AND 96002")
+        Ejecutar("DELETE FROM ASOCIACION WHERE CODASOCIACION BETWEEN 96001 AND 96002")
         Ejecutar("DELETE FROM APORTE WHERE CODCLIENTE BETWEEN 96001 AND 96002")
         Ejecutar("DELETE FROM PRESTAMOCLIENTE WHERE CODCLIENTE BETWEEN 96001 AND 96002")
         Ejecutar("DELETE FROM PRESTAMODETALLE WHERE CODPRESTAMO = 96001")
         Ejecutar("DELETE FROM PRESTAMOCABECERA WHERE CODPRESTAMO = 96001")
         Ejecutar("DELETE FROM PRESTAMOSOLICITUD WHERE CODSOLICITUD = 96001")
         Ejecutar("DELETE FROM PRESTAMOCAJAEGRESO WHERE OBSERVACION = 'PAGO S6'")
+        Ejecutar("DELETE FROM PRESTAMOCAJACIERRE WHERE NUMCIERRE = 96001")
     End Sub
 
     ' Runs a screen action, answering every message box it opens and returning their texts.
@@ -311,5 +324,361 @@ Public Class CajaIngresosTests
             Assert.Contains("ImpresionPagos", mdi.MdiChildren.Select(Function(f) f.GetType().Name))
         End Using
         Assert.Equal({"Ingreso 1", "CajaEgreso 1", "IngresoASO 1"}, abiertas.ToArray())
+    End Sub
+
+    ' Runs a screen action that opens a dialog of type T (with that caption, if given): "manejar" drives
+    ' the dialog once it shows, and every message box on the way is answered; returns their texts. A
+    ' failure inside "manejar", or a dialog still open 2 s after it, closes it and fails the test.
+    Private Shared Function ConDialogo(Of T As Form)(ByVal accion As Action, ByVal manejar As Action(Of T), Optional ByVal titulo As String = Nothing) As List(Of String)
+        Dim dialogo As Form = Nothing
+        Dim hasta As Date
+        Dim fallo As Exception = Nothing
+        Dim textos As New List(Of String)
+        Using reloj As New Timer With {.Interval = 50}
+            AddHandler reloj.Tick, Sub()
+                                       For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                                           If f.GetType().Name.Contains("MessageBox") Then
+                                               Dim campo = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
+                                               textos.Add(If(campo Is Nothing, f.Text, CStr(campo.GetValue(f))))
+                                               f.DialogResult = DialogResult.Yes
+                                           ElseIf TypeOf f Is T AndAlso f.Visible AndAlso dialogo Is Nothing AndAlso (titulo Is Nothing OrElse f.Text = titulo) Then
+                                               dialogo = f
+                                               hasta = Date.MaxValue
+                                               Try
+                                                   manejar(CType(f, T))
+                                               Catch ex As Exception
+                                                   fallo = ex
+                                               End Try
+                                               hasta = Now.AddSeconds(2)
+                                           ElseIf f Is dialogo AndAlso f.Visible AndAlso (fallo IsNot Nothing OrElse Now > hasta) Then
+                                               If fallo Is Nothing Then fallo = New Exception(f.Text & " no se cerró")
+                                               f.DialogResult = DialogResult.Cancel
+                                           End If
+                                       Next
+                                   End Sub
+            reloj.Start()
+            accion()
+        End Using
+        If fallo IsNot Nothing Then Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(fallo).Throw()
+        Assert.True(dialogo IsNot Nothing, GetType(T).Name & " no se abrió")
+        Return textos
+    End Function
+
+    Private Shared Function Popup(ByVal frm As Form) As String
+        Return CType(Ctl(frm, "WinPopup1"), WinPopup.WinPopup).WinPopupMensaje
+    End Function
+
+    ' Starts a receipt of a voucher type dated "fecha", for a client when one is given.
+    Private Shared Sub NuevoIngreso(ByVal frm As Ingreso, ByVal comprobante As String, ByVal cliente As String, ByVal fecha As String)
+        Responder(Sub() frm.Show())
+        Responder(Sub() CType(Ctl(frm, "cmdNuevo"), Button).PerformClick())
+        Escribir(frm, "TextBox8", comprobante)
+        If cliente <> "" Then Escribir(frm, "TextBox2", cliente)
+        Ctl(frm, "Fecha1").Text = fecha : Ctl(frm, "Fecha2").Text = fecha
+    End Sub
+
+    ' Pays what the receipt owes with a form of payment in the main currency (the cashier clicks the
+    ' button, so the focus leaves the detail grid), and saves it.
+    Private Shared Sub CobrarYGrabar(ByVal frm As Ingreso, Optional ByVal formaCobro As String = "1", Optional ByVal cheque As Action(Of IngresoCheque) = Nothing)
+        Ctl(frm, "cmdFormaCobro").Focus()
+        CType(Ctl(frm, "cmdFormaCobro"), Button).PerformClick()
+        Escribir(frm, "TextBox6", formaCobro)
+        Escribir(frm, "TextBox7", "1")
+        If cheque Is Nothing Then
+            Llamar(frm, "LinkAgregarFormaCobro_LinkClicked", Nothing, Nothing)
+        Else
+            ConDialogo(Of IngresoCheque)(Sub() Llamar(frm, "LinkAgregarFormaCobro_LinkClicked", Nothing, Nothing), cheque)
+        End If
+        Assert.Equal("0", Ctl(frm, "Label9").Text)
+        Assert.Empty(Responder(Sub() CType(Ctl(frm, "cmdGrabar"), Button).PerformClick()))
+        Assert.Equal("Registro guardado correctamente", Popup(frm))
+    End Sub
+
+    ' A receipt (invoice 6) of client 96001 collecting loan 96001 on "fecha": the concept opens the
+    ' loan dialog, which "elegir" fills in.
+    Private Shared Sub CobrarPrestamo(ByVal fecha As String, ByVal elegir As Action(Of IngresoPrestamo), Optional ByVal formaCobro As String = "1", Optional ByVal cheque As Action(Of IngresoCheque) = Nothing)
+        Ejecutar("UPDATE DETPC SET ULTIMO = 96100 WHERE IP = '127.0.0.1' AND CODCOMPROBANTE = 6")
+        Using frm As New Ingreso
+            NuevoIngreso(frm, "6", "96001", fecha)
+            ConDialogo(Of IngresoPrestamo)(Sub() Escribir(frm, "TextBox4", "1"), Sub(d)
+                                                                 Escribir(d, "TextBox1", "96001")
+                                                                 elegir(d)
+                                                                 CType(Ctl(d, "cmdAceptar"), Button).PerformClick()
+                                                             End Sub)
+            CobrarYGrabar(frm, formaCobro, cheque)
+        End Using
+    End Sub
+
+    ' The cheque form of payment (CHE) and bank 96001.
+    Private Shared Sub AltaCheque()
+        Ejecutar("INSERT INTO TIPOFORMACOBRO (CODFORCOBRO, NUMFORCOBRO, DESFORCOBRO, COBRANZAS, CAJA, CODUSUARIO, CODEMPRESA, PRIORIDAD) VALUES (96001, 'CHE', 'CHEQUE', 1, 1, 1, 1, 0)")
+        Ejecutar("INSERT INTO BANCO (CODBANCO, NUMBANCO, DESBANCO, CODUSUARIO, CODEMPRESA) VALUES (96001, '96001', 'BANCO S6', 1, 1)")
+    End Sub
+
+    ' The cashier goes through the cheque's fields (cheque 96001-7 of bank 96001) and accepts (closing checks every field again).
+    Private Shared Sub LlenarCheque(ByVal d As IngresoCheque)
+        For Each campo In {({"TextBox1", "96001"}), ({"TextBox2", "96001-7"}), ({"TextBox3", "JUAN PEREZ"}), ({"Fecha1", "30/03/2026"})}
+            Ctl(d, campo(0)).Focus() : Ctl(d, campo(0)).Text = campo(1)
+        Next
+        Ctl(d, "cmdAceptar").Focus()
+        CType(Ctl(d, "cmdAceptar"), Button).PerformClick()
+    End Sub
+
+    ' Brings a receipt to the screen with the search (navigation lists loan receipts only).
+    Private Shared Sub BuscarIngreso(ByVal frm As Ingreso, ByVal cod As Object)
+        ConDialogo(Of Form)(Sub() CType(Ctl(frm, "cmdBuscar"), Button).PerformClick(),
+                            Sub(d)
+                                Dim grilla = d.Controls.OfType(Of DataGridView)().First()
+                                grilla.CurrentCell = grilla.Rows.Cast(Of DataGridViewRow)().First(Function(f) CStr(f.Cells("CODIGO").Value) = CStr(cod)).Cells("NUMCODIGO")
+                                d.GetType().GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(d, {New KeyEventArgs(Keys.Enter)})
+                            End Sub, "Buscar Ingreso")
+    End Sub
+
+    Private Shared Function Cuotas() As DataTable
+        Return Filas("SELECT NUMCUOTA, SALDOAMORTI, SALDOINTERES, SALDOCUOTA, MORA, MORACOBRADA FROM PRESTAMODETALLE WHERE CODPRESTAMO = 96001 ORDER BY NUMCUOTA")
+    End Function
+
+    <Fact>
+    Public Sub IngresoCobraLasCuotasDelPrestamo()
+        CrearPrestamo()
+        ' On 10/03 instalments 1-2: their capital and 59 days of interest (10% a month) on the 300.000 lent on 10/01.
+        CobrarPrestamo("10/03/2026", Sub(d)
+                                         Escribir(d, "TextBox4", "2")
+                                         Assert.Equal("59.000", Ctl(d, "TxtMoneda13").Text)
+                                         Assert.Equal("259.000", Ctl(d, "TxtMoneda18").Text)
+                                     End Sub)
+        Dim cab = Filas("SELECT CODINGRESO, CODCOMPROBANTE, NUMINGRESO, IMPORTE FROM PRESTAMOCAJAINGRESOCAB WHERE CODCLIENTE = 96001 AND ELIMINADO = 0")
+        Assert.Equal(1, cab.Rows.Count)
+        Assert.Equal({6, 96101}, {CInt(cab.Rows(0)("CODCOMPROBANTE")), CInt(cab.Rows(0)("NUMINGRESO"))})
+        Assert.Equal(259000D, CDec(cab.Rows(0)("IMPORTE")))
+        Dim cod As Object = cab.Rows(0)("CODINGRESO")
+        Assert.Equal(1, Contar("SELECT COUNT(*) FROM PRESTAMOCAJAINGRESODET WHERE CODINGRESO = @C AND CODCONCEPTO = 1 AND CODPRESTAMO = 96001 AND IMPORTE = 259000", "@C", cod))
+        Dim cobros = Filas("SELECT NUMCUOTA, AMORTIZACION, INTERES FROM PRESTAMOCOBRO WHERE CODINGRESO = @C ORDER BY NUMCUOTA", "@C", cod)
+        Assert.Equal({"1 100000 59000", "2 100000 0"}, cobros.Rows.Cast(Of DataRow)().Select(Function(f) CInt(f(0)) & " " & CInt(f(1)) & " " & CInt(f(2))).ToArray())
+        Assert.Equal({0D, 0D, 110000D}, Cuotas().Rows.Cast(Of DataRow)().Select(Function(f) CDec(f("SALDOCUOTA"))).ToArray())
+        Assert.Equal(100000D, CDec(Filas("SELECT SALDOCAPITAL FROM PRESTAMOCABECERA WHERE CODPRESTAMO = 96001").Rows(0)(0)))
+    End Sub
+
+    <Fact>
+    Public Sub LaCuotaVencidaPagaInteresYMoraPorSusDiasDeAtraso()
+        CrearPrestamo()
+        Ejecutar("UPDATE PRESTAMOCABECERA SET PORMORATORIO = 3 WHERE CODPRESTAMO = 96001")
+        ' Instalment 1, due 10/02, paid on 10/03: 28 days late at 3% a month on its 100.000.
+        CobrarPrestamo("10/03/2026", Sub(d)
+                                         Assert.Equal("28", Ctl(d, "TxtMoneda20").Text)
+                                         Assert.Equal("59.000", Ctl(d, "TxtMoneda13").Text)
+                                         Assert.Equal("2.800", Ctl(d, "TxtMoneda15").Text)
+                                         Assert.Equal("161.800", Ctl(d, "TxtMoneda18").Text)
+                                     End Sub)
+        Assert.Equal(161800D, CDec(Filas("SELECT IMPORTE FROM PRESTAMOCAJAINGRESOCAB WHERE CODCLIENTE = 96001").Rows(0)(0)))
+        Dim primera As DataRow = Cuotas().Rows(0)
+        Assert.Equal({0D, 2800D, 2800D}, {CDec(primera("SALDOCUOTA")), CDec(primera("MORA")), CDec(primera("MORACOBRADA"))})
+    End Sub
+
+    <Fact>
+    Public Sub ElInteresCorreDesdeElUltimoPagoDelPrestamo()
+        CrearPrestamo()
+        Ejecutar("UPDATE PRESTAMODETALLE SET SALDOAMORTI = 0, SALDOINTERES = 0, SALDOCUOTA = 0 WHERE CODPRESTAMO = 96001 AND NUMCUOTA = 1")
+        Ejecutar("UPDATE PRESTAMOCABECERA SET SALDOCAPITAL = 200000, ULTIMOPAGO = '2026-03-10' WHERE CODPRESTAMO = 96001")
+        Using frm As New IngresoPrestamo
+            frm._Ingreso = 1 : frm.codCliente = 96001 : frm.codMoneda = 1 : frm.dt = New DataTable
+            frm.FechaMovimiento = "10/04/2026" : frm.FechaProceso = "10/04/2026"
+            Responder(Sub() frm.Show())
+            Escribir(frm, "TextBox1", "96001")
+            ' 31 days since the payment of 10/03 at 10% a month on the 200.000 still owed.
+            Assert.Equal("2", Ctl(frm, "TextBox3").Text)
+            Assert.Equal("20.667", Ctl(frm, "TxtMoneda13").Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub UnPagoParcialDejaElSaldoEnLaCuota()
+        CrearPrestamo()
+        ' Instalments 1-2 with 150.000 of their 200.000 capital.
+        CobrarPrestamo("10/03/2026", Sub(d)
+                                         Escribir(d, "TextBox4", "2")
+                                         CType(Ctl(d, "TxtMoneda12"), TxtMoneda.TxtMoneda).TextoSQL(150000)
+                                         Assert.Equal("209.000", Ctl(d, "TxtMoneda18").Text)
+                                     End Sub)
+        Dim cuota = Cuotas()
+        Assert.Equal(0D, CDec(cuota.Rows(0)("SALDOCUOTA")))
+        Assert.Equal({50000D, 50000D}, {CDec(cuota.Rows(1)("SALDOAMORTI")), CDec(cuota.Rows(1)("SALDOCUOTA"))})
+        Assert.Equal(110000D, CDec(cuota.Rows(2)("SALDOCUOTA")))
+        Assert.Equal(150000D, CDec(Filas("SELECT SALDOCAPITAL FROM PRESTAMOCABECERA WHERE CODPRESTAMO = 96001").Rows(0)(0)))
+        ' The next collection starts at the instalment left owing.
+        Using frm As New IngresoPrestamo
+            frm._Ingreso = 1 : frm.codCliente = 96001 : frm.codMoneda = 1 : frm.dt = New DataTable
+            frm.FechaMovimiento = "10/04/2026" : frm.FechaProceso = "10/04/2026"
+            Responder(Sub() frm.Show())
+            Escribir(frm, "TextBox1", "96001")
+            Escribir(frm, "TextBox4", "3")
+            Assert.Equal({"2", "3", "150.000"}, {Ctl(frm, "TextBox3").Text, Ctl(frm, "TextBox4").Text, Ctl(frm, "TxtMoneda12").Text})
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub IngresoCobradoConChequeGuardaElCheque()
+        AltaCheque()
+        Ejecutar("UPDATE DETPC SET ULTIMO = 96200 WHERE IP = '127.0.0.1' AND CODCOMPROBANTE = 1")
+        Using frm As New Ingreso
+            NuevoIngreso(frm, "1", "96002", "14/02/2026")
+            Escribir(frm, "TextBox4", "3")
+            CType(Ctl(frm, "TxtMoneda5"), TxtMoneda.TxtMoneda).TextoSQL(80000)
+            Llamar(frm, "LinkAgregarDetalle_LinkClicked", Nothing, Nothing)
+            CobrarYGrabar(frm, "CHE", AddressOf LlenarCheque)
+        End Using
+        Dim cod As Object = Filas("SELECT CODINGRESO FROM PRESTAMOCAJAINGRESOCAB WHERE CODCLIENTE = 96002").Rows(0)(0)
+        Assert.Equal(1, Contar("SELECT COUNT(*) FROM PRESTAMOCAJAINGFORCOB WHERE CODINGRESO = @C AND CODDETFORCOBRO = 1 AND CODFORCOBRO = 96001 AND IMPORTE = 80000", "@C", cod))
+        Dim cheque = Filas("SELECT CODDETFORCOB, NUMCHEQUE, LIBRADOR, FECHAVENCIMIENTO, IMPORTE, CODCLIENTE FROM PRESTAMOCAJAINGCHEQUE WHERE CODINGRESO = @C AND CODBANCO = 96001", "@C", cod)
+        Assert.Equal(1, cheque.Rows.Count)
+        Assert.Equal({"1", "96001-7", "JUAN PEREZ", "30/03/2026", "80000", "96002"},
+                     {CStr(CInt(cheque.Rows(0)(0))), CStr(cheque.Rows(0)(1)), CStr(cheque.Rows(0)(2)), CDate(cheque.Rows(0)(3)).ToString("dd/MM/yyyy"), CStr(CInt(cheque.Rows(0)(4))), CStr(CInt(cheque.Rows(0)(5)))})
+        ' The same cheque is not taken twice.
+        Using d As New IngresoCheque With {.dt = New DataTable}
+            Responder(Sub() d.Show())
+            Escribir(d, "TextBox1", "96001")
+            Ctl(d, "TextBox2").Text = "96001-7" : Ctl(d, "TextBox3").Text = "JUAN PEREZ"
+            CType(Ctl(d, "cmdAceptar"), Button).PerformClick()
+            Assert.Equal("El Cheque ingresado ya fue cobrado", Popup(d))
+            Assert.NotEqual(DialogResult.OK, d.DialogResult)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ModificarIngresoCambiaLaAsociacionYElSocio()
+        For Each cod In {96001, 96002}
+            Ejecutar("INSERT INTO ASOCIACION (CODASOCIACION, NUMASOCIACION, DESCRIPCION, CODEMPRESA, ELIMINADO) VALUES (@C, @N, 'ASOC S6', 1, 0)", "@C", cod, "@N", CStr(cod))
+            Ejecutar("INSERT INTO ASOCIACIONSOCIOS (CODSOCIO, NUMSOCIO, NOMBRE, APELLIDO, CODASOCIACION, CODEMPRESA, ELIMINADO) VALUES (@C, @N, 'ANA', 'SOCIA S6', @C, 1, 0)", "@C", cod, "@N", CStr(cod))
+        Next
+        Ejecutar("UPDATE DETPC SET ULTIMO = 96400 WHERE IP = '127.0.0.1' AND CODCOMPROBANTE = 1")
+        Using frm As New Ingreso
+            NuevoIngreso(frm, "1", "", "14/02/2026")
+            Escribir(frm, "TextBox9", "96001")
+            Escribir(frm, "TextBox10", "96001")
+            Escribir(frm, "TextBox4", "5")
+            CType(Ctl(frm, "TxtMoneda5"), TxtMoneda.TxtMoneda).TextoSQL(45000)
+            Llamar(frm, "LinkAgregarDetalle_LinkClicked", Nothing, Nothing)
+            CobrarYGrabar(frm)
+            ' The receipt is found with the search, and changed.
+            BuscarIngreso(frm, Filas("SELECT CODINGRESO FROM PRESTAMOCAJAINGRESOCAB WHERE CODASOCIACION = 96001").Rows(0)(0))
+            Assert.Equal("96401", Ctl(frm, "TextBox1").Text)
+            Responder(Sub() CType(Ctl(frm, "cmdModificar"), Button).PerformClick())
+            Escribir(frm, "TextBox9", "96002")
+            Escribir(frm, "TextBox10", "96002")
+            Assert.Empty(Responder(Sub() CType(Ctl(frm, "cmdGrabar"), Button).PerformClick()))
+            Assert.Equal("Registro Modificado", Popup(frm))
+        End Using
+        Dim cab = Filas("SELECT NUMINGRESO, CODASOCIACION, CODSOCIO, IMPORTE FROM PRESTAMOCAJAINGRESOCAB WHERE CODASOCIACION IN (96001, 96002)")
+        Assert.Equal(1, cab.Rows.Count)
+        Assert.Equal({96401D, 96002D, 96002D, 45000D}, cab.Rows(0).ItemArray.Select(Function(v) CDec(v)).ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub ElNumeroDeIngresoSaltaLosUsadosYAvanzaEnElDetpc()
+        Ejecutar("UPDATE DETPC SET ULTIMO = 96500 WHERE IP = '127.0.0.1' AND CODCOMPROBANTE = 1")
+        Ejecutar("INSERT INTO PRESTAMOCAJAINGRESOCAB (CODINGRESO, CODCOMPROBANTE, NUMINGRESO, CODCLIENTE, CODEMPRESA, ELIMINADO, SERIE, IMPORTE) " &
+                 "SELECT ISNULL(MAX(CODINGRESO), 0) + 1, 1, 96501, 96002, 1, 0, '001-001', 0 FROM PRESTAMOCAJAINGRESOCAB")
+        Using frm As New Ingreso
+            NuevoIngreso(frm, "1", "96001", "14/02/2026")
+            Assert.Equal("96501", Ctl(frm, "TextBox1").Text)
+            Escribir(frm, "TextBox4", "3")
+            CType(Ctl(frm, "TxtMoneda5"), TxtMoneda.TxtMoneda).TextoSQL(20000)
+            Llamar(frm, "LinkAgregarDetalle_LinkClicked", Nothing, Nothing)
+            CobrarYGrabar(frm)
+            ' 96501 is taken: the receipt gets 96502, and the station's next number follows it.
+            Assert.Equal(96502, Contar("SELECT NUMINGRESO FROM PRESTAMOCAJAINGRESOCAB WHERE CODCLIENTE = 96001"))
+            Assert.Equal(96502, Contar("SELECT ULTIMO FROM DETPC WHERE IP = '127.0.0.1' AND CODCOMPROBANTE = 1"))
+            Responder(Sub() CType(Ctl(frm, "cmdNuevo"), Button).PerformClick())
+            Escribir(frm, "TextBox8", "1")
+            Assert.Equal("96503", Ctl(frm, "TextBox1").Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub EliminarIngresoDevuelveLasCuotasYLiberaElCheque()
+        CrearPrestamo()
+        AltaCheque()
+        ' Instalments 1-2 (259.000, with 59.000 of interest on the first) paid with a cheque, then voided.
+        CobrarPrestamo("10/03/2026", Sub(d) Escribir(d, "TextBox4", "2"), "CHE", AddressOf LlenarCheque)
+        Dim cod As Object = Filas("SELECT CODINGRESO FROM PRESTAMOCAJAINGRESOCAB WHERE CODCLIENTE = 96001").Rows(0)(0)
+        Using frm As New Ingreso
+            Responder(Sub() frm.Show())
+            BuscarIngreso(frm, cod)
+            Assert.Empty(Responder(Sub() CType(Ctl(frm, "cmdEliminar"), Button).PerformClick()))
+            Assert.Equal("Registro Eliminado", Popup(frm))
+        End Using
+        For Each tabla In {"PRESTAMOCAJAINGRESOCAB", "PRESTAMOCAJAINGRESODET", "PRESTAMOCAJAINGFORCOB", "PRESTAMOCAJAINGCHEQUE", "PRESTAMOCOBRO", "PRESTAMOVENTAS"}
+            Assert.Equal(tabla & " 0", tabla & " " & Contar("SELECT COUNT(*) FROM " & tabla & " WHERE CODINGRESO = @C", "@C", cod))
+        Next
+        ' Each instalment owes again what the receipt took from it; the loan, its capital.
+        Assert.Equal({"100000 159000", "100000 100000", "100000 110000"}, Cuotas().Rows.Cast(Of DataRow)().Select(Function(f) CInt(f("SALDOAMORTI")) & " " & CInt(f("SALDOCUOTA"))).ToArray())
+        Assert.Equal(300000D, CDec(Filas("SELECT SALDOCAPITAL FROM PRESTAMOCABECERA WHERE CODPRESTAMO = 96001").Rows(0)(0)))
+        ' The station's invoice number stays where the receipt left it.
+        Assert.Equal(96101, Contar("SELECT ULTIMO FROM DETPC WHERE IP = '127.0.0.1' AND CODCOMPROBANTE = 6"))
+        ' The cheque can be taken again.
+        Using d As New IngresoCheque With {.dt = New DataTable}
+            Responder(Sub() d.Show())
+            LlenarCheque(d)
+            Assert.Equal(DialogResult.OK, d.DialogResult)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ImprimirIngresoMandaLaFacturaALaImpresoraDeLaEstacion()
+        CrearPrestamo()
+        CobrarPrestamo("10/03/2026", Sub(d) Escribir(d, "TextBox4", "2"))
+        Ejecutar("UPDATE DETPC SET IMPRESORA = 'S6PRN' WHERE IP = '127.0.0.1' AND CODCOMPROBANTE = 6")
+        Try
+            Using frm As New Ingreso
+                Responder(Sub() frm.Show())
+                BuscarIngreso(frm, Filas("SELECT CODINGRESO FROM PRESTAMOCAJAINGRESOCAB WHERE CODCLIENTE = 96001").Rows(0)(0))
+                ' No printer is installed here: the report stand-in refuses the job.
+                Dim ex As Exception = Nothing
+                Dim avisos = Responder(Sub()
+                                           Try
+                                               CType(Ctl(frm, "cmdImprimir"), Button).PerformClick()
+                                           Catch e As InvalidOperationException
+                                               ex = e
+                                           End Try
+                                       End Sub)
+                Assert.Equal({"¿Desea imprimir la Factura?"}, avisos.ToArray())
+                Assert.Contains("no se imprimió", ex.Message)
+                Assert.Equal("S6PRN", Principal.reporte.PrintOptions.PrinterName)
+                Assert.Equal("96101", Ctl(frm, "TextBox1").Text)
+                ' The invoice of the receipt: its client, and the interest it collected.
+                Dim datos = CType(Principal.reporte.GetType().GetProperty("Datos", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Principal.reporte), DataSet)
+                Assert.Equal("CAJA S6 LUIS", CStr(datos.Tables("Cabecera").Rows(0)("Campo6")))
+                Dim linea As DataRow = datos.Tables("Detalle").Rows(0)
+                Assert.StartsWith("96001 CUOTA 1 - 2", CStr(linea("Campo2")))
+                Assert.Equal(59000D, CDec(linea("Numero2")))
+            End Using
+        Finally
+            Ejecutar("UPDATE DETPC SET IMPRESORA = '' WHERE IP = '127.0.0.1' AND CODCOMPROBANTE = 6")
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub NoSeEliminaElIngresoDeCajaCerradaNiElIntegradoEnContabilidad()
+        Ejecutar("UPDATE DETPC SET ULTIMO = 96600 WHERE IP = '127.0.0.1' AND CODCOMPROBANTE = 1")
+        Using frm As New Ingreso
+            NuevoIngreso(frm, "1", "96002", "02/01/2026")
+            Escribir(frm, "TextBox4", "3")
+            CType(Ctl(frm, "TxtMoneda5"), TxtMoneda.TxtMoneda).TextoSQL(20000)
+            Llamar(frm, "LinkAgregarDetalle_LinkClicked", Nothing, Nothing)
+            CobrarYGrabar(frm)
+            Dim cod As Object = Filas("SELECT CODINGRESO FROM PRESTAMOCAJAINGRESOCAB WHERE CODCLIENTE = 96002").Rows(0)(0)
+            BuscarIngreso(frm, cod)
+            ' Cash box 1 was closed that day: a cashier (not the administrator) can't void it.
+            Ejecutar("INSERT INTO PRESTAMOCAJACIERRE (CODCAJA, CODEMPRESA, FECCIERRE, NUMCIERRE) VALUES (1, 1, '2026-01-02', 96001)")
+            Principal.UsuNivel = 2
+            Assert.Empty(Responder(Sub() CType(Ctl(frm, "cmdEliminar"), Button).PerformClick()))
+            Assert.Equal("Este Ingreso no puede ser eliminado porque la caja ya fue cerrada!", Popup(frm))
+            ' Nor anybody once it is in the accounts.
+            Principal.UsuNivel = 1
+            Ejecutar("INSERT INTO MOVIASIENTOMOVI (CODINGRESO) VALUES (@C)", "@C", cod)
+            Assert.Empty(Responder(Sub() CType(Ctl(frm, "cmdEliminar"), Button).PerformClick()))
+            Assert.Equal("Este Ingreso no puede ser eliminado porque ya fue Integrado en Contabilidad", Popup(frm))
+            Assert.Equal(1, Contar("SELECT COUNT(*) FROM PRESTAMOCAJAINGRESODET WHERE CODINGRESO = @C", "@C", cod))
+        End Using
     End Sub
 End Class

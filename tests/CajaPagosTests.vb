@@ -172,6 +172,8 @@ Public Class CajaPagosTests
         Dim lineas = IO.File.ReadAllLines(archivo)
         Assert.Equal(Date.Today.ToString("yyyyMMdd") & ";3;", lineas(0))
         Assert.Equal({"97001';'ANA PRUEBA';'S'", "97002';'ANA PRUEBA';'S'", "97003';'ANA PRUEBA';'N'"}, lineas.Skip(1).OrderBy(Function(l) l).ToArray())
+        ' The exported clients are marked as sent.
+        Assert.Equal(3, Contar("SELECT COUNT(*) FROM PRESTAMOCLIENTE WHERE CODCLIENTE BETWEEN 97001 AND 97003 AND AQUIPAGO = 1"))
     End Sub
     <Fact>
     Public Sub OrdenEmitidaIssuesAnOrderAndDeletesIt()

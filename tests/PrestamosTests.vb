@@ -2,10 +2,11 @@ Imports System.Reflection
 Imports Prestamos
 
 ''' <summary>
-''' Loan screens, part 2: loans of members (Préstamo - Socio) from their request, the association
-''' loan cancellation by instalment and its deletion, the payroll of purchase instalments, driven
+''' Loan screens, part 2: loans of members (Préstamo - Socio, Préstamo - Cliente) and of association
+''' members (Préstamo) from their request, their pagarés and consultations, the association loan
+''' cancellation by instalment and its deletion, the payroll of purchase instalments, driven
 ''' through their own handlers. Rows of their own: codes 95001-95009 (clients, requests,
-''' association, members, loans, supplier).
+''' association, members, contracts, loans, supplier).
 ''' </summary>
 Public Class PrestamosTests
     Implements IDisposable
@@ -53,13 +54,18 @@ Public Class PrestamosTests
         Ejecutar("DELETE FROM PROVEEDOR WHERE CODPROVEEDOR BETWEEN 95001 AND 95009")
     End Sub
 
-    ' Runs a screen action, answering every message box it opens and returning their texts.
-    Private Shared Function Responder(ByVal accion As Action, Optional ByVal respuesta As DialogResult = DialogResult.Yes) As List(Of String)
+    ' Runs a screen action, answering every message box it opens and returning their texts;
+    ' a question that contains the text "no" is answered No.
+    Private Shared Function Responder(ByVal accion As Action, Optional ByVal respuesta As DialogResult = DialogResult.Yes, Optional ByVal no As String = Nothing) As List(Of String)
         Dim textos As New List(Of String)
         Using reloj As New Timer With {.Interval = 50}
             AddHandler reloj.Tick, Sub()
                                        For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
-                                           If f.GetType().Name = "frmMensaje" Then f.DialogResult = respuesta
+                                           If f.GetType().Name = "frmMensaje" Then
+                                               Dim pregunta As String = Ctl(f, "lblMensaje").Text
+                                               textos.Add(pregunta)
+                                               f.DialogResult = If(no IsNot Nothing AndAlso pregunta.Contains(no), DialogResult.No, respuesta)
+                                           End If
                                            If f.GetType().Name.Contains("MessageBox") Then
                                                Dim campo = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
                                                textos.Add(If(campo Is Nothing, f.Text, CStr(campo.GetValue(f))))
@@ -91,9 +97,14 @@ Public Class PrestamosTests
         Llamar(frm, nombre & "_Validated", Ctl(frm, nombre), EventArgs.Empty)
     End Sub
 
-    Private Shared Function Clic(ByVal frm As Form, ByVal boton As String) As List(Of String)
-        Return Responder(Sub() CType(Ctl(frm, boton), Button).PerformClick())
+    Private Shared Function Clic(ByVal frm As Form, ByVal boton As String, Optional ByVal no As String = Nothing) As List(Of String)
+        Return Responder(Sub() CType(Ctl(frm, boton), Button).PerformClick(), no:=no)
     End Function
+
+    ' Presses a key in a field (Enter moves on, as the screens' KeyPress handlers do).
+    Private Shared Sub Tecla(ByVal frm As Form, ByVal nombre As String, ByVal tecla As Char)
+        Llamar(frm, nombre & "_KeyPress", Ctl(frm, nombre), New KeyPressEventArgs(tecla))
+    End Sub
 
     ' Rows of the report last given to the viewer (the Crystal stand-in keeps its data set).
     Private Shared Function FilasDelInforme() As Integer
@@ -145,6 +156,10 @@ Public Class PrestamosTests
             Assert.Equal(114472D, CDec(cuotas.Rows(0)("CUOTA")))
             Assert.Equal("10/01/2028", cuotas.Rows(11)("VENCIMIENTO"))
             Assert.Equal(12000D, Suma(cuotas, "SEGURO"))
+            ' The proforma of the schedule, before saving.
+            Principal.reporte = Nothing
+            Responder(Sub() Clic(frm, "cmdImprimirProforma"))
+            Assert.True(FilasDelInforme() >= 12)
 
             Dim avisos = Clic(frm, "cmdGrabar")
             Assert.Contains("Registro guardado correctamente", avisos)
@@ -207,8 +222,150 @@ Public Class PrestamosTests
             End Using
             Assert.Equal(10000D, CDec(Filas("SELECT SALDOINTERES FROM PRESTAMODETALLE WHERE CODPRESTAMO = @C AND NUMCUOTA = 1", "@C", codigo).Rows(0)(0)))
 
+            ' Its state modified, then the loan deleted.
+            Clic(frm, "cmdModificar")
+            Responder(Sub() Escribir(frm, "TextBox2", "2"))
+            Assert.Contains("Registro guardado correctamente", Clic(frm, "cmdGrabar"))
+            Assert.Equal(1, Contar("SELECT COUNT(*) FROM PRESTAMOCABECERA WHERE CODPRESTAMO = @C AND CODESTADOPRESTAMO = 2", "@C", codigo))
             avisos = Clic(frm, "cmdEliminar")
             Assert.Contains("Registro Eliminado", avisos)
+            Assert.Equal(1, Contar("SELECT COUNT(*) FROM PRESTAMOCABECERA WHERE CODPRESTAMO = @C AND ELIMINADO = 1", "@C", codigo))
+        End Using
+    End Sub
+    ' A member's request to the association: 1.000.000 in 3 instalments at the contract's 3% a month, made on 15/01/2027.
+    Private Shared Sub SolicitudAsociacion()
+        Ejecutar("INSERT INTO ASOCIACION (CODASOCIACION, NUMASOCIACION, DESCRIPCION, CODMONEDA, CODEMPRESA, ELIMINADO) VALUES (95002, '95002', 'ASOCIACION S5B', 1, 1, 0)")
+        Ejecutar("INSERT INTO ASOCIACIONSOCIOS (CODSOCIO, NUMSOCIO, NOMBRE, APELLIDO, CODASOCIACION, ACTIVO, CODEMPRESA, ELIMINADO) VALUES (95002, '95002', 'LUIS', 'SOCIO S5B', 95002, 1, 1, 0)")
+        Ejecutar("INSERT INTO ASOCIACIONCONTRATO (CODCONTRATO, NUMCONTRATO, CODASOCIACION, INTERESPORCEN, CODEMPRESA, ELIMINADO) VALUES (95002, '95002', 95002, 3, 1, 0)")
+        Ejecutar("INSERT INTO ASOCIACIONSOLICITUDPRESTAMO (CODSOLICITUD, NUMSOLICITUD, FECHASOLICITUD, CODSOCIO, ORDENCOMPRANRO, IMPORTE, CODMONEDA, PLAZO, CODASOCIACION, CODEMPRESA, ELIMINADO, COTIZACION1, COTIZACION2, CODCONTRATO) " &
+                 "VALUES (95002, 95002, CONVERT(DATETIME, '15/01/2027', 103), 95002, '95002', 1000000, 1, 3, 95002, 1, 0, 1, 1, 95002)")
+    End Sub
+
+    ' Préstamo (association loan) from its request: schedule, save, browse back to it, delete.
+    <Fact>
+    Public Sub PrestamoDeAsociacionDesdeSuSolicitud()
+        SolicitudAsociacion()
+        Using frm As New Prestamo
+            Responder(Sub() frm.Show())
+            Clic(frm, "cmdNuevo")
+            If Ctl(frm, "TextBox6").Text = "" Then Ctl(frm, "TextBox6").Text = "95002"
+            Dim pagare As String = Ctl(frm, "lblNroPagare").Text
+            Responder(Sub()
+                          Escribir(frm, "TextBox1", "95002")
+                          Escribir(frm, "Fecha3", "")
+                          Llamar(frm, "TxtMoneda3_Validated", Nothing, EventArgs.Empty)
+                      End Sub)
+            ' 333.333 of capital and 30.000 of interest a month; the instalments add up to the loan plus its interest.
+            Assert.Equal("363.333", Ctl(frm, "TxtMoneda2").Text)
+            Assert.Equal(1090000D, Suma(Campo(frm, "dtDetalle"), "CUOTA"))
+            Assert.Equal("1.090.000", Ctl(frm, "TxtMoneda4").Text)
+            Assert.Contains("Registro guardado correctamente", Clic(frm, "cmdGrabar", no:="imprimir"))
+
+            Dim cab = Filas("SELECT CODPRESTAMO, CAPITAL, INTERES, IMPORTECUOTA FROM ASOCIACIONPRESTAMOCAB WHERE CODSOLICITUD = 95002 AND ELIMINADO = 0")
+            Assert.Equal(1, cab.Rows.Count)
+            Dim codigo As Long = CLng(cab.Rows(0)("CODPRESTAMO"))
+            Assert.Equal(90000D, CDec(cab.Rows(0)("INTERES")))
+            ' Due at each month's end from the month of the request.
+            Dim cuotas = Filas("SELECT FECHAVCTO, CUOTA FROM ASOCIACIONPRESTAMODET WHERE CODPRESTAMO = @C ORDER BY NUMCUOTA", "@C", codigo)
+            Assert.Equal({New Date(2027, 1, 31), New Date(2027, 2, 28), New Date(2027, 3, 31)}, cuotas.Rows.Cast(Of DataRow).Select(Function(r) CDate(r(0)).Date))
+            Assert.Equal(1090000D, Suma(cuotas, "CUOTA"))
+            Assert.Equal(1090000D, CDec(Filas("SELECT IMPORTE FROM PAGARE WHERE CODPRESTAMO = @C AND NUMPAGARE = @N", "@C", codigo, "@N", pagare).Rows(0)(0)))
+
+            ' Browsing from the first loan reaches it with its request and instalments.
+            Clic(frm, "cmdCancelar")
+            Clic(frm, "cmdPrimero")
+            For n As Integer = 1 To CType(Campo(frm, "dtCodigo"), DataTable).Rows.Count
+                If CLng(Val(Ctl(frm, "TextBox6").Tag)) = codigo Then Exit For
+                Clic(frm, "cmdSiguiente")
+            Next
+            Assert.Equal(codigo, CLng(Val(Ctl(frm, "TextBox6").Tag)))
+            Assert.Equal("95002", Ctl(frm, "TextBox1").Text)
+            Assert.Equal("1.000.000", Ctl(frm, "TxtMoneda1").Text)
+            Assert.Equal(3, CType(Campo(frm, "dtDetalle"), DataTable).Rows.Count)
+
+            Assert.Contains("Registro Eliminado", Clic(frm, "cmdEliminar"))
+            Assert.Equal(4, Contar("SELECT (SELECT COUNT(*) FROM ASOCIACIONPRESTAMOCAB WHERE CODPRESTAMO = @C AND ELIMINADO = 1) + " &
+                                   "(SELECT COUNT(*) FROM ASOCIACIONPRESTAMODET WHERE CODPRESTAMO = @C AND ELIMINADO = 1)", "@C", codigo))
+        End Using
+    End Sub
+
+    ' Typing another instalment sets the rate: 3 x 370.000 on 1.000.000 is 110.001 of interest (3,6667% a month),
+    ' the last instalment taking the unit of rounding; an instalment below the capital part is refused.
+    <Fact>
+    Public Sub LaCuotaDelPrestamoDeAsociacionFijaSuInteres()
+        SolicitudAsociacion()
+        Using frm As New Prestamo
+            Responder(Sub() frm.Show())
+            Clic(frm, "cmdNuevo")
+            Responder(Sub() Escribir(frm, "TextBox1", "95002"))
+            Assert.Contains("El importe de Cuota no puede ser menor que la Amortización", Responder(Sub() Escribir(frm, "TxtMoneda2", "300.000")))
+            Responder(Sub()
+                          Escribir(frm, "TxtMoneda2", "370.000")
+                          Escribir(frm, "Fecha3", "")
+                          Llamar(frm, "TxtMoneda3_Validated", Nothing, EventArgs.Empty)
+                      End Sub)
+            Assert.Equal("3,6667", Ctl(frm, "TxtMoneda3").Text)
+            Assert.Equal({"370.000", "370.000", "370.001"}, CType(Campo(frm, "dtDetalle"), DataTable).Rows.Cast(Of DataRow).Select(Function(r) CStr(r("CUOTA"))))
+            Assert.Equal("110.001", Ctl(frm, "TxtMoneda14").Text)
+            Assert.Equal("1.110.001", Ctl(frm, "TxtMoneda4").Text)
+        End Using
+    End Sub
+
+    ' Préstamo - Cliente (ALLAVEX): the French schedule of an authorised request (1.200.000 at 2% in 12 monthly
+    ' instalments, of which 50.000 administrative charge and 12.000 insurance), saved with its prints, its state
+    ' changed, deleted.
+    <Fact>
+    Public Sub PrestamoClienteAllavexDesdeSuSolicitud()
+        Ejecutar("INSERT INTO PRESTAMOCLIENTE (CODCLIENTE, NUMCLIENTE, NOMBRE, APELLIDO, ACTIVO, ELIMINADO, CODEMPRESA, TOTALAPORTE) VALUES (95003, '95003', 'RITA', 'CLIENTA S5', 1, 0, 1, 0)")
+        Ejecutar("INSERT INTO PRESTAMOSOLICITUD (CODSOLICITUD, NUMSOLICITUD, FECHASOLICITUD, CODCLIENTE, IMPORTE, RELACIONIMPORTE, PLAZO, CUOTAS, TIPOPLAZO, CODMONEDA, COTIZACION1, COTIZACION2, " &
+                 "PORINTERES, PORSEGURO, PORMORATORIO, PRIMERVENCIMIENTO, CODTIPOPRESTAMO, ELIMINADO, CODEMPRESA, AUTORIZADO, GASTOADMINISTRATIVO, SEGURO) " &
+                 "VALUES (95003, 95003, CONVERT(DATETIME, '10/01/2027', 103), 95003, 1200000, 1, 1, 12, 'M', 1, 1, 1, 2, 1, 3, CONVERT(DATETIME, '10/02/2027', 103), 1, 0, 1, 1, 50000, 12000)")
+        Using frm As New PrestamoCliente_ALLAVEX
+            Responder(Sub() frm.Show())
+            Clic(frm, "cmdNuevo")
+            Dim pagare As String = Ctl(frm, "lblNroPagare").Text
+            frm.Activate()
+            Responder(Sub()
+                          Escribir(frm, "TextBox1", "95003")
+                          Tecla(frm, "TextBox1", ChrW(13))
+                          Ctl(frm, "TxtMoneda3").Focus()
+                          Tecla(frm, "TxtMoneda3", ChrW(13))
+                      End Sub)
+            Dim cuotas As DataTable = Campo(frm, "dtDetalle")
+            Assert.Equal(12, cuotas.Rows.Count)
+            ' Equal instalments that add up to the capital, its interest and the interest's VAT; the charge and the insurance spread over them.
+            Assert.Single(cuotas.Rows.Cast(Of DataRow).Select(Function(r) r("CUOTA")).Distinct())
+            Assert.Equal(CDec(Ctl(frm, "TxtMoneda1").Text) + CDec(Ctl(frm, "lblInteresTOTAL").Text) + CDec(Ctl(frm, "lblIVATOTAL").Text), Suma(cuotas, "CUOTA"))
+            Assert.Equal(50000D, Suma(cuotas, "GASTOS_ADMINISTRATIVOS"))
+            Assert.Equal(12000D, Suma(cuotas, "SEGURO"))
+
+            Principal.reporte = Nothing
+            Assert.Contains("Registro guardado correctamente", Clic(frm, "cmdGrabar"))
+            Assert.True(FilasDelInforme() > 0)
+            Dim cab = Filas("SELECT CODPRESTAMO, CAPITAL, GASTOSADMINISTRATIVOS, SEGURO FROM PRESTAMOCABECERA WHERE CODSOLICITUD = 95003")
+            Dim codigo As Long = CLng(cab.Rows(0)("CODPRESTAMO"))
+            Assert.Equal({1200000D, 50000D, 12000D}, {CDec(cab.Rows(0)(1)), CDec(cab.Rows(0)(2)), CDec(cab.Rows(0)(3))})
+            Dim vencimientos = Filas("SELECT FECHAVCTO FROM PRESTAMODETALLE WHERE CODPRESTAMO = @C ORDER BY NUMCUOTA", "@C", codigo).Rows.Cast(Of DataRow).Select(Function(r) CDate(r(0)).Date).ToList()
+            Assert.Equal(Enumerable.Range(1, 12).Select(Function(n) New Date(2027, 1, 10).AddMonths(n)), vencimientos)
+            ' Mantenimiento de Pagarés: the loan's pagaré, found and deleted.
+            Dim codPagare As Object = Filas("SELECT CODPAGARE FROM PAGARE WHERE CODPRESTAMO = @C AND NUMPAGARE = @N", "@C", codigo, "@N", pagare).Rows(0)(0)
+            Using p As New Pagares
+                Responder(Sub() p.Show())
+                Ctl(p, "txtCodPagare").Tag = codPagare
+                Llamar(p, "AsignarDataBindsBuscar", CLng(codPagare))
+                Assert.Equal("RITA CLIENTA S5", Ctl(p, "txtDeudor").Text)
+                Assert.Contains("Registro Eliminado", Clic(p, "cmdEliminar"))
+            End Using
+            Assert.Equal(0, Contar("SELECT COUNT(*) FROM PAGARE WHERE CODPAGARE = @P", "@P", codPagare))
+
+            If Not Ctl(frm, "cmdUltimo").Enabled Then Clic(frm, "cmdCancelar")
+            Clic(frm, "cmdUltimo")
+            Assert.Equal(codigo, CLng(Val(Ctl(frm, "TextBox6").Tag)))
+            Clic(frm, "cmdModificar")
+            Responder(Sub() Escribir(frm, "TextBox2", "2"))
+            Assert.Contains("Registro Modificado", Clic(frm, "cmdGrabar"))
+            Assert.Equal(1, Contar("SELECT COUNT(*) FROM PRESTAMOCABECERA WHERE CODPRESTAMO = @C AND CODESTADOPRESTAMO = 2", "@C", codigo))
+            Assert.Contains("Registro Eliminado", Clic(frm, "cmdEliminar"))
             Assert.Equal(1, Contar("SELECT COUNT(*) FROM PRESTAMOCABECERA WHERE CODPRESTAMO = @C AND ELIMINADO = 1", "@C", codigo))
         End Using
     End Sub
@@ -216,9 +373,11 @@ Public Class PrestamosTests
     Private Shared Sub PrestamoAsociacion()
         Ejecutar("INSERT INTO ASOCIACION (CODASOCIACION, NUMASOCIACION, DESCRIPCION, CODMONEDA, CODEMPRESA, ELIMINADO) VALUES (95001, '95001', 'ASOCIACION S5', 1, 1, 0)")
         Ejecutar("INSERT INTO ASOCIACIONSOCIOS (CODSOCIO, NUMSOCIO, NOMBRE, APELLIDO, CODASOCIACION, ACTIVO, CODEMPRESA, ELIMINADO) VALUES (95001, '95001', 'JUAN', 'SOCIO S5', 95001, 1, 1, 0)")
+        Ejecutar("INSERT INTO ASOCIACIONSOLICITUDPRESTAMO (CODSOLICITUD, NUMSOLICITUD, FECHASOLICITUD, CODSOCIO, ORDENCOMPRANRO, IMPORTE, CODMONEDA, PLAZO, CODASOCIACION, CODEMPRESA, ELIMINADO) " &
+                 "VALUES (95001, 95001, CONVERT(DATETIME, '10/11/2026', 103), 95001, '95001', 300000, 1, 3, 95001, 1, 0)")
         Ejecutar("INSERT INTO ASOCIACIONPRESTAMOCAB (CODPRESTAMO, NUMPRESTAMO, FECHAENTREGA, CODSOCIO, CODASOCIACION, CODMONEDA, COTIZACION1, COTIZACION2, PLAZO, CAPITAL, INTERES, " &
-                 "SALDOCAPITAL, SALDOINTERES, PORINTERES, DESCUENTO, IMPORTECUOTA, ORDENCOMPRANRO, CODSUCURSAL, CODEMPRESA, ELIMINADO) " &
-                 "VALUES (95001, '95001', CONVERT(DATETIME, '10/11/2026', 103), 95001, 95001, 1, 1, 1, 3, 300000, 30000, 300000, 30000, 3, 0, 110000, '95001', 1, 1, 0)")
+                 "SALDOCAPITAL, SALDOINTERES, PORINTERES, DESCUENTO, IMPORTECUOTA, ORDENCOMPRANRO, CODSOLICITUD, CODSUCURSAL, CODEMPRESA, ELIMINADO) " &
+                 "VALUES (95001, '95001', CONVERT(DATETIME, '10/11/2026', 103), 95001, 95001, 1, 1, 1, 3, 300000, 30000, 300000, 30000, 3, 0, 110000, '95001', 95001, 1, 1, 0)")
         For n As Integer = 1 To 3
             Ejecutar("INSERT INTO ASOCIACIONPRESTAMODET (CODPRESTAMO, NUMCUOTA, FECHAVCTO, AMORTIZACION, INTERES, SALDOAMORTI, SALDOINTERES, CUOTA, SALDOCUOTA, MORA, MORACOBRADA, DESCUENTOCUOTA, ELIMINADO) " &
                      "VALUES (95001, @N, DATEADD(MONTH, @N, CONVERT(DATETIME, '10/11/2026', 103)), 100000, 10000, 100000, 10000, 110000, 110000, 0, 0, 0, 0)", "@N", n)
@@ -252,6 +411,21 @@ Public Class PrestamosTests
         Assert.Equal(3, Contar("SELECT COUNT(*) FROM ASOCIACIONCOBRODET WHERE CODCOBRO = @C", "@C", cobro.Rows(0)("CODCOBRO")))
         Assert.Equal(0, Contar("SELECT COUNT(*) FROM ASOCIACIONPRESTAMODET WHERE CODPRESTAMO = 95001 AND SALDOCUOTA > 0"))
         Assert.Equal(0D, CDec(Filas("SELECT SALDOCAPITAL FROM ASOCIACIONPRESTAMOCAB WHERE CODPRESTAMO = 95001").Rows(0)(0)))
+
+        ' Consulta de Préstamos - Asociación: the member's loan by its order number, its instalments settled and their payments.
+        Using frm As New ConsultaPrestamoAso
+            Responder(Sub() frm.Show())
+            Responder(Sub()
+                          Escribir(frm, "TextBox1", "95001")
+                          Escribir(frm, "TextBox4", "95001")
+                      End Sub)
+            Assert.Equal("300.000", Ctl(frm, "TxtMoneda1").Text)
+            Clic(frm, "cmdCuotas")
+            Dim detalle As DataTable = Campo(frm, "dtDetalle")
+            Assert.Equal({"0", "0", "0"}, detalle.Rows.Cast(Of DataRow).Select(Function(r) CStr(r("SALDOCUOTA"))))
+            Clic(frm, "cmdPagos")
+            Assert.Equal(330000D, Suma(detalle, "CUOTA"))
+        End Using
 
         Using frm As New EliminarCancelacionAnticipada
             Responder(Sub() frm.Show())
@@ -329,6 +503,22 @@ Public Class PrestamosTests
         Assert.Equal(1, cancelacion.Rows.Count)
         Assert.Equal(1200000D, CDec(cancelacion.Rows(0)(1)))
         Assert.Equal(0, Contar("SELECT COUNT(*) FROM PRESTAMODETALLE D INNER JOIN PRESTAMOCABECERA P ON P.CODPRESTAMO = D.CODPRESTAMO WHERE P.CODSOLICITUD = 95001 AND D.SALDOCUOTA > 0"))
+
+        ' The consultation lists the 12 instalments paid by the cancellation, and prints the statements of instalments and payments.
+        Using c As New ConsultaPrestamosPersonales
+            Responder(Sub() c.Show())
+            Responder(Sub() Escribir(c, "TextBox6", numero))
+            Clic(c, "cmdPagos")
+            Dim pagos As DataTable = Campo(c, "dtDetalle")
+            Assert.Equal(12, pagos.Rows.Count)
+            Assert.All(pagos.Rows.Cast(Of DataRow), Sub(r) Assert.Contains("CANCELACION ANTICIPADA", CStr(r("COMPROBANTE"))))
+            Assert.Equal(1200000D, Suma(pagos, "AMORTIZACION"))
+            For Each boton In {"Button1", "Button2"}
+                Principal.reporte = Nothing
+                Responder(Sub() Clic(c, boton))
+                Assert.True(FilasDelInforme() >= 12, boton)
+            Next
+        End Using
     End Sub
     ' Saving with the required fields empty is refused with the screen's message, and nothing is written.
     <Fact>
@@ -338,6 +528,13 @@ Public Class PrestamosTests
             Clic(frm, "cmdNuevo")
             Assert.Contains("Ingrese una Solicitud", Clic(frm, "cmdGrabar"))
         End Using
+        For Each tipo In {GetType(Prestamo), GetType(PrestamoCliente_ALLAVEX)}
+            Using frm As Form = CType(Activator.CreateInstance(tipo), Form)
+                Responder(Sub() frm.Show())
+                Clic(frm, "cmdNuevo")
+                Assert.Contains("Ingrese una Solicitud", Clic(frm, "cmdGrabar"))
+            End Using
+        Next
         Using frm As New CancelacionporCuota
             Responder(Sub() frm.Show())
             Clic(frm, "cmdNuevo")

@@ -47,5 +47,26 @@ Partial Public Class CajaEgreso
         TxtMoneda7.Text = ""
         TextBox9.Focus()
     End Sub
+
+    ' Prints the invoice of the administrative costs kept from a loan payout (cmdImprimir is
+    ' enabled only for those) on the printer of the station's invoice DETPC row.
+    Private Sub cmdImprimir_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdImprimir.Click
+        comprobanteFactura = funcion.Descripcion_Tabla("ISNULL(COMPROBANTEFACTURA, 0)", "PRESTAMOCONFIGURACION", "CODEMPRESA", EmpCodigo, EmpCodigo)
+        If funcion.Validar_Tabla("CODVENTA", "PRESTAMOVENTAS", "CODEGRESO", Val(TextBox1.Tag), EmpCodigo) = 0 Then
+            Mensaje("Este Egreso no tiene Factura", WinPopup1)
+            Exit Sub
+        End If
+        Dim impresora As String = funcion.Descripcion_Tabla("IMPRESORA", "DETPC", "CODSUCURSAL = " & SucCodigo & " AND CODCOMPROBANTE = " & Val(comprobanteFactura) & " AND IP", IpMaquina, EmpCodigo)
+        If impresora.Trim = "" Then
+            Mensaje("No ha seleccionado una impresora", WinPopup1)
+            Exit Sub
+        End If
+        Dim appPath As String = New Funcion.Sistema().AppPath(False)
+        If appPath.EndsWith("bin") Then appPath = appPath.Substring(0, appPath.Length - 4)
+        reporte = New Reportes.impFacturaCaja
+        reporte.SetDataSource(New TalnoTec.Informes().impFacturaCajaEgreso(appPath & "\DsBalance.xsd", EmpCodigo, EmpDescripcion, SucCodigo, SucDescripcion, CLng(Val(TextBox1.Tag)), canDecimales))
+        reporte.PrintOptions.PrinterName = impresora.Trim
+        reporte.PrintToPrinter(1, False, 0, 0)
+    End Sub
 End Class
 End Namespace

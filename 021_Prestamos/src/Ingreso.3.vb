@@ -309,6 +309,8 @@ Partial Public Class Ingreso
     Private Sub CargarDetalle()
         Dim dt As New DataTable
         dt = sentCajaIngreso.DsRecorrerDetalle(CLng(Val(TextBox1.Tag)))
+        ' The grid lets go of the table while it is refilled (a bound grid keeps its old current row).
+        dgDetalle.DataSource = Nothing
         dtDetalle.Rows.Clear()
         Call AgregarNuevoDetalle()
 

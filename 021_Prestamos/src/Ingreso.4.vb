@@ -297,14 +297,14 @@ Partial Public Class Ingreso
         If Val(dtDetalle.Rows.Count) > 0 Then
             If MsgBox(mensaje, 36, "Ingreso") = MsgBoxResult.Yes Then
                 Dim num As String = TextBox1.Text
-                Me.TextBox1.Text = funcion.ExecuteScalar("SELECT  RTRIM(V.CODINGRESO) AS DESCRIPCION FROM PRESTAMOVENTAS V " & _
+                Dim venta As String = funcion.ExecuteScalar("SELECT  RTRIM(V.CODINGRESO) AS DESCRIPCION FROM PRESTAMOVENTAS V " & _
                                                    " INNER JOIN PRESTAMOCAJAINGRESOCAB PC ON V.CODINGRESO = PC.CODINGRESO " & _
                                                    " WHERE RTRIM(NUMINGRESO) = '" & num.Trim.Replace("'", "''") & "' AND V.CODEMPRESA = 1 AND SERIE = '" & serieRecibo & "'")
                 PRUEBA = funcion.ExecuteScalar("SELECT  RTRIM(V.CODINGRESO) AS DESCRIPCION FROM PRESTAMOVENTAS V " & _
                                                 " INNER JOIN PRESTAMOCAJAINGRESOCAB PC ON V.CODINGRESO = PC.CODINGRESO " & _
                                                 " WHERE RTRIM(NUMINGRESO) = '" & num.Trim.Replace("'", "''") & "' AND  PC.CODINGRESO = " & TextBox1.Tag & " and V.CODEMPRESA = 1")
 
-                If TextBox1.Text.Trim <> "" Then
+                If Trim(venta) <> "" Then
                     If TextBox8.Tag = comprobanteFactura Then
                         ImprimirComprobante()
                     ElseIf TextBox8.Tag = comprobanteRecibo Then

@@ -692,8 +692,7 @@ Public Class LevantaAquiPago
                 If dt.Rows.Count > 1 Then
                     If Cont = dt.Rows.Count Then
                         Mensaje("Se han exportado los " & dt.Rows.Count & " Registros cargados ", Nothing)
-                        ' No table records an export and no query here reads such a mark, so nothing is updated:
-                        ' funcion.UpdateAquiPagoCliente(dt)
+                        funcion.UpdateAquiPagoCliente(dt)
                     ElseIf Cont < dt.Rows.Count Then
                         Mensaje("Se ha exportado solamente  " & Cont & " de los " & dt.Rows.Count & " registros cargados ", Nothing)
                     End If

@@ -633,8 +633,7 @@ Namespace Prestamos
                             ' Rows are marked through UpdateAquiPago only after the loop has
                             ' written every loaded row, so a file cut short by an exception leaves
                             ' the database rows unmarked.
-                            ' No table records an export and no query here reads such a mark, so nothing is updated:
-                            ' funcion.UpdateAquiPago(dt)
+                            funcion.UpdateAquiPago(dt)
                         ElseIf Cont < dt.Rows.Count Then
                             Mensaje("Se ha exportado solamente  " & Cont & " de los " & dt.Rows.Count & " registros cargados ", Nothing)
                         End If

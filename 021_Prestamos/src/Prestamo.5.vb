@@ -117,6 +117,8 @@ Partial Public Class Prestamo
                 ' instalment. Example: a loan of 1000 over 3 rows of 333 gives 999, so
                 ' montoredondeo is 1.
                 cuota = Math.Round(Convert.ToDouble(TxtMoneda17.Text), 0)
+                ' What the instalments must add up to: the loan plus the interest of every row.
+                TotalAux = montopestamo + Math.Round(Convert.ToDouble(TxtMoneda8.Text) * Val(TextBox4.Text), 0)
 
                 ' The rounding gap is put into the last row's interest, not its principal, so the
                 ' AMORTIZACION column stays uniform. In the 1000 over 3 example the last interest
@@ -225,7 +227,7 @@ Partial Public Class Prestamo
                 dtDetalle.Rows(i - 1)("CUOTA") = TxtMoneda2.Text
                 SumaTotalAmo = SumaTotalAmo + CDbl(TxtMoneda2.Text)
 
-                TotalInteres = TotalInteres + Val(TxtMoneda8.Text)
+                TotalInteres = TotalInteres + Val(TxtMoneda8.Text.Replace(".", ""))
 
                 TxtMoneda15.Text = CDec(TxtMoneda15.Text) + CDec(TxtMoneda9.Text)
                 TxtMoneda16.Text = CDec(TxtMoneda16.Text) + CDec(TxtMoneda8.Text)

@@ -41,13 +41,16 @@ Partial Public Class PrestamoCliente
                          CLng(codEstadoPrestamo))
     End Function
 
-    ''' <summary>The loan as DsRecorrerDescripcion reads it, with MONTOSOLICITADO of its request.</summary>
+    ''' <summary>The loan as DsRecorrerDescripcion reads it, with MONTOSOLICITADO and GASTOADMINISTRATIVO of its request.</summary>
     Public Function DsRecorrerDescripcion_ALLAVEX(ByVal codigo As Double) As DataTable
         Dim dt As DataTable = DsRecorrerDescripcion(CLng(codigo)).Copy()
-        Dim partes As DataTable = PartesSolicitud("SELECT ISNULL(S.IMPORTE, 0) - ISNULL(S.GASTOADMINISTRATIVO, 0) - ISNULL(S.SEGURO, 0) AS MONTOSOLICITADO " & _
+        Dim partes As DataTable = PartesSolicitud("SELECT ISNULL(S.IMPORTE, 0) - ISNULL(S.GASTOADMINISTRATIVO, 0) - ISNULL(S.SEGURO, 0) AS MONTOSOLICITADO, " & _
+                                                  "ISNULL(S.GASTOADMINISTRATIVO, 0) AS GASTOADMINISTRATIVO " & _
                                                   "FROM PRESTAMOCABECERA P INNER JOIN PRESTAMOSOLICITUD S ON S.CODSOLICITUD = P.CODSOLICITUD WHERE P.CODPRESTAMO = @CODIGO", CLng(codigo))
-        dt.Columns.Add("MONTOSOLICITADO", GetType(Decimal))
-        If dt.Rows.Count > 0 AndAlso partes.Rows.Count > 0 Then dt.Rows(0)("MONTOSOLICITADO") = partes.Rows(0)(0)
+        For Each columna As DataColumn In partes.Columns
+            dt.Columns.Add(columna.ColumnName, GetType(Decimal))
+            If dt.Rows.Count > 0 AndAlso partes.Rows.Count > 0 Then dt.Rows(0)(columna.ColumnName) = partes.Rows(0)(columna)
+        Next
         Return dt
     End Function
 

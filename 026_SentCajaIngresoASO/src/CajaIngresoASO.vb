@@ -423,6 +423,8 @@ Public Class CajaIngresoASO
                             " (SELECT ISNULL(MAX(LINEA), 0) + 1 + " & c & " FROM PAGOASO WHERE CODPAGOASO = " & codIngresoRecibo & "), " & HASTANROCUOTA & ")" + vbCrLf
                         c = c + 1
 
+                        ' The balance updates that the two Cobro functions build in sql go with the receipt.
+                        sql = ""
                         If funcion.Validar_Tabla("CODCONCEPTO", "PRESTAMOCAJACONCEPTO", "CODCONCEPTO", Val(dtDetalle.Rows(i)("codconcepto")), codEmpresa) = 4 Then
                             CobroOrdenDeCompra(codCliente, CobroOrdenCompra, NROORDEN, NROCUOTA, HASTANROCUOTA)
                         End If
@@ -430,6 +432,7 @@ Public Class CajaIngresoASO
                         If funcion.Validar_Tabla("CODCONCEPTO", "PRESTAMOCAJACONCEPTO", "CODCONCEPTO", Val(dtDetalle.Rows(i)("codconcepto")), codEmpresa) = 7 Then
                             CobroEventoSocial(codCliente, CODEVENTO, CobroEvento, NUMEVENTO)
                         End If
+                        sqlRecibo = sqlRecibo + sql
 
                         sqlRecibo = sqlRecibo + " INSERT INTO PRESTAMOCAJAINGRESODET(CODINGRESODET, " + vbCrLf + _
                         " CODINGRESO, CODCONCEPTO, CODPRESTAMO, " + vbCrLf + _
@@ -536,6 +539,7 @@ Public Class CajaIngresoASO
     Private Sub InsertarFormaCobroSeparada(ByVal codIngresoDestino As Long, ByVal importeDestino As Decimal, ByVal dtFormaCobro As DataTable, ByVal dtCheque As DataTable, ByVal codCliente As String, ByVal fechaMovimiento As String, ByVal codEstadoCheque As Long, ByVal codUsuario As Long, ByVal codEmpresa As Long, ByVal cmd As SqlCommand)
         Dim cotizacion1, cotizacion2 As String
         Dim l As Integer
+        Dim pagado As Decimal = 0
         Dim comando As String = ""
 
         If dtCheque.Rows.Count > 0 Then
@@ -546,11 +550,14 @@ Public Class CajaIngresoASO
             cotizacion1 = dtFormaCobro.Rows(i)("COTIZACION1").ToString.Replace(".", "").Replace(",", ".")
             cotizacion2 = dtFormaCobro.Rows(i)("COTIZACION2").ToString.Replace(".", "").Replace(",", ".")
             l = i + 1
+            ' Each line keeps its own amount; the change comes off the last one.
+            Dim importeLinea As Decimal = If(i = dtFormaCobro.Rows.Count - 1, importeDestino - pagado, CDec(dtFormaCobro.Rows(i)("IMPORTE")))
+            pagado += importeLinea
             comando = comando & " INSERT INTO PRESTAMOCAJAINGFORCOB(CODINGRESO, CODDETFORCOBRO, " + vbCrLf + _
             " CODFORCOBRO, CODMONEDA, COTIZACION1, COTIZACION2, IMPORTE, FECGRA, ELIMINADO)" + vbCrLf + _
             " VALUES(" & codIngresoDestino & ", " & l & ", " & dtFormaCobro.Rows(i)("CODFORCOBRO") & ", " + vbCrLf + _
             " " & dtFormaCobro.Rows(i)("CODMONEDA") & ", " & cotizacion1 & ", " & cotizacion2 & ", " + vbCrLf + _
-            " " & importeDestino.ToString.Replace(",", ".") & ", GETDATE(), 0) " + vbCrLf
+            " " & importeLinea.ToString.Replace(",", ".") & ", GETDATE(), 0) " + vbCrLf
 
             For j = 0 To dtCheque.Rows.Count - 1
                 If dtFormaCobro.Rows(i)("LINEACOBRO") = dtCheque.Rows(j)("LINEACOBRO") Then
@@ -559,7 +566,7 @@ Public Class CajaIngresoASO
                       " IMPORTE, CODCLIENTE, FECHAINGRESO, FECHAVENCIMIENTO, LIBRADOR, CODBANCO, NUMCHEQUE, CODESTADO, TESORERIA, " + vbCrLf + _
                       " CODUSUARIO, CODEMPRESA, ELIMINADO, FECGRA) " + vbCrLf + _
                       " VALUES(@CODIGO, " & codIngresoDestino & ", " & l & ", " & dtFormaCobro.Rows(i)("CODMONEDA") & ", " + vbCrLf + _
-                      " " & cotizacion1 & ", " & cotizacion2 & ", " & importeDestino.ToString.Replace(",", ".") & ", " & codCliente & ", '" & Literal(fechaMovimiento) & "', " + vbCrLf + _
+                      " " & cotizacion1 & ", " & cotizacion2 & ", " & importeLinea.ToString.Replace(",", ".") & ", " & codCliente & ", '" & Literal(fechaMovimiento) & "', " + vbCrLf + _
                       " '" & Literal(dtCheque.Rows(j)("VENCIMIENTO")) & "', '" & dtCheque.Rows(j)("LIBRADOR").ToString.Replace("'", "''") & "', " & dtCheque.Rows(j)("CODBANCO") & ", " + vbCrLf + _
                       " '" & dtCheque.Rows(j)("NUMCHEQUE").ToString.Replace("'", "''") & "', " & codEstadoCheque & ", 0, " & codUsuario & ", " & codEmpresa & ", 0, GETDATE()) " + vbCrLf
 

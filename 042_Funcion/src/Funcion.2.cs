@@ -110,6 +110,7 @@ namespace Funcion
 
 		static long Codigo(object valor)
 		{
+			if (valor is bool) return (bool)valor ? 1 : 0;  // a BIT column (AUTORIZADO, PRIORIDAD)
 			decimal d;
 			return decimal.TryParse(Texto(valor), NumberStyles.Number, Inv, out d) ? (long)d : 0;
 		}
@@ -117,7 +118,9 @@ namespace Funcion
 		/// <summary>The value of campo in the row of tabla whose clave is valor, trimmed; "" when there is none.</summary>
 		public string Descripcion_Tabla(string campo, string tabla, string clave, object valor, object empresa)
 		{
-			return Texto(Buscar(campo, tabla, clave, valor, empresa, true)).Trim();
+			// Written as the program reads it back (CDec, TextoSQL): numbers in the current culture.
+			object r = Buscar(campo, tabla, clave, valor, empresa, true);
+			return (r == null ? "" : Convert.ToString(r, CultureInfo.CurrentCulture)).Trim();
 		}
 
 		/// <summary>The same look-up, for a clave that the caller builds with more conditions.</summary>
@@ -167,6 +170,22 @@ namespace Funcion
 		public object EjecutarScript(string sql)
 		{
 			return Primero(sql) ?? 0;
+		}
+
+		/// <summary>Marks the instalments of an AquíPago export (LevantaAquiPagoMovimiento's rows) as sent.</summary>
+		public void UpdateAquiPago(DataTable dt)
+		{
+			foreach (DataRow fila in dt.Rows)
+				Ejecutar("UPDATE PRESTAMODETALLE SET AQUIPAGO = 1 WHERE NUMCUOTA = @CUOTA AND CODPRESTAMO IN " +
+					"(SELECT CODPRESTAMO FROM PRESTAMOCABECERA WHERE NUMPRESTAMO = @PRESTAMO)",
+					"@CUOTA", fila["NUMEROCUOTA"], "@PRESTAMO", fila["NUMEROPRESTAMO"]);
+		}
+
+		/// <summary>Marks the clients of an AquíPago export (LevantaAquiPago's rows) as sent.</summary>
+		public void UpdateAquiPagoCliente(DataTable dt)
+		{
+			foreach (DataRow fila in dt.Rows)
+				Ejecutar("UPDATE PRESTAMOCLIENTE SET AQUIPAGO = 1 WHERE NUMCLIENTE = @CLIENTE", "@CLIENTE", fila["NUMCLIENTE"]);
 		}
 
 		/// <summary>MAX(campo) over tabla (which may carry its own WHERE); 0 for an empty table.</summary>

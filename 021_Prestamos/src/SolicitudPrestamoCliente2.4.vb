@@ -36,8 +36,8 @@ Partial Public Class SolicitudPrestamoCliente2
                     If MsgBox("Atención..." & vbCrLf & "El cliente " & Me.Label5.Text & " tiene un préstamo con saldo pendiente." & vbCrLf & "Para concederle un nuevo Préstamo debe cancelar sus cuotas o tener permiso del Administrador." & vbCrLf & " Presione F1 para visualizar." & vbCrLf & "¿Desea continuar?", MsgBoxStyle.OkCancel + MsgBoxStyle.Critical, "Solicitud de Préstamos Personales") = MsgBoxResult.Ok Then
 
                         Dim Adm As New AccesoAdministrador
-                        Adm.TopLeftColor.Color = TopLeftColor.Color
-                        Adm.BottomRightColor.Color = BottomRightColor.Color
+                        Adm.TopLeftColor.Color = System.Drawing.Color.FromName(Color1)
+                        Adm.BottomRightColor.Color = System.Drawing.Color.FromName(Color2)
                         Adm.ShowDialog()
 
                         ' Only a returned level of 1 grants the override; any other value clears

@@ -144,8 +144,8 @@ Partial Public Class SolicitudPrestamoCliente_ALLAVEX
                         ' The dialog takes this form's colours. Only NivelDevuelto = 1 counts as
                         ' permission.
                         accesoAdmin = New AccesoAdministrador
-                        accesoAdmin.TopLeftColor.Color = TopLeftColor.Color
-                        accesoAdmin.BottomRightColor.Color = BottomRightColor.Color
+                        accesoAdmin.TopLeftColor.Color = System.Drawing.Color.FromName(Color1)
+                        accesoAdmin.BottomRightColor.Color = System.Drawing.Color.fromname(Color2)
                         accesoAdmin.ShowDialog()
                         If accesoAdmin.NivelDevuelto = 1 Then
                             Mensaje("Permiso concedido", Nothing)

@@ -5,7 +5,8 @@ Namespace LaMarvin.Windows.Forms
     Public Class ColorPicker
         Inherits System.Windows.Forms.Control
 
-        Private colorActual As Color = SystemColors.Control
+        ' Empty until a form sets it, so the designer's first colour raises ColorChanged (the forms keep its name then).
+        Private colorActual As Color = Color.Empty
         Private mostrarTexto As Boolean = True
 
         Public Event ColorChanged As EventHandler

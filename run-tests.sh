@@ -24,7 +24,7 @@ for cls in $(grep -ho '^Public Class [A-Za-z]*Tests' tests/*.vb | awk '{print $3
     LANG=es_PY.UTF-8 timeout -k 10 300 mono "$runner" tests/bin/Debug/net48/Tests.dll \
       -noshadow -parallel none -class "Tests.$cls" >"$log" 2>&1 || true
     cat "$log"
-    summary=$(grep -E 'Total: [0-9]+, Errors: [0-9]+, Failed: [0-9]+, Skipped: [0-9]+' "$log" | tail -1)
+    summary=$(grep -E 'Total: [0-9]+, Errors: [0-9]+, Failed: [0-9]+, Skipped: [0-9]+' "$log" | tail -1 || true)
     [ -n "$summary" ] && break
   done
   if [ -z "$summary" ]; then echo "$cls: the test process ended without a summary"; failed=$((failed + 1)); continue; fi

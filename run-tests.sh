@@ -7,6 +7,8 @@ cd "$(dirname "$0")"
 # The whole run goes inside one Xvfb (the tests make forms).
 [ -n "${PRESTAMOS_XVFB:-}" ] || PRESTAMOS_XVFB=1 exec xvfb-run -a bash "$PWD/$(basename "$0")" "$@"
 export MONO_IOMAP=all
+# Fewer collections, so fewer fonts freed by the finalizer while a test makes others (see below).
+export MONO_GC_PARAMS=nursery-size=64m
 dotnet build Prestamos.sln -nologo -v q -clp:ErrorsOnly
 bash scripts/services.sh start
 trap 'bash scripts/services.sh stop' EXIT

@@ -256,25 +256,16 @@ namespace SqlServerStandIn
         static int CallEnd(List<Tok> t, int s)
         {
             if (s + 1 >= t.Count || !(t[s].Is("CAST") || t[s].Is("CONVERT")) || t[s + 1].Kind != TokKind.LParen) return -1;
-            int e = ExprEnd(t, s + 2);
-            while (e < t.Count && t[e].Kind != TokKind.RParen) e = ExprEnd(t, e + 1);
-            return e < t.Count ? e + 1 : -1;
+            int close = TSqlTranslator.Close(t, s + 1);
+            return close < 0 ? -1 : close + 1;
         }
 
         /// <summary>The target type of the CAST/CONVERT call in tokens s..e (exclusive), or null.</summary>
         static TSqlType? CallType(List<Tok> t, int s, int e)
         {
-            int from = s + 2, to;
-            if (t[s].Is("CONVERT")) to = ExprEnd(t, from);
-            else
-            {
-                int d = 0;
-                for (from = s + 2; from < e - 1 && !(d == 0 && t[from].Is("AS")); from++)
-                    if (t[from].Kind == TokKind.LParen) d++; else if (t[from].Kind == TokKind.RParen) d--;
-                from++;
-                to = e - 1;
-            }
-            if (from >= to) return null;
+            int from = s + 2, to = ExprEnd(t, from);
+            if (t[s].Is("CAST")) { from = TSqlTranslator.AsAt(t, s + 1, e - 1) + 1; to = e - 1; }
+            if (from <= 0 || from >= to) return null;
             try { return TSqlType.From(t.GetRange(from, to - from)); } catch (TSqlException) { return null; }
         }
 

@@ -73,8 +73,8 @@ namespace SqlServerStandIn
         static readonly HashSet<string> PatternEnd = new(StringComparer.OrdinalIgnoreCase)
         { "AND", "OR", "THEN", "WHEN", "ELSE", "END", "ESCAPE", "ORDER", "GROUP", "HAVING", "UNION", "FROM", "WHERE", "INTO" };
 
-        /// <summary>Index of the ')' matching the '(' at open.</summary>
-        int Close(int open)
+        /// <summary>Index of the ')' matching the '(' at open, or -1.</summary>
+        internal static int Close(List<Tok> t, int open)
         {
             int d = 0;
             for (int i = open; i < t.Count; i++)
@@ -82,7 +82,22 @@ namespace SqlServerStandIn
                 if (t[i].Kind == TokKind.LParen) d++;
                 else if (t[i].Kind == TokKind.RParen && --d == 0) return i;
             }
-            throw new TSqlException("Incorrect syntax: missing ')'.", 102);
+            return -1;
+        }
+
+        int Close(int open) => Close(t, open) is var c and >= 0 ? c : throw new TSqlException("Incorrect syntax: missing ')'.", 102);
+
+        /// <summary>Index of the AS of CAST(x AS type) between the parentheses at open..close, or -1.</summary>
+        internal static int AsAt(List<Tok> t, int open, int close)
+        {
+            int asAt = -1, d = 0;
+            for (int x = open + 1; x < close; x++)
+            {
+                if (t[x].Kind == TokKind.LParen) d++;
+                else if (t[x].Kind == TokKind.RParen) d--;
+                else if (d == 0 && t[x].Is("AS")) asAt = x;
+            }
+            return asAt;
         }
 
         /// <summary>Top-level comma-separated ranges inside the parentheses at open..close.</summary>
@@ -232,13 +247,7 @@ namespace SqlServerStandIn
                         case "CAST":
                         case "TRY_CAST":
                             {
-                                int asAt = -1, d = 0;
-                                for (int x = open + 1; x < close; x++)
-                                {
-                                    if (t[x].Kind == TokKind.LParen) d++;
-                                    else if (t[x].Kind == TokKind.RParen) d--;
-                                    else if (d == 0 && t[x].Is("AS")) asAt = x;
-                                }
+                                int asAt = AsAt(t, open, close);
                                 if (asAt < 0) break;
                                 rewritten = Convert(t.GetRange(asAt + 1, close - asAt - 1), Sub(open + 1, asAt), null);
                                 break;

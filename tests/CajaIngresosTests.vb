@@ -55,34 +55,6 @@ Public Class CajaIngresosTests
         Ejecutar("DELETE FROM PRESTAMOCAJACIERRE WHERE NUMCIERRE = 96001")
     End Sub
 
-    ' Runs a screen action, answering every message box it opens and returning their texts.
-    Private Shared Function Responder(ByVal accion As Action, Optional ByVal respuesta As DialogResult = DialogResult.Yes) As List(Of String)
-        Dim textos As New List(Of String)
-        Using reloj As New Timer With {.Interval = 50}
-            AddHandler reloj.Tick, Sub()
-                                       For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
-                                           If f.GetType().Name = "frmMensaje" Then f.DialogResult = respuesta
-                                           If f.GetType().Name.Contains("MessageBox") Then
-                                               Dim campo = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
-                                               textos.Add(If(campo Is Nothing, f.Text, CStr(campo.GetValue(f))))
-                                               f.DialogResult = respuesta
-                                           End If
-                                       Next
-                                   End Sub
-            reloj.Start()
-            accion()
-        End Using
-        Return textos
-    End Function
-
-    Private Shared Function Ctl(ByVal frm As Form, ByVal nombre As String) As Control
-        Return frm.Controls.Find(nombre, True)(0)
-    End Function
-
-    Private Shared Function Llamar(ByVal frm As Object, ByVal metodo As String, ParamArray args() As Object) As Object
-        Return frm.GetType().GetMethod(metodo, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).Invoke(frm, args)
-    End Function
-
     ' Types a code into a field and leaves it, as the cashier does.
     Private Shared Sub Escribir(ByVal frm As Form, ByVal campo As String, ByVal texto As String)
         Ctl(frm, campo).Text = texto

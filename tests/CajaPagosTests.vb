@@ -107,10 +107,6 @@ Public Class CajaPagosTests
         End Using
     End Sub
 
-    Private Shared Function Ctl(ByVal frm As Form, ByVal nombre As String) As Control
-        Return frm.Controls.Find(nombre, True)(0)
-    End Function
-
     Private Shared Sub Llamar(ByVal frm As Form, ByVal metodo As String, ParamArray args() As Object)
         frm.GetType().GetMethod(metodo, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).Invoke(frm, args)
     End Sub

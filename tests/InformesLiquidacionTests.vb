@@ -69,16 +69,6 @@ Public Class InformesLiquidacionTests
         Return Grillas(visor).Single(Function(g) g.Name = "Detalle")
     End Function
 
-    ' The values of a column of the report's detail ("" when no row has one, the viewer hides it).
-    Private Shared Function Columna(ByVal detalle As DataGridView, ByVal campo As String) As String()
-        Dim col = detalle.Columns.Cast(Of DataGridViewColumn)().FirstOrDefault(Function(c) c.HeaderText = campo)
-        Return detalle.Rows.Cast(Of DataGridViewRow)().Select(Function(r) If(col Is Nothing, "", CStr(r.Cells(col.Index).Value))).ToArray()
-    End Function
-
-    Private Shared Function Grillas(padre As Control) As IEnumerable(Of DataGridView)
-        Return padre.Controls.OfType(Of DataGridView)().Concat(padre.Controls.Cast(Of Control)().SelectMany(Function(c) Grillas(c)))
-    End Function
-
     ' Amounts as the viewer shows them.
     Private Shared Function Importes(ParamArray valores() As Decimal) As String()
         Return valores.Select(Function(v) v.ToString("#,##0.##")).ToArray()

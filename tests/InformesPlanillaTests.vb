@@ -96,16 +96,6 @@ Public Class InformesPlanillaTests
         Next
     End Sub
 
-    ' The values of a column of the report's detail ("" when no row has one, the viewer hides it).
-    Private Shared Function Columna(ByVal detalle As DataGridView, ByVal campo As String) As String()
-        Dim col = detalle.Columns.Cast(Of DataGridViewColumn)().FirstOrDefault(Function(c) c.HeaderText = campo)
-        Return detalle.Rows.Cast(Of DataGridViewRow)().Select(Function(r) If(col Is Nothing, "", CStr(r.Cells(col.Index).Value))).ToArray()
-    End Function
-
-    Private Shared Function Grillas(padre As Control) As IEnumerable(Of DataGridView)
-        Return padre.Controls.OfType(Of DataGridView)().Concat(padre.Controls.Cast(Of Control)().SelectMany(Function(c) Grillas(c)))
-    End Function
-
     Private Shared Function Gs(ByVal valor As Decimal) As String
         Return valor.ToString("#,##0.##")
     End Function

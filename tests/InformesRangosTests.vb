@@ -92,35 +92,8 @@ Public Class InformesRangosTests
         Return CType(Activator.CreateInstance(GetType(RangoCliente).Assembly.GetType("Prestamos." & nombre, True)), Form)
     End Function
 
-    ' The values of a column of the report's detail ("" when no row has one, the viewer hides it).
-    Private Shared Function Columna(ByVal detalle As DataGridView, ByVal campo As String) As String()
-        Dim col = detalle.Columns.Cast(Of DataGridViewColumn)().FirstOrDefault(Function(c) c.HeaderText = campo)
-        Return detalle.Rows.Cast(Of DataGridViewRow)().Select(Function(r) If(col Is Nothing, "", CStr(r.Cells(col.Index).Value))).ToArray()
-    End Function
-
     Private Shared Function Importes(ParamArray valores() As Decimal) As String()
         Return valores.Select(Function(v) v.ToString("#,##0.##")).ToArray()
-    End Function
-
-    Private Shared Function Grillas(padre As Control) As IEnumerable(Of DataGridView)
-        Return padre.Controls.OfType(Of DataGridView)().Concat(padre.Controls.Cast(Of Control)().SelectMany(Function(c) Grillas(c)))
-    End Function
-
-    ' Runs a screen's action, closing the message boxes it shows; gives their texts.
-    Private Shared Function ConAvisos(ByVal accion As Action) As List(Of String)
-        Dim avisos As New List(Of String)
-        Using reloj As New Timer With {.Interval = 200}
-            AddHandler reloj.Tick, Sub()
-                                       For Each f In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.GetType.Name.Contains("MessageBox")).ToList()
-                                           avisos.AddRange(f.GetType.GetFields(Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance) _
-                                               .Where(Function(x) x.FieldType Is GetType(String)).Select(Function(x) CStr(x.GetValue(f))).Where(Function(t) t <> ""))
-                                           f.Close()
-                                       Next
-                                   End Sub
-            reloj.Start()
-            accion()
-        End Using
-        Return avisos
     End Function
 
     <Fact>

@@ -86,14 +86,6 @@ Public Class MaestrosClientesTests
 
     Private Shared ReadOnly Si As Action(Of Form) = Sub(d) CType(C(d, "cmdSi"), Button).PerformClick()
 
-    ' The search dialog: filter by the number, then Enter picks the row.
-    Private Shared Function Elegir(ByVal filtro As String) As Action(Of Form)
-        Return Sub(d)
-                   d.Controls.OfType(Of TextBox).First().Text = filtro
-                   GetType(Control).GetMethod("OnKeyDown", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(d, {New KeyEventArgs(Keys.Enter)})
-               End Sub
-    End Function
-
     Private Shared Function Abrir(ByVal f As Form) As Form
         Assert.Empty(Modal(Sub()
                                f.Show()

@@ -26,12 +26,6 @@ Public Class MaestrosNuevosTests
         Ejecutar("DELETE FROM AUDITORIATABLAS WHERE NUMCODIGO LIKE @N", "@N", "%" & numero & "%")
     End Sub
 
-    Private Shared Function Abrir(ByVal f As Form) As Form
-        f.Show()
-        Application.DoEvents()
-        Return f
-    End Function
-
     Private Shared Function C(ByVal f As Form, ByVal nombre As String) As Control
         Return f.Controls.Find(nombre, True)(0)
     End Function

@@ -27,23 +27,12 @@ Public Class MaestrosTablasTests
         Next
     End Sub
 
-    Private Shared Function Abrir(ByVal f As Form) As Form
-        f.Show()
-        Application.DoEvents()
-        Return f
-    End Function
-
     Private Shared Function C(ByVal f As Form, ByVal nombre As String) As Control
         Return f.Controls.Find(nombre, True)(0)
     End Function
 
     Private Shared Sub Poner(ByVal f As Form, ByVal nombre As String, ByVal texto As String)
         C(f, nombre).Text = texto
-    End Sub
-
-    ' Runs one of the screen's own private methods (a handler or a step such as MakeDataset).
-    Private Shared Sub Llamar(ByVal f As Form, ByVal metodo As String, ParamArray args() As Object)
-        f.GetType().GetMethod(metodo, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(f, args)
     End Sub
 
     Private Shared Sub Validar(ByVal f As Form, ByVal nombre As String)

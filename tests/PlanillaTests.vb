@@ -68,14 +68,6 @@ Public Class PlanillaTests
         Return textos
     End Function
 
-    Private Shared Function Ctl(ByVal frm As Form, ByVal nombre As String) As Control
-        Return frm.Controls.Find(nombre, True)(0)
-    End Function
-
-    Private Shared Function Llamar(ByVal frm As Object, ByVal metodo As String, ParamArray args() As Object) As Object
-        Return frm.GetType().GetMethod(metodo, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).Invoke(frm, args)
-    End Function
-
     Private Shared Function Detalle(ByVal frm As Planilla) As DataTable
         Return CType(frm.GetType().GetField("detPlanilla", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(frm), DataTable)
     End Function

@@ -79,8 +79,4 @@ Public Class ReportsTests
         End Try
     End Sub
 
-    Private Shared Function Grillas(padre As Control) As IEnumerable(Of DataGridView)
-        Return padre.Controls.OfType(Of DataGridView)().Concat(padre.Controls.Cast(Of Control)().SelectMany(Function(c) Grillas(c)))
-    End Function
-
 End Class

@@ -112,14 +112,6 @@ Public Class SolicitudesOtrasTests
         limpieza.Add("DELETE FROM ASOCIACION WHERE CODASOCIACION = @N")
     End Sub
 
-    ' The search dialog: filter by the number, then Enter picks the row.
-    Private Shared Function Elegir(ByVal filtro As String) As Action(Of Form)
-        Return Sub(d)
-                   d.Controls.OfType(Of TextBox).First().Text = filtro
-                   GetType(Control).GetMethod("OnKeyDown", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(d, {New KeyEventArgs(Keys.Enter)})
-               End Sub
-    End Function
-
     ' Last, previous and first show the rows of the screen's own list of requests.
     Private Sub Recorrer(ByVal f As Form)
         Dim lista As DataTable = Nothing

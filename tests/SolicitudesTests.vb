@@ -25,22 +25,12 @@ Public Class SolicitudesTests
         Next
     End Sub
 
-    Private Shared Function Abrir(ByVal f As Form) As Form
-        f.Show()
-        Application.DoEvents()
-        Return f
-    End Function
-
     Private Shared Function C(ByVal f As Form, ByVal nombre As String) As Control
         Return f.Controls.Find(nombre, True)(0)
     End Function
 
     Private Shared Sub Poner(ByVal f As Form, ByVal nombre As String, ByVal texto As String)
         C(f, nombre).Text = texto
-    End Sub
-
-    Private Shared Sub Llamar(ByVal f As Form, ByVal metodo As String, ParamArray args() As Object)
-        f.GetType().GetMethod(metodo, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(f, args)
     End Sub
 
     Private Shared Sub Validar(ByVal f As Form, ByVal nombre As String)
@@ -93,14 +83,6 @@ Public Class SolicitudesTests
     End Sub
 
     Private Shared ReadOnly Si As Action(Of Form) = Sub(d) CType(C(d, "cmdSi"), Button).PerformClick()
-
-    ' Answers the search dialog: types the filter and takes the first row with Enter.
-    Private Shared Function Elegir(ByVal filtro As String) As Action(Of Form)
-        Return Sub(d)
-                   d.Controls.OfType(Of TextBox).First().Text = filtro
-                   GetType(Control).GetMethod("OnKeyDown", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(d, {New KeyEventArgs(Keys.Enter)})
-               End Sub
-    End Function
 
     Private Sub Aviso(ByVal texto As String)
         Assert.True(avisos.Any(Function(a) a.Contains(texto)), "expected """ & texto & """, got: " & String.Join(" | ", avisos))

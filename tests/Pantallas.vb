@@ -1,0 +1,75 @@
+Imports System.Reflection
+
+''' <summary>What the screen tests share: finding controls, calling a form's own members, answering its message
+''' boxes and reading the report window.</summary>
+Friend Module Pantallas
+
+    Friend Function Ctl(ByVal frm As Form, ByVal nombre As String) As Control
+        Return frm.Controls.Find(nombre, True)(0)
+    End Function
+
+    Friend Function Llamar(ByVal frm As Object, ByVal metodo As String, ParamArray args() As Object) As Object
+        Return frm.GetType().GetMethod(metodo, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).Invoke(frm, args)
+    End Function
+
+    Friend Function Abrir(ByVal f As Form) As Form
+        f.Show()
+        Application.DoEvents()
+        Return f
+    End Function
+
+    ' The search dialog: filter by the number, then Enter picks the row.
+    Friend Function Elegir(ByVal filtro As String) As Action(Of Form)
+        Return Sub(d)
+                   d.Controls.OfType(Of TextBox).First().Text = filtro
+                   GetType(Control).GetMethod("OnKeyDown", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(d, {New KeyEventArgs(Keys.Enter)})
+               End Sub
+    End Function
+
+    ' Runs a screen action, answering every message box it opens and returning their texts.
+    Friend Function Responder(ByVal accion As Action, Optional ByVal respuesta As DialogResult = DialogResult.Yes) As List(Of String)
+        Dim textos As New List(Of String)
+        Using reloj As New Timer With {.Interval = 50}
+            AddHandler reloj.Tick, Sub()
+                                       For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                                           If f.GetType().Name = "frmMensaje" Then f.DialogResult = respuesta
+                                           If f.GetType().Name.Contains("MessageBox") Then
+                                               Dim campo = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
+                                               textos.Add(If(campo Is Nothing, f.Text, CStr(campo.GetValue(f))))
+                                               f.DialogResult = respuesta
+                                           End If
+                                       Next
+                                   End Sub
+            reloj.Start()
+            accion()
+        End Using
+        Return textos
+    End Function
+
+    ' Runs a screen's action, closing the message boxes it shows; gives their texts.
+    Friend Function ConAvisos(ByVal accion As Action) As List(Of String)
+        Dim avisos As New List(Of String)
+        Using reloj As New Timer With {.Interval = 200}
+            AddHandler reloj.Tick, Sub()
+                                       For Each f In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.GetType.Name.Contains("MessageBox")).ToList()
+                                           avisos.AddRange(f.GetType.GetFields(Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance) _
+                                               .Where(Function(x) x.FieldType Is GetType(String)).Select(Function(x) CStr(x.GetValue(f))).Where(Function(t) t <> ""))
+                                           f.Close()
+                                       Next
+                                   End Sub
+            reloj.Start()
+            accion()
+        End Using
+        Return avisos
+    End Function
+
+    Friend Function Grillas(padre As Control) As IEnumerable(Of DataGridView)
+        Return padre.Controls.OfType(Of DataGridView)().Concat(padre.Controls.Cast(Of Control)().SelectMany(Function(c) Grillas(c)))
+    End Function
+
+    ' The values of a column of the report's detail ("" when no row has one, the viewer hides it).
+    Friend Function Columna(ByVal detalle As DataGridView, ByVal campo As String) As String()
+        Dim col = detalle.Columns.Cast(Of DataGridViewColumn)().FirstOrDefault(Function(c) c.HeaderText = campo)
+        Return detalle.Rows.Cast(Of DataGridViewRow)().Select(Function(r) If(col Is Nothing, "", CStr(r.Cells(col.Index).Value))).ToArray()
+    End Function
+End Module

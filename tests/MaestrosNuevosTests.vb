@@ -1,4 +1,4 @@
-Imports System.Reflection
+﻿Imports System.Reflection
 Imports Prestamos
 
 ''' <summary>
@@ -36,7 +36,12 @@ Public Class MaestrosNuevosTests
 
     ' Leaving a field: runs the screen's own Validated handler of it.
     Private Shared Sub Validar(ByVal f As Form, ByVal nombre As String)
-        f.GetType().GetMethod(nombre & "_Validated", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(f, {C(f, nombre), EventArgs.Empty})
+        ' A screen built on another (Rubro on Concepto) keeps its handlers in the base class.
+        Dim t As Type = f.GetType()
+        Do While t.GetMethod(nombre & "_Validated", BindingFlags.Instance Or BindingFlags.NonPublic) Is Nothing
+            t = t.BaseType
+        Loop
+        t.GetMethod(nombre & "_Validated", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(f, {C(f, nombre), EventArgs.Empty})
     End Sub
 
     Private Shared Function Aviso(ByVal f As Form) As String

@@ -1,9 +1,13 @@
 Namespace Prestamos
 ''' <summary>
 ''' Maintenance of the concepts (CONCEPTO): number and description, through SentConceptos.Conceptos.
+''' EventoSocial and Rubro are this screen on their own table and data class.
 ''' </summary>
 Public Class Concepto
-    Dim SentConcepto As New SentConceptos.Conceptos
+    ' The table kept (its code, number and description columns) and the data class that reads and writes it.
+    Protected Datos As Object = New SentConceptos.Conceptos
+    Protected Tabla As String = "CONCEPTO", CampoCodigo As String = "CODCONCEPTO", CampoNumero As String = "NUMCONCEPTO"
+    Protected CampoDescripcion As String = "DESCONCEPTO", TituloBusqueda As String = "Buscar Concepto"
     Dim CargarDatos As Boolean = True
     Dim dtCodigo As DataTable
     Dim dtDescripcion As DataTable
@@ -118,7 +122,7 @@ Public Class Concepto
     Private Sub VerificarDatos()
         If CargarDatos = True Then
             dtCodigo.Rows.Clear()
-            dtCodigo = SentConcepto.DsRecorrerCodigo(EmpCodigo)
+            dtCodigo = Datos.DsRecorrerCodigo(EmpCodigo)
             AsignarDataBinds()
             CargarDatos = False
         End If
@@ -212,7 +216,7 @@ Public Class Concepto
     Private Sub Nuevo()
         DeshabilitarBotones()
         Limpiar()
-        Me.TextBox1.Text = Val(SentConcepto.UltimoNumero(EmpCodigo)) + 1
+        Me.TextBox1.Text = Val(Datos.UltimoNumero(EmpCodigo)) + 1
         Me.TextBox1.Focus()
     End Sub
 
@@ -237,14 +241,14 @@ Public Class Concepto
         End If
         ' El texto del botón indica el modo: "&Grabar" inserta, "&Grabar Mod." modifica.
         If Me.cmdGrabar.Text = "&Grabar" Then
-            If SentConcepto.Insertar(TextBox1.Text, TextBox2.Text, UsuCodigo, EmpCodigo) Then
+            If Datos.Insertar(TextBox1.Text, TextBox2.Text, UsuCodigo, EmpCodigo) Then
                 Mensaje("Registro guardado correctamente", WinPopup1)
             Else
                 Mensaje("El registro no se ha guardado", WinPopup1)
                 Return
             End If
         Else
-            If SentConcepto.Modificar(Val(TextBox1.Tag), TextBox1.Text, TextBox2.Text, UsuCodigo, EmpCodigo) Then
+            If Datos.Modificar(Val(TextBox1.Tag), TextBox1.Text, TextBox2.Text, UsuCodigo, EmpCodigo) Then
                 Mensaje("Registro Modificado", WinPopup1)
             Else
                 Mensaje("Registro No se Modifico", WinPopup1)
@@ -285,7 +289,7 @@ Public Class Concepto
         Msg.lblMensaje.Text = "¿Está seguro de eliminar este registro?"
         Msg.ShowDialog()
         If Msg.DialogResult = Windows.Forms.DialogResult.Yes Then
-            If SentConcepto.Eliminar(Val(TextBox1.Tag), TextBox1.Text, TextBox2.Text, UsuCodigo, EmpCodigo) Then
+            If Datos.Eliminar(Val(TextBox1.Tag), TextBox1.Text, TextBox2.Text, UsuCodigo, EmpCodigo) Then
                 Limpiar()
                 CargarDatos = True
                 VerificarDatos()
@@ -322,7 +326,7 @@ Public Class Concepto
     End Sub
 
     Private Sub Buscar()
-        MdBuscador.Buscar_Tabla("CONCEPTO", "DESCONCEPTO", "CODCONCEPTO", "NUMCONCEPTO", "Buscar Concepto", "CODEMPRESA = ", "", "", "", "", "", "", "", "", "", "", "")
+        MdBuscador.Buscar_Tabla(Tabla, CampoDescripcion, CampoCodigo, CampoNumero, TituloBusqueda, "CODEMPRESA = ", "", "", "", "", "", "", "", "", "", "", "")
         If MdBuscador.Campo_clave_tablas <> 0 Then
             TextBox1.Tag = MdBuscador.Campo_clave_tablas
             AsignarDataBindsBuscar(MdBuscador.Campo_clave_tablas)
@@ -338,7 +342,7 @@ Public Class Concepto
     ' El código del registro actual de dtCodigo pasa por TextBox1.Tag.
     Private Sub AsignarDataBinds()
         LimpiarDatabinds()
-        Me.TextBox1.DataBindings.Add(New Binding("Tag", dtCodigo, "CODCONCEPTO"))
+        Me.TextBox1.DataBindings.Add(New Binding("Tag", dtCodigo, CampoCodigo))
         AsignarDataBindsBuscar(Val(TextBox1.Tag))
     End Sub
 
@@ -346,9 +350,9 @@ Public Class Concepto
     Private Sub AsignarDataBindsBuscar(ByVal parametro As Long)
         LimpiarDatabinds()
         dtDescripcion.Clear()
-        dtDescripcion = SentConcepto.DsRecorrerDescripcion(parametro)
-        TextBox1.DataBindings.Add(New Binding("Text", dtDescripcion, "NUMCONCEPTO"))
-        TextBox2.DataBindings.Add(New Binding("Text", dtDescripcion, "DESCONCEPTO"))
+        dtDescripcion = Datos.DsRecorrerDescripcion(parametro)
+        TextBox1.DataBindings.Add(New Binding("Text", dtDescripcion, CampoNumero))
+        TextBox2.DataBindings.Add(New Binding("Text", dtDescripcion, CampoDescripcion))
         LimpiarDatabinds()
     End Sub
 
@@ -375,7 +379,7 @@ Public Class Concepto
     End Sub
 
     Private Sub TextBox1_Validated(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox1.Validated
-        Mensaje(funcion.crear_validated_codigo(Me.cmdGrabar, Me.TextBox1, Me.TextBox2, "CODCONCEPTO", "CONCEPTO", "NUMCONCEPTO", EmpCodigo), WinPopup1)
+        Mensaje(funcion.crear_validated_codigo(Me.cmdGrabar, Me.TextBox1, Me.TextBox2, CampoCodigo, Tabla, CampoNumero, EmpCodigo), WinPopup1)
     End Sub
 
 End Class

@@ -7,8 +7,10 @@ Imports System.Drawing.Drawing2D
 
 Namespace Prestamos
 Public Class Evento_Pagos
-    Private i, tipo As Integer
-    Private condicion, orden As String
+    Private i As Integer
+    Protected tipo As Integer
+    Protected condicion As String
+    Private orden As String
     Private canDecimales As Long
     Private Color1, Color2 As String
 
@@ -245,7 +247,7 @@ Public Class Evento_Pagos
         Return True
     End Function
 
-    Private Sub ArmarCondicion()
+    Protected Overridable Sub ArmarCondicion()
         condicion = ""
         If Fecha1.FechaCadena <> "" And Fecha2.FechaCadena <> "" Then
             ' Each fragment starts with " AND". When both dates are empty, the condition stays
@@ -271,7 +273,7 @@ Public Class Evento_Pagos
 
     End Sub
 
-    Private Sub infExtractoCuenta()
+    Protected Overridable Sub infExtractoCuenta()
         ' The checkbox is sent to the report query as 1 or 0.
         Dim checktitulo As Byte
         If Me.FlatCheckBox1.Checked Then

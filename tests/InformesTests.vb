@@ -72,7 +72,13 @@ Public Class InformesTests
         frm.Show()
         For i = 0 To campos.Length - 2 Step 2
             frm.Controls.Find(campos(i), True)(0).Text = campos(i + 1)
-            Dim validar = frm.GetType.GetMethod(campos(i) & "_Validated", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+            ' A screen built on another (RangoSocioPorCargo on RangoPagosPorCliente) keeps its handlers in the base class.
+            Dim validar As Reflection.MethodInfo = Nothing
+            Dim t As Type = frm.GetType
+            Do While validar Is Nothing AndAlso t IsNot GetType(Form)
+                validar = t.GetMethod(campos(i) & "_Validated", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                t = t.BaseType
+            Loop
             If validar IsNot Nothing Then validar.Invoke(frm, {frm, EventArgs.Empty})
         Next
         CType(frm.Controls.Find("cmdMostrar", True)(0), Button).PerformClick()

@@ -3,16 +3,20 @@ Imports System.Drawing.Drawing2D
 Namespace Prestamos
 ''' <summary>
 ''' "Registro de Cobros por Cliente": the instalments of the members' loans with a balance, with what was paid in the date range.
+''' RangoPagosPorClienteASO, RangoSocioPorCargo and AporteRetiroInf are this screen with their own condition and report.
 ''' </summary>
 Public Class RangoPagosPorCliente
-    Private condicion, condicionCliente As String
-    Private codMoneda As Long
-    Private desMoneda As String = ""
-    Private canDecimales As Integer
+    Protected condicion, condicionCliente As String
+    Protected codMoneda As Long
+    Protected desMoneda As String = ""
+    Protected canDecimales As Integer
+    ' The field that Enter and Down lead to from Hasta Fecha.
+    Protected TrasFechas As Control
 
     Public Sub New()
         MyBase.New()
         InitializeComponent()
+        TrasFechas = TextBox3
     End Sub
 
     Private Sub ColorChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TopLeftColor.ColorChanged, BottomRightColor.ColorChanged
@@ -162,7 +166,7 @@ Public Class RangoPagosPorCliente
     End Sub
 
     Private Sub Fecha2_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles Fecha2.KeyPress
-        If Asc(e.KeyChar) = 13 Then TextBox3.Focus()
+        If Asc(e.KeyChar) = 13 Then TrasFechas.Focus()
     End Sub
 
     Private Sub Fecha2_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Fecha2.KeyDown
@@ -171,7 +175,7 @@ Public Class RangoPagosPorCliente
                 Fecha1.Focus()
                 e.Handled = True
             Case Keys.Down
-                TextBox3.Focus()
+                TrasFechas.Focus()
                 e.Handled = True
         End Select
     End Sub
@@ -262,26 +266,26 @@ Public Class RangoPagosPorCliente
     End Function
 
     ' A range on a number field, compared as numbers: "AND campo >= desde AND campo <= hasta" with the bounds filled.
-    Private Function Rango(ByVal campo As String, ByVal desde As String, ByVal hasta As String) As String
+    Protected Function Rango(ByVal campo As String, ByVal desde As String, ByVal hasta As String) As String
         Rango = ""
         If desde.Trim <> "" Then Rango &= " AND " & campo & " >= " & Val(desde).ToString(System.Globalization.CultureInfo.InvariantCulture)
         If hasta.Trim <> "" Then Rango &= " AND " & campo & " <= " & Val(hasta).ToString(System.Globalization.CultureInfo.InvariantCulture)
     End Function
 
     ' The dates of Fecha1 and Fecha2 on a date field: from 00:00:00 of the first to 23:59:59 of the last day.
-    Private Function Fechas(ByVal campo As String) As String
+    Protected Function Fechas(ByVal campo As String) As String
         Fechas = ""
         If Fecha1.FechaCadena <> "" Then Fechas &= " AND " & campo & " >= CAST('" & Replace(Fecha1.FechaCadena, "'", "''") & " 00:00:00' AS DATETIME)"
         If Fecha2.FechaCadena <> "" Then Fechas &= " AND " & campo & " <= CAST('" & Replace(Fecha2.FechaCadena, "'", "''") & " 23:59:59' AS DATETIME)"
     End Function
 
-    Private Sub ArmarCondicion()
+    Protected Overridable Sub ArmarCondicion()
         condicionCliente = Rango("CAST(CL.NUMCLIENTE AS numeric)", TextBox1.Text, TextBox2.Text)
         condicion = Fechas("I.FECHAINGRESO")
     End Sub
 
     ' The report is in the company's main currency (MONEDA.PRIORIDAD = 1); other currencies are converted at their rate.
-    Private Sub MonedaPrincipal()
+    Protected Overridable Sub MonedaPrincipal()
         Dim Ds As DataSet = funcion.Predeterminado("CODMONEDA", "NUMMONEDA", "DESMONEDA", "MONEDA", EmpCodigo, "PRIORIDAD")
         If Ds.Tables(0).Rows.Count = 0 Then
             Mensaje("No existe una moneda predeterminada", WinPopup1)
@@ -299,13 +303,18 @@ Public Class RangoPagosPorCliente
     Private Sub Generar()
         Dim titulo As Byte = IIf(FlatCheckBox1.Checked, 1, 0)
         Ver = New VerInformes
-        reporte = New Reportes.infPagosPorCliente
-        reporte.SetDataSource(informe.infPagosPorCliente(Label6.Text, Label10.Text, Fecha1.FechaCadena, Fecha2.FechaCadena, codMoneda, desMoneda, 1, canDecimales, condicionCliente, condicion, IIf(TextBox3.Tag = "", "0", TextBox3.Tag), IIf(TextBox4.Tag = "", "999999999999999999", TextBox4.Tag)))
+        reporte = Documento(titulo)
         Ver.MyCrystalReportViewer1.DisplayGroupTree = False
         Ver.MyCrystalReportViewer1.ReportSource = reporte
         Ver.WindowState = FormWindowState.Maximized
         Ver.Show()
     End Sub
+
+    ' The screen's report with the rows of the condition.
+    Protected Overridable Function Documento(ByVal titulo As Byte) As CrystalDecisions.CrystalReports.Engine.ReportDocument
+        Documento = New Reportes.infPagosPorCliente
+        Documento.SetDataSource(informe.infPagosPorCliente(Label6.Text, Label10.Text, Fecha1.FechaCadena, Fecha2.FechaCadena, codMoneda, desMoneda, 1, canDecimales, condicionCliente, condicion, IIf(TextBox3.Tag = "", "0", TextBox3.Tag), IIf(TextBox4.Tag = "", "999999999999999999", TextBox4.Tag)))
+    End Function
 
 End Class
 End Namespace

@@ -578,4 +578,22 @@ Public Class PrestamosTests
             Next
         End Using
     End Sub
+
+    ' Consulta de Préstamos - Asociación and Autorización de Solicitudes de Préstamo, maximized by their designers,
+    ' open from the menu with their buttons (anchored to the right) inside the window.
+    <Fact>
+    Public Sub LasPantallasMaximizadasMuestranSusBotones()
+        Principal.NumSistemas = "1"
+        Using mdi As New MDIPrestamos
+            mdi.Show()
+            For Each menu In {"MenuItem99_Click", "MenuItem25_Click"}
+                Responder(Sub() Llamar(mdi, menu, Nothing, EventArgs.Empty))
+                Dim frm As Form = mdi.MdiChildren.Single()
+                For Each boton In frm.Controls.OfType(Of Button)()
+                    Assert.True(frm.ClientRectangle.Contains(boton.Bounds), frm.Name & "." & boton.Name & ": " & boton.Bounds.ToString())
+                Next
+                frm.Close()
+            Next
+        End Using
+    End Sub
 End Class

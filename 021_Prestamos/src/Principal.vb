@@ -104,8 +104,20 @@ Public Module Principal
                 Exit For
             End If
         Next
-        frm.Show()
+        MostrarASuTamano(frm)
         frm.Activate()
+    End Sub
+
+    ''' <summary>
+    ''' Shows a screen at its own size and then in the state its designer gave it. Mono widens a screen to its
+    ''' font as it shows it: a screen that its designer maximizes would be widened past the window, and what is
+    ''' anchored to its right (the buttons of ConsultaPrestamoAso and AutorizacionPrestamosPersonales) left outside.
+    ''' </summary>
+    Private Sub MostrarASuTamano(ByVal frm As Form)
+        Dim estado As FormWindowState = frm.WindowState
+        frm.WindowState = FormWindowState.Normal
+        frm.Show()
+        If frm.WindowState = FormWindowState.Normal Then frm.WindowState = estado
     End Sub
 
     ''' <summary>The search dialog that takes the same columns as MdBuscador.Buscar_Tabla (table, description, key, number, caption, condition, then the extra columns), leaving the choice in Campo_clave_tablas / Campo_numero_tablas / Campo_descripcion_tablas.</summary>

@@ -138,7 +138,9 @@ Public Class CancelacionesTests
                 Dim cancelacion = Filas("SELECT CODCANCELACION, CAPITALCANCELADO, INTERESCANCELADO, DESCUENTO FROM PRESTAMOCANCELACION WHERE CODCLIENTE = 91101")
                 Assert.Equal({1200000D, 240000D, 120000D}, {CDec(cancelacion.Rows(0)(1)), CDec(cancelacion.Rows(0)(2)), CDec(cancelacion.Rows(0)(3))})
                 Dim codigo = cancelacion.Rows(0)(0)
-                Assert.Equal(120000D, CDec(Filas("SELECT TOTALDESCUENTO FROM PRESTAMOVENTAS WHERE CODCANCELACION = @C", "@C", codigo).Rows(0)(0)))
+                ' The invoice: the interest of 240.000 with its VAT (one 21st) apart.
+                Dim factura = Filas("SELECT TOTALDESCUENTO, TOTALGRAVADA, TOTALIVA FROM PRESTAMOVENTAS WHERE CODCANCELACION = @C", "@C", codigo).Rows(0)
+                Assert.Equal({120000D, 228571D, 11429D}, factura.ItemArray.Select(Function(x) CDec(x)))
                 Assert.Equal(120000D, CDec(Filas("SELECT SUM(DESCUENTOCUOTA) FROM PRESTAMODETALLE WHERE CODPRESTAMO = 91101").Rows(0)(0)))
                 Assert.Equal(0, Contar("SELECT COUNT(*) FROM PRESTAMODETALLE WHERE CODPRESTAMO = 91101 AND SALDOCUOTA > 0"))
 

@@ -51,6 +51,33 @@ Public Class ControlsTests
         End Try
     End Sub
 
+    ' A screen binds the box to its record: leaving it with the amount it shows ("3.000.000") or with "1.5"
+    ' typed is not refused, and the record gets that amount.
+    <Fact>
+    Public Sub TxtMonedaEnlazadaDevuelveLoQueMuestra()
+        Dim antes = Thread.CurrentThread.CurrentCulture
+        Thread.CurrentThread.CurrentCulture = New CultureInfo("es-PY")
+        Dim registro As New DataTable
+        registro.Columns.Add("IMPORTE", GetType(Decimal))
+        registro.Rows.Add(0D)
+        Try
+            Using f As New Form, m As New TxtMoneda.TxtMoneda
+                f.Controls.Add(m)
+                m.DataBindings.Add(New Binding("Text", registro, "IMPORTE"))
+                f.Show()
+                m.TextoSQL(3000000D)
+                Assert.Equal("3.000.000", m.Text)
+                Assert.True(f.ValidateChildren())
+                Assert.Equal(3000000D, registro.Rows(0)(0))
+                m.Text = "1.5"
+                Assert.True(f.ValidateChildren())
+                Assert.Equal(15D, registro.Rows(0)(0))
+            End Using
+        Finally
+            Thread.CurrentThread.CurrentCulture = antes
+        End Try
+    End Sub
+
     <Fact>
     Public Sub TxtContaEscribeElCodigoSegunSuMascara()
         Using c As New TextConta.TxtConta

@@ -14,10 +14,11 @@ Namespace TxtMoneda
 
         Public Sub New()
             MyBase.New()
+            AddHandler DataBindings.CollectionChanged, AddressOf Enlazar
         End Sub
 
         Public Sub New(ByVal container As System.ComponentModel.IContainer)
-            MyBase.New()
+            Me.New()
             container.Add(Me)
         End Sub
 
@@ -28,12 +29,14 @@ Namespace TxtMoneda
             End Get
             Set(ByVal value As Integer)
                 decimales = Math.Max(0, Math.Min(value, 10))
+                Seguir()
             End Set
         End Property
 
         ''' <summary>
         ''' El importe como texto de número SQL (punto decimal, sin separador de miles). Sigue
-        ''' al texto de la caja: vacía o no numérica da "0".
+        ''' al texto de la caja y a sus decimales: vacía o no numérica da "0"; "172.304,00" con 0
+        ''' decimales da "172304".
         ''' </summary>
         Public Property TxtMonedaBase() As String
             Get
@@ -95,13 +98,31 @@ Namespace TxtMoneda
         End Function
 
         Protected Overrides Sub OnTextChanged(ByVal e As EventArgs)
+            Seguir()
+            MyBase.OnTextChanged(e)
+        End Sub
+
+        Private Sub Seguir()
             Dim importe As Decimal
             If Text.Trim <> "" AndAlso Leer(Text, importe) Then
                 base = TextoNumeroSQL(importe, decimales)
             Else
                 base = "0"
             End If
-            MyBase.OnTextChanged(e)
+        End Sub
+
+        ''' <summary>
+        ''' Un enlace de Text devuelve a su origen el importe que la caja muestra ("3.000.000,00",
+        ''' "1.5"), leído como la caja lo lee: el conversor del tipo no toma separadores de miles.
+        ''' </summary>
+        Private Sub Enlazar(ByVal sender As Object, ByVal e As System.ComponentModel.CollectionChangeEventArgs)
+            Dim enlace As Binding = TryCast(e.Element, Binding)
+            If e.Action = System.ComponentModel.CollectionChangeAction.Add AndAlso enlace IsNot Nothing AndAlso enlace.PropertyName = "Text" Then AddHandler enlace.Parse, AddressOf Devolver
+        End Sub
+
+        Private Sub Devolver(ByVal sender As Object, ByVal e As ConvertEventArgs)
+            Dim importe As Decimal
+            If e.DesiredType IsNot GetType(String) AndAlso Leer(e.Value, importe) Then e.Value = Convert.ChangeType(importe, e.DesiredType)
         End Sub
 
         ''' <summary>Al dejar la caja, un importe escrito queda con su formato.</summary>

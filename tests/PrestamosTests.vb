@@ -245,6 +245,7 @@ Public Class PrestamosTests
             Responder(Sub()
                           Escribir(frm, "TextBox1", "95002")
                           Escribir(frm, "Fecha3", "")
+                          Escribir(frm, "TxtMoneda18", "")
                           Llamar(frm, "TxtMoneda3_Validated", Nothing, EventArgs.Empty)
                       End Sub)
             ' 333.333 of capital and 30.000 of interest a month; the instalments add up to the loan plus its interest.
@@ -273,6 +274,7 @@ Public Class PrestamosTests
             Assert.Equal(codigo, CLng(Val(Ctl(frm, "TextBox6").Tag)))
             Assert.Equal("95002", Ctl(frm, "TextBox1").Text)
             Assert.Equal("1.000.000", Ctl(frm, "TxtMoneda1").Text)
+            Assert.Equal("0,00", Ctl(frm, "TxtMoneda18").Text)
             Assert.Equal(3, CType(Campo(frm, "dtDetalle"), DataTable).Rows.Count)
 
             Assert.Contains("Registro Eliminado", Clic(frm, "cmdEliminar"))

@@ -126,12 +126,32 @@ Public Class PrestamosTests
         Next
     End Sub
 
-    ' A member with an approved request: 1.200.000 at 2% a month in 12 instalments, 1% insurance, from 10/02/2027.
-    Private Shared Sub Solicitud()
-        Ejecutar("INSERT INTO PRESTAMOCLIENTE (CODCLIENTE, NUMCLIENTE, NOMBRE, APELLIDO, ACTIVO, ELIMINADO, CODEMPRESA, TOTALAPORTE) VALUES (95001, '95001', 'ANA', 'SOCIA S5', 1, 0, 1, 0)")
+    ' A member with an approved request: 1.200.000 at 2% a month in 12 instalments, 1% insurance, from 10/02/2027
+    ' (request 95001, authorised; with autorizado 0, request "codigo" not yet).
+    Private Shared Sub Solicitud(Optional ByVal codigo As Integer = 95001, Optional ByVal autorizado As Integer = 1)
+        If codigo = 95001 Then Ejecutar("INSERT INTO PRESTAMOCLIENTE (CODCLIENTE, NUMCLIENTE, NOMBRE, APELLIDO, ACTIVO, ELIMINADO, CODEMPRESA, TOTALAPORTE) VALUES (95001, '95001', 'ANA', 'SOCIA S5', 1, 0, 1, 0)")
         Ejecutar("INSERT INTO PRESTAMOSOLICITUD (CODSOLICITUD, NUMSOLICITUD, FECHASOLICITUD, CODCLIENTE, IMPORTE, RELACIONIMPORTE, PLAZO, CUOTAS, TIPOPLAZO, CODMONEDA, COTIZACION1, COTIZACION2, " &
-                 "PORINTERES, PORSEGURO, PORMORATORIO, PRIMERVENCIMIENTO, CODTIPOPRESTAMO, ELIMINADO, CODEMPRESA) " &
-                 "VALUES (95001, 95001, GETDATE(), 95001, 1200000, 1, 12, 12, 'M', 1, 1, 1, 2, 1, 3, CONVERT(DATETIME, '10/02/2027', 103), 1, 0, 1)")
+                 "PORINTERES, PORSEGURO, PORMORATORIO, PRIMERVENCIMIENTO, CODTIPOPRESTAMO, ELIMINADO, CODEMPRESA, AUTORIZADO) " &
+                 "VALUES (@C, @C, GETDATE(), 95001, 1200000, 1, 12, 12, 'M', 1, 1, 1, 2, 1, 3, CONVERT(DATETIME, '10/02/2027', 103), 1, 0, 1, @A)", "@C", codigo, "@A", autorizado)
+    End Sub
+
+    ' Préstamo - Socio refuses a request not yet authorised; each loan saved moves the pagaré number on.
+    <Fact>
+    Public Sub PrestamoSocioSoloDeSolicitudAutorizadaConSuPagare()
+        Solicitud()
+        Solicitud(95002, 0)
+        Using frm As New PrestamoCliente
+            Responder(Sub() frm.Show())
+            Clic(frm, "cmdNuevo")
+            Assert.Contains("Esta Solicitud esta pendiente de aprobación", Responder(Sub() Escribir(frm, "TextBox1", "95002")))
+            Assert.Contains("Ingrese una Solicitud", Clic(frm, "cmdGrabar"))
+            Escribir(frm, "TextBox1", "95001")
+            Dim pagare As Long = CLng(Ctl(frm, "lblNroPagare").Text)
+            Assert.Contains("Registro guardado correctamente", Clic(frm, "cmdGrabar"))
+            Clic(frm, "cmdNuevo")
+            Assert.Equal(CStr(pagare + 1), Ctl(frm, "lblNroPagare").Text)
+        End Using
+        Assert.Equal(0, Contar("SELECT COUNT(*) FROM PRESTAMOCABECERA WHERE CODSOLICITUD = 95002"))
     End Sub
 
     <Fact>

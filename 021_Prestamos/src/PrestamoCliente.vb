@@ -48,6 +48,7 @@ Partial Public Class PrestamoCliente
     Dim dtCodigo As New DataTable("CODIGO"), dtDescripcion As DataTable, dtDetalle As DataTable
     Dim CargarDatos As Boolean = True
     Dim canDecimales As Integer
+    Dim comprobantePagare As Long
 
     Public Sub New()
         MyBase.New()
@@ -148,8 +149,8 @@ Partial Public Class PrestamoCliente
             TextBox2.Text = funcion.Descripcion_Tabla("NUMESTADOPRESTAMO", "ESTADOPRESTAMO", "CODESTADOPRESTAMO", estado, EmpCodigo)
             Label21.Text = funcion.Descripcion_Tabla("DESESTADOPRESTAMO", "ESTADOPRESTAMO", "CODESTADOPRESTAMO", estado, EmpCodigo)
         End If
-        Dim comprobante As Long = Val(funcion.ExecuteScalar("SELECT ISNULL(MIN(CODCOMPROBANTE), 0) FROM TIPOCOMPROBANTE WHERE DESCOMPROBANTE LIKE '%PAGAR%' AND CODEMPRESA = " & EmpCodigo))
-        lblNroPagare.Text = Val(SentPrestamo.UltimoNumeroPagare(comprobante, IpMaquina, EmpCodigo, SucCodigo)) + 1
+        comprobantePagare = Val(funcion.ExecuteScalar("SELECT ISNULL(MIN(CODCOMPROBANTE), 0) FROM TIPOCOMPROBANTE WHERE DESCOMPROBANTE LIKE '%PAGAR%' AND CODEMPRESA = " & EmpCodigo))
+        lblNroPagare.Text = Val(SentPrestamo.UltimoNumeroPagare(comprobantePagare, IpMaquina, EmpCodigo, SucCodigo)) + 1
         TextBox1.Focus()
     End Sub
 
@@ -190,6 +191,8 @@ Partial Public Class PrestamoCliente
                 Mensaje("El registro no se ha guardado", Nothing)
                 Exit Sub
             End If
+            ' As Préstamo - Cliente (ALLAVEX): the pagaré counter moves on only once the loan is saved.
+            SentPrestamo.AvanzarUltimoNumeroPagare(comprobantePagare, IpMaquina, EmpCodigo, SucCodigo)
             TextBox6.Tag = codigo
         ElseIf Not SentPrestamo.Modificar(Val(TextBox6.Tag), TextBox6.Text.Trim, Fecha2.FechaCadena, TxtMoneda15.TxtMonedaBase, Val(TextBox3.Tag), Val(TextBox1.Tag), _
                 Val(TextBox7.Tag), TxtMoneda5.TxtMonedaBase, TxtMoneda6.TxtMonedaBase, TextBox4.Text.Trim, TxtMoneda1.TxtMonedaBase, TxtMoneda3.TxtMonedaBase, _
@@ -352,11 +355,16 @@ Partial Public Class PrestamoCliente
         dtDetalle.Rows.Add(fila)
     End Sub
 
-    ''' <summary>Loads the approved request of code codSolicitud and builds the loan from it.</summary>
+    ''' <summary>Loads the approved request of code codSolicitud and builds the loan from it; one not authorised is refused.</summary>
     Private Sub DatosSolicitud(ByVal codSolicitud As Long)
         Dim dt As DataTable = SentPrestamo.DsRecorrerSolicitud(codSolicitud)
         If dt.Rows.Count = 0 Then
             Mensaje("La solicitud no existe", Nothing)
+            TextBox1.Tag = 0
+            Exit Sub
+        End If
+        If funcion.Validar_Tabla("AUTORIZADO", "PRESTAMOSOLICITUD", "CODSOLICITUD", codSolicitud, EmpCodigo) = 0 Then
+            Mensaje("Esta Solicitud esta pendiente de aprobación", Nothing)
             TextBox1.Tag = 0
             Exit Sub
         End If

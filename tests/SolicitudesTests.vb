@@ -211,6 +211,27 @@ Public Class SolicitudesTests
         End Using
     End Sub
 
+    ' Imprimir prints the request shown; Imprimir Proforma lists its instalments for the socio.
+    <Fact>
+    Public Sub SolicitudClienteImprimeLaMostradaYSuProforma()
+        CrearClienteYCodeudor()
+        SolicitudGuardada(3)
+        Dim datos = Function() CType(GetType(CrystalDecisions.CrystalReports.Engine.ReportDocument).GetProperty("Datos", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Principal.reporte), DataSet)
+        Using f As Form = Abierta(New SolicitudPrestamoCliente)
+            Clic(f, "cmdUltimo")
+            Principal.reporte = Nothing
+            Clic(f, "btnImprimir", Sub(d) d.DialogResult = DialogResult.Yes, "imprimir")
+            Assert.IsType(Of Reportes.impSolicitud_prestamo2)(Principal.reporte)
+            Clic(f, "cmdImprimirProforma")
+            Assert.IsType(Of Reportes.infProforma)(Principal.reporte)
+            Dim cuotas As DataTable = datos().Tables("Detalle")
+            Assert.Equal(3, cuotas.Rows.Count)
+            Assert.Equal(1260000D, cuotas.Rows.Cast(Of DataRow).Sum(Function(r) CDec(r("Numero1"))))
+            Assert.Equal("PRUEBA ANA", CStr(cuotas.Rows(0)("Campo2")))
+        End Using
+        Principal.Ver.Dispose()
+    End Sub
+
     <Fact>
     Public Sub SolicitudClienteModificaLaMostrada()
         CrearClienteYCodeudor()

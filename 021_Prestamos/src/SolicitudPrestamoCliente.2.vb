@@ -567,6 +567,23 @@ Tool1.SetToolTip(cmdBuscar, "Busca registros")
 
     End Sub
 
+    Private Sub btnImprimir_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnImprimir.Click
+        Call infSolicitud()
+    End Sub
+
+    ' The proforma of the instalments from what the screen shows: request date, first due date,
+    ' socio, amount, instalments, insurance and interest rates, months between due dates.
+    Private Sub cmdImprimirProforma_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdImprimirProforma.Click
+        If Fecha1.FechaCadena = "" Or Fecha3.FechaCadena = "" Then Exit Sub
+        Principal.Ver = New VerInformes
+        Principal.reporte = New Reportes.infProforma
+        Principal.reporte.SetDataSource(Principal.informe.infProforma_solicitud(Fecha1.FechaCadena, Fecha3.FechaCadena, Val(TextBox3.Tag), Val(TxtMoneda1.TxtMonedaBase), Val(TextBox7.Text), TxtMoneda4.Text, TxtPorcentaje.Text, Val(TextBox5.Text)))
+        Principal.Ver.MyCrystalReportViewer1.DisplayGroupTree = False
+        Principal.Ver.MyCrystalReportViewer1.ReportSource = Principal.reporte
+        Principal.Ver.WindowState = FormWindowState.Maximized
+        Principal.Ver.Show()
+    End Sub
+
 
     Private Sub Cancelar()
 

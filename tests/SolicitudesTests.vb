@@ -436,6 +436,22 @@ Public Class SolicitudesTests
         End Using
     End Sub
 
+    ' The seed's loan type 1 (PRESTAMO NORMAL) brings its own rate for 12 instalments, and the plan is made.
+    <Fact>
+    Public Sub SolicitudNuevaDelTipoDeLaBaseTomaSuTasa()
+        CrearClienteYCodeudor()
+        CrearTipoConTasas()
+        Using f As Form = Abierta(New SolicitudPrestamoNuevo)
+            Clic(f, "cmdNuevo")
+            LlenarNueva(f, 1200000, 1, 12)
+            Poner(f, "TextBox6", "1")
+            Paso(Sub() Validar(f, "TextBox6"))
+            Assert.Equal("24,0000", C(f, "txtPorcentaje").Text)
+            Paso(Sub() Validar(f, "txtPorcentaje"))
+            Assert.Equal(12, CType(Campo(f, "dtDetalleNvo"), DataTable).Rows.Count)
+        End Using
+    End Sub
+
     ' Without its instalment plan (the rate never left) the request is refused.
     <Fact>
     Public Sub SolicitudNuevaSinPlanNoSeGraba()

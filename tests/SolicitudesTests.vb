@@ -211,6 +211,27 @@ Public Class SolicitudesTests
         End Using
     End Sub
 
+    ' Imprimir prints the request shown; Imprimir Proforma lists its instalments for the socio.
+    <Fact>
+    Public Sub SolicitudClienteImprimeLaMostradaYSuProforma()
+        CrearClienteYCodeudor()
+        SolicitudGuardada(3)
+        Dim datos = Function() CType(GetType(CrystalDecisions.CrystalReports.Engine.ReportDocument).GetProperty("Datos", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Principal.reporte), DataSet)
+        Using f As Form = Abierta(New SolicitudPrestamoCliente)
+            Clic(f, "cmdUltimo")
+            Principal.reporte = Nothing
+            Clic(f, "btnImprimir", Sub(d) d.DialogResult = DialogResult.Yes, "imprimir")
+            Assert.IsType(Of Reportes.impSolicitud_prestamo2)(Principal.reporte)
+            Clic(f, "cmdImprimirProforma")
+            Assert.IsType(Of Reportes.infProforma)(Principal.reporte)
+            Dim cuotas As DataTable = datos().Tables("Detalle")
+            Assert.Equal(3, cuotas.Rows.Count)
+            Assert.Equal(1260000D, cuotas.Rows.Cast(Of DataRow).Sum(Function(r) CDec(r("Numero1"))))
+            Assert.Equal("PRUEBA ANA", CStr(cuotas.Rows(0)("Campo2")))
+        End Using
+        Principal.Ver.Dispose()
+    End Sub
+
     <Fact>
     Public Sub SolicitudClienteModificaLaMostrada()
         CrearClienteYCodeudor()
@@ -412,6 +433,22 @@ Public Class SolicitudesTests
             Dim plan As DataRow = CType(Campo(f, "dtDetalleNvo"), DataTable).Rows.Cast(Of DataRow).Single()
             Assert.Equal({1025000D, 61500D, 1086500D}, {CDec(plan("AMORTIZACION")), CDec(plan("INTERES")), CDec(plan("CUOTA"))})
             Assert.Equal(Today.AddMonths(3), CDate(plan("VENCIMIENTO")))
+        End Using
+    End Sub
+
+    ' The seed's loan type 1 (PRESTAMO NORMAL) brings its own rate for 12 instalments, and the plan is made.
+    <Fact>
+    Public Sub SolicitudNuevaDelTipoDeLaBaseTomaSuTasa()
+        CrearClienteYCodeudor()
+        CrearTipoConTasas()
+        Using f As Form = Abierta(New SolicitudPrestamoNuevo)
+            Clic(f, "cmdNuevo")
+            LlenarNueva(f, 1200000, 1, 12)
+            Poner(f, "TextBox6", "1")
+            Paso(Sub() Validar(f, "TextBox6"))
+            Assert.Equal("24,0000", C(f, "txtPorcentaje").Text)
+            Paso(Sub() Validar(f, "txtPorcentaje"))
+            Assert.Equal(12, CType(Campo(f, "dtDetalleNvo"), DataTable).Rows.Count)
         End Using
     End Sub
 

@@ -233,21 +233,40 @@ Public Class CajaPagosTests
             Principal.Ver.Close()
         End Using
     End Sub
+    ' Nuevo takes the sheet and Grabar saves its order; the list (Último) and Buscar show it again,
+    ' Modificar rewrites its date and Eliminar takes it away with the receipt and sale it made.
     <Fact>
     Public Sub OrdenPagoGrabarSavesTheOrderForTheSheet()
         Ejecutar("INSERT INTO PLANILLA (CODPLANILLA, CODCOMPROBANTE, CODPROVEEDOR, NUMPLANILLA, FECHAPLANILLA, CODMONEDA, CODSUCURSAL, COTIZACION1, COTIZACION2, TOTALFACTURAS, TOTALCOMISION, TOTALPLANILLA, CODEMPRESA) " &
                  "VALUES (97001, 6, 97001, 97001, '2026-03-10', 1, 1, 1, 1, 500000, 25000, 475000, 1)")
         Using frm As New OrdenPago
             frm.Show()
+            Dim clic = Function(boton As String) Responder(Sub() CType(Ctl(frm, boton), Button).PerformClick())
             Ctl(frm, "Label6").Tag = 1 : Ctl(frm, "Label7").Tag = 1
+            clic("cmdNuevo")
             Ctl(frm, "TextBox11").Tag = 97001 : Ctl(frm, "TextBox11").Text = "97001"
             Llamar(frm, "TextBox11_Validated", frm, EventArgs.Empty)
-            Dim avisos = Responder(Sub() CType(Ctl(frm, "cmdGrabar"), Button).PerformClick())
-            Assert.Contains("Registro guardado correctamente", avisos)
-            Dim orden = Filas("SELECT NROORDEN, IMPORTE FROM ORDENPAGO WHERE CODPLANILLA = 97001")
-            Assert.Equal(CStr(orden.Rows(0)("NROORDEN")), Ctl(frm, "TextBox1").Text)
+            Assert.Contains("Registro guardado correctamente", clic("cmdGrabar"))
+            Dim nro = CStr(Filas("SELECT NROORDEN FROM ORDENPAGO WHERE CODPLANILLA = 97001").Rows(0)(0))
+            Assert.Equal(nro, Ctl(frm, "TextBox1").Text)
             ' The commission is what the cash desk receives from the supplier.
             Assert.Equal(25000D, CDec(Filas("SELECT IMPORTE FROM PRESTAMOCAJAINGRESOCAB WHERE CODPROVEEDOR = 97001").Rows(0)(0)))
+
+            Llamar(frm, "Limpiar")
+            clic("cmdUltimo")
+            Assert.Equal({nro, "COMERCIAL S7"}, {Ctl(frm, "TextBox1").Text, Ctl(frm, "Label9").Text})
+            Llamar(frm, "Limpiar")
+            Elegir("Buscar Orden de Pago", "COMERCIAL S7", Sub() CType(Ctl(frm, "cmdBuscar"), Button).PerformClick())
+            Assert.Equal({nro, "10/03/2026"}, {Ctl(frm, "TextBox1").Text, Ctl(frm, "Fecha1").Text})
+
+            clic("cmdModificar")
+            Ctl(frm, "Fecha1").Text = "12/03/2026"
+            Assert.Contains("Registro Modificado", clic("cmdGrabar"))
+            Assert.Equal(New Date(2026, 3, 12), CDate(Filas("SELECT FECORDEN FROM ORDENPAGO WHERE CODPLANILLA = 97001").Rows(0)(0)))
+
+            Assert.Contains("Registro Eliminado", clic("cmdEliminar"))
+            Assert.Equal(0, Contar("SELECT COUNT(*) FROM ORDENPAGO WHERE CODPLANILLA = 97001"))
+            Assert.Equal(0, Contar("SELECT COUNT(*) FROM PRESTAMOVENTAS WHERE CODPROVEEDOR = 97001") + Contar("SELECT COUNT(*) FROM PRESTAMOCAJAINGRESOCAB WHERE CODPROVEEDOR = 97001"))
         End Using
     End Sub
 

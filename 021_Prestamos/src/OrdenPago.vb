@@ -31,13 +31,163 @@ Partial Public Class OrdenPago
     Dim Timbrado As String = ""
     Dim numVenta As String = ""
     Dim ultimoNro As String = ""
+    Dim dtCodigo As New DataTable
+    Dim CargarDatos As Boolean = True
 
     Private Sub OrdenPago_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        ' The designer leaves each box's name as its text: the screen opens with the boxes empty.
-        For Each ctl As Control In Me.Controls
-            If TypeOf ctl Is TextBox Then ctl.Text = ""
-        Next
+        Limpiar()
         AsignarEventos(Me)
+        HabilitarBotones()
+        VerificarDatos()
+    End Sub
+
+    ''' <summary>
+    ''' Empties the boxes (the designer leaves each box's name as its text) and the codes their Tags
+    ''' hold; TextBox1.Tag 0 is "no order shown". The cash desk labels the menu filled stay.
+    ''' </summary>
+    Private Sub Limpiar()
+        For Each ctl As Control In Me.Controls
+            If TypeOf ctl Is TextBox Then ctl.Text = "" : ctl.Tag = 0
+        Next
+        Label8.Text = "" : Label9.Text = "" : Label15.Text = ""
+        ultimoo = ""
+    End Sub
+
+    Private Sub HabilitarBotones()
+        For Each b As Button In New Button() {cmdNuevo, cmdModificar, cmdEliminar, cmdBuscar, cmdPrimero, cmdAnterior, cmdSiguiente, cmdUltimo, cmdReporte}
+            b.Enabled = True
+        Next
+        cmdGrabar.Enabled = False
+        cmdCancelar.Enabled = False
+        TextBox11.Enabled = True
+    End Sub
+
+    ''' <summary>While an order is made or modified only Grabar and Cancelar stay enabled.</summary>
+    Private Sub DeshabilitarBotones()
+        For Each b As Button In New Button() {cmdNuevo, cmdModificar, cmdEliminar, cmdBuscar, cmdPrimero, cmdAnterior, cmdSiguiente, cmdUltimo, cmdReporte}
+            b.Enabled = False
+        Next
+        cmdGrabar.Enabled = True
+        cmdCancelar.Enabled = True
+    End Sub
+
+    ''' <summary>
+    ''' The company's order numbers (SentOrdenPago.DsRecorrerCodigo) are read again only after a
+    ''' save, a delete or Cancelar set CargarDatos; the first of them is then shown.
+    ''' </summary>
+    Private Sub VerificarDatos()
+        If CargarDatos Then
+            dtCodigo = sentOrdenPago.DsRecorrerCodigo(EmpCodigo).Tables(0)
+            AsignarDataBinds()
+            CargarDatos = False
+        End If
+    End Sub
+
+    ''' <summary>Shows the order at the list's current position.</summary>
+    Private Sub AsignarDataBinds()
+        Dim lista As BindingManagerBase = BindingContext(dtCodigo)
+        MostrarOrden(If(lista.Count = 0, 0, CLng(CType(lista.Current, DataRowView)("NROORDEN"))))
+    End Sub
+
+    ''' <summary>
+    ''' Shows one order as SentOrdenPago.DsRecorrerDescripcion gives it: its sheet, supplier, date,
+    ''' currency and rates, amount, concept and the invoice made with it. TextBox1.Tag keeps its
+    ''' number, which Modificar and Eliminar act on.
+    ''' </summary>
+    Private Sub MostrarOrden(ByVal nroOrden As Long)
+        Limpiar()
+        Dim dt As DataTable = sentOrdenPago.DsRecorrerDescripcion(nroOrden, EmpCodigo).Tables(0)
+        If dt.Rows.Count = 0 Then Exit Sub
+        Dim r As DataRow = dt.Rows(0)
+        TextBox1.Tag = r("NROORDEN") : TextBox1.Text = "" & r("NROORDEN")
+        TextBox2.Tag = r("CODSUCURSAL") : TextBox2.Text = "" & r("NUMSUCURSAL") : Label8.Text = "" & r("DESSUCURSAL")
+        TextBox11.Tag = r("CODPLANILLA") : TextBox11.Text = "" & r("NUMPLANILLA")
+        TextBox3.Tag = r("CODPROVEEDOR") : TextBox3.Text = "" & r("NUMPROVEEDOR") : Label9.Text = "" & r("PROVEEDOR")
+        Fecha1.Text = "" & r("FECORDEN")
+        TextBox8.Tag = r("CODMONEDA") : TextBox8.Text = "" & r("NUMMONEDA") : Label15.Text = "" & r("DESMONEDA")
+        TxtMoneda1.TextoSQL("" & r("COTIZACION1"))
+        TxtMoneda2.TextoSQL("" & r("COTIZACION2"))
+        TxtMoneda3.TextoSQL("" & r("IMPORTE"))
+        TextBox9.Text = "" & r("CONCEPTO")
+        TextBox12.Text = "" & r("NROFACTURA")
+        TxtMoneda4.TextoSQL("" & r("MONTOFACTURA"))
+        TextBox13.Text = "" & r("DESFACTURA")
+    End Sub
+
+    Private Sub cmdNuevo_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdNuevo.Click
+        DeshabilitarBotones()
+        Limpiar()
+        TextBox11.Focus()
+    End Sub
+
+    ''' <summary>The order's sheet stays: SentOrdenPago.Modificar rewrites the rest of the order.</summary>
+    Private Sub cmdModificar_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdModificar.Click
+        If Val(TextBox1.Tag) = 0 Then Exit Sub
+        DeshabilitarBotones()
+        TextBox11.Enabled = False
+        cmdGrabar.Text = "&Grabar Mod."
+        Fecha1.Focus()
+    End Sub
+
+    Private Sub cmdCancelar_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdCancelar.Click
+        cmdGrabar.Text = "&Grabar"
+        HabilitarBotones()
+        CargarDatos = True
+        VerificarDatos()
+    End Sub
+
+    ''' <summary>
+    ''' Deletes the order shown with the receipt and the sale it made, found by the order's number
+    ''' as DsRecorrerDescripcion finds its invoice.
+    ''' </summary>
+    Private Sub cmdEliminar_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdEliminar.Click
+        If Val(TextBox1.Tag) = 0 Then Exit Sub
+        Dim m As New frmMensaje
+        m.lblMensaje.Text = "¿Está seguro de eliminar este registro?"
+        m.ShowDialog()
+        If m.DialogResult <> DialogResult.Yes Then Exit Sub
+        Dim nro As Long = CLng(Val(TextBox1.Tag))
+        Dim venta As String = sentFuncion.Descripcion_Tabla("CODVENTA", "PRESTAMOVENTAS", "NROORDEN", nro, EmpCodigo)
+        Dim ingreso As String = sentFuncion.Descripcion_Tabla("CODINGRESO", "PRESTAMOVENTAS", "NROORDEN", nro, EmpCodigo)
+        If sentOrdenPago.Eliminar(nro, SucCodigo, CLng(Val(TextBox3.Tag)), Fecha1.FechaCadena, CLng(Val(TextBox8.Tag)), TxtMoneda1.TxtMonedaBase, TxtMoneda2.TxtMonedaBase,
+                TxtMoneda3.TxtMonedaBase, TextBox9.Text, EmpCodigo, UsuCodigo, CLng(Val(venta)), CLng(Val(ingreso))) Then
+            CargarDatos = True
+            VerificarDatos()
+            Mensaje("Registro Eliminado", Nothing)
+        Else
+            Mensaje("Registro no fue Eliminado", Nothing)
+        End If
+    End Sub
+
+    Private Sub cmdPrimero_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdPrimero.Click
+        VerificarDatos()
+        BindingContext(dtCodigo).Position = 0
+        AsignarDataBinds()
+    End Sub
+
+    Private Sub cmdAnterior_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdAnterior.Click
+        VerificarDatos()
+        BindingContext(dtCodigo).Position -= 1
+        AsignarDataBinds()
+    End Sub
+
+    Private Sub cmdSiguiente_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdSiguiente.Click
+        VerificarDatos()
+        BindingContext(dtCodigo).Position += 1
+        AsignarDataBinds()
+    End Sub
+
+    Private Sub cmdUltimo_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdUltimo.Click
+        VerificarDatos()
+        BindingContext(dtCodigo).Position = BindingContext(dtCodigo).Count - 1
+        AsignarDataBinds()
+    End Sub
+
+    ''' <summary>Picks an order by its number or its supplier and shows it; the list's position stays.</summary>
+    Private Sub cmdBuscar_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdBuscar.Click
+        Buscar_Tabla("ORDENPAGO O INNER JOIN PROVEEDOR P ON O.CODPROVEEDOR = P.CODPROVEEDOR", "RTRIM(P.APELLIDO)", "O.NROORDEN", "O.NROORDEN", "Buscar Orden de Pago",
+            "O.CODEMPRESA = ", "", "", "CONVERT(VARCHAR(10), O.FECORDEN, 103)", "Fecha", "", "", "", "", "", "", "")
+        If Val(Campo_clave_tablas) <> 0 Then MostrarOrden(CLng(Val(Campo_clave_tablas)))
     End Sub
 
     Private Sub TextBox2_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox2.KeyDown
@@ -330,7 +480,8 @@ Partial Public Class OrdenPago
     ''' <summary>
     ''' Saves the order for the sheet taken in TextBox11, with its receipt and sale (SentOrdenPago.Insertar):
     ''' the receipt number (ultimoo) and sale number (TextBox12) that TextBox11_Validated proposed, the
-    ''' cash desk and cashier of the labels the menu filled. The order number comes back in TextBox1.
+    ''' cash desk and cashier of the labels the menu filled. After Modificar ("&amp;Grabar Mod.") it
+    ''' rewrites the order shown (SentOrdenPago.Modificar). The order saved is shown again.
     ''' </summary>
     Private Sub cmdGrabar_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdGrabar.Click
         If Val(TextBox11.Tag) = 0 Then
@@ -338,15 +489,28 @@ Partial Public Class OrdenPago
             TextBox11.Focus()
             Exit Sub
         End If
-        Dim nro As Long = sentOrdenPago.Insertar(UsuCodigo, SucCodigo, EmpCodigo, CLng(Val(TextBox11.Tag)), CLng(Val(TextBox3.Tag)), CLng(Val(TextBox8.Tag)),
-            TxtMoneda1.TxtMonedaBase, TxtMoneda2.TxtMonedaBase, Fecha1.FechaCadena, TxtMoneda3.Text, CStr(Val(TextBox6.Tag)), TextBox9.Text,
-            CLng(Val(Label6.Tag)), CLng(Val(Label7.Tag)), IpMaquina, TextBox12.Text, TxtMoneda4.Text, ultimoo, TextBox13.Text)
-        If nro = 0 Then
-            Mensaje("El registro no se ha guardado", Nothing)
-            Exit Sub
+        Dim nro As Long = CLng(Val(TextBox1.Tag))
+        If cmdGrabar.Text = "&Grabar Mod." Then
+            If Not sentOrdenPago.Modificar(nro, UsuCodigo, SucCodigo, EmpCodigo, CLng(Val(TextBox3.Tag)), CLng(Val(TextBox8.Tag)), TxtMoneda1.TxtMonedaBase,
+                    TxtMoneda2.TxtMonedaBase, Fecha1.FechaCadena, TxtMoneda3.TxtMonedaBase, CStr(Val(TextBox6.Tag)), TextBox9.Text) Then
+                Mensaje("Registro No se Modifico", Nothing)
+                Exit Sub
+            End If
+            Mensaje("Registro Modificado", Nothing)
+        Else
+            nro = sentOrdenPago.Insertar(UsuCodigo, SucCodigo, EmpCodigo, CLng(Val(TextBox11.Tag)), CLng(Val(TextBox3.Tag)), CLng(Val(TextBox8.Tag)),
+                TxtMoneda1.TxtMonedaBase, TxtMoneda2.TxtMonedaBase, Fecha1.FechaCadena, TxtMoneda3.Text, CStr(Val(TextBox6.Tag)), TextBox9.Text,
+                CLng(Val(Label6.Tag)), CLng(Val(Label7.Tag)), IpMaquina, TextBox12.Text, TxtMoneda4.Text, ultimoo, TextBox13.Text)
+            If nro = 0 Then
+                Mensaje("El registro no se ha guardado", Nothing)
+                Exit Sub
+            End If
+            Mensaje("Registro guardado correctamente", Nothing)
         End If
-        TextBox1.Text = CStr(nro)
-        Mensaje("Registro guardado correctamente", Nothing)
+        cmdGrabar.Text = "&Grabar"
+        HabilitarBotones()
+        CargarDatos = True
+        MostrarOrden(nro)
     End Sub
 
     Private Sub DatosOrdenPago(ByVal CODPLANILLA As Long)

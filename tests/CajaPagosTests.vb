@@ -66,6 +66,8 @@ Public Class CajaPagosTests
         Ejecutar("DELETE FROM PRESTAMOVENTASDETALLE WHERE CODVENTA IN (SELECT CODVENTA FROM PRESTAMOVENTAS WHERE CODPROVEEDOR = 97001)")
         Ejecutar("DELETE FROM PRESTAMOVENTAS WHERE CODPROVEEDOR = 97001")
         Ejecutar("DELETE FROM PRESTAMOCAJAINGRESOCAB WHERE CODPROVEEDOR = 97001")
+        Ejecutar("DELETE FROM PRESTAMOCAJACAJERO WHERE CODCAJERO = 97")
+        Ejecutar("DELETE FROM PRESTAMOCAJERO WHERE CODCAJERO = 97")
     End Sub
 
     ' Runs a screen action, answering every message box it opens (Yes where asked) and
@@ -394,6 +396,15 @@ Public Class CajaPagosTests
         Assert.Equal(New Date(2026, 3, 15), CDate(dt.Rows(0)("FECHAMOVIMIENTO")))
     End Sub
 
+    ' Configuración → Cajero keeps the key in capitals; the sign-in takes it as the cashier typed it.
+    <Fact>
+    Public Sub CashierSignInTakesTheKeyInAnyCase()
+        Ejecutar("INSERT INTO PRESTAMOCAJERO (CODCAJERO, DNICAJERO, DESCAJERO, CLAVECAJERO, CODSUCURSAL, CODEMPRESA) VALUES (97, '97001', 'CAJERO S7', 'CLAVE1', 1, 1)")
+        Ejecutar("INSERT INTO PRESTAMOCAJACAJERO (CODCAJA, CODCAJERO, CODEMPRESA) VALUES (1, 97, 1)")
+        Using frm As New AccesoCajero
+            Assert.True(frm.Entrar("1", "97001", "clave1"))
+        End Using
+    End Sub
     <Fact>
     Public Sub CajeroPromptTakesOnlyDigitsAndReturnsTheValue()
         Using frm As New frmCajero("Cantidad de cuotas", "Descuento", Nothing)

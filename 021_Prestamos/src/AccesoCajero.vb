@@ -4,7 +4,7 @@ Namespace Prestamos
 ''' <summary>
 ''' The cashier's sign-in before the cash jobs: a cash box of the session's branch (NUMCAJA), a
 ''' cashier assigned to it (PRESTAMOCAJACAJERO, by DNICAJERO) and the cashier's password
-''' (CLAVECAJERO). On success it fills NumCaja, NumeroCaja, CodCobrador and DesCobrador, sets
+''' (CLAVECAJERO, without regard to case, as SQL Server's default collation compares it). On success it fills NumCaja, NumeroCaja, CodCobrador and DesCobrador, sets
 ''' Tag to True and closes; the menu reads Tag.
 ''' </summary>
 Public Class AccesoCajero
@@ -48,7 +48,7 @@ Public Class AccesoCajero
             bd.Cerrar(cn)
         End Try
         For Each fila As DataRow In dt.Rows
-            If Not IsDBNull(fila("CLAVECAJERO")) AndAlso RTrim(CStr(fila("CLAVECAJERO"))) = clave Then
+            If Not IsDBNull(fila("CLAVECAJERO")) AndAlso StrComp(RTrim(CStr(fila("CLAVECAJERO"))), clave, CompareMethod.Text) = 0 Then
                 NumCaja = CLng(fila("CODCAJA"))
                 NumeroCaja = CStr(fila("NUMCAJA"))
                 CodCobrador = CLng(fila("CODCAJERO"))

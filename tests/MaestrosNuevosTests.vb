@@ -204,6 +204,21 @@ Public Class MaestrosNuevosTests
         End Using
     End Sub
 
+    ' The concept's code, its account and its company are numbers: their boxes drop a letter typed
+    ' in them, as the description's box does not.
+    <Fact>
+    Public Sub ConceptoDeCajaTomaSoloCifrasEnSusCodigos()
+        Using f As Form = Abrir(New CajaConcepto)
+            Clic(f, "cmdNuevo")
+            For Each campo As String In {"TextBox1", "TextBox3", "TextBox4", "TextBox2"}
+                Dim letra As New KeyPressEventArgs("A"c), cifra As New KeyPressEventArgs("7"c)
+                Llamar(f, "Campo_KeyPress", C(f, campo), letra)
+                Llamar(f, "Campo_KeyPress", C(f, campo), cifra)
+                Assert.Equal({campo <> "TextBox2", False}, {letra.Handled, cifra.Handled})
+            Next
+        End Using
+    End Sub
+
     <Fact>
     Public Sub ProveedorSeMarcaEliminadoYSaleDeLaLista()
         Dim cuenta As Long = 800000 + CLng(numero) Mod 100000

@@ -411,9 +411,10 @@ Public Class CajaConcepto
         Return True
     End Function
 
-    ' Sólo pasan los caracteres de StringCadena; Enter lleva al campo siguiente.
+    ' Sólo pasan los caracteres de StringCadena, y en los códigos (numéricos) sólo cifras, StringCadena1;
+    ' Enter lleva al campo siguiente.
     Private Sub Campo_KeyPress(ByVal sender As Object, ByVal e As KeyPressEventArgs) Handles TextBox1.KeyPress, TextBox2.KeyPress, TextBox3.KeyPress, TextBox4.KeyPress
-        If e.KeyChar = "*"c AndAlso BuscarDependiente(CType(sender, Control)) OrElse InStr(StringCadena, e.KeyChar) = 0 Then
+        If e.KeyChar = "*"c AndAlso BuscarDependiente(CType(sender, Control)) OrElse InStr(If(sender Is TextBox2, StringCadena, StringCadena1), e.KeyChar) = 0 Then
             e.Handled = True
         ElseIf Asc(e.KeyChar) = 13 Then
             Me.SelectNextControl(CType(sender, Control), True, True, False, True)

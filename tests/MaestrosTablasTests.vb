@@ -294,6 +294,42 @@ Public Class MaestrosTablasTests
         End Using
     End Sub
 
+    ' Tipo de Forma de Cobro: a new one keeps the account picked and shows its marks again; left
+    ' without an account, Modificar asks for none and writes the marks back as they are.
+    <Fact>
+    Public Sub FormaDeCobroGuardaSuCuentaYSusMarcas()
+        Dim cuenta As String = "10101" & numero
+        Ejecutar("INSERT INTO PLANCUENTAS (CODPLANCUENTA, NUMPLANCUENTA, DESPLANCUENTA, ASENTABLE, CODEMPRESA) VALUES (@C, @N, 'CAJA CHICA', 1, 1)", "@C", CLng(numero), "@N", CLng(cuenta))
+        limpieza.Add("DELETE FROM PLANCUENTAS WHERE CAST(CODPLANCUENTA AS VARCHAR(50)) = @N")
+        limpieza.Add("DELETE FROM TIPOFORMACOBRO WHERE NUMFORCOBRO = @N")
+        Using f As Form = Abrir(New TipoFormaCobro)
+            Dim conta = CType(C(f, "TxtConta1"), TextConta.TxtConta)
+            Clic(f, "cmdNuevo")
+            Poner(f, "TextBox2", numero)
+            Poner(f, "TextBox3", "COBRO CON CUENTA")
+            conta.SetText(cuenta)
+            Validar(f, "TxtConta1")
+            CType(C(f, "CheckBox2"), CheckBox).Checked = True
+            CType(C(f, "CheckBox3"), CheckBox).Checked = True
+            Clic(f, "cmdGrabar")
+            Aviso("Registro guardado correctamente")
+            Assert.Equal(CDec(numero), CDec(Filas("SELECT CODPLANCUENTA FROM TIPOFORMACOBRO WHERE NUMFORCOBRO = @N", "@N", numero).Rows(0)(0)))
+            ' the new one is shown (the last of the list) with its marks
+            Assert.Equal(numero, C(f, "TextBox2").Text)
+            Assert.True(CType(C(f, "CheckBox2"), CheckBox).Checked And CType(C(f, "CheckBox3"), CheckBox).Checked)
+
+            Clic(f, "cmdModificar")
+            conta.Reset = True
+            Validar(f, "TxtConta1")
+            Assert.Equal(0, CInt(Val(conta.Tag)))
+            Clic(f, "cmdGrabar")
+            Aviso("Registro Modificado")
+            Dim fila As DataRow = Filas("SELECT CODPLANCUENTA, COBRANZAS, CAJA FROM TIPOFORMACOBRO WHERE NUMFORCOBRO = @N", "@N", numero).Rows(0)
+            Assert.True(IsDBNull(fila(0)))
+            Assert.Equal({1, 1}, {CInt(fila(1)), CInt(fila(2))})
+        End Using
+    End Sub
+
     ' A contract of an association; its monthly interest comes from the amount per million:
     ' (90000 - 83333) * 1200 / 1000000 / 12 = 0.6667.
     <Fact>

@@ -55,13 +55,14 @@ Public Class formaCobro
         End If
         Try
             sql = ""
-            sql = "INSERT INTO TIPOFORMACOBRO (CODFORCOBRO, NUMFORCOBRO, DESFORCOBRO,COBRANZAS,CAJA,CODUSUARIO, CODEMPRESA, PRIORIDAD, FECGRA) " & _
+            sql = "INSERT INTO TIPOFORMACOBRO (CODFORCOBRO, NUMFORCOBRO, DESFORCOBRO,COBRANZAS,CAJA,CODUSUARIO, CODEMPRESA, PRIORIDAD, FECGRA, CODPLANCUENTA) " & _
             " VALUES (" & codforcobro & ", @numforcobro, @desforcobro," & cobranzas & ", " & caja & ", " & usugra & _
-            ", " & codempresa & ", @prioridad, GETDATE ())"
+            ", " & codempresa & ", @prioridad, GETDATE (), @codplancuenta)"
             cmd.CommandText = sql
             cmd.Parameters.AddWithValue("@numforcobro", NUMForCobro)
             cmd.Parameters.AddWithValue("@desforcobro", DESForCobro)
             cmd.Parameters.AddWithValue("@prioridad", prioridad)
+            cmd.Parameters.AddWithValue("@codplancuenta", If(codplancuenta = "NULL", CObj(DBNull.Value), codplancuenta))
             cmd.ExecuteNonQuery()
             cmd.Parameters.Clear()
             ' The parameters were cleared because the audit call reuses this command and its

@@ -47,13 +47,14 @@ Namespace TextConta
 
         ''' <summary>
         ''' Las cifras del código. Escrito con puntos, cada nivel se completa con ceros a la
-        ''' izquierda ("1.1.1" da "10101"). "" si el texto no cabe en la máscara o tiene otra cosa
-        ''' que cifras y puntos. Asignarla es lo mismo que SetText.
+        ''' izquierda ("1.1.1" da "10101"). "0", "sin cuenta" para los formularios, si la caja está
+        ''' vacía; "" si el texto no cabe en la máscara o tiene otra cosa que cifras y puntos.
+        ''' Asignarla es lo mismo que SetText.
         ''' </summary>
         Public Property Cuenta() As String
             Get
                 Dim texto As String = Text.Trim
-                If texto = "" Then Return ""
+                If texto = "" Then Return "0"
                 Dim anchos As List(Of Integer) = Niveles()
                 Dim partes() As String = texto.Split("."c)
                 For Each p As String In partes
@@ -104,7 +105,7 @@ Namespace TextConta
         ''' <summary>Al dejar la caja, un código que cabe en la máscara queda escrito con sus puntos.</summary>
         Protected Overrides Sub OnValidated(ByVal e As EventArgs)
             Dim cifras As String = Cuenta
-            If cifras <> "" Then SetText(cifras)
+            If cifras <> "" And Text.Trim <> "" Then SetText(cifras)
             MyBase.OnValidated(e)
         End Sub
 

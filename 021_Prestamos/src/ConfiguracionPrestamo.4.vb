@@ -196,7 +196,7 @@ Partial Public Class ConfiguracionPrestamo
             ok = ConfigPrestamo.Modificar(Val(Me.Tag), TxtMoneda1.TxtMonedaBase, TextBox1.Text, Val(TxtConta1.Tag), Val(TxtConta5.Tag), Val(TxtConta2.Tag), Val(TxtConta3.Tag), _
                 Val(TxtConta4.Tag), Val(TxtConta6.Tag), Val(TxtConta7.Tag), Val(TextBox2.Tag), Val(TxtConta8.Tag), UsuCodigo, EmpCodigo, TxtMoneda2.TxtMonedaBase, _
                 Val(TextBox3.Tag), Val(TextBox5.Tag), Val(TextBox6.Tag), Val(TextBox7.Tag), Val(TextBox8.Tag), Val(TextBox9.Tag), Val(TextBox4.Tag), _
-                If(Fecha1.FechaCadena = "", "NULL", Fecha1.FechaCadena), Val(TextBox10.Tag))
+                Fecha1.FechaCadena, Val(TextBox10.Tag))
             Mensaje(If(ok, "Registro Modificado", "Registro No se Modifico"))
         End If
         If Not ok Then Exit Sub
@@ -322,6 +322,46 @@ Partial Public Class ConfiguracionPrestamo
 
     Private Sub TxtConta6_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles TxtConta6.Validated
         ValidarCuenta(TxtConta6, Label16)
+    End Sub
+
+    Private Sub TxtConta7_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles TxtConta7.Validated
+        ValidarCuenta(TxtConta7, Label18)
+    End Sub
+
+    Private Sub TxtConta8_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles TxtConta8.Validated
+        ValidarCuenta(TxtConta8, Label22)
+    End Sub
+
+    ''' <summary>
+    ''' Un comprobante o concepto tecleado se busca por su número, como Concepto Seguro (TextBox4),
+    ''' Gastos Adm. (TextBox9) y Comprobante Recibo (TextBox10): su código va al Tag, que Grabar guarda.
+    ''' </summary>
+    Private Sub TextBox3_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox3.Validated
+        Mensaje(funcion.validacion_codigo_tabla_dependiente(cmdGrabar, TextBox3, Label25, "CODCOMPROBANTE", "TIPOCOMPROBANTE", "DESCOMPROBANTE", "NUMTIPOCOMPRO", EmpCodigo))
+    End Sub
+
+    Private Sub ValidarConcepto(ByVal concepto As TextBox, ByVal etiqueta As Label)
+        Mensaje(funcion.validacion_codigo_tabla_dependiente(cmdGrabar, concepto, etiqueta, "CODCONCEPTO", "PRESTAMOCAJACONCEPTO", "DESCONCEPTO", "NUMCONCEPTO", EmpCodigo))
+    End Sub
+
+    Private Sub TextBox2_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox2.Validated
+        ValidarConcepto(TextBox2, Label20)
+    End Sub
+
+    Private Sub TextBox5_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox5.Validated
+        ValidarConcepto(TextBox5, Label29)
+    End Sub
+
+    Private Sub TextBox6_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox6.Validated
+        ValidarConcepto(TextBox6, Label31)
+    End Sub
+
+    Private Sub TextBox7_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox7.Validated
+        ValidarConcepto(TextBox7, Label33)
+    End Sub
+
+    Private Sub TextBox8_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox8.Validated
+        ValidarConcepto(TextBox8, Label35)
     End Sub
 
 End Class

@@ -272,4 +272,19 @@ Public Class PlanillaTests
         End Using
     End Sub
 
+    ' Procesos → Autorización de Préstamos Personales: the menu grants the sheet's Grabar, which
+    ' stays disabled until Nuevo.
+    <Fact>
+    Public Sub ElMenuAbreLaPlanillaSinGrabar()
+        Principal.NumSistemas = "1"
+        Using mdi As New MDIPrestamos
+            mdi.Show()
+            Llamar(mdi, "MenuItem177_Click", Nothing, EventArgs.Empty)
+            Dim frm = mdi.MdiChildren.OfType(Of Planilla)().Single()
+            Assert.False(Ctl(frm, "cmdGrabar").Enabled)
+            Clic(frm, "cmdNuevo")
+            Assert.True(Ctl(frm, "cmdGrabar").Enabled)
+        End Using
+    End Sub
+
 End Class

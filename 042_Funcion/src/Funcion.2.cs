@@ -375,11 +375,14 @@ namespace Funcion
 			return fila != null;
 		}
 
-		/// <summary>Enables a report screen's button (show, print, save) by the user's [PRINT] flag; false with no permission row.</summary>
+		/// <summary>
+		/// Disables a report screen's button (show, print, save) when the user lacks the [PRINT] flag;
+		/// with it the button keeps the state its screen gave it. False with no permission row.
+		/// </summary>
 		public bool Otorgarpermisos_reportes(object modulo, object sistema, object usuario, string modulos, string usuarios, string sistemas, string moduloUsuario, Control boton, object empresa)
 		{
 			DataRow fila = Permisos(modulo, sistema, usuario, modulos, usuarios, sistemas, moduloUsuario, empresa);
-			Habilitar(boton, Marca(fila, "IMPRIMIR"));
+			if (!Marca(fila, "IMPRIMIR")) Habilitar(boton, false);
 			return fila != null;
 		}
 

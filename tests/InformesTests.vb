@@ -180,6 +180,17 @@ Public Class InformesTests
         End Try
     End Sub
 
+    ' Equifax Movimientos opens with "Desde" blank: Cargar takes the loans delivered up to "Hasta".
+    <Fact>
+    Public Sub EquifaxMovimientosLoadsFromABlankStart()
+        Using frm As New EquifaxActualizaciones
+            frm.Show()
+            frm.Controls.Find("Fecha2", True)(0).Text = "31/05/2031"
+            Dim avisos = ConAvisos(Sub() CType(frm.Controls.Find("Button1", True)(0), Button).PerformClick())
+            Assert.Single(avisos, Function(t) t.StartsWith("Se ha cargado"))
+        End Using
+    End Sub
+
     ' Cargar with the dates, then Exportar to the folder.
     Private Shared Sub Exportar(ByVal frm As Form, ByVal desde As String, ByVal hasta As String, ByVal carpeta As String)
         frm.Show()

@@ -32,8 +32,8 @@ Public Class Equifax
         ser.Abrir(sqlc)
         Try
             Using cmd As New SqlCommand(sql, sqlc)
-                cmd.Parameters.Add("@DESDE", SqlDbType.DateTime).Value = Dia(desde)
-                cmd.Parameters.Add("@HASTA", SqlDbType.DateTime).Value = Dia(hasta).AddDays(1)
+                cmd.Parameters.Add("@DESDE", SqlDbType.DateTime).Value = Dia(desde, New Date(1900, 1, 1))
+                cmd.Parameters.Add("@HASTA", SqlDbType.DateTime).Value = Dia(hasta, Date.Today).AddDays(1)
                 Using da As New SqlDataAdapter(cmd)
                     da.Fill(dt)
                 End Using
@@ -44,7 +44,10 @@ Public Class Equifax
         Return dt
     End Function
 
-    Private Shared Function Dia(ByVal fecha As String) As Date
+    ' A bound left blank (Movimientos opens with "Desde" empty) is the date the screens take for it:
+    ' 01/01/1900, a date box's own, from; today, the one Movimientos puts back in "Hasta", to.
+    Private Shared Function Dia(ByVal fecha As String, ByVal vacia As Date) As Date
+        If fecha.Trim = "" Then Return vacia
         Return Date.ParseExact(fecha.Trim, New String() {"dd/MM/yyyy", "d/M/yyyy"}, CultureInfo.InvariantCulture, DateTimeStyles.None)
     End Function
 End Class

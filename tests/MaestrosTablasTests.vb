@@ -197,6 +197,11 @@ Public Class MaestrosTablasTests
         Ejecutar("INSERT INTO PLANCUENTAS (CODPLANCUENTA, NUMPLANCUENTA, DESPLANCUENTA, ASENTABLE, CODEMPRESA) VALUES (@C, @N, 'INTERESES A VENCER', 1, 2)", "@C", CLng(numero), "@N", CLng(cuenta))
         limpieza.Add("DELETE FROM PLANCUENTAS WHERE CAST(CODPLANCUENTA AS VARCHAR(50)) = @N")
         limpieza.Add("DELETE FROM PRESTAMOCONFIGURACION WHERE CODEMPRESA = 2")
+        ' a concept and a voucher of company 2, typed by their numbers
+        Ejecutar("INSERT INTO PRESTAMOCAJACONCEPTO (CODCONCEPTO, NUMCONCEPTO, DESCONCEPTO, CODEMPRESA) VALUES (@C, @C, 'CAPITAL DE PRUEBA', 2)", "@C", CLng(numero))
+        Ejecutar("INSERT INTO TIPOCOMPROBANTE (CODCOMPROBANTE, NUMTIPOCOMPRO, DESCOMPROBANTE, CODEMPRESA) VALUES (@C, @N, 'FACTURA DE PRUEBA', 2)", "@C", CLng(numero), "@N", numero)
+        limpieza.Add("DELETE FROM PRESTAMOCAJACONCEPTO WHERE CAST(CODCONCEPTO AS VARCHAR(50)) = @N")
+        limpieza.Add("DELETE FROM TIPOCOMPROBANTE WHERE NUMTIPOCOMPRO = @N")
         Using f As Form = Abrir(New ConfiguracionPrestamo)
             Clic(f, "cmdNuevo")
             CType(C(f, "TxtMoneda1"), TxtMoneda.TxtMoneda).TextoSQL(3.5)
@@ -204,21 +209,30 @@ Public Class MaestrosTablasTests
             CType(C(f, "TxtConta1"), TextConta.TxtConta).SetText(cuenta)
             Validar(f, "TxtConta1")
             Assert.Equal("INTERESES A VENCER", C(f, "Label6").Text.Trim)
+            CType(C(f, "TxtConta8"), TextConta.TxtConta).SetText(cuenta)
+            Validar(f, "TxtConta8")
+            Poner(f, "TextBox5", numero)
+            Validar(f, "TextBox5")
+            Poner(f, "TextBox3", numero)
+            Validar(f, "TextBox3")
             Poner(f, "Fecha1", "31/01/2025")
             Clic(f, "cmdGrabar")
             Aviso("Registro guardado correctamente")
-            Dim fila As DataRow = Filas("SELECT CODPARAMETRO, INTERESMORATORIO, DIASDEGRACIA, CTAINTERESAVENCER, ULTIMOPAGO FROM PRESTAMOCONFIGURACION WHERE CODEMPRESA = 2").Rows(0)
+            Dim fila As DataRow = Filas("SELECT CODPARAMETRO, INTERESMORATORIO, DIASDEGRACIA, CTAINTERESAVENCER, ULTIMOPAGO, CTACAJA, CONCEPTOCAPITAL, COMPROBANTEFACTURA FROM PRESTAMOCONFIGURACION WHERE CODEMPRESA = 2").Rows(0)
             Assert.Equal(3.5D, CDec(fila("INTERESMORATORIO")))
             Assert.Equal(5, CInt(fila("DIASDEGRACIA")))
             Assert.Equal(CLng(numero), CLng(fila("CTAINTERESAVENCER")))
             Assert.Equal(New Date(2025, 1, 31), CDate(fila("ULTIMOPAGO")))
+            Assert.Equal({CLng(numero), CLng(numero), CLng(numero)}, {CLng(fila("CTACAJA")), CLng(fila("CONCEPTOCAPITAL")), CLng(fila("COMPROBANTEFACTURA"))})
             ' the saved settings are shown again, the account with its description
             Assert.Equal(CLng(fila("CODPARAMETRO")), CLng(Val(f.Tag)))
             Assert.Equal("5", C(f, "TextBox1").Text.Trim)
             Assert.Equal("INTERESES A VENCER", C(f, "Label6").Text.Trim)
 
+            ' modified without a last-payment date
             Clic(f, "cmdModificar")
             Poner(f, "TextBox1", "10")
+            Poner(f, "Fecha1", "")
             Clic(f, "cmdGrabar")
             Aviso("Registro Modificado")
             Assert.Equal(10, Contar("SELECT DIASDEGRACIA FROM PRESTAMOCONFIGURACION WHERE CODPARAMETRO = @C", "@C", fila("CODPARAMETRO")))
@@ -291,6 +305,42 @@ Public Class MaestrosTablasTests
         Using f As Form = Abrir(New TipoFormaCobro)
             Ciclo(f, "TIPOFORMACOBRO", "CODFORCOBRO", "NUMFORCOBRO", "TextBox2", "TextBox3", "DESFORCOBRO",
                   Sub() Poner(f, "TextBox3", "COBRO DE PRUEBA"), "Registro Modificado", "cmdBuscarCodigo")
+        End Using
+    End Sub
+
+    ' Tipo de Forma de Cobro: a new one keeps the account picked and shows its marks again; left
+    ' without an account, Modificar asks for none and writes the marks back as they are.
+    <Fact>
+    Public Sub FormaDeCobroGuardaSuCuentaYSusMarcas()
+        Dim cuenta As String = "10101" & numero
+        Ejecutar("INSERT INTO PLANCUENTAS (CODPLANCUENTA, NUMPLANCUENTA, DESPLANCUENTA, ASENTABLE, CODEMPRESA) VALUES (@C, @N, 'CAJA CHICA', 1, 1)", "@C", CLng(numero), "@N", CLng(cuenta))
+        limpieza.Add("DELETE FROM PLANCUENTAS WHERE CAST(CODPLANCUENTA AS VARCHAR(50)) = @N")
+        limpieza.Add("DELETE FROM TIPOFORMACOBRO WHERE NUMFORCOBRO = @N")
+        Using f As Form = Abrir(New TipoFormaCobro)
+            Dim conta = CType(C(f, "TxtConta1"), TextConta.TxtConta)
+            Clic(f, "cmdNuevo")
+            Poner(f, "TextBox2", numero)
+            Poner(f, "TextBox3", "COBRO CON CUENTA")
+            conta.SetText(cuenta)
+            Validar(f, "TxtConta1")
+            CType(C(f, "CheckBox2"), CheckBox).Checked = True
+            CType(C(f, "CheckBox3"), CheckBox).Checked = True
+            Clic(f, "cmdGrabar")
+            Aviso("Registro guardado correctamente")
+            Assert.Equal(CDec(numero), CDec(Filas("SELECT CODPLANCUENTA FROM TIPOFORMACOBRO WHERE NUMFORCOBRO = @N", "@N", numero).Rows(0)(0)))
+            ' the new one is shown (the last of the list) with its marks
+            Assert.Equal(numero, C(f, "TextBox2").Text)
+            Assert.True(CType(C(f, "CheckBox2"), CheckBox).Checked And CType(C(f, "CheckBox3"), CheckBox).Checked)
+
+            Clic(f, "cmdModificar")
+            conta.Reset = True
+            Validar(f, "TxtConta1")
+            Assert.Equal(0, CInt(Val(conta.Tag)))
+            Clic(f, "cmdGrabar")
+            Aviso("Registro Modificado")
+            Dim fila As DataRow = Filas("SELECT CODPLANCUENTA, COBRANZAS, CAJA FROM TIPOFORMACOBRO WHERE NUMFORCOBRO = @N", "@N", numero).Rows(0)
+            Assert.True(IsDBNull(fila(0)))
+            Assert.Equal({1, 1}, {CInt(fila(1)), CInt(fila(2))})
         End Using
     End Sub
 

@@ -1,6 +1,7 @@
 #!/usr/bin/env bash
 # Starts or stops what the program needs besides itself: PostgreSQL 15 and the SQL Server stand-in
-# (stubs/SqlServer), with the database `prestamos` loaded from db/ through the stand-in.
+# (stubs/SqlServer), with the database `prestamos` loaded from db/ through the stand-in, and the
+# station's printer: CUPS with the PDF printer of cups-pdf as the default queue PDF.
 #   scripts/services.sh start   installs/starts what is missing, remembers what it started
 #   scripts/services.sh stop    stops only what start started
 set -euo pipefail
@@ -14,6 +15,7 @@ db=$(sed -nE 's/.*Database=([^;"]+).*/\1/p' "$stub/settings.json")
 
 pg() { runuser -u postgres -- psql -X -q -tA -d "${2:-postgres}" -c "$1"; }
 listening() { (exec 3<>"/dev/tcp/127.0.0.1/$1") 2>/dev/null; }
+cups() { LC_ALL=C lpstat -r 2>/dev/null | grep -qx 'scheduler is running'; }
 
 start() {
   if ! command -v pg_ctlcluster >/dev/null || [ ! -d /usr/lib/postgresql/15 ]; then
@@ -49,16 +51,35 @@ start() {
       if [ -f "$f" ]; then dotnet "$dll" --load "$f"; fi
     done
   fi
+
+  local need=()
+  for pkg in cups printer-driver-cups-pdf; do dpkg -s "$pkg" >/dev/null 2>&1 || need+=("$pkg"); done
+  if [ ${#need[@]} -gt 0 ]; then
+    apt-get update -qq
+    DEBIAN_FRONTEND=noninteractive apt-get install -y -qq "${need[@]}" >/dev/null
+  fi
+  if ! cups; then
+    nohup cupsd -f >/dev/null 2>&1 </dev/null &
+    echo "cupsd $!" >>"$state"
+    for _ in $(seq 1 40); do cups && break; sleep 0.25; done
+  fi
+  # What the queue prints lands as a PDF in ~/PDF of the user who printed (Out of /etc/cups/cups-pdf.conf).
+  if ! lpstat -v PDF >/dev/null 2>&1; then
+    lpadmin -p PDF -E -v cups-pdf:/ -P /usr/share/ppd/cups-pdf/CUPS-PDF_opt.ppd 2>/dev/null
+    lpadmin -d PDF
+  fi
 }
 
 stop() {
   [ -f "$state" ] || return 0
   local pid
-  pid=$(sed -n 's/^standin //p' "$state")
-  if [ -n "$pid" ] && kill -0 "$pid" 2>/dev/null; then
-    kill "$pid"
-    for _ in $(seq 1 20); do kill -0 "$pid" 2>/dev/null || break; sleep 0.25; done
-  fi
+  for name in standin cupsd; do
+    pid=$(sed -n "s/^$name //p" "$state")
+    if [ -n "$pid" ] && kill -0 "$pid" 2>/dev/null; then
+      kill "$pid"
+      for _ in $(seq 1 20); do kill -0 "$pid" 2>/dev/null || break; sleep 0.25; done
+    fi
+  done
   if grep -qx postgresql "$state"; then pg_ctlcluster 15 main stop || true; fi
   rm -f "$state"
 }

@@ -191,7 +191,7 @@ Public Class CajaAsoTests
         End Using
     End Sub
 
-    ' The invoice goes to the printer of the station's DETPC row (none is installed here, so the
+    ' The invoice goes to the printer of the station's DETPC row (ASOPRN, not installed, so the
     ' report stand-in refuses it by that name), with the receipt's data.
     <Fact>
     Public Sub ImprimirMandaLaFacturaALaImpresoraDeLaEstacion()
@@ -387,7 +387,7 @@ Public Class CajaAsoTests
         Return Filas("SELECT SALDOCUOTA FROM ORDENUTILIZADADET WHERE NROORDEN = 97301 ORDER BY CUOTA").Rows.Cast(Of DataRow)().Select(Function(f) CDec(f(0))).ToArray()
     End Function
     ' Paying out a member's loan keeps its administrative costs, invoiced at the station; the
-    ' payout shown prints that invoice on the station's invoice printer (none is installed here,
+    ' payout shown prints that invoice on the station's invoice printer (ASOPRN, not installed,
     ' so the report stand-in refuses it by that name).
     <Fact>
     Public Sub EgresoDeUnPrestamoFacturaLosGastosYLosImprime()

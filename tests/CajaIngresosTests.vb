@@ -169,35 +169,25 @@ Public Class CajaIngresosTests
     Public Sub ImpresionPagosListaLaFacturaYLaMandaALaImpresoraDeLaEstacion()
         GrabarCuotaSocial()
         Dim cod As Object = Filas("SELECT CODINGRESO FROM PRESTAMOCAJAINGRESOCAB WHERE CODCLIENTE = 96002").Rows(0)(0)
-        Ejecutar("UPDATE DETPC SET IMPRESORA = 'S6PRN' WHERE IP = '127.0.0.1' AND CODCOMPROBANTE = 6")
-        Try
-            Using frm As New ImpresionPagos
-                Responder(Sub() frm.Show())
-                CType(Ctl(frm, "Asociacion"), RadioButton).Checked = True
-                For Each campo In {"TextBox1", "TextBox2"}
-                    Ctl(frm, campo).Tag = cod : Ctl(frm, campo).Text = "71"
-                Next
-                Responder(Sub() CType(Ctl(frm, "cmdmostrar1"), Button).PerformClick())
-                Dim dt = CType(CType(Ctl(frm, "dgDetalle"), DataGrid).DataSource, DataTable)
-                ' One line per invoice line, all of this receipt.
-                Assert.NotEmpty(dt.Rows)
-                Assert.All(dt.Rows.Cast(Of DataRow)(), Sub(f) Assert.Equal(CStr(cod), CStr(f("CODINGRESO"))))
-                ' No printer is installed here: the report stand-in refuses the job by name.
-                Dim ex As Exception = Nothing
-                Dim avisos = Responder(Sub()
-                                           Try
-                                               Llamar(frm, "cmdMostrar_Click", Nothing, EventArgs.Empty)
-                                           Catch e As TargetInvocationException
-                                               ex = e.InnerException
-                                           End Try
-                                       End Sub)
-                Console.Error.WriteLine("IMPRIMIR: " & String.Join(" | ", avisos))
-                Assert.Empty(avisos)
-                Assert.Contains("no se imprimió", ex.Message)
-            End Using
-        Finally
-            Ejecutar("UPDATE DETPC SET IMPRESORA = '' WHERE IP = '127.0.0.1' AND CODCOMPROBANTE = 6")
-        End Try
+        Using frm As New ImpresionPagos
+            Responder(Sub() frm.Show())
+            CType(Ctl(frm, "Asociacion"), RadioButton).Checked = True
+            For Each campo In {"TextBox1", "TextBox2"}
+                Ctl(frm, campo).Tag = cod : Ctl(frm, campo).Text = "71"
+            Next
+            Responder(Sub() CType(Ctl(frm, "cmdmostrar1"), Button).PerformClick())
+            Dim dt = CType(CType(Ctl(frm, "dgDetalle"), DataGrid).DataSource, DataTable)
+            ' One line per invoice line, all of this receipt.
+            Assert.NotEmpty(dt.Rows)
+            Assert.All(dt.Rows.Cast(Of DataRow)(), Sub(f) Assert.Equal(CStr(cod), CStr(f("CODINGRESO"))))
+            ' The invoice again on the station's printer: its client and amount.
+            Dim avisos As List(Of String) = Nothing
+            Dim pdf = Impresos(Sub() avisos = Responder(Sub() Llamar(frm, "cmdMostrar_Click", Nothing, EventArgs.Empty)), 1)
+            Assert.Empty(avisos)
+            Assert.Single(pdf)
+            Assert.Contains("CAJA S6 LUIS", pdf(0))
+            Assert.Contains("30.000", pdf(0))
+        End Using
     End Sub
     ' A loan of client 96001: three instalments of 100.000 capital and 10.000 interest, due from 10/02/2026.
     Private Shared Sub CrearPrestamo()
@@ -599,34 +589,34 @@ Public Class CajaIngresosTests
     Public Sub ImprimirIngresoMandaLaFacturaALaImpresoraDeLaEstacion()
         CrearPrestamo()
         CobrarPrestamo("10/03/2026", Sub(d) Escribir(d, "TextBox4", "2"))
-        Ejecutar("UPDATE DETPC SET IMPRESORA = 'S6PRN' WHERE IP = '127.0.0.1' AND CODCOMPROBANTE = 6")
-        Try
-            Using frm As New Ingreso
-                Responder(Sub() frm.Show())
-                BuscarIngreso(frm, Filas("SELECT CODINGRESO FROM PRESTAMOCAJAINGRESOCAB WHERE CODCLIENTE = 96001").Rows(0)(0))
-                ' No printer is installed here: the report stand-in refuses the job.
-                Dim ex As Exception = Nothing
-                Dim avisos = Responder(Sub()
-                                           Try
-                                               CType(Ctl(frm, "cmdImprimir"), Button).PerformClick()
-                                           Catch e As InvalidOperationException
-                                               ex = e
-                                           End Try
-                                       End Sub)
-                Assert.Equal({"¿Desea imprimir la Factura?"}, avisos.ToArray())
-                Assert.Contains("no se imprimió", ex.Message)
-                Assert.Equal("S6PRN", Principal.reporte.PrintOptions.PrinterName)
-                Assert.Equal("96101", Ctl(frm, "TextBox1").Text)
-                ' The invoice of the receipt: its client, and the interest it collected.
-                Dim datos = CType(Principal.reporte.GetType().GetProperty("Datos", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Principal.reporte), DataSet)
-                Assert.Equal("CAJA S6 LUIS", CStr(datos.Tables("Cabecera").Rows(0)("Campo6")))
-                Dim linea As DataRow = datos.Tables("Detalle").Rows(0)
-                Assert.StartsWith("96001 CUOTA 1 - 2", CStr(linea("Campo2")))
-                Assert.Equal(59000D, CDec(linea("Numero2")))
-            End Using
-        Finally
-            Ejecutar("UPDATE DETPC SET IMPRESORA = '' WHERE IP = '127.0.0.1' AND CODCOMPROBANTE = 6")
-        End Try
+        Using frm As New Ingreso
+            Responder(Sub() frm.Show())
+            BuscarIngreso(frm, Filas("SELECT CODINGRESO FROM PRESTAMOCAJAINGRESOCAB WHERE CODCLIENTE = 96001").Rows(0)(0))
+            Dim avisos As List(Of String) = Nothing
+            Dim pdf = Impresos(Sub() avisos = Responder(Sub() CType(Ctl(frm, "cmdImprimir"), Button).PerformClick()), 1)
+            Assert.Equal({"¿Desea imprimir la Factura?"}, avisos.ToArray())
+            Assert.Equal("PDF", Principal.reporte.PrintOptions.PrinterName)
+            Assert.Equal("96101", Ctl(frm, "TextBox1").Text)
+            ' The invoice of the receipt on paper: its client, and the interest it collected.
+            Assert.Single(pdf)
+            Assert.Contains("CAJA S6 LUIS", pdf(0))
+            Assert.Contains("96001 CUOTA 1 - 2", pdf(0))
+            Assert.Contains("59.000", pdf(0))
+        End Using
+        ' Impresión de Pagos finds it among the cash desk's invoices and prints it again.
+        Dim cod As Object = Filas("SELECT CODINGRESO FROM PRESTAMOCAJAINGRESOCAB WHERE CODCLIENTE = 96001").Rows(0)(0)
+        Using frm As New ImpresionPagos
+            Responder(Sub() frm.Show())
+            CType(Ctl(frm, "Caja"), RadioButton).Checked = True
+            For Each campo In {"TextBox1", "TextBox2"}
+                Ctl(frm, campo).Tag = cod : Ctl(frm, campo).Text = "96101"
+            Next
+            Responder(Sub() CType(Ctl(frm, "cmdmostrar1"), Button).PerformClick())
+            Dim pdf = Impresos(Sub() Responder(Sub() Llamar(frm, "cmdMostrar_Click", Nothing, EventArgs.Empty)), 1)
+            Assert.Single(pdf)
+            Assert.Contains("CAJA S6 LUIS", pdf(0))
+            Assert.Contains("59.000", pdf(0))
+        End Using
     End Sub
 
     <Fact>

@@ -342,7 +342,8 @@ Public Class CajaPagosTests
             ' Only the client with a contribution due gets a line, on the first receipt number.
             Assert.Equal({"97001 APORTE 1001 7001"}, dt.Rows.Cast(Of DataRow)().Select(Function(r) String.Format("{0} {1} {2:0} {3}", r("SOCIO"), r("DESCRIPCION"), CDec(r("IMPORTE")), r("NRORECIBO"))).ToArray())
             Ctl(frm, "Label19").Tag = 1 : Ctl(frm, "Label20").Tag = 1
-            avisos = Responder(Sub() CType(Ctl(frm, "btnGrabarImprimir"), Button).PerformClick(), DialogResult.Yes)
+            ' Its receipt goes to the station's printer.
+            Impresos(Sub() avisos = Responder(Sub() CType(Ctl(frm, "btnGrabarImprimir"), Button).PerformClick(), DialogResult.Yes), 1)
             Assert.Contains(avisos, Function(t) t.StartsWith("Registro Gener"))
         End Using
         Dim recibo = Filas("SELECT NUMINGRESO, IMPORTE FROM PRESTAMOCAJAINGRESOCAB WHERE CODCLIENTE = 97001 AND CODCOMPROBANTE = 1")

@@ -153,7 +153,7 @@ Public Class CancelacionesTests
                 Assert.Equal("91101", Ctl(frm, "TextBox4").Text)
                 Assert.Equal(1320000D, Importe(frm, "TxtMoneda3"))
 
-                ' The invoice goes to the printer of the workstation's invoice voucher (none is installed here).
+                ' The invoice goes to the printer of the workstation's invoice voucher (not installed: refused).
                 Principal.reporte = Nothing
                 Dim impresion = Assert.Throws(Of InvalidOperationException)(Sub() Clic(frm, "cmdImprimir"))
                 Assert.Contains("impFacturaCaja", impresion.Message)

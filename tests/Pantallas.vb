@@ -67,6 +67,33 @@ Friend Module Pantallas
         Return padre.Controls.OfType(Of DataGridView)().Concat(padre.Controls.Cast(Of Control)().SelectMany(Function(c) Grillas(c)))
     End Function
 
+    ' Runs a print action and gives the text (pdftotext) of each PDF that the station's printer, cups-pdf's
+    ' queue PDF, wrote for it in ~/PDF, in the order of the jobs; the files are removed once read.
+    Friend Function Impresos(ByVal accion As Action, ByVal cuantos As Integer) As String()
+        Dim carpeta = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF")
+        Dim archivos = Function() If(IO.Directory.Exists(carpeta), IO.Directory.GetFiles(carpeta, "*.pdf"), New String() {})
+        Dim antes = archivos()
+        accion()
+        Dim textos As New List(Of String)
+        For intento = 1 To 120
+            Dim nuevos = archivos().Except(antes).OrderBy(Function(f) CInt(Text.RegularExpressions.Regex.Match(f, "job_(\d+)").Groups(1).Value)).ToArray()
+            textos.Clear()
+            For Each pdf In nuevos
+                Using p = Diagnostics.Process.Start(New Diagnostics.ProcessStartInfo("pdftotext", "-layout """ & pdf & """ -") With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True})
+                    Dim texto = p.StandardOutput.ReadToEnd()
+                    p.WaitForExit()
+                    If p.ExitCode = 0 AndAlso texto.Trim <> "" Then textos.Add(texto)
+                End Using
+            Next
+            If textos.Count >= cuantos Then
+                For Each pdf In nuevos : IO.File.Delete(pdf) : Next
+                Exit For
+            End If
+            Threading.Thread.Sleep(250)
+        Next
+        Return textos.ToArray()
+    End Function
+
     ' The values of a column of the report's detail ("" when no row has one, the viewer hides it).
     Friend Function Columna(ByVal detalle As DataGridView, ByVal campo As String) As String()
         Dim col = detalle.Columns.Cast(Of DataGridViewColumn)().FirstOrDefault(Function(c) c.HeaderText = campo)

@@ -54,12 +54,16 @@ namespace CrystalDecisions.CrystalReports.Engine
             documento.PrinterSettings.Copies = (short)Math.Max(1, nCopies);
             documento.PrinterSettings.Collate = collated;
 
-            List<string> lineas = Lineas();
+            List<string> lineas = null;
             int siguiente = 0, pagina = 1;
             using (var letra = new Font(FontFamily.GenericMonospace, 8f))
             {
                 documento.PrintPage += (s, e) =>
                 {
+                    // Mono's printing surface takes the page's hundredths of an inch for points: scaled back,
+                    // the lines keep within the margins, and the report's columns within the line's width.
+                    if (Type.GetType("Mono.Runtime") != null) e.Graphics.ScaleTransform(0.72f, 0.72f);
+                    if (lineas == null) lineas = Lineas((int)(e.MarginBounds.Width * 100 / e.Graphics.MeasureString(new string('0', 100), letra).Width));
                     int porPagina = Math.Max(1, (int)(e.MarginBounds.Height / letra.GetHeight(e.Graphics)));
                     for (; pagina < startPageN; pagina++) siguiente += porPagina;
                     float y = e.MarginBounds.Top;
@@ -75,8 +79,9 @@ namespace CrystalDecisions.CrystalReports.Engine
             }
         }
 
-        /// <summary>The report as text: each table with its name, the columns that hold data and its rows.</summary>
-        internal List<string> Lineas()
+        /// <summary>The report as text: each table with its name, the columns that hold data and its rows. Columns
+        /// beyond a line's width (in characters) go on below in a band of their own, so none falls off the paper.</summary>
+        internal List<string> Lineas(int ancho)
         {
             var lineas = new List<string> { Titulo, "" };
             foreach (DataTable tabla in datos.Tables)
@@ -86,9 +91,16 @@ namespace CrystalDecisions.CrystalReports.Engine
                     .Select(f => Texto(f[c]).Length).DefaultIfEmpty(0).Max())).ToList();
                 lineas.Add(tabla.TableName);
                 for (int i = 0; i < columnas.Count; i++) anchos[i] = Math.Max(anchos[i], Math.Min(30, columnas[i].ColumnName.Length));
-                lineas.Add(Fila(columnas.Select(c => c.ColumnName), anchos));
-                foreach (DataRow fila in tabla.Rows) lineas.Add(Fila(columnas.Select(c => Texto(fila[c])), anchos));
-                lineas.Add("");
+                for (int desde = 0, hasta; desde < columnas.Count; desde = hasta)
+                {
+                    int usado = anchos[desde];
+                    for (hasta = desde + 1; hasta < columnas.Count && usado + 2 + anchos[hasta] <= ancho; hasta++) usado += 2 + anchos[hasta];
+                    List<DataColumn> banda = columnas.GetRange(desde, hasta - desde);
+                    List<int> anchosBanda = anchos.GetRange(desde, hasta - desde);
+                    lineas.Add(Fila(banda.Select(c => c.ColumnName), anchosBanda));
+                    foreach (DataRow fila in tabla.Rows) lineas.Add(Fila(banda.Select(c => Texto(fila[c])), anchosBanda));
+                    lineas.Add("");
+                }
             }
             return lineas;
         }

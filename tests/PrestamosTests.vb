@@ -488,7 +488,9 @@ Public Class PrestamosTests
                       End Sub)
             Assert.Equal(12, CType(Campo(frm, "dtDetalle"), DataTable).Rows.Count)
             Ctl(frm, "TextBox2").Text = "GERENTE"
-            Dim avisos = Clic(frm, "cmdGrabar")
+            ' Saved, its invoice goes to the station's printer.
+            Dim avisos As List(Of String) = Nothing
+            Impresos(Sub() avisos = Clic(frm, "cmdGrabar"), 1)
             Assert.Contains("Registro guardado correctamente", avisos)
         End Using
         Dim cancelacion = Filas("SELECT CODCANCELACION, CAPITALCANCELADO FROM PRESTAMOCANCELACION WHERE CODCLIENTE = 95001")

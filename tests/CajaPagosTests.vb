@@ -44,6 +44,7 @@ Public Class CajaPagosTests
         Ejecutar("DELETE FROM SEGUROCOBRO WHERE CODCLIENTE BETWEEN 97001 AND 97003")
         Ejecutar("DELETE FROM SEGURO WHERE CODSEGURO = 97")
         Ejecutar("DELETE FROM APORTERETIRO WHERE CODCLIENTE BETWEEN 97001 AND 97003")
+        Ejecutar("DELETE FROM PRESTAMOCOBRO WHERE CODPRESTAMO = 97001")
         Ejecutar("DELETE FROM PRESTAMODETALLE WHERE CODPRESTAMO = 97001")
         Ejecutar("DELETE FROM PRESTAMOCABECERA WHERE CODPRESTAMO = 97001")
         For Each tabla In {"PRESTAMOCAJAINGRESODET", "PRESTAMOCAJAINGFORCOB"}
@@ -350,6 +351,43 @@ Public Class CajaPagosTests
         Assert.Equal(1, recibo.Rows.Count)
         Assert.Equal("7001 1001", String.Format("{0} {1:0}", recibo.Rows(0)(0), CDec(recibo.Rows(0)(1))))
         Assert.Equal(0D, CDec(Filas("SELECT SALDO FROM APORTE WHERE CODCLIENTE = 97001").Rows(0)(0)))
+    End Sub
+    ' With the numbers the screen proposes from the station's DETPC rows, the invoice printed holds the
+    ' interest saved and the receipt the capital and the contribution.
+    <Fact>
+    Public Sub PagoAutomaticoCajaPrintsTheInvoiceAndTheReceiptItSaved()
+        Dim anio As Integer = Today.Year
+        Ejecutar("UPDATE PRESTAMOCLIENTE SET RUC = '80000003-2' WHERE CODCLIENTE = 97001")
+        Ejecutar("INSERT INTO APORTE (CODAPORTE, NUMAPORTE, CODCLIENTE, IMPORTE, SALDO, MES, ANNO, FECHAMOVIMIENTO, CODEMPRESA) VALUES (97001, 'S7', 97001, 1001, 1001, 3, @A, @F, 1)",
+                 "@A", anio, "@F", New Date(anio, 3, 1))
+        Ejecutar("INSERT INTO PRESTAMOCABECERA (CODPRESTAMO, NUMPRESTAMO, CODCLIENTE, FECHAENTREGA, CODMONEDA, COTIZACION1, COTIZACION2, PLAZO, CAPITAL, SALDOCAPITAL, " &
+                 "PORINTERES, PORSEGURO, CODSUCURSAL, CODEMPRESA, ELIMINADO, CODTIPOPRESTAMO) VALUES (97001, 97001, 97001, @F, 1, 1, 1, 3, 300000, 300000, 10, 0, 1, 1, 0, 1)",
+                 "@F", New Date(anio, 2, 1))
+        For cuota = 1 To 3
+            Ejecutar("INSERT INTO PRESTAMODETALLE (CODPRESTAMO, NUMCUOTA, FECHAVCTO, AMORTIZACION, INTERES, SALDOAMORTI, SALDOINTERES, CUOTA, SALDOCUOTA, SEGURO, SALDOSEGURO, ELIMINADO) " &
+                     "VALUES (97001, @N, @V, 100000, 0, 100000, 0, 100000, 100000, 0, 0, 0)", "@N", cuota, "@V", New Date(anio, 2 + cuota, 1))
+        Next
+        Dim pdf As String()
+        Using frm As New frmPagoAutomaticoCaja
+            frm.Show()
+            Ctl(frm, "txtDesdeSocio").Text = "97001" : Ctl(frm, "txtHastaSocio").Text = "97001"
+            Ctl(frm, "txtDesdeNivel").Text = "97" : Ctl(frm, "txtHastaNivel").Text = "97"
+            Responder(Sub() Llamar(frm, "TextBox4_Validated", frm, EventArgs.Empty))
+            Ctl(frm, "txtDesdeNivel").Tag = 97 : Ctl(frm, "txtHastaNivel").Tag = 97
+            ' 30 days of 10% a month on the 300.000 lent, plus its 10%: 33.000 of interest.
+            Ctl(frm, "txtFecha").Text = "01/03/" & anio : Ctl(frm, "txtfechaproceso").Text = "01/03/" & anio : Ctl(frm, "Fecha3").Text = "30/01/" & anio
+            Responder(Sub() CType(Ctl(frm, "btnProcesar"), Button).PerformClick())
+            Ctl(frm, "Label19").Tag = 1 : Ctl(frm, "Label20").Tag = 1
+            pdf = Impresos(Sub() Responder(Sub() CType(Ctl(frm, "btnGrabarImprimir"), Button).PerformClick(), DialogResult.Yes), 2)
+        End Using
+        Dim factura = pdf.Single(Function(t) t.StartsWith("impFacturaCaja"))
+        Dim recibo = pdf.Single(Function(t) t.StartsWith("impReciboCaja"))
+        Assert.Contains("97001 Cuota 1//3", factura)
+        Assert.Contains("33.000", factura)
+        Assert.DoesNotContain("APORTE", factura)
+        Assert.Contains("APORTE", recibo)
+        Assert.Contains("1.001", recibo)
+        Assert.Contains("100.000", recibo)
     End Sub
     <Fact>
     Public Sub RetiroDeAporteRefusesMoreThanTheBalanceAndSavesTheWithdrawal()

@@ -201,6 +201,54 @@ Public Class CajaPagosTests
             Assert.Equal(0, Contar("SELECT COUNT(*) FROM ORDENEMITIDA WHERE CODCLIENTE = 97001"))
         End Using
     End Sub
+    ' Issue 17: Ordenes Emitidas, a dialog, closes on the order it shows. Mono validated every field of
+    ' a closing dialog (.NET none), and the shown order's bound amount refused its own text "150.000".
+    <Fact>
+    Public Sub OrdenEmitidaShownInItsDialogCloses()
+        Dim intentada, cerrada As Boolean
+        Using frm As New OrdenEmitida, reloj As New Timer With {.Interval = 300}
+            AddHandler reloj.Tick, Sub()
+                                       reloj.Stop()
+                                       ' A dialog that stayed open is let go.
+                                       If intentada Then frm.DialogResult = DialogResult.Cancel : Exit Sub
+                                       intentada = True
+                                       CType(Ctl(frm, "cmdNuevo"), Button).PerformClick()
+                                       Ctl(frm, "TextBox3").Tag = 97001 : Ctl(frm, "TextBox3").Text = "97001"
+                                       Ctl(frm, "TextBox6").Tag = 97001 : Ctl(frm, "TextBox6").Text = "97001"
+                                       CType(Ctl(frm, "TxtMoneda1"), TxtMoneda.TxtMoneda).TextoSQL("150000")
+                                       Responder(Sub() CType(Ctl(frm, "cmdGrabar"), Button).PerformClick(), DialogResult.No)
+                                       Assert.Equal("150.000", Ctl(frm, "TxtMoneda1").Text)
+                                       frm.Close()
+                                       cerrada = Not frm.Visible
+                                       reloj.Start()
+                                   End Sub
+            reloj.Start()
+            frm.ShowDialog()
+            reloj.Stop()
+        End Using
+        Assert.True(cerrada)
+    End Sub
+    ' Issue 17: closing the empty Paganzas validates only the field with the focus, as .NET does. Mono
+    ' validated every field, and the payment order's check read the cleared supplier ("") as a number.
+    <Fact>
+    Public Sub PaganzasClosesEmpty()
+        Principal.MONEDA1 = "1"
+        Dim fallos As New List(Of Exception)
+        Dim anotar As Threading.ThreadExceptionEventHandler = Sub(o, e) fallos.Add(e.Exception)
+        AddHandler Application.ThreadException, anotar
+        Try
+            Using mdi As New Form With {.IsMdiContainer = True}
+                mdi.Show()
+                Dim frm As New Paganzas1
+                Responder(Sub() Principal.AbreForm(frm))
+                Responder(Sub() frm.Close())
+                Assert.Empty(fallos)
+                Assert.True(frm.IsDisposed)
+            End Using
+        Finally
+            RemoveHandler Application.ThreadException, anotar
+        End Try
+    End Sub
     <Fact>
     Public Sub OrdenPagoTakesTheSheetRefusesASecondOrderAndShowsIt()
         Ejecutar("INSERT INTO PLANILLA (CODPLANILLA, CODCOMPROBANTE, CODPROVEEDOR, NUMPLANILLA, FECHAPLANILLA, CODMONEDA, CODSUCURSAL, COTIZACION1, COTIZACION2, TOTALFACTURAS, TOTALCOMISION, TOTALPLANILLA, CODEMPRESA) " &

@@ -133,6 +133,17 @@ Public Class MaestrosClientesTests
             Assert.Equal({"BANCO PRUEBA", "01/02/2024"}, {CStr(ref(0)).Trim, CStr(ref(2))})
             Assert.Equal(2500000.5D, CDec(ref(1)))
             Assert.Equal(1, CType(CType(C(f, "dgReferencia"), DataGrid).DataSource, DataTable).Rows.Count)
+            ' Modified: the grid is given its table again and shows the row, which it can be entered on
+            ' (issue 17: Mono kept the rows it had drawn, none, and entering the grid threw).
+            Dim grilla As DataGrid = CType(C(f, "dgReferencia"), DataGrid)
+            grilla.Select(0)
+            Modal(Sub() Metodo(f, "LinkModificar_LinkClicked").Invoke(f, {Nothing, Nothing}),
+                  Sub(d)
+                      Poner(d, "TextBox1", "BANCO CAMBIADO")
+                      CType(C(d, "cmdGrabar"), Button).PerformClick()
+                  End Sub)
+            f.ActiveControl = grilla
+            Assert.Equal(1, grilla.VisibleRowCount)
 
             ' The list has no order of its own (the program's SELECT has no ORDER BY): move over it,
             ' then find the client by its number.

@@ -280,6 +280,34 @@ Public Class SolicitudesTests
         End Using
     End Sub
 
+    ' Issue 22: the focus goes into the empty (unbound) instalment grid of a new request and on to the
+    ' co-debtor; Mono's DataGrid threw in OnLeave.
+    <Fact>
+    Public Sub SolicitudClientePasaPorLaGrillaVacia()
+        Using f As Form = Abierta(New SolicitudPrestamoCliente2)
+            Clic(f, "cmdNuevo")
+            f.ActiveControl = C(f, "dgDetalle")
+            f.ActiveControl = C(f, "TextBox4")
+            Assert.Same(C(f, "TextBox4"), f.ActiveControl)
+        End Using
+    End Sub
+
+    ' Issue 21: Agregar's check, run when the link gets the focus, warns once: the focus coming back to
+    ' the link after the message box does not set it off again.
+    <Fact>
+    Public Sub AgregarSinCodeudorAvisaUnaVez()
+        Using mdi As New MDIPrestamos With {.WindowState = FormWindowState.Normal}
+            mdi.Show()
+            Dim f As New SolicitudPrestamoCliente2
+            Paso(Sub() Principal.AbreForm(f))
+            Clic(f, "cmdNuevo")
+            Paso(Sub() f.ActiveControl = C(f, "LinkAgregar"))
+            Dim activa As Message = Message.Create(mdi.Handle, &H6, New IntPtr(1), IntPtr.Zero)
+            Paso(Sub() mdi.WindowTarget.OnMessage(activa))
+            Assert.Empty(avisos)
+        End Using
+    End Sub
+
     ' The loan type and credit type numbered `numero`, with the rate rows of the new-request
     ' screen: 24 % a year for each number of instalments, its charge a fixed amount or a percentage.
     Private Sub CrearTipoConTasas(ByVal ParamArray tasas()() As Decimal)

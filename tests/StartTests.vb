@@ -76,6 +76,24 @@ Public Class StartTests
         End Using
     End Sub
 
+    ' Issue 19: when the program's window takes the focus back after a field's message box, Mono makes
+    ' the screen its active control anew and validates the field again: Socios' Lugar de Nacimiento
+    ' "XX" would show "Codigo no existe" after every OK.
+    <Fact>
+    Public Sub TakingTheFocusBackDoesNotCheckTheFieldAgain()
+        Principal.EmpCodigo = 1
+        Using mdi As New MDIPrestamos With {.WindowState = FormWindowState.Normal}
+            mdi.Show()
+            Dim socios As New Cliente
+            Responder(Sub() Principal.AbreForm(socios))
+            Responder(Sub() CType(Ctl(socios, "cmdNuevo"), Button).PerformClick())
+            Ctl(socios, "TextBox19").Text = "XX"
+            socios.ActiveControl = Ctl(socios, "TextBox19")
+            Dim activa As Message = Message.Create(mdi.Handle, &H6, New IntPtr(1), IntPtr.Zero)
+            Assert.Empty(Responder(Sub() mdi.WindowTarget.OnMessage(activa)))
+        End Using
+    End Sub
+
     <Fact>
     Public Sub MenuRefusesAModuleTheUserLacks()
         Using acceso As New Acceso

@@ -370,11 +370,8 @@ Public Class IngresoCheque
 #Region "BASE DE DATOS"
 
     Private Sub TextBox1_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox1.Validated
-        Dim banco As String = CStr(Me.TextBox1.Tag)
         Call Mensaje(funcion.validacion_codigo_tabla_dependiente_Usuario(Me.cmdAceptar, Me.TextBox1, Me.Label4, "CODBANCO", "BANCO", "DESBANCO", "NUMBANCO", EmpCodigo, _
                                                                UsuCodigo), WinPopup1)
-        ' Closing the dialog validates every field again: the cheque is cleared only when the bank changes.
-        If banco = CStr(Me.TextBox1.Tag) Then Exit Sub
         Me.TextBox2.Text = ""
         Me.TextBox2.Tag = 0
         Me.Fecha1.Text = Today.ToShortDateString

@@ -14,6 +14,7 @@ Partial Public Class MDIPrestamos
 
         sentFuncion = New Funcion.Funcion
         If EmpDescripcion <> "" Then Me.Text = "Préstamos - " & EmpDescripcion & " - " & SucDescripcion
+        PrepararPantalla(Me)
     End Sub
 
     'Form reemplaza a Dispose para limpiar la lista de componentes.

@@ -60,6 +60,8 @@ Public Module Principal
     Public Sub Mensaje(ByVal texto As String, Optional ByVal popup As WinPopup.WinPopup = Nothing)
         If texto Is Nothing OrElse texto.Trim = "" OrElse texto.Trim = "0" Then Exit Sub
         If popup Is Nothing Then
+            ' A check that the focus coming back after the box sets off again (a GotFocus) shows nothing.
+            If RetomandoFoco Then Exit Sub
             MsgBox(texto, MsgBoxStyle.Information, "Préstamos")
             Exit Sub
         End If
@@ -75,8 +77,10 @@ Public Module Principal
     ''' <summary>
     ''' Gives the direct children of a form or panel the program's fonts and colours by kind of
     ''' control (ModPrincipal.TAMANO1-3, CONCOLOR1-4). A screen sets its title font afterwards.
+    ''' A form is first prepared for Mono (PrepararPantalla).
     ''' </summary>
     Public Sub AsignarEventos(ByVal elControl As Control)
+        If TypeOf elControl Is Form Then PrepararPantalla(CType(elControl, Form))
         For Each ctl As Control In elControl.Controls
             Select Case ctl.GetType.Name
                 Case "TextBox", "RadioButton", "TxtConta", "ComboBox", "TxtMoneda", "Fecha", "CheckedListBox", "DataGrid"
@@ -96,8 +100,9 @@ Public Module Principal
         ctl.ForeColor = ColorTranslator.FromWin32(CInt(color))
     End Sub
 
-    ''' <summary>Opens a screen as a child window of the program's MDI window, and brings it forward.</summary>
+    ''' <summary>Opens a screen, prepared for Mono (PrepararPantalla), as a child window of the program's MDI window, and brings it forward.</summary>
     Public Sub AbreForm(ByVal frm As Form)
+        PrepararPantalla(frm)
         For Each abierto As Form In Application.OpenForms
             If abierto.IsMdiContainer Then
                 frm.MdiParent = abierto
@@ -106,6 +111,65 @@ Public Module Principal
         Next
         frm.Show()
         frm.Activate()
+    End Sub
+
+    ''' <summary>True while a window takes the focus back (a message box closed); see <see cref="Pantalla"/>.</summary>
+    Friend RetomandoFoco As Boolean
+
+    ''' <summary>
+    ''' Prepares a screen, or the program's window, for Mono: its window runs through a
+    ''' <see cref="Pantalla"/>, and its DataGrids have a source while they have the focus. Once per
+    ''' form; MDIPrestamos, AbreForm and AsignarEventos call it.
+    ''' </summary>
+    Public Sub PrepararPantalla(ByVal frm As Form)
+        If TypeOf frm.WindowTarget Is Pantalla Then Exit Sub
+        frm.WindowTarget = New Pantalla(frm)
+        PrepararGrillas(frm)
+    End Sub
+
+    ' Mono's DataGrid takes a source for granted while it has the focus: entering a grid that the
+    ' screen left without one (an empty grid) throws in Edit, leaving it throws in OnLeave. Such a grid
+    ' shows an empty list while it has the focus, and has no source again once the focus has left it.
+    ' And given the source it already has (a screen showing its table again), Mono keeps the rows it
+    ' had drawn, none of the table's, and entering it throws: the grid takes its source afresh.
+    Private ReadOnly sinFilas As Object() = {}
+    Private enlazando As Boolean
+
+    Private Sub PrepararGrillas(ByVal padre As Control)
+        For Each ctl As Control In padre.Controls
+            If TypeOf ctl Is DataGrid Then
+                AddHandler ctl.Enter, AddressOf GrillaConFoco
+                AddHandler ctl.Leave, AddressOf GrillaSinFoco
+                AddHandler CType(ctl, DataGrid).DataSourceChanged, AddressOf GrillaConFuente
+            End If
+            PrepararGrillas(ctl)
+        Next
+    End Sub
+
+    Private Sub GrillaConFoco(ByVal sender As Object, ByVal e As EventArgs)
+        Dim grilla As DataGrid = CType(sender, DataGrid)
+        If grilla.DataSource Is Nothing Then grilla.DataSource = sinFilas
+    End Sub
+
+    Private Sub GrillaConFuente(ByVal sender As Object, ByVal e As EventArgs)
+        Dim grilla As DataGrid = CType(sender, DataGrid)
+        Dim fuente As Object = grilla.DataSource
+        If enlazando OrElse fuente Is Nothing OrElse fuente Is sinFilas Then Exit Sub
+        enlazando = True
+        Try
+            Dim miembro As String = grilla.DataMember
+            grilla.SetDataBinding(Nothing, "")
+            grilla.SetDataBinding(fuente, miembro)
+        Finally
+            enlazando = False
+        End Try
+    End Sub
+
+    ' OnLeave still needs the list after the Leave event; the source goes once it is done.
+    Private Sub GrillaSinFoco(ByVal sender As Object, ByVal e As EventArgs)
+        Dim grilla As DataGrid = CType(sender, DataGrid)
+        GrillaConFoco(sender, e)
+        If grilla.IsHandleCreated Then grilla.BeginInvoke(New MethodInvoker(Sub() If grilla.DataSource Is sinFilas Then grilla.DataSource = Nothing))
     End Sub
 
     ''' <summary>The search dialog that takes the same columns as MdBuscador.Buscar_Tabla (table, description, key, number, caption, condition, then the extra columns), leaving the choice in Campo_clave_tablas / Campo_numero_tablas / Campo_descripcion_tablas.</summary>
@@ -223,6 +287,68 @@ Public Module Principal
     End Function
 
 End Module
+
+''' <summary>
+''' A screen's window, run as .NET runs it where Mono does otherwise. Mono validates every field of a
+''' form that closes (.NET only the field with the focus, and none of a dialog's), and when a window
+''' takes the focus back (a message box closed) it leaves and validates the field with the focus anew,
+''' whose check shows its message again, and again. Here closing validates what .NET validates, and
+''' taking the focus back validates nothing and shows no message box (Principal.Mensaje).
+''' </summary>
+Friend Class Pantalla
+    Implements IWindowTarget
+
+    Private Const WM_ACTIVATE As Integer = &H6, WM_SETFOCUS As Integer = &H7, WM_CLOSE As Integer = &H10
+    Private ReadOnly frm As Form
+    Private ReadOnly ventana As IWindowTarget
+
+    Public Sub New(ByVal frm As Form)
+        Me.frm = frm
+        ventana = frm.WindowTarget
+    End Sub
+
+    Public Sub OnHandleChange(ByVal newHandle As IntPtr) Implements IWindowTarget.OnHandleChange
+        ventana.OnHandleChange(newHandle)
+    End Sub
+
+    Public Sub OnMessage(ByRef m As Message) Implements IWindowTarget.OnMessage
+        If m.Msg <> WM_ACTIVATE AndAlso m.Msg <> WM_SETFOCUS AndAlso m.Msg <> WM_CLOSE Then
+            ventana.OnMessage(m)
+            Return
+        End If
+        ' Closing a window that is not a dialog validates the field with the focus (and what holds it).
+        Dim campo As Control = Nothing
+        If m.Msg = WM_CLOSE AndAlso Not frm.Modal Then
+            campo = frm
+            While TypeOf campo Is ContainerControl AndAlso CType(campo, ContainerControl).ActiveControl IsNot Nothing
+                campo = CType(campo, ContainerControl).ActiveControl
+            End While
+        End If
+        Dim retenidos As New List(Of Control)
+        Retener(frm, campo, retenidos)
+        Dim retomando As Boolean = Principal.RetomandoFoco
+        Principal.RetomandoFoco = retomando OrElse m.Msg <> WM_CLOSE
+        Try
+            ventana.OnMessage(m)
+        Finally
+            Principal.RetomandoFoco = retomando
+            For Each c As Control In retenidos
+                c.CausesValidation = True
+            Next
+        End Try
+    End Sub
+
+    ' Holds back the validation of every control under padre but campo and what holds it.
+    Private Shared Sub Retener(ByVal padre As Control, ByVal campo As Control, ByVal retenidos As List(Of Control))
+        For Each c As Control In padre.Controls
+            If c.CausesValidation AndAlso Not (c Is campo OrElse c.Contains(campo)) Then
+                c.CausesValidation = False
+                retenidos.Add(c)
+            End If
+            Retener(c, campo, retenidos)
+        Next
+    End Sub
+End Class
 
 ''' <summary>
 ''' The font sizes (points, as text) and colours (Win32 RGB codes) of the screens' controls:

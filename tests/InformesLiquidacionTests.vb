@@ -156,21 +156,4 @@ Public Class InformesLiquidacionTests
         End Using
     End Sub
 
-    ' Runs a screen's action, closing the message boxes it shows; gives their texts.
-    Private Shared Function ConAvisos(ByVal accion As Action) As List(Of String)
-        Dim avisos As New List(Of String)
-        Using reloj As New Timer With {.Interval = 200}
-            AddHandler reloj.Tick, Sub()
-                                       For Each f In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.GetType.Name.Contains("MessageBox")).ToList()
-                                           avisos.AddRange(f.GetType.GetFields(Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance) _
-                                               .Where(Function(x) x.FieldType Is GetType(String)).Select(Function(x) CStr(x.GetValue(f))).Where(Function(t) t <> "" AndAlso t <> "Préstamos"))
-                                           f.Close()
-                                       Next
-                                   End Sub
-            reloj.Start()
-            accion()
-        End Using
-        Return avisos
-    End Function
-
 End Class

@@ -100,23 +100,6 @@ Public Class InformesPlanillaTests
         Return valor.ToString("#,##0.##")
     End Function
 
-    ' Runs a screen's action, closing the message boxes it shows; gives their texts.
-    Private Shared Function ConAvisos(ByVal accion As Action) As List(Of String)
-        Dim avisos As New List(Of String)
-        Using reloj As New Timer With {.Interval = 100}
-            AddHandler reloj.Tick, Sub()
-                                       For Each f In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.GetType.Name.Contains("MessageBox")).ToList()
-                                           avisos.AddRange(f.GetType.GetFields(Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance) _
-                                               .Where(Function(x) x.FieldType Is GetType(String)).Select(Function(x) CStr(x.GetValue(f))).Where(Function(t) t <> ""))
-                                           f.Close()
-                                       Next
-                                   End Sub
-            reloj.Start()
-            accion()
-        End Using
-        Return avisos
-    End Function
-
     <Fact>
     Public Sub PlanillaDeDescuentoShowsTheInstalmentsDueInTheDates()
         ' April 2031: DELTA's second instalment and EPSILON's first, each still owed whole.

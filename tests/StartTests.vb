@@ -94,6 +94,41 @@ Public Class StartTests
         End Using
     End Sub
 
+    ' Issue 25: an error that a screen lets through (Paganzas' "+" with no amount) shows the error dialog, as
+    ' .NET does, and Continue leaves the program and the screen running; Mono would end the program.
+    <Fact>
+    Public Sub AnErrorInAScreenShowsTheErrorDialogAndTheScreenGoesOn()
+        Dim inicio As Type = GetType(Acceso).Assembly.GetType("My.MyApplication", True)
+        Activator.CreateInstance(inicio)
+        Dim mostrar = [Delegate].CreateDelegate(GetType(Threading.ThreadExceptionEventHandler), inicio.GetMethod("MostrarError", BindingFlags.NonPublic Or BindingFlags.Static))
+        Dim errores As New List(Of String)
+        Try
+            Principal.MONEDA1 = "1"
+            Using mdi As New Form With {.IsMdiContainer = True}, reloj As New Timer With {.Interval = 100}
+                mdi.Show()
+                Dim frm As New Paganzas1
+                Responder(Sub() Principal.AbreForm(frm))
+                AddHandler reloj.Tick, Sub()
+                                           For Each d In Application.OpenForms.OfType(Of ThreadExceptionDialog)().ToList()
+                                               errores.Add(d.Text)
+                                               d.DialogResult = DialogResult.Ignore
+                                           Next
+                                       End Sub
+                reloj.Start()
+                Ctl(frm, "cmdGrabar2").Focus()
+                SendKeys.SendWait(" ")
+                Dim hasta = Date.Now.AddSeconds(5)
+                While errores.Count = 0 AndAlso Date.Now < hasta
+                    Application.DoEvents()
+                End While
+                Assert.Single(errores)
+                Assert.False(frm.IsDisposed)
+            End Using
+        Finally
+            RemoveHandler Application.ThreadException, CType(mostrar, Threading.ThreadExceptionEventHandler)
+        End Try
+    End Sub
+
     <Fact>
     Public Sub MenuRefusesAModuleTheUserLacks()
         Using acceso As New Acceso

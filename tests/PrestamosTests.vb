@@ -603,6 +603,27 @@ Public Class PrestamosTests
         End Using
     End Sub
 
+    ' Issue 25: Préstamo closes with its X after Nuevo and a press on Cancelar that the empty request's check
+    ' answers with its message. Mono left the mouse with Cancelar once the box had taken the button's release,
+    ' and every later click, the X's too, went to Cancelar and set the check off again.
+    <Fact>
+    Public Sub PrestamoCierraTrasElAvisoDeCancelar()
+        Principal.NumSistemas = "1"
+        Using mdi As New MDIPrestamos
+            mdi.Show()
+            Responder(Sub() Llamar(mdi, "MenuItem90_Click", Nothing, EventArgs.Empty))
+            Dim frm As Form = mdi.MdiChildren.Single()
+            Clic(frm, "cmdNuevo")
+            Dim cancelar As Control = Ctl(frm, "cmdCancelar")
+            ' The left button pressed on Cancelar (WM_LBUTTONDOWN); no release comes, the box had it.
+            Dim pulsar As Action = Sub() cancelar.WindowTarget.OnMessage(Message.Create(cancelar.Handle, &H201, New IntPtr(1), IntPtr.Zero))
+            Assert.Contains("Ingrese un Nro de Solicitud", Responder(pulsar))
+            ' The click on the X goes to the control that holds the mouse, if one does.
+            Responder(Sub() If cancelar.Capture Then pulsar() Else frm.Close())
+            Assert.True(frm.IsDisposed)
+        End Using
+    End Sub
+
     ' Consulta de Préstamos - Asociación and Autorización de Solicitudes de Préstamo, maximized by their designers,
     ' open from the menu with their buttons (anchored to the right) inside the window.
     <Fact>

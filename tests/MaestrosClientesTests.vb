@@ -164,6 +164,39 @@ Public Class MaestrosClientesTests
         End Using
     End Sub
 
+    ' A click on a row of a DataGrid as Mono gives it: the mouse goes down and up in the row's first cell.
+    Private Shared Sub ClicEnFila(ByVal grilla As DataGrid, ByVal fila As Integer)
+        Dim celda As Drawing.Rectangle = grilla.GetCellBounds(fila, 0)
+        For Each paso As String In {"OnMouseDown", "OnMouseUp"}
+            GetType(DataGrid).GetMethod(paso, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(grilla, {New MouseEventArgs(MouseButtons.Left, 1, celda.X + 2, celda.Y + 2, 0)})
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub ReferenciaClicadaTrasRecargarLaListaEsLaEliminada()
+        limpieza.Add("DELETE FROM PRESTAMOCLIENTEREFCOMERCIAL WHERE CODCLIENTE IN (SELECT CODCLIENTE FROM PRESTAMOCLIENTE WHERE NUMCLIENTE = @N)")
+        limpieza.Add("DELETE FROM PRESTAMOCLIENTE WHERE NUMCLIENTE = @N")
+        Using f As Form = Abrir(New Cliente)
+            Clic(f, "cmdNuevo")
+            LlenarPersona(f)
+            Clic(f, "cmdGrabar")
+            Dim codigo As Long = CLng(Val(C(f, "TextBox1").Tag))
+            For Each banco As String In {"BANCO A", "BANCO B"}
+                Assert.True(New SentCliente.Cliente().InsertarReferencia(codigo, banco, "0", "0", "0", "", "", "", 1, 1))
+            Next
+            Clic(f, "cmdReferencia")
+            Clic(f, "cmdBuscar", Elegir(numero))
+            ' Row 1, Modificar, Cancelar: the list is emptied and read again under the grid (issue 26.3: Mono's
+            ' grid then kept row 1 current whatever was clicked, and Eliminar took BANCO A).
+            Dim grilla As DataGrid = CType(C(f, "dgReferencia"), DataGrid)
+            ClicEnFila(grilla, 0)
+            Modal(Sub() Metodo(f, "LinkModificar_LinkClicked").Invoke(f, {Nothing, Nothing}), Sub(d) CType(C(d, "cmdCancelar"), Button).PerformClick())
+            ClicEnFila(grilla, 1)
+            Assert.Contains("Registro eliminado", Modal(Sub() Metodo(f, "LinkEliminar_LinkClicked").Invoke(f, {Nothing, Nothing}), Si))
+            Assert.Equal({"BANCO B"}, Filas("SELECT ENTIDAD FROM PRESTAMOCLIENTEREFCOMERCIAL WHERE CODCLIENTE = @C AND ELIMINADO = 1", "@C", codigo).Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0)).Trim))
+        End Using
+    End Sub
+
     <Fact>
     Public Sub CodeudorNuevoNavegaModificaYElimina()
         limpieza.Add("DELETE FROM PRESTAMOCODEUDOR WHERE NUMCODEUDOR = @N")

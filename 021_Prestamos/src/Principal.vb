@@ -153,6 +153,8 @@ Public Module Principal
                 AddHandler ctl.Enter, AddressOf GrillaConFoco
                 AddHandler ctl.Leave, AddressOf GrillaSinFoco
                 AddHandler CType(ctl, DataGrid).DataSourceChanged, AddressOf GrillaConFuente
+                Dim vigia As New VigiaDeTabla(CType(ctl, DataGrid))
+                AddHandler CType(ctl, DataGrid).DataSourceChanged, AddressOf vigia.FuenteCambiada
             End If
             PrepararGrillas(ctl)
         Next
@@ -183,6 +185,60 @@ Public Module Principal
         GrillaConFoco(sender, e)
         If grilla.IsHandleCreated Then grilla.BeginInvoke(New MethodInvoker(Sub() If grilla.DataSource Is sinFilas Then grilla.DataSource = Nothing))
     End Sub
+
+    ' Mono's DataGrid on an empty table (its rows cleared, as Cliente's CargarReferencia does before it reads them
+    ' again) takes the table's first row badly: the list moves to that row before the grid has made it, the grid
+    ' throws in CurrentCell and from then on keeps its current row whatever is clicked. So the grid leaves the
+    ' table while its first row goes in, and takes it back once the screen's code is done, unless the screen has
+    ' given it a source meanwhile.
+    Private Class VigiaDeTabla
+        Private ReadOnly grilla As DataGrid
+        Private fuente As Object
+        Private miembro As String
+        Private tabla As DataTable
+        Private anterior As Object
+        Private porDevolver As Boolean
+
+        Public Sub New(ByVal grilla As DataGrid)
+            Me.grilla = grilla
+        End Sub
+
+        ' Watches the table of the source a screen gives; GrillaConFoco's empty list and its removal are not one.
+        Public Sub FuenteCambiada(ByVal sender As Object, ByVal e As EventArgs)
+            Dim nueva As Object = grilla.DataSource
+            Dim dePantalla As Boolean = Not enlazando AndAlso nueva IsNot sinFilas AndAlso Not (nueva Is Nothing AndAlso anterior Is sinFilas)
+            anterior = nueva
+            If Not dePantalla Then Exit Sub
+            porDevolver = False
+            If tabla IsNot Nothing Then RemoveHandler tabla.RowChanging, AddressOf FilaEntrando
+            fuente = nueva
+            miembro = grilla.DataMember
+            tabla = If(TypeOf nueva Is DataView, CType(nueva, DataView).Table, TryCast(nueva, DataTable))
+            If tabla IsNot Nothing Then AddHandler tabla.RowChanging, AddressOf FilaEntrando
+        End Sub
+
+        Private Sub FilaEntrando(ByVal sender As Object, ByVal e As DataRowChangeEventArgs)
+            If e.Action <> DataRowAction.Add OrElse porDevolver OrElse Not grilla.IsHandleCreated OrElse grilla.BindingContext(fuente, miembro).Count > 0 Then Exit Sub
+            porDevolver = True
+            Enlazar(If(grilla.ContainsFocus, sinFilas, Nothing), "")
+            grilla.BeginInvoke(New MethodInvoker(AddressOf Devolver))
+        End Sub
+
+        Private Sub Devolver()
+            If Not porDevolver Then Exit Sub
+            porDevolver = False
+            Enlazar(fuente, miembro)
+        End Sub
+
+        Private Sub Enlazar(ByVal nueva As Object, ByVal nuevoMiembro As String)
+            enlazando = True
+            Try
+                grilla.SetDataBinding(nueva, nuevoMiembro)
+            Finally
+                enlazando = False
+            End Try
+        End Sub
+    End Class
 
     ''' <summary>The search dialog that takes the same columns as MdBuscador.Buscar_Tabla (table, description, key, number, caption, condition, then the extra columns), leaving the choice in Campo_clave_tablas / Campo_numero_tablas / Campo_descripcion_tablas.</summary>
     Public Sub Buscar_TablaCopia(ByVal tabla As String, ByVal descripcion As String, ByVal clave As String, ByVal numero As String, ByVal titulo As String,

@@ -344,6 +344,27 @@ Public Class MaestrosTablasTests
         End Using
     End Sub
 
+    ' Tipo de Forma de Cobro: a code that is there already is reported when the user moves on (Tab, or into
+    ' Descripción) and the focus stays on it, as crear_validated_codigo gives it back; no second row is saved (issue 25.3).
+    <Fact>
+    Public Sub UnCodigoRepetidoRetieneElFoco()
+        Ejecutar("INSERT INTO TIPOFORMACOBRO (CODFORCOBRO, NUMFORCOBRO, DESFORCOBRO, CODEMPRESA) VALUES (@C, @N, 'REPETIDA', 1)", "@C", CLng(numero), "@N", numero)
+        limpieza.Add("DELETE FROM TIPOFORMACOBRO WHERE NUMFORCOBRO = @N")
+        Using f As Form = Abrir(New TipoFormaCobro)
+            Clic(f, "cmdNuevo")
+            Dim codigo As Control = C(f, "TextBox2")
+            codigo.Focus()
+            codigo.Text = numero
+            For Each paso As Action In {Sub() f.SelectNextControl(codigo, True, True, True, True), Sub() C(f, "TextBox3").Focus()}
+                Assert.Contains("El código " & numero & " ya existe", ConAvisos(paso))
+                Assert.Same(codigo, f.ActiveControl)
+                Application.DoEvents()
+            Next
+            Clic(f, "cmdGrabar")
+            Assert.Equal(1, Contar("SELECT COUNT(*) FROM TIPOFORMACOBRO WHERE NUMFORCOBRO = @N", "@N", numero))
+        End Using
+    End Sub
+
     ' A contract of an association; its monthly interest comes from the amount per million:
     ' (90000 - 83333) * 1200 / 1000000 / 12 = 0.6667.
     <Fact>

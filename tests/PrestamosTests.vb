@@ -618,6 +618,7 @@ Public Class PrestamosTests
             ' The left button pressed on Cancelar (WM_LBUTTONDOWN); no release comes, the box had it.
             Dim pulsar As Action = Sub() cancelar.WindowTarget.OnMessage(Message.Create(cancelar.Handle, &H201, New IntPtr(1), IntPtr.Zero))
             Assert.Contains("Ingrese un Nro de Solicitud", Responder(pulsar))
+            Application.DoEvents()
             ' The click on the X goes to the control that holds the mouse, if one does.
             Responder(Sub() If cancelar.Capture Then pulsar() Else frm.Close())
             Assert.True(frm.IsDisposed)

@@ -137,6 +137,53 @@ Public Module Principal
         If TypeOf frm.WindowTarget Is Pantalla Then Exit Sub
         frm.WindowTarget = New Pantalla(frm)
         PrepararGrillas(frm)
+        PrepararValidaciones(frm)
+    End Sub
+
+    ' Mono validates a field that the focus leaves before the focus moves, and there the field's Focus() does
+    ' nothing (it has the focus): a check that gives the focus back to its field from its Validated (a message,
+    ' then Focus()) loses to the focus change under way, where .NET keeps the user on the field. While a field
+    ' with the focus is validated it counts as unfocused, so that its Focus() makes it the active control again;
+    ' the field the focus was going to, never entered, is not validated meanwhile. A focus kept so ends the
+    ' click that moved it as a cancelled check does (no Click of the button), and a click on a TextBox, which
+    ' tries the focus change twice (TextBox.WndProc, then Control.WmLButtonDown), is not checked again.
+    Private ReadOnly conFoco As Reflection.FieldInfo = GetType(Control).GetField("has_focus", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
+    Private ReadOnly fallida As Reflection.FieldInfo = GetType(ContainerControl).GetField("validation_failed", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
+    Private saliendo, destino, retenido, devuelto As Control
+
+    Private Sub PrepararValidaciones(ByVal padre As Control)
+        For Each ctl As Control In padre.Controls
+            AddHandler ctl.Validating, AddressOf Validando
+            AddHandler ctl.Validated, AddressOf Validado
+            PrepararValidaciones(ctl)
+        Next
+    End Sub
+
+    Private Sub Validando(ByVal sender As Object, ByVal e As ComponentModel.CancelEventArgs)
+        Dim campo As Control = CType(sender, Control)
+        ' From now on after the field's data bindings, whose handler sets Cancel anew.
+        RemoveHandler campo.Validating, AddressOf Validando
+        AddHandler campo.Validating, AddressOf Validando
+        If campo Is devuelto Then e.Cancel = True
+        If conFoco Is Nothing OrElse e.Cancel OrElse Not campo.Focused Then Exit Sub
+        Validado(saliendo, e) ' what a check that threw has left
+        saliendo = campo
+        destino = campo.GetContainerControl().ActiveControl
+        If destino IsNot campo AndAlso destino IsNot Nothing AndAlso destino.CausesValidation Then retenido = destino : retenido.CausesValidation = False
+        conFoco.SetValue(campo, False)
+    End Sub
+
+    Private Sub Validado(ByVal sender As Object, ByVal e As EventArgs)
+        If sender Is Nothing OrElse sender IsNot saliendo Then Exit Sub
+        Dim campo As Control = saliendo
+        saliendo = Nothing
+        conFoco.SetValue(campo, campo.ContainsFocus)
+        If retenido IsNot Nothing Then retenido.CausesValidation = True : retenido = Nothing
+        If destino IsNot campo AndAlso campo.GetContainerControl().ActiveControl Is campo Then
+            fallida.SetValue(campo.GetContainerControl(), True)
+            devuelto = campo
+            campo.BeginInvoke(New MethodInvoker(Sub() devuelto = Nothing))
+        End If
     End Sub
 
     ' Mono's DataGrid takes a source for granted while it has the focus: entering a grid that the

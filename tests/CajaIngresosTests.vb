@@ -330,6 +330,27 @@ Public Class CajaIngresosTests
         Return CType(Ctl(frm, "WinPopup1"), WinPopup.WinPopup).WinPopupMensaje
     End Function
 
+    ' Issue 26: as Ingreso opens, the focus goes into the empty detail grid and on to Concepto, which
+    ' asks for the currency first; Concepto's check then took the row 0 that Mono gave the grid's empty
+    ' list for a line and ended the program (DataGrid.IsSelected). The receipt is then made as usual.
+    <Fact>
+    Public Sub ConceptoTrasLaGrillaVaciaPideLaMoneda()
+        Using frm As New Ingreso
+            Responder(Sub() frm.Show())
+            ' The menu opens it with Grabar granted (MenuItem160_Click).
+            Ctl(frm, "cmdGrabar").Enabled = True
+            frm.Activate()
+            Ctl(frm, "dgDetalle").Focus()
+            Ctl(frm, "TextBox4").Focus()
+            Assert.Equal("Ingrese una Moneda", Popup(frm))
+            NuevoIngreso(frm, "1", "96001", "14/02/2026")
+            Escribir(frm, "TextBox4", "3")
+            CType(Ctl(frm, "TxtMoneda5"), TxtMoneda.TxtMoneda).TextoSQL(50000)
+            Llamar(frm, "LinkAgregarDetalle_LinkClicked", Nothing, Nothing)
+            CobrarYGrabar(frm)
+        End Using
+    End Sub
+
     ' Starts a receipt of a voucher type dated "fecha", for a client when one is given.
     Private Shared Sub NuevoIngreso(ByVal frm As Ingreso, ByVal comprobante As String, ByVal cliente As String, ByVal fecha As String)
         Responder(Sub() frm.Show())

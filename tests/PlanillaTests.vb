@@ -272,6 +272,21 @@ Public Class PlanillaTests
         End Using
     End Sub
 
+    ' Issue 26: Nuevo after a saved sheet empties the detail table that the read-only grid shows; the
+    ' focus going on into that grid ended the program under Mono (DataGrid.Edit). The next sheet is saved.
+    <Fact>
+    Public Sub NuevoTrasGrabarPasaPorLaGrillaVacia()
+        Casa(97308, "10/04/2031", 100000, "10/05/2031", 100000)
+        Using frm As New Planilla
+            Responder(Sub() Principal.AbreForm(frm))
+            Grabar(frm, 97308, "30/04/2031")
+            Clic(frm, "cmdNuevo")
+            frm.ActiveControl = Ctl(frm, "dgDetalle")
+            Grabar(frm, 97308, "31/05/2031")
+        End Using
+        Assert.Equal(2, Contar("SELECT COUNT(*) FROM PLANILLA WHERE CODPROVEEDOR = 97308"))
+    End Sub
+
     ' Procesos → Autorización de Préstamos Personales: the menu grants the sheet's Grabar, which
     ' stays disabled until Nuevo.
     <Fact>

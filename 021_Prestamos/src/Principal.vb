@@ -139,12 +139,18 @@ Public Module Principal
         PrepararGrillas(frm)
     End Sub
 
-    ' Mono's DataGrid takes a source for granted while it has the focus: entering a grid that the
-    ' screen left without one (an empty grid) throws in Edit, leaving it throws in OnLeave. Such a grid
-    ' shows an empty list while it has the focus, and has no source again once the focus has left it.
+    ' Mono's DataGrid takes a source with rows for granted while it has the focus: entering a grid that
+    ' the screen left without one (an empty grid), or a read-only grid on a table the screen emptied,
+    ' throws in Edit (as do the keys that move in it), and leaving a grid without a source throws in
+    ' OnLeave. Such a grid shows an empty list while it has the focus, its table styles standing aside
+    ' (Mono would strip the current one of its columns), and has its own source again once the focus
+    ' has left it: as soon as it is validated on its way out, since Mono gives the empty list a current
+    ' row (0) where .NET gives none (-1, "no row" to the screens) and the next field's checks run before
+    ' the message loop; else when the message loop comes back.
     ' And given the source it already has (a screen showing its table again), Mono keeps the rows it
     ' had drawn, none of the table's, and entering it throws: the grid takes its source afresh.
     Private ReadOnly sinFilas As Object() = {}
+    Private ReadOnly fuentesPropias As New Runtime.CompilerServices.ConditionalWeakTable(Of DataGrid, Object())
     Private enlazando As Boolean
 
     Private Sub PrepararGrillas(ByVal padre As Control)
@@ -152,6 +158,7 @@ Public Module Principal
             If TypeOf ctl Is DataGrid Then
                 AddHandler ctl.Enter, AddressOf GrillaConFoco
                 AddHandler ctl.Leave, AddressOf GrillaSinFoco
+                AddHandler ctl.Validated, AddressOf GrillaValidada
                 AddHandler CType(ctl, DataGrid).DataSourceChanged, AddressOf GrillaConFuente
             End If
             PrepararGrillas(ctl)
@@ -160,7 +167,17 @@ Public Module Principal
 
     Private Sub GrillaConFoco(ByVal sender As Object, ByVal e As EventArgs)
         Dim grilla As DataGrid = CType(sender, DataGrid)
-        If grilla.DataSource Is Nothing Then grilla.DataSource = sinFilas
+        Dim fuente As Object = grilla.DataSource
+        If fuente Is sinFilas OrElse fuente IsNot Nothing AndAlso Not (grilla.ReadOnly AndAlso grilla.BindingContext(fuente, grilla.DataMember).Count = 0) Then Exit Sub
+        fuentesPropias.Remove(grilla)
+        fuentesPropias.Add(grilla, New Object() {fuente, grilla.DataMember})
+        Dim estilos(grilla.TableStyles.Count - 1) As DataGridTableStyle
+        grilla.TableStyles.CopyTo(estilos, 0)
+        For Each estilo As DataGridTableStyle In estilos
+            grilla.TableStyles.Remove(estilo)
+        Next
+        grilla.SetDataBinding(sinFilas, "")
+        grilla.TableStyles.AddRange(estilos)
     End Sub
 
     Private Sub GrillaConFuente(ByVal sender As Object, ByVal e As EventArgs)
@@ -177,11 +194,24 @@ Public Module Principal
         End Try
     End Sub
 
-    ' OnLeave still needs the list after the Leave event; the source goes once it is done.
+    ' OnLeave still needs the list after the Leave event; the source comes back once it is done.
     Private Sub GrillaSinFoco(ByVal sender As Object, ByVal e As EventArgs)
         Dim grilla As DataGrid = CType(sender, DataGrid)
         GrillaConFoco(sender, e)
-        If grilla.IsHandleCreated Then grilla.BeginInvoke(New MethodInvoker(Sub() If grilla.DataSource Is sinFilas Then grilla.DataSource = Nothing))
+        If grilla.IsHandleCreated Then grilla.BeginInvoke(New MethodInvoker(Sub() FuentePropia(grilla)))
+    End Sub
+
+    ' Validated on its way out: no longer the form's active control.
+    Private Sub GrillaValidada(ByVal sender As Object, ByVal e As EventArgs)
+        Dim grilla As DataGrid = CType(sender, DataGrid)
+        If grilla.FindForm().ActiveControl IsNot grilla Then FuentePropia(grilla)
+    End Sub
+
+    Private Sub FuentePropia(ByVal grilla As DataGrid)
+        Dim propia As Object() = Nothing
+        If Not fuentesPropias.TryGetValue(grilla, propia) Then Exit Sub
+        fuentesPropias.Remove(grilla)
+        If grilla.DataSource Is sinFilas Then grilla.SetDataBinding(propia(0), CStr(propia(1)))
     End Sub
 
     ''' <summary>The search dialog that takes the same columns as MdBuscador.Buscar_Tabla (table, description, key, number, caption, condition, then the extra columns), leaving the choice in Campo_clave_tablas / Campo_numero_tablas / Campo_descripcion_tablas.</summary>

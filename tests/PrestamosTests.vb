@@ -604,8 +604,8 @@ Public Class PrestamosTests
     End Sub
 
     ' Issue 25: Préstamo closes with its X after Nuevo and a press on Cancelar that the empty request's check
-    ' answers with its message. Mono left the mouse with Cancelar once the box had taken the button's release,
-    ' and every later click, the X's too, went to Cancelar and set the check off again.
+    ' answers with its message and gives the focus back to. Mono moved on to Cancelar and left the mouse with it
+    ' once the box had taken the button's release: every later click, the X's too, set the check off again.
     <Fact>
     Public Sub PrestamoCierraTrasElAvisoDeCancelar()
         Principal.NumSistemas = "1"

@@ -130,7 +130,8 @@ Public Module Principal
 
     ''' <summary>
     ''' Prepares a screen, or the program's window, for Mono: its window runs through a
-    ''' <see cref="Pantalla"/>, and its DataGrids have a source while they have the focus. Once per
+    ''' <see cref="Pantalla"/>, its DataGrids have a source while they have the focus, and a check that
+    ''' gives the focus back to its field keeps it there. Once per
     ''' form; MDIPrestamos, AbreForm and AsignarEventos call it.
     ''' </summary>
     Public Sub PrepararPantalla(ByVal frm As Form)
@@ -450,7 +451,6 @@ Friend Class Pantalla
     Public Sub New(ByVal frm As Form)
         Me.frm = frm
         ventana = frm.WindowTarget
-        SoltarRaton(frm)
     End Sub
 
     Public Sub OnHandleChange(ByVal newHandle As IntPtr) Implements IWindowTarget.OnHandleChange
@@ -482,17 +482,6 @@ Friend Class Pantalla
                 c.CausesValidation = True
             Next
         End Try
-    End Sub
-
-    ' Mono takes the mouse for a pressed control once it has selected it: when the check of the field it
-    ' left showed a message box, the box took the button's release and the control kept the mouse, so
-    ' that every later click (the window's X, the menu) went to it and set the check off again. Windows
-    ' takes the mouse away as the box opens; here the control lets it go once the button is up.
-    Private Shared Sub SoltarRaton(ByVal padre As Control)
-        For Each c As Control In padre.Controls
-            AddHandler c.MouseDown, Sub(o, e) If Control.MouseButtons = MouseButtons.None Then CType(o, Control).Capture = False
-            SoltarRaton(c)
-        Next
     End Sub
 
     ' Holds back the validation of every control under padre but campo and what holds it.

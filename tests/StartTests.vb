@@ -94,15 +94,20 @@ Public Class StartTests
         End Using
     End Sub
 
-    ' Issue 25: an error that a screen lets through (Paganzas' "+" with no amount) shows the error dialog, as
-    ' .NET does, and Continue leaves the program and the screen running; Mono would end the program.
+    ' Issue 25: an error that a screen lets through (Paganzas' "+" clicked with no amount) shows the error dialog,
+    ' as .NET does, and Ignore leaves the program and the screen running; Mono would end the program. The click
+    ' goes through the window's message queue (Mono's XplatUI.PostMessage), as the mouse's does.
     <Fact>
     Public Sub AnErrorInAScreenShowsTheErrorDialogAndTheScreenGoesOn()
         Dim inicio As Type = GetType(Acceso).Assembly.GetType("My.MyApplication", True)
         Activator.CreateInstance(inicio)
         Dim mostrar = [Delegate].CreateDelegate(GetType(Threading.ThreadExceptionEventHandler), inicio.GetMethod("MostrarError", BindingFlags.NonPublic Or BindingFlags.Static))
+        Dim mensaje As Type = GetType(Control).Assembly.GetType("System.Windows.Forms.Msg", True)
+        Dim poner As MethodInfo = GetType(Control).Assembly.GetType("System.Windows.Forms.XplatUI", True).GetMethods(BindingFlags.Static Or BindingFlags.NonPublic) _
+            .First(Function(m) m.Name = "PostMessage" AndAlso m.GetParameters().Length = 4 AndAlso m.GetParameters()(1).ParameterType Is mensaje)
         Dim errores As New List(Of String)
         Try
+            Principal.EmpCodigo = 1
             Principal.MONEDA1 = "1"
             Using mdi As New Form With {.IsMdiContainer = True}, reloj As New Timer With {.Interval = 100}
                 mdi.Show()
@@ -115,8 +120,10 @@ Public Class StartTests
                                            Next
                                        End Sub
                 reloj.Start()
-                Ctl(frm, "cmdGrabar2").Focus()
-                SendKeys.SendWait(" ")
+                Dim mas As Control = Ctl(frm, "cmdGrabar2")
+                For Each m As Integer In {&H201, &H202} ' WM_LBUTTONDOWN, WM_LBUTTONUP at (5, 5)
+                    poner.Invoke(Nothing, {mas.Handle, [Enum].ToObject(mensaje, m), New IntPtr(If(m = &H201, 1, 0)), New IntPtr(5 + (5 << 16))})
+                Next
                 Dim hasta = Date.Now.AddSeconds(5)
                 While errores.Count = 0 AndAlso Date.Now < hasta
                     Application.DoEvents()

@@ -186,6 +186,23 @@ Public Class InformesTests
         End Try
     End Sub
 
+    ' Issue 25: a press on Hasta Sucursal that sets off Desde's check, whose message box takes the button's release,
+    ' leaves the mouse free. Under Mono Hasta kept it and took the next click, the one on Desde, and the click was lost.
+    <Fact>
+    Public Sub EquifaxUnaPulsacionAvisadaNoRetieneElRaton()
+        Principal.EmpCodigo = 1
+        Using mdi As New Form With {.IsMdiContainer = True}
+            mdi.Show()
+            Dim frm As New EquifaxActualizaciones
+            Responder(Sub() Principal.AbreForm(frm))
+            Dim desde = Ctl(frm, "TextBox1"), hasta = Ctl(frm, "TextBox2")
+            desde.Focus()
+            desde.Text = "9"
+            Assert.Contains("El código 9 no existe", Responder(Sub() hasta.WindowTarget.OnMessage(Message.Create(hasta.Handle, &H201, New IntPtr(1), IntPtr.Zero))))
+            Assert.False(hasta.Capture)
+        End Using
+    End Sub
+
     ' Equifax Movimientos opens with "Desde" blank: Cargar takes the loans delivered up to "Hasta".
     <Fact>
     Public Sub EquifaxMovimientosLoadsFromABlankStart()

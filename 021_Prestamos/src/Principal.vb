@@ -451,6 +451,7 @@ Friend Class Pantalla
     Public Sub New(ByVal frm As Form)
         Me.frm = frm
         ventana = frm.WindowTarget
+        SoltarRaton(frm)
     End Sub
 
     Public Sub OnHandleChange(ByVal newHandle As IntPtr) Implements IWindowTarget.OnHandleChange
@@ -482,6 +483,17 @@ Friend Class Pantalla
                 c.CausesValidation = True
             Next
         End Try
+    End Sub
+
+    ' Mono takes the mouse for a pressed control once it has selected it: when the check of the field it
+    ' left showed a message box, the box took the button's release and the control kept the mouse, so
+    ' that the next click (on another field, the window's X) went to it and was lost. Windows takes the
+    ' mouse away as the box opens; here the control lets it go once the button is up.
+    Private Shared Sub SoltarRaton(ByVal padre As Control)
+        For Each c As Control In padre.Controls
+            AddHandler c.MouseDown, Sub(o, e) If Control.MouseButtons = MouseButtons.None Then CType(o, Control).Capture = False
+            SoltarRaton(c)
+        Next
     End Sub
 
     ' Holds back the validation of every control under padre but campo and what holds it.

@@ -94,9 +94,9 @@ Public Class StartTests
         End Using
     End Sub
 
-    ' Issue 25: an error that a screen lets through (Paganzas' "+" clicked with no amount) shows the error dialog,
-    ' as .NET does, and Ignore leaves the program and the screen running; Mono would end the program. The click
-    ' goes through the window's message queue (Mono's XplatUI.PostMessage), as the mouse's does.
+    ' Issue 25: an error that a screen lets through (Paganzas' "+" pressed with no amount) shows the error dialog,
+    ' as .NET does, and Ignore leaves the program and the screen running; Mono would end the program. The space
+    ' bar that presses it goes through the window's message queue (Mono's XplatUI.PostMessage), as a key's does.
     <Fact>
     Public Sub AnErrorInAScreenShowsTheErrorDialogAndTheScreenGoesOn()
         Dim inicio As Type = GetType(Acceso).Assembly.GetType("My.MyApplication", True)
@@ -121,8 +121,9 @@ Public Class StartTests
                                        End Sub
                 reloj.Start()
                 Dim mas As Control = Ctl(frm, "cmdGrabar2")
-                For Each m As Integer In {&H201, &H202} ' WM_LBUTTONDOWN, WM_LBUTTONUP at (5, 5)
-                    poner.Invoke(Nothing, {mas.Handle, [Enum].ToObject(mensaje, m), New IntPtr(If(m = &H201, 1, 0)), New IntPtr(5 + (5 << 16))})
+                mas.Focus()
+                For Each m As Integer In {&H100, &H101} ' WM_KEYDOWN, WM_KEYUP of the space bar
+                    poner.Invoke(Nothing, {mas.Handle, [Enum].ToObject(mensaje, m), New IntPtr(Keys.Space), IntPtr.Zero})
                 Next
                 Dim hasta = Date.Now.AddSeconds(5)
                 While errores.Count = 0 AndAlso Date.Now < hasta

@@ -165,17 +165,22 @@ Public Class CajaIngresosTests
         Assert.Equal(1, Contar("SELECT COUNT(*) FROM PRESTAMOCAJAINGRESODET WHERE CODINGRESO = @C AND CODCONCEPTO = 6", "@C", cab.Rows(0)("CODINGRESO")))
     End Sub
 
+    ' Impresión de Pagos on one receipt (key cod, number numero) of the invoices that the radio button tipo picks: Mostrar lists it.
+    Private Shared Sub Listar(ByVal frm As Form, ByVal tipo As String, ByVal cod As Object, ByVal numero As String)
+        Responder(Sub() frm.Show())
+        CType(Ctl(frm, tipo), RadioButton).Checked = True
+        For Each campo In {"TextBox1", "TextBox2"}
+            Ctl(frm, campo).Tag = cod : Ctl(frm, campo).Text = numero
+        Next
+        Responder(Sub() CType(Ctl(frm, "cmdmostrar1"), Button).PerformClick())
+    End Sub
+
     <Fact>
     Public Sub ImpresionPagosListaLaFacturaYLaMandaALaImpresoraDeLaEstacion()
         GrabarCuotaSocial()
         Dim cod As Object = Filas("SELECT CODINGRESO FROM PRESTAMOCAJAINGRESOCAB WHERE CODCLIENTE = 96002").Rows(0)(0)
         Using frm As New ImpresionPagos
-            Responder(Sub() frm.Show())
-            CType(Ctl(frm, "Asociacion"), RadioButton).Checked = True
-            For Each campo In {"TextBox1", "TextBox2"}
-                Ctl(frm, campo).Tag = cod : Ctl(frm, campo).Text = "71"
-            Next
-            Responder(Sub() CType(Ctl(frm, "cmdmostrar1"), Button).PerformClick())
+            Listar(frm, "Asociacion", cod, "71")
             Dim dt = CType(CType(Ctl(frm, "dgDetalle"), DataGrid).DataSource, DataTable)
             ' One line per invoice line, all of this receipt.
             Assert.NotEmpty(dt.Rows)
@@ -627,12 +632,7 @@ Public Class CajaIngresosTests
         ' Impresión de Pagos finds it among the cash desk's invoices and prints it again.
         Dim cod As Object = Filas("SELECT CODINGRESO FROM PRESTAMOCAJAINGRESOCAB WHERE CODCLIENTE = 96001").Rows(0)(0)
         Using frm As New ImpresionPagos
-            Responder(Sub() frm.Show())
-            CType(Ctl(frm, "Caja"), RadioButton).Checked = True
-            For Each campo In {"TextBox1", "TextBox2"}
-                Ctl(frm, campo).Tag = cod : Ctl(frm, campo).Text = "96101"
-            Next
-            Responder(Sub() CType(Ctl(frm, "cmdmostrar1"), Button).PerformClick())
+            Listar(frm, "Caja", cod, "96101")
             Dim pdf = Impresos(Sub() Responder(Sub() Llamar(frm, "cmdMostrar_Click", Nothing, EventArgs.Empty)), 1)
             Assert.Single(pdf)
             Assert.Contains("CAJA S6 LUIS", pdf(0))

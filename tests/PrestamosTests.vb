@@ -452,6 +452,31 @@ Public Class PrestamosTests
         Assert.Equal(3, Contar("SELECT COUNT(*) FROM ASOCIACIONPRESTAMODET WHERE CODPRESTAMO = 95001 AND SALDOCUOTA = 110000 AND SALDOAMORTI = 100000"))
         Assert.Equal(300000D, CDec(Filas("SELECT SALDOCAPITAL FROM ASOCIACIONPRESTAMOCAB WHERE CODPRESTAMO = 95001").Rows(0)(0)))
     End Sub
+    ' Consulta de Préstamos - Asociación: after the instalments, two payments show under the payments' columns
+    ' (receipt, its number, discount), and the instalments again under theirs.
+    <Fact>
+    Public Sub ConsultaDeAsociacionMuestraLosPagosEnSusColumnas()
+        PrestamoAsociacion()
+        Ejecutar("INSERT INTO ASOCIACIONCOBROCAB (CODCOBRO, CODCOMPROBANTE, CODASOCIACION, NUMCOMPROBANTE, FECCOMPROBANTE, CODMONEDA, COTIZACION1, CODEMPRESA, ELIMINADO) " &
+                 "VALUES (95001, 1, 95001, 95001, CONVERT(DATETIME, '10/12/2026', 103), 1, 1, 1, 0)")
+        Ejecutar("INSERT INTO ASOCIACIONCOBRODET (CODCOBRO, CODPRESTAMO, NUMCUOTA, AMORTI, INTERES, CUOTA, DESCUENTO, ELIMINADO) VALUES (95001, 95001, 1, 100000, 10000, 110000, 0, 0), (95001, 95001, 2, 100000, 10000, 110000, 5000, 0)")
+        Using frm As New ConsultaPrestamoAso
+            Responder(Sub() frm.Show())
+            Responder(Sub()
+                          Escribir(frm, "TextBox1", "95001")
+                          Escribir(frm, "TextBox4", "95001")
+                      End Sub)
+            ' The columns the grid draws: those of its current table style.
+            Dim estilo = GetType(DataGrid).GetProperty("CurrentTableStyle", BindingFlags.NonPublic Or BindingFlags.Instance)
+            Dim columnas = Function() CType(estilo.GetValue(Ctl(frm, "dgDetalle")), DataGridTableStyle).GridColumnStyles.Cast(Of DataGridColumnStyle).Select(Function(c) c.MappingName).ToArray()
+            Clic(frm, "cmdCuotas")
+            Clic(frm, "cmdPagos")
+            Assert.Equal({"LIN", "DESCOMPROBANTE", "NUMCOBRO", "VENCIMIENTO", "AMORTIZACION", "INTERES", "DESCUENTO"}, columnas())
+            Clic(frm, "cmdCuotas")
+            Assert.Equal({"LIN", "VENCIMIENTO", "AMORTIZACION", "INTERES", "CUOTA", "SALDOAMORTIZACION", "SALDOINTERES", "SALDOCUOTA"}, columnas())
+        End Using
+    End Sub
+
     ' The payroll of a supplier: its purchase instalments still owed (3 of 100.000, commission 5%), saved and deleted.
     <Fact>
     Public Sub PlanillaDeUnaCasaComercial()

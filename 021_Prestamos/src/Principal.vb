@@ -221,12 +221,20 @@ Public Module Principal
         If fuente Is sinFilas OrElse fuente IsNot Nothing AndAlso Not (grilla.ReadOnly AndAlso grilla.BindingContext(fuente, grilla.DataMember).Count = 0) Then Exit Sub
         fuentesPropias.Remove(grilla)
         fuentesPropias.Add(grilla, New Object() {fuente, grilla.DataMember})
+        EnlazarConEstilosAparte(grilla, sinFilas, "")
+    End Sub
+
+    ' Mono's DataGrid keeps its current table style when it takes a source: stripped of its columns if the
+    ' source has no table of its name, and kept though no longer among the grid's styles if it has (its
+    ' styles changed while it had no source go unseen). With its styles aside the grid takes, once they
+    ' are back, the one that maps the new source's table.
+    Private Sub EnlazarConEstilosAparte(ByVal grilla As DataGrid, ByVal fuente As Object, ByVal miembro As String)
         Dim estilos(grilla.TableStyles.Count - 1) As DataGridTableStyle
         grilla.TableStyles.CopyTo(estilos, 0)
         For Each estilo As DataGridTableStyle In estilos
             grilla.TableStyles.Remove(estilo)
         Next
-        grilla.SetDataBinding(sinFilas, "")
+        grilla.SetDataBinding(fuente, miembro)
         grilla.TableStyles.AddRange(estilos)
     End Sub
 
@@ -268,7 +276,8 @@ Public Module Principal
     ' again) takes the table's first row badly: the list moves to that row before the grid has made it, the grid
     ' throws in CurrentCell and from then on keeps its current row whatever is clicked. So the grid leaves the
     ' table while its first row goes in, and takes it back once the screen's code is done, unless the screen has
-    ' given it a source meanwhile.
+    ' given it a source meanwhile; its styles go aside as it leaves and comes back, so that it takes a style the
+    ' screen sets meanwhile.
     Private Class VigiaDeTabla
         Private ReadOnly grilla As DataGrid
         Private fuente As Object
@@ -311,7 +320,7 @@ Public Module Principal
         Private Sub Enlazar(ByVal nueva As Object, ByVal nuevoMiembro As String)
             enlazando = True
             Try
-                grilla.SetDataBinding(nueva, nuevoMiembro)
+                EnlazarConEstilosAparte(grilla, nueva, nuevoMiembro)
             Finally
                 enlazando = False
             End Try

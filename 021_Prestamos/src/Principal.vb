@@ -169,6 +169,7 @@ Public Module Principal
         If conFoco Is Nothing OrElse e.Cancel OrElse Not campo.Focused Then Exit Sub
         Validado(saliendo, e) ' what a check that threw has left
         saliendo = campo
+        AddHandler Application.ThreadException, AddressOf Escapado
         destino = campo.GetContainerControl().ActiveControl
         If destino IsNot campo AndAlso destino IsNot Nothing AndAlso destino.CausesValidation Then retenido = destino : retenido.CausesValidation = False
         conFoco.SetValue(campo, False)
@@ -178,6 +179,7 @@ Public Module Principal
         If sender Is Nothing OrElse sender IsNot saliendo Then Exit Sub
         Dim campo As Control = saliendo
         saliendo = Nothing
+        RemoveHandler Application.ThreadException, AddressOf Escapado
         conFoco.SetValue(campo, campo.ContainsFocus)
         If retenido IsNot Nothing Then retenido.CausesValidation = True : retenido = Nothing
         If destino IsNot campo AndAlso campo.GetContainerControl().ActiveControl Is campo Then
@@ -185,6 +187,12 @@ Public Module Principal
             devuelto = campo
             campo.BeginInvoke(New MethodInvoker(Sub() devuelto = Nothing))
         End If
+    End Sub
+
+    ' A check that throws reaches the message loop's error dialog without Validado: the validation ends there, and the
+    ' field the focus went to is checked again.
+    Private Sub Escapado(ByVal sender As Object, ByVal e As Threading.ThreadExceptionEventArgs)
+        Validado(saliendo, e)
     End Sub
 
     ' Mono's DataGrid takes a source with rows for granted while it has the focus: entering a grid that

@@ -43,7 +43,7 @@ Public Class DataLayerFuncionTests
         Assert.Equal("DOLAR PRUEBA", etiqueta.Text)
         texto.Text = "9003"
         Assert.NotEqual("", f.validacion_codigo_tabla_dependiente(New Button, texto, etiqueta, "CODMONEDA", "MONEDA", "DESMONEDA", "NUMMONEDA", 1))
-        Assert.Equal("", CStr(texto.Tag))
+        Assert.Null(texto.Tag)
         Assert.Equal("", etiqueta.Text)
 
         ' A new record may not take a number in use; the record itself (Tag) and a screen that is not saving are not checked.

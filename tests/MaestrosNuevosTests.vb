@@ -175,6 +175,30 @@ Public Class MaestrosNuevosTests
                   End Sub)
         End Using
     End Sub
+
+    ' Cajero: a user number that does not exist, then one that does, typed in Usuario and left with Tab: the
+    ' second is looked up (its name shown), the user goes on to Clave and the cashier is saved (issue 29.2).
+    <Fact>
+    Public Sub UnUsuarioCorregidoSeBuscaYSeGraba()
+        limpieza.Add("DELETE FROM PRESTAMOCAJERO WHERE DNICAJERO = @N")
+        Using f As Form = Abrir(New PrestamoCajero)
+            Clic(f, "cmdNuevo")
+            Poner(f, "TextBox1", numero)
+            Poner(f, "TextBox2", "CAJERO R4")
+            Dim usuario As Control = C(f, "TextBox3")
+            For Each codigo As String In {"99", "1"}
+                usuario.Focus()
+                usuario.Text = codigo
+                f.SelectNextControl(usuario, True, True, True, True)
+                If codigo = "99" Then Assert.Equal("El código 99 no existe", Aviso(f))
+            Next
+            Assert.Equal({"ADMIN", "TextBox4"}, {C(f, "lblTextBox3").Text, f.ActiveControl.Name})
+            Clic(f, "cmdGrabar")
+            Assert.Equal("Registro guardado correctamente", Aviso(f))
+            Assert.Equal(1D, CDec(Filas("SELECT USUARIOCAJERO FROM PRESTAMOCAJERO WHERE DNICAJERO = @N", "@N", numero).Rows(0)(0)))
+        End Using
+    End Sub
+
     <Fact>
     Public Sub ConceptoDeCajaConCuentaEmpresaYMarcas()
         Dim cuenta As Long = 900000 + CLng(numero) Mod 100000

@@ -279,8 +279,10 @@ namespace Funcion
 		/// <summary>
 		/// For a field holding the number of a row of another table: puts its code in the field's
 		/// Tag and its description in the label, or clears both and returns the message when the
-		/// number does not exist. The button is the form's action button; it keeps the state that
-		/// the permissions gave it.
+		/// number does not exist. A cleared Tag is null: the screens read it as no code, and a Tag
+		/// bound to a numeric column takes it (as DBNull), where "" makes the binding cancel every
+		/// later validation of the field. The button is the form's action button; it keeps the
+		/// state that the permissions gave it.
 		/// </summary>
 		public string validacion_codigo_tabla_dependiente(Control boton, Control texto, Control etiqueta, string codigo, string tabla, string descripcion, string numero, object empresa)
 		{
@@ -295,7 +297,7 @@ namespace Funcion
 
 		string Dependiente(Control texto, Control etiqueta, string codigo, string tabla, string descripcion, string numero, object empresa, string mas)
 		{
-			texto.Tag = "";
+			texto.Tag = null;
 			if (etiqueta != null) etiqueta.Text = "";
 			if (texto.Text.Trim() == "") return "";
 			object valor = texto.Text.Trim();

@@ -137,6 +137,34 @@ Public Class StartTests
         End Try
     End Sub
 
+    ' Issue 29: a key that names no button of a message box does nothing, as on .NET; Mono's box took "i" for an
+    ' Ignore button it lacks and threw, ending the program. The keys go through the box's message queue, as typed.
+    <Fact>
+    Public Sub AKeyThatNamesNoButtonOfAMessageBoxDoesNothing()
+        Dim inicio As Object = Activator.CreateInstance(GetType(Acceso).Assembly.GetType("My.MyApplication", True))
+        Dim mensaje As Type = GetType(Control).Assembly.GetType("System.Windows.Forms.Msg", True)
+        Dim poner As MethodInfo = GetType(Control).Assembly.GetType("System.Windows.Forms.XplatUI", True).GetMethods(BindingFlags.Static Or BindingFlags.NonPublic) _
+            .First(Function(m) m.Name = "PostMessage" AndAlso m.GetParameters().Length = 4 AndAlso m.GetParameters()(1).ParameterType Is mensaje)
+        Try
+            Using reloj As New Timer With {.Interval = 100}
+                AddHandler reloj.Tick, Sub()
+                                           Dim caja = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = "MessageBoxForm")
+                                           If caja Is Nothing Then Return
+                                           reloj.Stop()
+                                           ' "i", "c", Alt+I, then Return (WM_CHAR twice, WM_SYSCHAR, WM_KEYDOWN, WM_KEYUP) to the box's focused button.
+                                           For Each t In {(&H102, AscW("i"c)), (&H102, AscW("c"c)), (&H106, AscW("i"c)), (&H100, Keys.Return), (&H101, Keys.Return)}
+                                               poner.Invoke(Nothing, {If(caja.ActiveControl, caja).Handle, [Enum].ToObject(mensaje, t.Item1), New IntPtr(t.Item2), IntPtr.Zero})
+                                           Next
+                                       End Sub
+                reloj.Start()
+                Assert.Equal(MsgBoxResult.Ok, MsgBox("El código 1 ya existe", MsgBoxStyle.OkOnly))
+            End Using
+        Finally
+            Application.RemoveMessageFilter(TryCast(inicio, IMessageFilter))
+            RemoveHandler Application.ThreadException, CType([Delegate].CreateDelegate(GetType(Threading.ThreadExceptionEventHandler), inicio.GetType().GetMethod("MostrarError", BindingFlags.NonPublic Or BindingFlags.Static)), Threading.ThreadExceptionEventHandler)
+        End Try
+    End Sub
+
     <Fact>
     Public Sub MenuRefusesAModuleTheUserLacks()
         Using acceso As New Acceso

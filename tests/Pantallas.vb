@@ -99,4 +99,44 @@ Friend Module Pantallas
         Dim col = detalle.Columns.Cast(Of DataGridViewColumn)().FirstOrDefault(Function(c) c.HeaderText = campo)
         Return detalle.Rows.Cast(Of DataGridViewRow)().Select(Function(r) If(col Is Nothing, "", CStr(r.Cells(col.Index).Value))).ToArray()
     End Function
+
+    ' Runs the action under the program's start (My.MyApplication), as the program runs: an error that comes out of
+    ' the message loop shows the start's error dialog, answered here with Ignore (the action sees the dialogs' captions),
+    ' and typed keys go through the start's message filter. Both are taken off afterwards.
+    Friend Sub ConElInicio(ByVal accion As Action(Of List(Of String)))
+        Dim inicio As Object = Activator.CreateInstance(GetType(Prestamos.Acceso).Assembly.GetType("My.MyApplication", True))
+        Dim errores As New List(Of String)
+        Try
+            Using reloj As New Timer With {.Interval = 100}
+                AddHandler reloj.Tick, Sub()
+                                           For Each d In Application.OpenForms.OfType(Of ThreadExceptionDialog)().ToList()
+                                               errores.Add(d.Text)
+                                               d.DialogResult = DialogResult.Ignore
+                                           Next
+                                       End Sub
+                reloj.Start()
+                accion(errores)
+            End Using
+        Finally
+            Application.RemoveMessageFilter(CType(inicio, IMessageFilter))
+            RemoveHandler Application.ThreadException, CType([Delegate].CreateDelegate(GetType(Threading.ThreadExceptionEventHandler), inicio.GetType().GetMethod("MostrarError", BindingFlags.NonPublic Or BindingFlags.Static)), Threading.ThreadExceptionEventHandler)
+        End Try
+    End Sub
+
+    ' Posts a message to a control's window, as the mouse and the keyboard do (Mono's XplatUI.PostMessage): it runs
+    ' without a window manager (CI's Xvfb has none).
+    Friend Sub Publicar(ByVal ventana As Control, ByVal mensaje As Integer, ByVal wParam As Integer, Optional ByVal lParam As Integer = 0)
+        Dim tipo As Type = GetType(Control).Assembly.GetType("System.Windows.Forms.Msg", True)
+        GetType(Control).Assembly.GetType("System.Windows.Forms.XplatUI", True).GetMethods(BindingFlags.Static Or BindingFlags.NonPublic) _
+            .First(Function(m) m.Name = "PostMessage" AndAlso m.GetParameters().Length = 4 AndAlso m.GetParameters()(1).ParameterType Is tipo) _
+            .Invoke(Nothing, {ventana.Handle, [Enum].ToObject(tipo, mensaje), New IntPtr(wParam), New IntPtr(lParam)})
+    End Sub
+
+    ' Lets the message loop run until the condition holds, for 5 seconds at most.
+    Friend Sub Esperar(ByVal hecho As Func(Of Boolean))
+        Dim hasta = Date.Now.AddSeconds(5)
+        While Not hecho() AndAlso Date.Now < hasta
+            Application.DoEvents()
+        End While
+    End Sub
 End Module

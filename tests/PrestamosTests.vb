@@ -244,53 +244,31 @@ Public Class PrestamosTests
             Assert.Equal(1, Contar("SELECT COUNT(*) FROM PRESTAMOCABECERA WHERE CODPRESTAMO = @C AND ELIMINADO = 1", "@C", codigo))
         End Using
     End Sub
+
     ' Descuento de Intereses: Interes Nuevo left empty, then a click on Préstamo N° shows the error dialog (its
     ' Validated converts "" to Decimal); after Ignore, the loan number typed there with Return is looked up.
     <Fact>
     Public Sub DescuentoDeInteresesTrasElDialogoDeErrorBuscaElPrestamo()
         Ejecutar("INSERT INTO PRESTAMOCLIENTE (CODCLIENTE, NOMBRE, APELLIDO, CODEMPRESA, ELIMINADO) VALUES (95001, 'ANA', 'DESCUENTO', 1, 0)")
         Ejecutar("INSERT INTO PRESTAMOCABECERA (CODPRESTAMO, NUMPRESTAMO, CODCLIENTE, CODSOLICITUD, CODEMPRESA, ELIMINADO) VALUES (95001, 95001, 95001, 95001, 1, 0)")
-        Dim inicio As Type = GetType(Acceso).Assembly.GetType("My.MyApplication", True)
-        Activator.CreateInstance(inicio)
-        Dim mostrar = [Delegate].CreateDelegate(GetType(Threading.ThreadExceptionEventHandler), inicio.GetMethod("MostrarError", BindingFlags.NonPublic Or BindingFlags.Static))
-        Dim mensaje As Type = GetType(Control).Assembly.GetType("System.Windows.Forms.Msg", True)
-        Dim poner As MethodInfo = GetType(Control).Assembly.GetType("System.Windows.Forms.XplatUI", True).GetMethods(BindingFlags.Static Or BindingFlags.NonPublic) _
-            .First(Function(m) m.Name = "PostMessage" AndAlso m.GetParameters().Length = 4 AndAlso m.GetParameters()(1).ParameterType Is mensaje)
-        Dim errores As New List(Of String)
-        Try
-            Using mdi As New Form With {.IsMdiContainer = True}, reloj As New Timer With {.Interval = 100}
-                mdi.Show()
-                Dim d As New DescuentoInteres With {.CodUsuarioAuto = 1, .DesUsuarioAuto = "ADMIN"}
-                Responder(Sub() Principal.AbreForm(d))
-                AddHandler reloj.Tick, Sub()
-                                           For Each f In Application.OpenForms.OfType(Of ThreadExceptionDialog)().ToList()
-                                               errores.Add(f.Text)
-                                               f.DialogResult = DialogResult.Ignore
-                                           Next
-                                       End Sub
-                reloj.Start()
-                Dim prestamo As Control = Ctl(d, "txtPrestamo")
-                Ctl(d, "txtInteresNew").Focus()
-                For Each m As Integer In {&H201, &H202} ' WM_LBUTTONDOWN, WM_LBUTTONUP
-                    poner.Invoke(Nothing, {prestamo.Handle, [Enum].ToObject(mensaje, m), New IntPtr(If(m = &H201, 1, 0)), New IntPtr(5 << 16 Or 5)})
-                Next
-                Dim hasta = Date.Now.AddSeconds(5)
-                While errores.Count = 0 AndAlso Date.Now < hasta
-                    Application.DoEvents()
-                End While
-                Assert.Single(errores)
-                For Each tecla As Char In "95001" & vbCr
-                    poner.Invoke(Nothing, {prestamo.Handle, [Enum].ToObject(mensaje, &H102), New IntPtr(AscW(tecla)), IntPtr.Zero}) ' WM_CHAR
-                Next
-                hasta = Date.Now.AddSeconds(5)
-                While Ctl(d, "lblCliente").Text = "" AndAlso Date.Now < hasta
-                    Application.DoEvents()
-                End While
-                Assert.Equal("ANA DESCUENTO", Ctl(d, "lblCliente").Text)
-            End Using
-        Finally
-            RemoveHandler Application.ThreadException, CType(mostrar, Threading.ThreadExceptionEventHandler)
-        End Try
+        ConElInicio(Sub(errores)
+                        Using mdi As New Form With {.IsMdiContainer = True}
+                            mdi.Show()
+                            Dim d As New DescuentoInteres With {.CodUsuarioAuto = 1, .DesUsuarioAuto = "ADMIN"}
+                            Responder(Sub() Principal.AbreForm(d))
+                            Dim prestamo As Control = Ctl(d, "txtPrestamo")
+                            Ctl(d, "txtInteresNew").Focus()
+                            Publicar(prestamo, &H201, 1, 5 << 16 Or 5) ' WM_LBUTTONDOWN
+                            Publicar(prestamo, &H202, 0, 5 << 16 Or 5) ' WM_LBUTTONUP
+                            Esperar(Function() errores.Count > 0)
+                            Assert.Single(errores)
+                            For Each tecla As Char In "95001" & vbCr
+                                Publicar(prestamo, &H102, AscW(tecla)) ' WM_CHAR
+                            Next
+                            Esperar(Function() Ctl(d, "lblCliente").Text <> "")
+                            Assert.Equal("ANA DESCUENTO", Ctl(d, "lblCliente").Text)
+                        End Using
+                    End Sub)
     End Sub
 
     ' A member's request to the association: 1.000.000 in 3 instalments at the contract's 3% a month, made on 15/01/2027.

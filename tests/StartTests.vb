@@ -99,70 +99,43 @@ Public Class StartTests
     ' bar that presses it goes through the window's message queue (Mono's XplatUI.PostMessage), as a key's does.
     <Fact>
     Public Sub AnErrorInAScreenShowsTheErrorDialogAndTheScreenGoesOn()
-        Dim inicio As Type = GetType(Acceso).Assembly.GetType("My.MyApplication", True)
-        Activator.CreateInstance(inicio)
-        Dim mostrar = [Delegate].CreateDelegate(GetType(Threading.ThreadExceptionEventHandler), inicio.GetMethod("MostrarError", BindingFlags.NonPublic Or BindingFlags.Static))
-        Dim mensaje As Type = GetType(Control).Assembly.GetType("System.Windows.Forms.Msg", True)
-        Dim poner As MethodInfo = GetType(Control).Assembly.GetType("System.Windows.Forms.XplatUI", True).GetMethods(BindingFlags.Static Or BindingFlags.NonPublic) _
-            .First(Function(m) m.Name = "PostMessage" AndAlso m.GetParameters().Length = 4 AndAlso m.GetParameters()(1).ParameterType Is mensaje)
-        Dim errores As New List(Of String)
-        Try
-            Principal.EmpCodigo = 1
-            Principal.MONEDA1 = "1"
-            Using mdi As New Form With {.IsMdiContainer = True}, reloj As New Timer With {.Interval = 100}
-                mdi.Show()
-                Dim frm As New Paganzas1
-                Responder(Sub() Principal.AbreForm(frm))
-                AddHandler reloj.Tick, Sub()
-                                           For Each d In Application.OpenForms.OfType(Of ThreadExceptionDialog)().ToList()
-                                               errores.Add(d.Text)
-                                               d.DialogResult = DialogResult.Ignore
-                                           Next
-                                       End Sub
-                reloj.Start()
-                Dim mas As Control = Ctl(frm, "cmdGrabar2")
-                mas.Focus()
-                For Each m As Integer In {&H100, &H101} ' WM_KEYDOWN, WM_KEYUP of the space bar
-                    poner.Invoke(Nothing, {mas.Handle, [Enum].ToObject(mensaje, m), New IntPtr(Keys.Space), IntPtr.Zero})
-                Next
-                Dim hasta = Date.Now.AddSeconds(5)
-                While errores.Count = 0 AndAlso Date.Now < hasta
-                    Application.DoEvents()
-                End While
-                Assert.Single(errores)
-                Assert.False(frm.IsDisposed)
-            End Using
-        Finally
-            RemoveHandler Application.ThreadException, CType(mostrar, Threading.ThreadExceptionEventHandler)
-        End Try
+        Principal.EmpCodigo = 1
+        Principal.MONEDA1 = "1"
+        ConElInicio(Sub(errores)
+                        Using mdi As New Form With {.IsMdiContainer = True}
+                            mdi.Show()
+                            Dim frm As New Paganzas1
+                            Responder(Sub() Principal.AbreForm(frm))
+                            Dim mas As Control = Ctl(frm, "cmdGrabar2")
+                            mas.Focus()
+                            Publicar(mas, &H100, Keys.Space) ' WM_KEYDOWN
+                            Publicar(mas, &H101, Keys.Space) ' WM_KEYUP
+                            Esperar(Function() errores.Count > 0)
+                            Assert.Single(errores)
+                            Assert.False(frm.IsDisposed)
+                        End Using
+                    End Sub)
     End Sub
 
     ' Issue 29: a key that names no button of a message box does nothing, as on .NET; Mono's box took "i" for an
     ' Ignore button it lacks and threw, ending the program. The keys go through the box's message queue, as typed.
     <Fact>
     Public Sub AKeyThatNamesNoButtonOfAMessageBoxDoesNothing()
-        Dim inicio As Object = Activator.CreateInstance(GetType(Acceso).Assembly.GetType("My.MyApplication", True))
-        Dim mensaje As Type = GetType(Control).Assembly.GetType("System.Windows.Forms.Msg", True)
-        Dim poner As MethodInfo = GetType(Control).Assembly.GetType("System.Windows.Forms.XplatUI", True).GetMethods(BindingFlags.Static Or BindingFlags.NonPublic) _
-            .First(Function(m) m.Name = "PostMessage" AndAlso m.GetParameters().Length = 4 AndAlso m.GetParameters()(1).ParameterType Is mensaje)
-        Try
-            Using reloj As New Timer With {.Interval = 100}
-                AddHandler reloj.Tick, Sub()
-                                           Dim caja = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = "MessageBoxForm")
-                                           If caja Is Nothing Then Return
-                                           reloj.Stop()
-                                           ' "i", "c", Alt+I, then Return (WM_CHAR twice, WM_SYSCHAR, WM_KEYDOWN, WM_KEYUP) to the box's focused button.
-                                           For Each t In {(&H102, AscW("i"c)), (&H102, AscW("c"c)), (&H106, AscW("i"c)), (&H100, Keys.Return), (&H101, Keys.Return)}
-                                               poner.Invoke(Nothing, {If(caja.ActiveControl, caja).Handle, [Enum].ToObject(mensaje, t.Item1), New IntPtr(t.Item2), IntPtr.Zero})
-                                           Next
-                                       End Sub
-                reloj.Start()
-                Assert.Equal(MsgBoxResult.Ok, MsgBox("El código 1 ya existe", MsgBoxStyle.OkOnly))
-            End Using
-        Finally
-            Application.RemoveMessageFilter(TryCast(inicio, IMessageFilter))
-            RemoveHandler Application.ThreadException, CType([Delegate].CreateDelegate(GetType(Threading.ThreadExceptionEventHandler), inicio.GetType().GetMethod("MostrarError", BindingFlags.NonPublic Or BindingFlags.Static)), Threading.ThreadExceptionEventHandler)
-        End Try
+        ConElInicio(Sub(errores)
+                        Using reloj As New Timer With {.Interval = 100}
+                            AddHandler reloj.Tick, Sub()
+                                                       Dim caja = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = "MessageBoxForm")
+                                                       If caja Is Nothing Then Return
+                                                       reloj.Stop()
+                                                       ' "i", "c", Alt+I, then Return (WM_CHAR twice, WM_SYSCHAR, WM_KEYDOWN, WM_KEYUP) to the box's focused button.
+                                                       For Each t In {(&H102, AscW("i"c)), (&H102, AscW("c"c)), (&H106, AscW("i"c)), (&H100, Keys.Return), (&H101, Keys.Return)}
+                                                           Publicar(If(caja.ActiveControl, caja), t.Item1, t.Item2)
+                                                       Next
+                                                   End Sub
+                            reloj.Start()
+                            Assert.Equal(MsgBoxResult.Ok, MsgBox("El código 1 ya existe", MsgBoxStyle.OkOnly))
+                        End Using
+                    End Sub)
     End Sub
 
     <Fact>

@@ -410,6 +410,15 @@ Public Class PrestamosTests
             Assert.Equal(1, Contar("SELECT COUNT(*) FROM PRESTAMOCABECERA WHERE CODPRESTAMO = @C AND ELIMINADO = 1", "@C", codigo))
         End Using
     End Sub
+    ' Consulta de Préstamos - Asociación shows PrestamoAsociacion's loan: its member, then its order number.
+    Private Shared Sub MostrarPrestamoAsociacion(ByVal frm As ConsultaPrestamoAso)
+        Responder(Sub() frm.Show())
+        Responder(Sub()
+                      Escribir(frm, "TextBox1", "95001")
+                      Escribir(frm, "TextBox4", "95001")
+                  End Sub)
+    End Sub
+
     ' An association loan of 300.000 in 3 instalments of 110.000 (100.000 + 10.000 interest), nothing paid.
     Private Shared Sub PrestamoAsociacion()
         Ejecutar("INSERT INTO ASOCIACION (CODASOCIACION, NUMASOCIACION, DESCRIPCION, CODMONEDA, CODEMPRESA, ELIMINADO) VALUES (95001, '95001', 'ASOCIACION S5', 1, 1, 0)")
@@ -455,11 +464,7 @@ Public Class PrestamosTests
 
         ' Consulta de Préstamos - Asociación: the member's loan by its order number, its instalments settled and their payments.
         Using frm As New ConsultaPrestamoAso
-            Responder(Sub() frm.Show())
-            Responder(Sub()
-                          Escribir(frm, "TextBox1", "95001")
-                          Escribir(frm, "TextBox4", "95001")
-                      End Sub)
+            MostrarPrestamoAsociacion(frm)
             Assert.Equal("300.000", Ctl(frm, "TxtMoneda1").Text)
             Clic(frm, "cmdCuotas")
             Dim detalle As DataTable = Campo(frm, "dtDetalle")
@@ -479,6 +484,7 @@ Public Class PrestamosTests
         Assert.Equal(3, Contar("SELECT COUNT(*) FROM ASOCIACIONPRESTAMODET WHERE CODPRESTAMO = 95001 AND SALDOCUOTA = 110000 AND SALDOAMORTI = 100000"))
         Assert.Equal(300000D, CDec(Filas("SELECT SALDOCAPITAL FROM ASOCIACIONPRESTAMOCAB WHERE CODPRESTAMO = 95001").Rows(0)(0)))
     End Sub
+
     ' Consulta de Préstamos - Asociación: after the instalments, two payments show under the payments' columns
     ' (receipt, its number, discount), and the instalments again under theirs.
     <Fact>
@@ -488,11 +494,7 @@ Public Class PrestamosTests
                  "VALUES (95001, 1, 95001, 95001, CONVERT(DATETIME, '10/12/2026', 103), 1, 1, 1, 0)")
         Ejecutar("INSERT INTO ASOCIACIONCOBRODET (CODCOBRO, CODPRESTAMO, NUMCUOTA, AMORTI, INTERES, CUOTA, DESCUENTO, ELIMINADO) VALUES (95001, 95001, 1, 100000, 10000, 110000, 0, 0), (95001, 95001, 2, 100000, 10000, 110000, 5000, 0)")
         Using frm As New ConsultaPrestamoAso
-            Responder(Sub() frm.Show())
-            Responder(Sub()
-                          Escribir(frm, "TextBox1", "95001")
-                          Escribir(frm, "TextBox4", "95001")
-                      End Sub)
+            MostrarPrestamoAsociacion(frm)
             ' The columns the grid draws: those of its current table style.
             Dim estilo = GetType(DataGrid).GetProperty("CurrentTableStyle", BindingFlags.NonPublic Or BindingFlags.Instance)
             Dim columnas = Function() CType(estilo.GetValue(Ctl(frm, "dgDetalle")), DataGridTableStyle).GridColumnStyles.Cast(Of DataGridColumnStyle).Select(Function(c) c.MappingName).ToArray()

@@ -271,6 +271,7 @@ Public Class CancelacionesTests
             Assert.Equal(numero, Ctl(frm, "TextBox2").Text)
             Clic(frm, "cmdCuotas")
             Assert.True(Ctl(frm, "Panel1").Visible)
+            Assert.Equal(0, frm.Controls.GetChildIndex(Ctl(frm, "Panel1"))) ' in front of the fields (issue 32.2)
             Clic(frm, "cmdPrimero")
             Elegir("Buscar Cancelación Anticipada", numero, Sub() CType(Ctl(frm, "cmdBuscar"), Button).PerformClick())
             Assert.Equal(numero, Ctl(frm, "TextBox2").Text)

@@ -424,6 +424,27 @@ Public Class MaestrosTablasTests
         End Using
     End Sub
 
+    ' 'Asignar Caja': an unknown box, then another typed in Caja and left with Tab; Primero shows the first box
+    ' again and Siguiente the next, since the list behind the buttons keeps its codes (issue 32.1).
+    <Fact>
+    Public Sub AsignarCajaVuelveALaPrimeraTrasLasTecleadas()
+        Ejecutar("INSERT INTO PRESTAMOCAJA (CODCAJA, NUMCAJA, DESCAJA, CODSUCURSAL, CODUSUARIO, CODEMPRESA) VALUES (@C, @N, 'CAJA DE PRUEBA', 1, 1, 1)", "@C", CLng(numero), "@N", numero)
+        limpieza.Add("DELETE FROM PRESTAMOCAJA WHERE NUMCAJA = @N")
+        Using f As Form = Abrir(New PrestamoCajaCajero)
+            Dim caja As Control = C(f, "TextBox1")
+            For Each codigo As String In {"99", numero}
+                caja.Focus()
+                caja.Text = codigo
+                Responder(Sub() f.SelectNextControl(caja, True, True, True, True), DialogResult.OK)
+            Next
+            Assert.Equal("CAJA DE PRUEBA", C(f, "Label2").Text.Trim)
+            Clic(f, "cmdPrimero")
+            Assert.Equal("CAJA 1", C(f, "Label2").Text.Trim)
+            Clic(f, "cmdSiguiente")
+            Assert.Equal("CAJA DE PRUEBA", C(f, "Label2").Text.Trim)
+        End Using
+    End Sub
+
     ' The signature set of an association with one picture, used by the loan request `numero`.
     Private Sub CrearFirmas()
         CrearAsociacion()

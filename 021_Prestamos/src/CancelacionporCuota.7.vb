@@ -425,9 +425,10 @@ Partial Public Class CancelacionporCuota
         dgDetalle.DataSource = dtDetalle
     End Sub
 
-    ''' <summary>Muestra u oculta el panel con las cuotas que se cancelan.</summary>
+    ''' <summary>Muestra u oculta el panel con las cuotas que se cancelan; mostrado, queda delante de los campos.</summary>
     Private Sub cmdCuotas_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdCuotas.Click
         Panel1.Visible = Not Panel1.Visible
+        Panel1.BringToFront()
     End Sub
 
     ' "Nuevo" y "Ultimo" (lo que se hace después de grabar) se excluyen: siempre queda uno marcado.

@@ -156,7 +156,19 @@ Public Module Principal
         For Each ctl As Control In padre.Controls
             AddHandler ctl.Validating, AddressOf Validando
             AddHandler ctl.Validated, AddressOf Validado
+            AddHandler ctl.DataBindings.CollectionChanging, AddressOf EnlacesQuitados
             PrepararValidaciones(ctl)
+        Next
+    End Sub
+
+    ' Mono leaves a binding that a screen takes off its field (DataBindings.Clear, Remove) on the field's Validating
+    ' and on its list's moves: it would go on writing the field into the row its list stands on, and filling the
+    ' field from it. As on .NET, a binding taken off neither writes nor reads.
+    Private Sub EnlacesQuitados(ByVal sender As Object, ByVal e As ComponentModel.CollectionChangeEventArgs)
+        If e.Action = ComponentModel.CollectionChangeAction.Add Then Exit Sub
+        For Each enlace As Binding In If(e.Element Is Nothing, CType(sender, IEnumerable), {e.Element})
+            enlace.DataSourceUpdateMode = DataSourceUpdateMode.Never
+            enlace.ControlUpdateMode = ControlUpdateMode.Never
         Next
     End Sub
 

@@ -131,8 +131,8 @@ Public Module Principal
     ''' <summary>
     ''' Prepares a screen, or the program's window, for Mono: its window runs through a
     ''' <see cref="Pantalla"/>, its DataGrids have a source while they have the focus, and a check that
-    ''' gives the focus back to its field keeps it there. Once per
-    ''' form; MDIPrestamos, AbreForm and AsignarEventos call it.
+    ''' gives the focus back to its field keeps it there, and a binding the screen takes off is dead. Once
+    ''' per form; MDIPrestamos, AbreForm and AsignarEventos call it.
     ''' </summary>
     Public Sub PrepararPantalla(ByVal frm As Form)
         If TypeOf frm.WindowTarget Is Pantalla Then Exit Sub

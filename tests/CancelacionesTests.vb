@@ -267,12 +267,19 @@ Public Class CancelacionesTests
             Dim prestamo = Filas("SELECT SALDOCAPITAL, SALDOINTERES FROM ASOCIACIONPRESTAMOCAB WHERE CODPRESTAMO = 91101")
             Assert.Equal({200000D, 20000D}, {CDec(prestamo.Rows(0)(0)), CDec(prestamo.Rows(0)(1))})
 
-            ' Saved with "Último" ticked, the screen shows the cancellation; the search finds it again.
+            ' Saved with "Último" ticked, the screen shows the cancellation; opened again, Primero shows
+            ' it with its instalments in the grid, and the search finds it again.
             Assert.Equal(numero, Ctl(frm, "TextBox2").Text)
             Clic(frm, "cmdCuotas")
             Assert.True(Ctl(frm, "Panel1").Visible)
             Assert.Equal(0, frm.Controls.GetChildIndex(Ctl(frm, "Panel1"))) ' in front of the fields (issue 32.2)
+        End Using
+        Using frm As New CancelacionporCuota
+            Responder(Sub() frm.Show())
             Clic(frm, "cmdPrimero")
+            Dim grilla As DataGrid = Ctl(frm, "dgDetalle")
+            Dim filas = grilla.BindingContext(grilla.DataSource, grilla.DataMember)
+            Assert.Equal({numero, "2", "3"}, {Ctl(frm, "TextBox2").Text}.Concat(Enumerable.Range(0, filas.Count).Select(Function(n) CStr(grilla(n, 0)))))
             Elegir("Buscar Cancelación Anticipada", numero, Sub() CType(Ctl(frm, "cmdBuscar"), Button).PerformClick())
             Assert.Equal(numero, Ctl(frm, "TextBox2").Text)
             Assert.Equal("91101", Ctl(frm, "TextBox8").Text)

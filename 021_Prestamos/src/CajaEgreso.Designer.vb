@@ -175,35 +175,35 @@ Partial Public Class CajaEgreso
         '
         Me.Label18.Location = New System.Drawing.Point(80, 8)
         Me.Label18.Name = "Label18"
-        Me.Label18.Size = New System.Drawing.Size(190, 18)
+        Me.Label18.Size = New System.Drawing.Size(340, 24)
         Me.Label18.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
         '
         ' Label16
         '
-        Me.Label16.Location = New System.Drawing.Point(290, 8)
+        Me.Label16.Location = New System.Drawing.Point(430, 8)
         Me.Label16.Name = "Label16"
         Me.Label16.Size = New System.Drawing.Size(70, 18)
         Me.Label16.AutoSize = True
         '
         ' Label19
         '
-        Me.Label19.Location = New System.Drawing.Point(360, 8)
+        Me.Label19.Location = New System.Drawing.Point(480, 8)
         Me.Label19.Name = "Label19"
-        Me.Label19.Size = New System.Drawing.Size(190, 18)
+        Me.Label19.Size = New System.Drawing.Size(150, 24)
         Me.Label19.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
         '
         ' Label17
         '
-        Me.Label17.Location = New System.Drawing.Point(570, 8)
+        Me.Label17.Location = New System.Drawing.Point(640, 8)
         Me.Label17.Name = "Label17"
         Me.Label17.Size = New System.Drawing.Size(70, 18)
         Me.Label17.AutoSize = True
         '
         ' Label20
         '
-        Me.Label20.Location = New System.Drawing.Point(640, 8)
+        Me.Label20.Location = New System.Drawing.Point(705, 8)
         Me.Label20.Name = "Label20"
-        Me.Label20.Size = New System.Drawing.Size(190, 18)
+        Me.Label20.Size = New System.Drawing.Size(150, 24)
         Me.Label20.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
         '
         ' cmdNuevo
@@ -345,7 +345,7 @@ Partial Public Class CajaEgreso
         '
         Me.TextBox1.Location = New System.Drawing.Point(130, 72)
         Me.TextBox1.Name = "TextBox1"
-        Me.TextBox1.Size = New System.Drawing.Size(100, 20)
+        Me.TextBox1.Size = New System.Drawing.Size(120, 24)
         Me.TextBox1.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
         '
         ' Label3

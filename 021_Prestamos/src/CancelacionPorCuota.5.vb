@@ -224,6 +224,7 @@ Partial Public Class CancelacionporCuota
                 dtDetalle.Rows(i - 1).Item("SOCIO") = dataTable.Rows(Index).Item("SOCIO")
 
             Next
+            dgDetalle.DataSource = dtDetalle
 
             ' Only TxtMoneda13 is cleared; TxtMoneda14 to TxtMoneda16 keep the last row's amounts.
             TxtMoneda13.Text = "" 'limpia

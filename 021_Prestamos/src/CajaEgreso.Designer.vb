@@ -820,9 +820,9 @@ Partial Public Class CajaEgreso
         '
         ' WinPopup1
         '
-        Me.WinPopup1.Location = New System.Drawing.Point(600, 544)
+        Me.WinPopup1.Location = New System.Drawing.Point(700, 512)
         Me.WinPopup1.Name = "WinPopup1"
-        Me.WinPopup1.Size = New System.Drawing.Size(80, 20)
+        Me.WinPopup1.Size = New System.Drawing.Size(230, 100)
         Me.Panel1.Controls.Add(Me.Label35)
         Me.Panel1.Controls.Add(Me.TextBox10)
         Me.Panel1.Controls.Add(Me.Label40)

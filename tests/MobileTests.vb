@@ -123,7 +123,9 @@ Public Class MobileTests
         Assert.Equal(10000, cuotas.Sum(Function(f) f.PrincipalPayment), 2)
         Assert.Equal(0, cuotas.Last().RemainingBalance, 2)
         Assert.Equal(New DateTime(2025, 3, 1).AddMonths(14), cuotas.Last().Date)
-        Assert.Equal(10000, filas.Last().PrincipalPayment, 2)
+        ' The last summary holds the second year's three months alone, and only once.
+        Assert.Equal(cuotas.Skip(12).Sum(Function(f) f.PrincipalPayment), filas.Last().PrincipalPayment, 2)
+        Assert.Equal({12, 15}, filas.Where(Function(f) f.IsYearlySummary).Select(Function(f) f.Month))
         Assert.True(filas.Last().IsYearlySummary)
         Assert.Equal(12, filas.First(Function(f) f.IsYearlySummary).Month)
     End Sub

@@ -124,16 +124,17 @@ namespace prestamos
                         IsYearlySummary = true
                     };
                     schedule.Add(yearlySummaryItem);
+                    yearlyPrincipal = 0;
+                    yearlyInterest = 0;
                 }
 
                 // Update current date to the next month
                 currentDate = currentDate.AddMonths(1);
             }
 
-            // This can add a second summary for the same months when line 110 has already added
-            // one because the balance reached 0. The yearly totals are never reset, so every
-            // summary row carries running totals since the first month.
-            if (totalMonths % 12 != 0)
+            // Adds a summary for the remaining months when the loop has not already added one
+            // because the balance reached 0.
+            if (totalMonths % 12 != 0 && remainingBalance != 0)
 {
                 // Add yearly summary for any remaining months at the end
                 var finalYearlySummary = new AmortizationItem

@@ -79,6 +79,19 @@ Public Class MobileTests
     End Sub
 
     <Fact>
+    Public Sub EntryPageComputesOnlyARealLockedField()
+        Dim entrada = NuevoPrestamo("Casa", "1", "0", "10000", "12")
+        ' With the term locked, a payment that doesn't cover the month's interest (100) ends no loan.
+        Plataforma.Tocar(entrada.FindByName(Of Button)("btn_lockTerm"))
+        Plataforma.Escribir(entrada.FindByName(Of Entry)("MonthlyPaymentEntry"), "50")
+        Assert.Equal({"1", "0"}, {entrada.FindByName(Of Entry)("YearsEntry").Text, entrada.FindByName(Of Entry)("MonthsEntry").Text})
+        ' With the principal locked, an emptied payment computes nothing.
+        Plataforma.Tocar(entrada.FindByName(Of Button)("btn_lockPrincipal"))
+        Plataforma.Escribir(entrada.FindByName(Of Entry)("MonthlyPaymentEntry"), "")
+        Assert.Equal("10000", entrada.FindByName(Of Entry)("PrincipalEntry").Text)
+    End Sub
+
+    <Fact>
     Public Sub EntryPageSavesNothingWithoutName()
         Dim entrada = NuevoPrestamo("", "1", "0", "10000", "12")
         Dim nombre = entrada.FindByName(Of Entry)("NameEntry")

@@ -31,7 +31,7 @@ namespace prestamos
             var lastPage = navigation.NavigationStack.LastOrDefault();
             navigation.RemovePage(lastPage);
             navigation.PopToRootAsync();
-            return base.OnBackButtonPressed();
+            return true;
         }
         private void btn_home_Clicked(object sender, EventArgs e)
         {
@@ -232,7 +232,7 @@ namespace prestamos
             switch (candadoSeleccionado)
             {
                 case "Term":
-                    if (loan.Principal > 0 && loan.MonthlyPayment > 0 && loan.InterestRate > 0)
+                    if (loan.Principal > 0 && loan.MonthlyPayment > 0 && loan.InterestRate > 0 && loan.MonthlyPayment > loan.Principal * ((loan.InterestRate / 100) / 12))
                     {
                         double principal = loan.Principal; // El monto del préstamo
                         double monthlyPayment = loan.MonthlyPayment; // La cuota mensual
@@ -246,8 +246,8 @@ namespace prestamos
                         }
                         // Months from n = -ln(1 - P*r/M) / ln(1 + r), rounded up so a partial last
                         // payment still counts as a month. Example: P=10000, M=300, r=0.005 gives
-                        // about 36.7, so 37 months. If M <= P*r the log argument is zero or
-                        // negative and the result is not a real month count.
+                        // about 36.7, so 37 months. The check above keeps M over P*r, so the
+                        // log argument is positive.
                         int totalMonths = (int)Math.Ceiling(-(Math.Log(1 - (principal * monthlyInterestRate / monthlyPayment)) / Math.Log(1 + monthlyInterestRate)));
                         int years = totalMonths / 12;
                         int months = totalMonths % 12;
@@ -273,8 +273,10 @@ namespace prestamos
                     if (loan.MonthlyPayment > 0 && loan.InterestRate > 0 && (loan.Years > 0 || loan.Months > 0))
                     {
                         var totalMonths = loan.Years * 12 + loan.Months;
-                        var monthlyPayment = Convert.ToDouble(MonthlyPaymentEntry.Text);
-                        var interestRate = Convert.ToDouble(InterestRateEntry.Text);
+                        if (!double.TryParse(MonthlyPaymentEntry.Text, out var monthlyPayment) || !double.TryParse(InterestRateEntry.Text, out var interestRate))
+                        {
+                            break;
+                        }
                         var monthlyInterestRate = (interestRate / 100) / 12;
                         var compoundedInterest = Math.Pow(1 + monthlyInterestRate, totalMonths);
                         double principal = monthlyPayment * (compoundedInterest - 1) / (monthlyInterestRate * compoundedInterest);

@@ -67,7 +67,8 @@ namespace prestamos
         }
 
         /// <summary>
-        /// Drops the top page and pops to the root before the default back handling runs.
+        /// Drops the top page and pops to the root; the press is then handled, so the default back
+        /// handling neither pops again nor closes the app.
         /// </summary>
         protected override bool OnBackButtonPressed()
         {
@@ -77,7 +78,7 @@ namespace prestamos
             var page = existingPages.LastOrDefault();
             navigationPage.RemovePage(page);
             navigationPage.PopToRootAsync();
-            return base.OnBackButtonPressed();
+            return true;
         }
 
         private void btn_home_Clicked(object sender, EventArgs e)

@@ -68,13 +68,14 @@ namespace prestamos
         protected override bool OnBackButtonPressed()
         {
             // Works on the application's root navigation rather than this page's, removing the top
-            // page and then returning to the root before the default back handling runs.
+            // page and then returning to the root. At the root the default back handling closes the app.
             INavigation navigation = Application.Current.MainPage.Navigation;
             Page page = navigation.NavigationStack.LastOrDefault();
+            if (navigation.NavigationStack.Count == 1)
+                return base.OnBackButtonPressed();
             navigation.RemovePage(page);
-            // The pop is not awaited, so the base call runs before it completes.
             navigation.PopToRootAsync();
-            return base.OnBackButtonPressed();
+            return true;
 
         }
         async void OnAddLoanButtonClicked(object sender, EventArgs e)

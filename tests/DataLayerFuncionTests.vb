@@ -35,6 +35,16 @@ Public Class DataLayerFuncionTests
     End Sub
 
     <Fact>
+    Public Sub InstalmentTablesGiveTheirConnectionBack()
+        ' Pago Automático - Caja asks once a client: a connection left open each time empties the pool.
+        Dim conexion = GetType(Global.Funcion.Funcion).GetField("cnn", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        Assert.NotNull(f.MakeTableCuotasNormal("2026-03-01", 1))
+        Assert.Equal(ConnectionState.Closed, CType(conexion.GetValue(f), SqlClient.SqlConnection).State)
+        Assert.NotNull(f.MakeTableCuotasEmer("2026-03-01", 1))
+        Assert.Equal(ConnectionState.Closed, CType(conexion.GetValue(f), SqlClient.SqlConnection).State)
+    End Sub
+
+    <Fact>
     Public Sub CodeFieldsAreCheckedAgainstTheirTables()
         Dim texto As New TextBox With {.Text = "9002"}
         Dim etiqueta As New Label

@@ -58,6 +58,10 @@ namespace Funcion
 				Exception ex2 = ex;
 				ProjectData.ClearProjectError();
 			}
+			finally
+			{
+				ser.Cerrar(ref cnn);
+			}
 			return result;
 		}
 		/// <summary>
@@ -99,6 +103,10 @@ namespace Funcion
 				ProjectData.SetProjectError(ex);
 				Exception ex2 = ex;
 				ProjectData.ClearProjectError();
+			}
+			finally
+			{
+				ser.Cerrar(ref cnn);
 			}
 			return result;
 		}

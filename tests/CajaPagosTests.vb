@@ -594,10 +594,21 @@ Public Class CajaPagosTests
             Assert.Equal((150000D).ToString("N2"), FormaDePago(frm))
             Assert.Equal((150000D).ToString("N2"), Ctl(frm, "TxtMoneda7").Text)
             Assert.Equal((0D).ToString("N2"), Ctl(frm, "TxtMoneda8").Text)
+            ' Another station is saving a payment under the next code while this one is saved.
+            Dim otra = New BD.ABD().Abrir(), transaccion = otra.BeginTransaction()
+            Using cmd As New SqlClient.SqlCommand("INSERT INTO PAGANZAS (CODPAGANZAS, CODEMPRESA, CODPROVEEDOR, MON_CODMONEDA, CODTIPOPAGO) " &
+                                                 "SELECT COALESCE(MAX(CODPAGANZAS), 0) + 1, 1, 97002, 1, 97 FROM PAGANZAS", otra, transaccion)
+                cmd.ExecuteNonQuery()
+            End Using
+            Dim guardada = Threading.Tasks.Task.Delay(1000).ContinueWith(Sub() transaccion.Commit())
             CType(Ctl(frm, "cmdGrabar"), Button).PerformClick()
+            guardada.Wait()
+            otra.Close()
             Assert.Equal("Registro guardado correctamente", Aviso(frm))
             Assert.True(Ctl(frm, "cmdNuevo").Enabled)
         End Using
+        Assert.Equal(2, Contar("SELECT COUNT(DISTINCT CODPAGANZAS) FROM PAGANZAS WHERE CODPROVEEDOR IN (97001, 97002)"))
+        Ejecutar("DELETE FROM PAGANZAS WHERE CODPROVEEDOR = 97002")
         Dim dt = Filas("SELECT CODTIPOPAGO, MON_CODMONEDA, CODMONEDA, CODSUCURSAL, CODCOMPROBANTE, NUMCOMPROBANTE, TIPPAGO, IMPORTE, SALDO, " &
                        "IMPORTERECIBO, SALDORECIBO, FECHAPAGO, CODUSUARIO FROM PAGANZAS WHERE CODPROVEEDOR = 97001")
         Assert.Equal(1, dt.Rows.Count)

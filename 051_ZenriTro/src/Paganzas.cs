@@ -56,14 +56,13 @@ namespace ZenriTro
 			//Seteamos la conexion.
 			myCommand.Connection = this.cnn;
 			myCommand.Transaction = myTrans;
-			maximo = (sentfuncion.Maximo ("CODPAGANZAS", "PAGANZAS") + 1);
-			if (maximo == 0) {
-				maximo = 1;
-			}
 
 			try {
 				int canDec;
 				int CodSucRec;
+
+				myCommand.CommandText = "SELECT ISNULL(MAX(CODPAGANZAS),0) + 1 FROM PAGANZAS WITH (UPDLOCK, HOLDLOCK)";
+				maximo = Convert.ToInt64 (myCommand.ExecuteScalar ());
 				decimal ImporteAux, ImporteMonCobro;
 				int ContLoop;
 				decimal Cotizacion;
@@ -1199,15 +1198,13 @@ namespace ZenriTro
 			//Seteamos la conexion.
 			myCommand.Connection = this.cnn;
 			myCommand.Transaction = myTrans;
-			maximo = (sentfuncion.Maximo ("CODPAGANZAS", "PAGANZAS") + 1);
-			if (maximo == 0) {
-				maximo = 1;
-			}
 
 			if (nroorden == "0" | string.IsNullOrEmpty (nroorden)) {
 				nroorden = "NULL";
 			}
 			try {
+				myCommand.CommandText = "SELECT ISNULL(MAX(CODPAGANZAS),0) + 1 FROM PAGANZAS WITH (UPDLOCK, HOLDLOCK)";
+				maximo = Convert.ToInt64 (myCommand.ExecuteScalar ());
 				int canDec;
 				int ContLoop;
 				int VarControl;
@@ -1986,12 +1983,10 @@ namespace ZenriTro
 			//Seteamos la conexion.
 			myCommand.Connection = this.cnn;
 			myCommand.Transaction = myTrans;
-			maximo = (sentfuncion.Maximo ("CODPAGANZAS", "PAGANZAS") + 1);
-			if (maximo == 0) {
-				maximo = 1;
-			}
 
 			try {
+				myCommand.CommandText = "SELECT ISNULL(MAX(CODPAGANZAS),0) + 1 FROM PAGANZAS WITH (UPDLOCK, HOLDLOCK)";
+				maximo = Convert.ToInt64 (myCommand.ExecuteScalar ());
 				int canDec;
 				int ContLoop;
 				int VarControl;

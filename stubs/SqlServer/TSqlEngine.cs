@@ -244,6 +244,7 @@ namespace SqlServerStandIn
         {
             string first = toks[0].Up;
             if (first is "EXEC" or "EXECUTE") throw new TSqlException("EXEC is not supported by this server.", 2812);
+            toks = TableHints(toks);
             if (first == "SELECT" && AssignSelect(toks, b)) return;
             if (first == "SELECT") toks = InKeyOrder(toks);
             var ps = new List<NpgsqlParameter>();
@@ -265,6 +266,23 @@ namespace SqlServerStandIn
                 b.Sink.Done(nocount ? null : n);
             }
             else if (first is "CREATE" or "ALTER" or "DROP") { bitColumns.Clear(); tableColumns.Clear(); primaryKeys.Clear(); }
+        }
+
+        /// <summary>Table hints WITH (UPDLOCK, HOLDLOCK) after a table's name, which PostgreSQL does not take, come out.
+        /// In a transaction they lock the table against other writers and other such readers until it ends, as SQL
+        /// Server's range locks keep a MAX(key) + 1 just read for the transaction that read it.</summary>
+        List<Tok> TableHints(List<Tok> toks)
+        {
+            for (int i = 1; i + 1 < toks.Count; i++)
+            {
+                int end = toks.FindIndex(i, k => k.Kind == TokKind.RParen);
+                if (!toks[i].Is("WITH") || toks[i + 1].Kind != TokKind.LParen || end < 0) continue;
+                var hints = toks.GetRange(i + 2, end - i - 2).Where(k => k.Kind != TokKind.Comma).ToList();
+                if (!hints.All(k => k.Is("UPDLOCK") || k.Is("HOLDLOCK"))) continue;
+                if (inTx) Exec("LOCK TABLE " + toks[i - 1].Text + " IN SHARE ROW EXCLUSIVE MODE");
+                toks = toks.Take(i).Concat(toks.Skip(end + 1)).ToList();
+            }
+            return toks;
         }
 
         /// <summary>SELECT @a = expr, @b = expr FROM ...: the last row's values go into the variables.</summary>

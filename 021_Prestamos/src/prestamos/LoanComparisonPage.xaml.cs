@@ -31,7 +31,7 @@ namespace prestamos
             var lastPage = navigationStack.NavigationStack.LastOrDefault();
             navigationStack.RemovePage(lastPage);
             navigationStack.PopToRootAsync();
-            return base.OnBackButtonPressed();
+            return true;
         }
 
 

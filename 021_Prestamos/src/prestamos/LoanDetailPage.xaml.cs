@@ -29,7 +29,7 @@ namespace prestamos
             Page lastPage = nav.NavigationStack.LastOrDefault();
             nav.RemovePage(lastPage);
             nav.PopToRootAsync();
-            return base.OnBackButtonPressed();
+            return true;
         }
         private void btn_home_Clicked(object sender, EventArgs e) 
         {

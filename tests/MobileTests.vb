@@ -56,11 +56,19 @@ Public Class MobileTests
     <Fact>
     Public Sub MainPageOpensEachJob()
         Dim inicio = Pagina(Of prestamos.MainPage)()
+        ' Back at the root is left to the phone, which closes the app; on any other page it returns
+        ' to the root, also from a main page opened again with the home button.
+        Assert.False(Plataforma.Atras())
         Plataforma.Tocar(inicio.FindByName(Of Button)("AddLoanButton"))
         Assert.IsType(Of Loan)(Pagina(Of prestamos.LoanEntryPage)().BindingContext)
-        AlInicio()
+        Plataforma.Tocar(Pagina(Of prestamos.LoanEntryPage)().FindByName(Of Button)("btn_home"))
+        Assert.NotSame(inicio, Pagina(Of prestamos.MainPage)())
+        Assert.True(Plataforma.Atras())
+        Assert.Same(inicio, Pagina(Of prestamos.MainPage)())
         Plataforma.Tocar(Pagina(Of prestamos.MainPage)().FindByName(Of Button)("CompareLoansButton"))
         Pagina(Of prestamos.LoanComparisonPage)()
+        Assert.True(Plataforma.Atras())
+        Assert.Same(inicio, Pagina(Of prestamos.MainPage)())
     End Sub
 
     <Fact>
@@ -76,6 +84,8 @@ Public Class MobileTests
                      {guardado.Name, guardado.Principal.ToString(), guardado.InterestRate.ToString(), guardado.Years.ToString(),
                       guardado.Months.ToString(), guardado.MonthlyPayment.ToString(), guardado.StartDate.ToString("dd/MM/yyyy")})
         Assert.Contains("Préstamo guardado!", Plataforma.Avisos.Last())
+        Assert.True(Plataforma.Atras())
+        Pagina(Of prestamos.MainPage)()
     End Sub
 
     <Fact>
@@ -119,6 +129,8 @@ Public Class MobileTests
         Assert.Equal({"Auto", "5.000,00 €", "0,00%", "0 años, 10 meses", "500,00 €", "0,00 €", "5.000,00 €"},
                      {"LoanNameLabel", "LoanAmountLabel", "InterestRateLabel", "LoanDurationLabel", "MonthlyPaymentLabel",
                       "TotalInterestPaidLabel", "TotalAmountPaidLabel"}.Select(Function(n) detalle.FindByName(Of Label)(n).Text))
+        Assert.True(Plataforma.Atras())
+        Pagina(Of prestamos.MainPage)()
     End Sub
 
     <Fact>

@@ -124,10 +124,13 @@ namespace XamarinFormsPlatform
             });
         }
 
-        /// <summary>Presses the phone's back button.</summary>
-        public static void Atras()
+        /// <summary>Presses the phone's back button. Tells whether the app handled it: the phone
+        /// closes an app that did not.</summary>
+        public static bool Atras()
         {
-            Ejecutar(() => aplicacion.MainPage.SendBackButtonPressed());
+            bool atendido = false;
+            Ejecutar(() => atendido = aplicacion.MainPage.SendBackButtonPressed());
+            return atendido;
         }
 
         /// <summary>

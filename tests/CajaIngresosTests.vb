@@ -335,7 +335,7 @@ Public Class CajaIngresosTests
         Return CType(Ctl(frm, "WinPopup1"), WinPopup.WinPopup).WinPopupMensaje
     End Function
 
-    ' Issue 26: as Ingreso opens, the focus goes into the empty detail grid and on to Concepto, which
+    ' As Ingreso opens, the focus goes into the empty detail grid and on to Concepto, which
     ' asks for the currency first; Concepto's check then took the row 0 that Mono gave the grid's empty
     ' list for a line and ended the program (DataGrid.IsSelected). The receipt is then made as usual.
     <Fact>

@@ -204,7 +204,7 @@ Public Class CajaPagosTests
             Assert.Equal(0, Contar("SELECT COUNT(*) FROM ORDENEMITIDA WHERE CODCLIENTE = 97001"))
         End Using
     End Sub
-    ' Issue 17: Ordenes Emitidas, a dialog, closes on the order it shows. Mono validated every field of
+    ' Ordenes Emitidas, a dialog, closes on the order it shows. Mono validated every field of
     ' a closing dialog (.NET none), and the shown order's bound amount refused its own text "150.000".
     <Fact>
     Public Sub OrdenEmitidaShownInItsDialogCloses()
@@ -231,7 +231,7 @@ Public Class CajaPagosTests
         End Using
         Assert.True(cerrada)
     End Sub
-    ' Issue 17: closing the empty Paganzas validates only the field with the focus, as .NET does. Mono
+    ' Closing the empty Paganzas validates only the field with the focus, as .NET does. Mono
     ' validated every field, and the payment order's check read the cleared supplier ("") as a number.
     <Fact>
     Public Sub PaganzasClosesEmpty()

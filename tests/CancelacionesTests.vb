@@ -272,7 +272,7 @@ Public Class CancelacionesTests
             Assert.Equal(numero, Ctl(frm, "TextBox2").Text)
             Clic(frm, "cmdCuotas")
             Assert.True(Ctl(frm, "Panel1").Visible)
-            Assert.Equal(0, frm.Controls.GetChildIndex(Ctl(frm, "Panel1"))) ' in front of the fields (issue 32.2)
+            Assert.Equal(0, frm.Controls.GetChildIndex(Ctl(frm, "Panel1"))) ' in front of the fields
         End Using
         Using frm As New CancelacionporCuota
             Responder(Sub() frm.Show())

@@ -186,7 +186,7 @@ Public Class InformesTests
         End Try
     End Sub
 
-    ' Issue 25: a press on Hasta Sucursal that sets off Desde's check, whose message box takes the button's release,
+    ' A press on Hasta Sucursal that sets off Desde's check, whose message box takes the button's release,
     ' leaves the mouse free. Under Mono Hasta kept it and took the next click, the one on Desde, and the click was lost.
     <Fact>
     Public Sub EquifaxUnaPulsacionAvisadaNoRetieneElRaton()

@@ -134,7 +134,7 @@ Public Class MaestrosClientesTests
             Assert.Equal(2500000.5D, CDec(ref(1)))
             Assert.Equal(1, CType(CType(C(f, "dgReferencia"), DataGrid).DataSource, DataTable).Rows.Count)
             ' Modified: the grid is given its table again and shows the row, which it can be entered on
-            ' (issue 17: Mono kept the rows it had drawn, none, and entering the grid threw).
+            ' (Mono kept the rows it had drawn, none, and entering the grid threw).
             Dim grilla As DataGrid = CType(C(f, "dgReferencia"), DataGrid)
             grilla.Select(0)
             Modal(Sub() Metodo(f, "LinkModificar_LinkClicked").Invoke(f, {Nothing, Nothing}),
@@ -186,7 +186,7 @@ Public Class MaestrosClientesTests
             Next
             Clic(f, "cmdReferencia")
             Clic(f, "cmdBuscar", Elegir(numero))
-            ' Row 1, Modificar, Cancelar: the list is emptied and read again under the grid (issue 26.3: Mono's
+            ' Row 1, Modificar, Cancelar: the list is emptied and read again under the grid (Mono's
             ' grid then kept row 1 current whatever was clicked, and Eliminar took BANCO A).
             Dim grilla As DataGrid = CType(C(f, "dgReferencia"), DataGrid)
             ClicEnFila(grilla, 0)

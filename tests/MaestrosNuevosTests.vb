@@ -177,7 +177,7 @@ Public Class MaestrosNuevosTests
     End Sub
 
     ' Cajero: a user number that does not exist, then one that does, typed in Usuario and left with Tab: the
-    ' second is looked up (its name shown), the user goes on to Clave and the cashier is saved (issue 29.2).
+    ' second is looked up (its name shown), the user goes on to Clave and the cashier is saved.
     <Fact>
     Public Sub UnUsuarioCorregidoSeBuscaYSeGraba()
         limpieza.Add("DELETE FROM PRESTAMOCAJERO WHERE DNICAJERO = @N")

@@ -3,7 +3,7 @@ Imports System.Reflection
 Imports Prestamos
 
 ''' <summary>
-''' Master-data screens of issue 9 (Asociacion, FirmasAsociacion, Contrato, TipoCredito,
+''' Master-data screens (Asociacion, FirmasAsociacion, Contrato, TipoCredito,
 ''' MetodoAmortizacion, Seguro, TipoFormaCobro, ConfiguracionPrestamo, PrestamoCajaCajero and the
 ''' signature consults), driven through their own buttons and handlers as a user would, asserting
 ''' the rows each step leaves. Company 1, user 1 (the seed's).
@@ -345,7 +345,7 @@ Public Class MaestrosTablasTests
     End Sub
 
     ' Tipo de Forma de Cobro: a code that is there already is reported when the user moves on (Tab, or into
-    ' Descripción) and the focus stays on it, as crear_validated_codigo gives it back; no second row is saved (issue 25.3).
+    ' Descripción) and the focus stays on it, as crear_validated_codigo gives it back; no second row is saved.
     <Fact>
     Public Sub UnCodigoRepetidoRetieneElFoco()
         Ejecutar("INSERT INTO TIPOFORMACOBRO (CODFORCOBRO, NUMFORCOBRO, DESFORCOBRO, CODEMPRESA) VALUES (@C, @N, 'REPETIDA', 1)", "@C", CLng(numero), "@N", numero)
@@ -425,7 +425,7 @@ Public Class MaestrosTablasTests
     End Sub
 
     ' 'Asignar Caja': an unknown box, then another typed in Caja and left with Tab; Primero shows the first box
-    ' again and Siguiente the next, since the list behind the buttons keeps its codes (issue 32.1).
+    ' again and Siguiente the next, since the list behind the buttons keeps its codes.
     <Fact>
     Public Sub AsignarCajaVuelveALaPrimeraTrasLasTecleadas()
         Ejecutar("INSERT INTO PRESTAMOCAJA (CODCAJA, NUMCAJA, DESCAJA, CODSUCURSAL, CODUSUARIO, CODEMPRESA) VALUES (@C, @N, 'CAJA DE PRUEBA', 1, 1, 1)", "@C", CLng(numero), "@N", numero)

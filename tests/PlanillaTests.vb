@@ -272,7 +272,7 @@ Public Class PlanillaTests
         End Using
     End Sub
 
-    ' Issue 26: Nuevo after a saved sheet empties the detail table that the read-only grid shows; the
+    ' Nuevo after a saved sheet empties the detail table that the read-only grid shows; the
     ' focus going on into that grid ended the program under Mono (DataGrid.Edit). The next sheet is saved.
     <Fact>
     Public Sub NuevoTrasGrabarPasaPorLaGrillaVacia()

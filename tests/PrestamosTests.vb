@@ -657,7 +657,7 @@ Public Class PrestamosTests
         End Using
     End Sub
 
-    ' Issue 25: Préstamo closes with its X after Nuevo and a press on Cancelar that the empty request's check
+    ' Préstamo closes with its X after Nuevo and a press on Cancelar that the empty request's check
     ' answers with its message and gives the focus back to. Mono moved on to Cancelar and left the mouse with it
     ' once the box had taken the button's release: every later click, the X's too, set the check off again.
     <Fact>

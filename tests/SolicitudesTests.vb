@@ -2,7 +2,7 @@ Imports System.Reflection
 Imports Prestamos
 
 ''' <summary>
-''' Loan-request screens of issue 10 (SolicitudPrestamo, SolicitudPrestamoCliente, -Cliente2,
+''' Loan-request screens (SolicitudPrestamo, SolicitudPrestamoCliente, -Cliente2,
 ''' -Cliente_ALLAVEX, SolicitudPrestamoNuevo) and the authorisation screens
 ''' (AutorizacionPrestamosPersonales, ModificarAutorizacionSolicitud), driven through their own
 ''' buttons and handlers, asserting the rows each step leaves. Company 1, user 1 (the seed's).
@@ -301,7 +301,7 @@ Public Class SolicitudesTests
         End Using
     End Sub
 
-    ' Issue 22: the focus goes into the empty (unbound) instalment grid of a new request and on to the
+    ' The focus goes into the empty (unbound) instalment grid of a new request and on to the
     ' co-debtor; Mono's DataGrid threw in OnLeave.
     <Fact>
     Public Sub SolicitudClientePasaPorLaGrillaVacia()
@@ -313,7 +313,7 @@ Public Class SolicitudesTests
         End Using
     End Sub
 
-    ' Issue 21: Agregar's check, run when the link gets the focus, warns once: the focus coming back to
+    ' Agregar's check, run when the link gets the focus, warns once: the focus coming back to
     ' the link after the message box does not set it off again.
     <Fact>
     Public Sub AgregarSinCodeudorAvisaUnaVez()

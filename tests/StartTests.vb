@@ -76,7 +76,7 @@ Public Class StartTests
         End Using
     End Sub
 
-    ' Issue 19: when the program's window takes the focus back after a field's message box, Mono makes
+    ' When the program's window takes the focus back after a field's message box, Mono makes
     ' the screen its active control anew and validates the field again: Socios' Lugar de Nacimiento
     ' "XX" would show "Codigo no existe" after every OK.
     <Fact>
@@ -94,7 +94,7 @@ Public Class StartTests
         End Using
     End Sub
 
-    ' Issue 25: an error that a screen lets through (Paganzas' "+" pressed with no amount) shows the error dialog,
+    ' An error that a screen lets through (Paganzas' "+" pressed with no amount) shows the error dialog,
     ' as .NET does, and Ignore leaves the program and the screen running; Mono would end the program. The space
     ' bar that presses it goes through the window's message queue (Mono's XplatUI.PostMessage), as a key's does.
     <Fact>
@@ -117,7 +117,7 @@ Public Class StartTests
                     End Sub)
     End Sub
 
-    ' Issue 29: a key that names no button of a message box does nothing, as on .NET; Mono's box took "i" for an
+    ' A key that names no button of a message box does nothing, as on .NET; Mono's box took "i" for an
     ' Ignore button it lacks and threw, ending the program. The keys go through the box's message queue, as typed.
     <Fact>
     Public Sub AKeyThatNamesNoButtonOfAMessageBoxDoesNothing()

@@ -6,7 +6,7 @@ set -euo pipefail
 cd "$(dirname "$0")"
 export MONO_IOMAP=all
 bash scripts/services.sh start
-dotnet build 021_Prestamos/src/App.vbproj -nologo -v q -clp:ErrorsOnly
+dotnet build Prestamos/src/App.vbproj -nologo -v q -clp:ErrorsOnly
 # The program runs with day-first Spanish dates and amounts, as on the association's Windows machines.
-exe=021_Prestamos/src/bin/Debug/net48/Prestamos.exe
+exe=Prestamos/src/bin/Debug/net48/Prestamos.exe
 if [ -n "${DISPLAY:-}" ]; then exec env LANG=es_PY.UTF-8 mono "$exe"; else exec env LANG=es_PY.UTF-8 xvfb-run -a mono "$exe"; fi

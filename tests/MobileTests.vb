@@ -7,7 +7,7 @@ Imports Loan = prestamos.Loan
 Imports LoanService = prestamos.LoanService
 
 ''' <summary>
-''' The phone loan calculator (021_Prestamos/src/prestamos), driven page by page through the platform
+''' The phone loan calculator (Prestamos/src/prestamos), driven page by page through the platform
 ''' stand-in as a user would, and read back from its controls and its database.
 ''' </summary>
 Public Class MobileTests

@@ -1,5 +1,5 @@
 // Stand-in for MarcTron.Admob (assembly Plugin.MtAdmob): the AdMob banner view and interstitials
-// that the phone calculator (021_Prestamos/src/prestamos) uses. There is no ad network here: the
+// that the phone calculator (Prestamos/src/prestamos) uses. There is no ad network here: the
 // banner is an empty view that shows nothing, no interstitial ever loads, and showing one does
 // nothing. Only the members the app calls are here.
 using System;

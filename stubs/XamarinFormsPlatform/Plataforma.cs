@@ -2,7 +2,7 @@
 // phone), for a host with no phone: Linux under Mono or .NET. It gives Forms the platform services
 // it asks for (Device.PlatformServices, the system resources), keeps one main thread whose queue the
 // host pumps, and does what a head's renderers do for the phone calculator
-// (021_Prestamos/src/prestamos): shows the page on top of the navigation stack (Appearing and
+// (Prestamos/src/prestamos): shows the page on top of the navigation stack (Appearing and
 // Disappearing), answers the alerts the pages display, and passes on the user's taps and typing.
 // Nothing is drawn: the host reads the pages' own controls back.
 using System;

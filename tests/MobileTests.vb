@@ -192,12 +192,6 @@ Public Class MobileTests
         Return entrada
     End Function
 
-    Private Shared Sub AlInicio()
-        While Not TypeOf Plataforma.PaginaActual Is prestamos.MainPage
-            Plataforma.Atras()
-        End While
-    End Sub
-
     ''' <summary>Waits until the page on top is a T that meets the condition.</summary>
     Private Shared Function Pagina(Of T As Page)(Optional condicion As Func(Of T, Boolean) = Nothing) As T
         Plataforma.Esperar(Function() TypeOf Plataforma.PaginaActual Is T AndAlso (condicion Is Nothing OrElse condicion(DirectCast(Plataforma.PaginaActual, T))))

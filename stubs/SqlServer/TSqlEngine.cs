@@ -275,8 +275,9 @@ namespace SqlServerStandIn
         {
             for (int i = 1; i + 1 < toks.Count; i++)
             {
+                if (!toks[i].Is("WITH") || toks[i + 1].Kind != TokKind.LParen) continue;
                 int end = toks.FindIndex(i, k => k.Kind == TokKind.RParen);
-                if (!toks[i].Is("WITH") || toks[i + 1].Kind != TokKind.LParen || end < 0) continue;
+                if (end < 0) continue;
                 var hints = toks.GetRange(i + 2, end - i - 2).Where(k => k.Kind != TokKind.Comma).ToList();
                 if (!hints.All(k => k.Is("UPDLOCK") || k.Is("HOLDLOCK"))) continue;
                 if (inTx) Exec("LOCK TABLE " + toks[i - 1].Text + " IN SHARE ROW EXCLUSIVE MODE");

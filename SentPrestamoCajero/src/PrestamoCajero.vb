@@ -195,6 +195,8 @@ Public Class PrestamoCajero
             da = New SqlDataAdapter(cmd)
             da.Fill(dtCodigo)
         Catch ex As Exception
+            Dim mensaje As String = ex.ToString
+            MsgBox(mensaje)
         Finally
             ser.Cerrar(sqlc)
         End Try
@@ -219,6 +221,8 @@ Public Class PrestamoCajero
             da = New SqlDataAdapter(cmd)
             da.Fill(dtDescripcion)
         Catch ex As Exception
+            Dim mensaje As String = ex.ToString
+            MsgBox(mensaje)
         Finally
             ser.Cerrar(sqlc)
         End Try

@@ -114,11 +114,12 @@ Public Class Aporte
                 nro = dr("ULTIMO")
             End While
         Catch ex As Exception
+            Throw
         Finally
-            dr.Close()
+            If dr IsNot Nothing Then dr.Close()
             ser.Cerrar(sqclst:=sqlc)
         End Try
-        ' Any exception is swallowed, so a failed query returns 0 as a String.
+        ' A failed query propagates its exception; otherwise the number is returned as a String.
         Return nro
     End Function
 
@@ -151,8 +152,9 @@ Public Class Aporte
                 cant = dr("CANTIDAD")
             End While
         Catch ex As Exception
+            Throw
         Finally
-            dr.Close()
+            If dr IsNot Nothing Then dr.Close()
             ser.Cerrar(sqclst:=sqlc)
         End Try
         Return cant

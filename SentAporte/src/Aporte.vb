@@ -97,7 +97,7 @@ Public Class Aporte
         ' ISNUMERIC keeps the CAST from failing on non-numeric charge numbers. With no numeric
         ' rows the result is 0.
         sql = "SELECT ISNULL(MAX(CAST(NUMAPORTE AS NUMERIC(10))), 0) AS ULTIMO FROM APORTE WHERE ISNUMERIC(NUMAPORTE) = 1 AND CODEMPRESA = " & codEmpresa & ""
-        ' Any error is swallowed here, so the caller gets 0, the same as when no charges exist.
+        ' Any error is passed on to the caller, so 0 is returned only when no charges exist.
         Try
             cmd.Connection = sqlc
             cmd.CommandText = sql
@@ -106,6 +106,7 @@ Public Class Aporte
                 ultimo = dr("ULTIMO")
             End While
         Catch ex As Exception
+            Throw
         Finally
             If dr IsNot Nothing Then dr.Close()
             ser.Cerrar(sqlc)
@@ -144,6 +145,7 @@ Public Class Aporte
                 cantidad = dr("CANTIDAD")
             End While
         Catch ex As Exception
+            Throw
         Finally
             If dr IsNot Nothing Then dr.Close()
             cmd.Parameters.Clear()

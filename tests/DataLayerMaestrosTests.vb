@@ -50,7 +50,7 @@ Public Class DataLayerMaestrosTests
     Public Sub Rubro()
         Dim c As New SentRubro.Rubro
         Ciclo("RUBRO", "CODRUBRO", "NUMRUBRO", "DESRUBRO", Function(n, d) c.Insertar(n, d, 1, 1),
-              Function(k, n, d) c.Modificar(k, n, d, 1, 1), Function(k, n, d) c.Eliminar(k, n, d, 1, 1), {"rubro", "RUBRO", "Rubro de Contacto"})
+              Function(k, n, d) c.Modificar(k, n, d, 1, 1), Function(k, n, d) c.Eliminar(k, n, d, 1, 1), {"rubro", "RUBRO", "RUBRO"})
     End Sub
 
     <Fact>

@@ -31,7 +31,7 @@ Public Class Rubro
             ' inside the same transaction as the insert. An empty table gives 1, and a highest
             ' value of 41 gives 42.
             sql = "DECLARE @CODIGO AS NUMERIC(18) " & _
-                    "SET @CODIGO = (SELECT ISNULL(MAX(CODRUBRO), 0) + 1 FROM RUBRO) " & _
+                    "SET @CODIGO = (SELECT ISNULL(MAX(CODRUBRO), 0) + 1 FROM RUBRO WITH (UPDLOCK, HOLDLOCK)) " & _
                     "INSERT INTO RUBRO(CODRUBRO, NUMRUBRO, DESRUBRO, CODUSUARIO, CODEMPRESA, FECGRA) VALUES(@CODIGO, @NUMRUBRO, @DESRUBRO, " & codUsuario & ", " & codEmpresa & ", GETDATE())"
 
             cmd.CommandText = sql
@@ -107,7 +107,7 @@ Public Class Rubro
             sql = "DELETE FROM RUBRO WHERE CODRUBRO = " & codigo & " "
             cmd.CommandText = sql
             cmd.ExecuteNonQuery()
-            auditoria.InsertarTabla("Rubro de Contacto", numcodigo, descripcion, 0, 0, 1, codUsuario, codEmpresa, cmd)
+            auditoria.InsertarTabla("RUBRO", numcodigo, descripcion, 0, 0, 1, codUsuario, codEmpresa, cmd)
             myTrans.Commit()
             Return True
         Catch ex As Exception
@@ -177,7 +177,7 @@ Public Class Rubro
                 codigo = dr("ULTIMO")
             End While
         Catch ex As Exception
-
+            Throw
         Finally
             dr.Close()
             ser.Cerrar(sqlc)

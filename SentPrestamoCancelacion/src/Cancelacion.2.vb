@@ -81,7 +81,7 @@ Public Class Cancelacion
             ' comprobante and empresa uses that number. With 100 and 101 taken and @NUMERO = 100,
             ' the record gets 101 + 1 = 102. DETPC.ULTIMO is then set to the number chosen.
             sql = " DECLARE @CODIGO AS NUMERIC(25), @CONDICION INTEGER, @NUMEROCOMPROBANTE INTEGER, @NUMORDEN INTEGER, @EXISTE NUMERIC(18)" & _
-                  " SET @CODIGO = (SELECT ISNULL(MAX(CODCANCELACION), 0) + 1 FROM PRESTAMOCANCELACION)" & _
+                  " SET @CODIGO = (SELECT ISNULL(MAX(CODCANCELACION), 0) + 1 FROM PRESTAMOCANCELACION WITH (UPDLOCK, HOLDLOCK))" & _
                   " SET @CONDICION = 10" & _
                   " SET @NUMORDEN = @NUMERO" & _
                   " WHILE @CONDICION = 10 " & _
@@ -201,10 +201,10 @@ Public Class Cancelacion
             ' interest 2100, VAT is 100 and the taxable net is 2000. The ToString result may use a
             ' decimal comma depending on culture, so it is turned into a point before it goes into
             ' the SQL text.
-            intImporteIva = Math.Round(CDec(interesCancelado) / 21, canDecimales)
+            intImporteIva = Math.Round(Decimal.Parse(interesCancelado, System.Globalization.CultureInfo.InvariantCulture) / 21, canDecimales)
             Iva = intImporteIva.ToString.Replace(",", ".")
 
-            intImporteIva = CDec(interesCancelado) - CDec(Iva)
+            intImporteIva = Decimal.Parse(interesCancelado, System.Globalization.CultureInfo.InvariantCulture) - intImporteIva
             gravada = intImporteIva.ToString.Replace(",", ".")
 
             ' Capital goes in as exempt and interest as taxed. The invoice is linked back to the
@@ -269,7 +269,7 @@ Public Class Cancelacion
                                          funcion.Descripcion_Tabla("DESMONEDA", "MONEDA", "CODMONEDA", CStr(codMoneda), codEmpresa), _
                                          cotizacion1, cotizacion2, fechaCancelacion, fechaCancelacion, _
                                          "Autorizado por " & autorizado & " - " & observacion, _
-                                         "Capital = " & capitalCancelado & " Interes = " & interesCancelado & " Tota Cancelado = " & capitalCancelado & interesCancelado, _
+                                         "Capital = " & capitalCancelado & " Interes = " & interesCancelado & " Tota Cancelado = " & (Decimal.Parse(capitalCancelado, System.Globalization.CultureInfo.InvariantCulture) + Decimal.Parse(interesCancelado, System.Globalization.CultureInfo.InvariantCulture)).ToString(System.Globalization.CultureInfo.InvariantCulture), _
                                          detalle.Rows.Count, 1, 0, 0, codUsuario, codEmpresa, cmd)
 
             myTrans.Commit()
@@ -379,7 +379,8 @@ Public Class Cancelacion
             cmd.ExecuteNonQuery()
 
             sql = ""
-            sql = "DELETE FROM PRESTAMOCANCELACIONDETALLE WHERE CODCANCELACION = " & codigo
+            sql = "UPDATE PRESTAMOCABECERA SET DESCUENTO = DESCUENTO - (SELECT ISNULL(SUM(DESCUENTOCUOTA), 0) FROM PRESTAMOCANCELACIONDETALLE WHERE CODCANCELACION = " & codigo & ") WHERE CODPRESTAMO = " & cancelado & vbCrLf & _
+                  "DELETE FROM PRESTAMOCANCELACIONDETALLE WHERE CODCANCELACION = " & codigo
             cmd.CommandText = sql
             cmd.ExecuteNonQuery()
 
@@ -394,7 +395,7 @@ Public Class Cancelacion
                                          funcion.Descripcion_Tabla("DESMONEDA", "MONEDA", "CODMONEDA", CStr(codMoneda), codEmpresa), _
                                          cotizacion1, cotizacion2, fechaCancelacion, fechaCancelacion, _
                                          "Autorizado por " & autorizado & " - " & observacion, _
-                                         "Capital = " & capitalCancelado & " Interes = " & interesCancelado & " Tota Cancelado = " & capitalCancelado & interesCancelado, _
+                                         "Capital = " & capitalCancelado & " Interes = " & interesCancelado & " Tota Cancelado = " & (Decimal.Parse(capitalCancelado, System.Globalization.CultureInfo.InvariantCulture) + Decimal.Parse(interesCancelado, System.Globalization.CultureInfo.InvariantCulture)).ToString(System.Globalization.CultureInfo.InvariantCulture), _
                                          detalle.Rows.Count, 0, 0, 1, codUsuario, codEmpresa, cmd)
 
             myTrans.Commit()
@@ -543,7 +544,7 @@ Public Class Cancelacion
             da.Fill(dtDetalle)
 
         Catch ex As Exception
-
+            MsgBox(ex.ToString)
         Finally
 
             ser.Cerrar(sqlc)

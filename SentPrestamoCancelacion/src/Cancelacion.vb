@@ -78,7 +78,7 @@ Public Class Cancelacion
                   "@NUMORDEN INTEGER, " & _
                   "@EXISTE NUMERIC(18) " & _
                   "SET @CODIGO = (SELECT ISNULL(MAX(CODCANCELACION), 0) + 1 " & _
-                  "FROM PRESTAMOCANCELACION) " & _
+                  "FROM PRESTAMOCANCELACION WITH (UPDLOCK, HOLDLOCK)) " & _
                   "SET @CONDICION = 10 " & _
                   "SET @NUMORDEN = @NUMERO" & _
                   " WHILE @CONDICION = 10 " & _
@@ -100,8 +100,8 @@ Public Class Cancelacion
                   vbTab & vbTab & "END " & _
                   "INSERT INTO PRESTAMOCANCELACION(CODCANCELACION, CODUSUARIO, CODEMPRESA, CODSUCURSAL, CODCLIENTE, CODPRESTAMOCANCELADO, CODMONEDA, CODCOMPROBANTE, NUMEROCANCELACION, FECHACANCELACION, FECHAPROCESO, COTIZACION1, COTIZACION2, " & _
                   "CAPITALCANCELADO, INTERESCANCELADO, AUTORIZADO, OBSERVACION, FECGRA, DESCUENTO) " & _
-                  "VALUES(@CODIGO, " + codUsuario.ToString + ", " + codEmpresa.ToString + ", " + codSucursal.ToString + ", " + codCliente.ToString + ", " + cancelado.ToString + ", " + codMoneda.ToString + ", " + codComprobante.ToString + ", @NUMEROCOMPROBANTE, @FECHACANCELACION, @FECHAPROCESO, " + cotizacion1 + ", " + _
-          cotizacion2 + ", " + capitalCancelado + ", " + interesCancelado + ", @AUTORIZADO, @OBSERVACION, GETDATE(), " + descuento + ") " & _
+                  "VALUES(@CODIGO, " + codUsuario.ToString + ", " + codEmpresa.ToString + ", " + codSucursal.ToString + ", " + codCliente.ToString + ", " + cancelado.ToString + ", " + codMoneda.ToString + ", " + codComprobante.ToString + ", @NUMEROCOMPROBANTE, @FECHACANCELACION, @FECHAPROCESO, @COTIZACION1, " + _
+          "@COTIZACION2, @CAPITALCANCELADO, @INTERESCANCELADO, @AUTORIZADO, @OBSERVACION, GETDATE(), @DESCUENTO) " & _
                 ControlChars.NewLine & "UPDATE DETPC SET ULTIMO =  @NUMEROCOMPROBANTE WHERE IP = @IP AND CODEMPRESA = " + codEmpresa.ToString() + _
                     " AND CODSUCURSAL = " + codSucursal.ToString() + " AND CODCOMPROBANTE = " + codComprobante.ToString() + " " & _
                 ControlChars.NewLine & "SELECT @CODIGO AS CODIGO, @NUMEROCOMPROBANTE AS NUMERO"
@@ -113,6 +113,11 @@ Public Class Cancelacion
             cmd.Parameters.Add("@AUTORIZADO", autorizado & "")
             cmd.Parameters.Add("@OBSERVACION", observacion & "")
             cmd.Parameters.Add("@IP", ip & "")
+            cmd.Parameters.Add("@COTIZACION1", cotizacion1)
+            cmd.Parameters.Add("@COTIZACION2", cotizacion2)
+            cmd.Parameters.Add("@CAPITALCANCELADO", capitalCancelado)
+            cmd.Parameters.Add("@INTERESCANCELADO", interesCancelado)
+            cmd.Parameters.Add("@DESCUENTO", descuento)
 
             cmd.CommandText = sql
             dr = cmd.ExecuteReader
@@ -151,9 +156,9 @@ Public Class Cancelacion
 
             'VenderCancelacion de Cancelacion
             numVenta = nroSucursal + ip + numVenta.PadLeft(7, "0"c)
-            Dim totalIva As Decimal = Math.Round(CDec(interesCancelado) / CDec(21), canDecimales)
+            Dim totalIva As Decimal = Math.Round(Decimal.Parse(interesCancelado, System.Globalization.CultureInfo.InvariantCulture) / CDec(21), canDecimales)
             nd = totalIva.ToString.Replace(",", ".")
-            Dim totalVentaNeto As Decimal = CDec(interesCancelado) - CDec(nd)
+            Dim totalVentaNeto As Decimal = Decimal.Parse(interesCancelado, System.Globalization.CultureInfo.InvariantCulture) - totalIva
             nd2 = totalVentaNeto.ToString.Replace(",", ".")
 
             sql = "DECLARE @CODUSUARIO " & vbTab & "NUMERIC(9), " & ControlChars.NewLine & _
@@ -169,39 +174,43 @@ Public Class Cancelacion
                   "CODSUCURSAL, CODUSUARIO, CODEMPRESA, NUMVENTA, FECHAVENTA, PORCENTAJEDESCUENTO, " & ControlChars.NewLine & _
                   "TOTALEXENTA, TOTALGRAVADA, TOTALIVA, TOTALDESCUENTO, COTIZACION1, COTIZACION2, " & ControlChars.NewLine & _
                   "MODALIDADPAGO, FECGRA, ESTADO, TIPOVENTA, DIRENVIO, CODCANCELACION) " & ControlChars.NewLine & _
-                  "VALUES(@CODVENTA, " + codMoneda.ToString() + ", " + comprobanteFactura + ", @CODCLIENTE, " & ControlChars.NewLine & _
-                  codSucursal.ToString() & ", @CODUSUARIO, @CODEMPRESA, @NUMVENTA, @FECHACANCELACION, " & porcDescuento & ", " & ControlChars.NewLine & _
-                  "" + capitalCancelado + ", " + nd2 + ", " + nd + ", " & _
-                 descuento + ", " + cotizacion1 + ", " + cotizacion2 & ", " & ControlChars.NewLine & _
+                  "VALUES(@CODVENTA, " + codMoneda.ToString() + ", @COMPFACTURA, @CODCLIENTE, " & ControlChars.NewLine & _
+                  codSucursal.ToString() & ", @CODUSUARIO, @CODEMPRESA, @NUMVENTA, @FECHACANCELACION, @PORCDESCUENTO, " & ControlChars.NewLine & _
+                  "@CAPITALCANCELADO, " + nd2 + ", " + nd + ", " & _
+                 "@DESCUENTO, @COTIZACION1, @COTIZACION2, " & ControlChars.NewLine & _
                   "0, GETDATE(), 0, 1, '', " + codigo.ToString() + ") " & ControlChars.NewLine
 
             sql = sql & "/*********** INSERTAMOS EN LA TABLA PRESTAMOVENTASDETALLE EL MONTO CAPITAL ***********/ " & ControlChars.NewLine & _
                   "INSERT INTO PRESTAMOVENTASDETALLE(CODCONCEPTO, CODVENTA, CANTIDADVENTA, PRECIOVENTABRUTO, " & ControlChars.NewLine & _
                   "PRECIOVENTANETO, IVA, [DESC], PORCENCOMI) " & ControlChars.NewLine & _
-                  "VALUES(" & conceptoCapital & ",  @CODVENTA, 1, " & capitalCancelado & ", " & ControlChars.NewLine & _
-                  capitalCancelado & ", 0 , 0, 0) " & ControlChars.NewLine
+                  "VALUES(@CONCEPTOCAPITAL,  @CODVENTA, 1, @CAPITALCANCELADO, " & ControlChars.NewLine & _
+                  "@CAPITALCANCELADO, 0 , 0, 0) " & ControlChars.NewLine
 
             sql = sql & "/*********** INSERTAMOS EN LA TABLA PRESTAMOVENTASDETALLE EL MONTO INTERES ***********/ " & ControlChars.NewLine & _
                   "INSERT INTO PRESTAMOVENTASDETALLE(CODCONCEPTO, CODVENTA, CANTIDADVENTA, PRECIOVENTABRUTO, " & ControlChars.NewLine & _
                   "PRECIOVENTANETO, IVA, [DESC], PORCENCOMI) " & ControlChars.NewLine & _
-                  "VALUES(" & conceptoInteres & ", @CODVENTA, 1, " & interesCancelado & ", " & ControlChars.NewLine & _
-                  (CDec(interesCancelado) - Math.Round((CDec(interesCancelado) / CDec(21)), 2)).ToString.Replace(",", ".") & _
-                  ", 5 , " & porcDescuento & ", 0) " & ControlChars.NewLine
+                  "VALUES(@CONCEPTOINTERES, @CODVENTA, 1, @INTERESCANCELADO, " & ControlChars.NewLine & _
+                  nd2 & _
+                  ", 5 , @PORCDESCUENTO, 0) " & ControlChars.NewLine
 
             sql = sql & "/*********** ACTUALIZAMOS EL ULTIMO NUMERO EN DETPC ***********/ " & ControlChars.NewLine & _
                   "UPDATE DETPC SET " & ControlChars.NewLine & _
                   "ULTIMO = ULTIMO + 1 " & ControlChars.NewLine & _
                   "WHERE IP = @IP AND CODEMPRESA = @CODEMPRESA AND " & ControlChars.NewLine & _
-                  "CODSUCURSAL = " & codSucursal.ToString & " AND CODCOMPROBANTE = " + comprobanteFactura & ControlChars.NewLine
+                  "CODSUCURSAL = " & codSucursal.ToString & " AND CODCOMPROBANTE = @COMPFACTURA" & ControlChars.NewLine
 
             cmd.Parameters.Add("@NUMVENTA", numVenta)
+            cmd.Parameters.Add("@COMPFACTURA", comprobanteFactura)
+            cmd.Parameters.Add("@PORCDESCUENTO", porcDescuento)
+            cmd.Parameters.Add("@CONCEPTOCAPITAL", conceptoCapital)
+            cmd.Parameters.Add("@CONCEPTOINTERES", conceptoInteres)
 
             cmd.CommandText = sql
             cmd.ExecuteNonQuery()
 
             cmd.Parameters.Clear()
 
-            registroAuditoria.InsertarMovimiento("Cancelación de Préstamo - Cliente", funciones.Descripcion_Tabla("DESSUCURSAL", "SUCURSAL", "CODSUCURSAL", codSucursal.ToString, codEmpresa), "", numCancelacion + " Cliente = " + funciones.Descripcion_Tabla("RTRIM(APELLIDO) + ' ' + RTRIM(NOMBRE)", "PRESTAMOCLIENTE", "CODCLIENTE", codCliente.ToString, codEmpresa), funciones.Descripcion_Tabla("DESMONEDA", "MONEDA", "CODMONEDA", codMoneda.ToString, codEmpresa), cotizacion1, cotizacion2, fechaCancelacion, fechaCancelacion, "Autorizado por " & autorizado & " - " & observacion, "Capital = " + capitalCancelado + " Interes = " + interesCancelado + " Tota Cancelado = " + capitalCancelado & interesCancelado, detalle.Rows.Count, 1, 0, 0, codUsuario, codEmpresa, cmd)
+            registroAuditoria.InsertarMovimiento("Cancelación de Préstamo - Cliente", funciones.Descripcion_Tabla("DESSUCURSAL", "SUCURSAL", "CODSUCURSAL", codSucursal.ToString, codEmpresa), "", numCancelacion + " Cliente = " + funciones.Descripcion_Tabla("RTRIM(APELLIDO) + ' ' + RTRIM(NOMBRE)", "PRESTAMOCLIENTE", "CODCLIENTE", codCliente.ToString, codEmpresa), funciones.Descripcion_Tabla("DESMONEDA", "MONEDA", "CODMONEDA", codMoneda.ToString, codEmpresa), cotizacion1, cotizacion2, fechaCancelacion, fechaCancelacion, "Autorizado por " & autorizado & " - " & observacion, "Capital = " + capitalCancelado + " Interes = " + interesCancelado + " Tota Cancelado = " + (Decimal.Parse(capitalCancelado, System.Globalization.CultureInfo.InvariantCulture) + Decimal.Parse(interesCancelado, System.Globalization.CultureInfo.InvariantCulture)).ToString(System.Globalization.CultureInfo.InvariantCulture), detalle.Rows.Count, 1, 0, 0, codUsuario, codEmpresa, cmd)
             myTrans.Commit()
             Insertar = codigo
         Catch ex As Exception
@@ -298,7 +307,7 @@ Public Class Cancelacion
             cmd.CommandText = sql
             cmd.ExecuteNonQuery()
 
-            registroAuditoria.InsertarMovimiento("Cancelación de Préstamo - Cliente", funciones.Descripcion_Tabla("DESSUCURSAL", "SUCURSAL", "CODSUCURSAL", codSucursal.ToString, codEmpresa), "", numero & " Cliente = " + funciones.Descripcion_Tabla("RTRIM(APELLIDO) + ' ' + RTRIM(NOMBRE)", "PRESTAMOCLIENTE", "CODCLIENTE", codCliente.ToString, codEmpresa), funciones.Descripcion_Tabla("DESMONEDA", "MONEDA", "CODMONEDA", codMoneda.ToString, codEmpresa), cotizacion1, cotizacion2, fechaCancelacion, fechaCancelacion, "Autorizado por " & autorizado & " - " & observacion, "Capital = " + capitalCancelado + " Interes = " + interesCancelado + " Tota Cancelado = " + capitalCancelado & interesCancelado, detalle.Rows.Count, 0, 0, 1, codUsuario, codEmpresa, cmd)
+            registroAuditoria.InsertarMovimiento("Cancelación de Préstamo - Cliente", funciones.Descripcion_Tabla("DESSUCURSAL", "SUCURSAL", "CODSUCURSAL", codSucursal.ToString, codEmpresa), "", numero & " Cliente = " + funciones.Descripcion_Tabla("RTRIM(APELLIDO) + ' ' + RTRIM(NOMBRE)", "PRESTAMOCLIENTE", "CODCLIENTE", codCliente.ToString, codEmpresa), funciones.Descripcion_Tabla("DESMONEDA", "MONEDA", "CODMONEDA", codMoneda.ToString, codEmpresa), cotizacion1, cotizacion2, fechaCancelacion, fechaCancelacion, "Autorizado por " & autorizado & " - " & observacion, "Capital = " + capitalCancelado + " Interes = " + interesCancelado + " Tota Cancelado = " + (Decimal.Parse(capitalCancelado, System.Globalization.CultureInfo.InvariantCulture) + Decimal.Parse(interesCancelado, System.Globalization.CultureInfo.InvariantCulture)).ToString(System.Globalization.CultureInfo.InvariantCulture), detalle.Rows.Count, 0, 0, 1, codUsuario, codEmpresa, cmd)
 
 
             myTrans.Commit()
@@ -333,6 +342,7 @@ Public Class Cancelacion
             da = New SqlClient.SqlDataAdapter(cmd)
             da.Fill(dtCodigo)
         Catch ex As Exception
+            MsgBox(ex.ToString)
         Finally
             ser.Cerrar(sqlc)
         End Try
@@ -413,6 +423,7 @@ Public Class Cancelacion
             da = New SqlClient.SqlDataAdapter(cmd)
             da.Fill(Me.dtDetalle)
         Catch ex As Exception
+            MsgBox(ex.ToString)
         Finally
             ser.Cerrar(sqlc)
         End Try
@@ -480,6 +491,7 @@ Public Class Cancelacion
                 ValidarNumero = False
             End If
         Catch ex As Exception
+            MsgBox(ex.ToString)
         Finally
             If Not dr Is Nothing Then
                 dr.Close()

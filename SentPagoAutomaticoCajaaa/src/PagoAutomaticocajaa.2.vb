@@ -182,7 +182,7 @@ Public Class PagoAutomaticocajaa
                     primerNro = primerNro + 1
                     numVenta = CInt(aux)
                     numVenta = aux + 1
-                    If dr.HasRows Then
+                    If dr IsNot Nothing AndAlso Not dr.IsClosed AndAlso dr.HasRows Then
                         dr.Read()
                         codIngresoCabecera = dr("CODIGO")
                         codVentaCabecera = dr("CODVENTA")
@@ -196,7 +196,7 @@ Public Class PagoAutomaticocajaa
             aux = numVenta
             aux = aux.ToString
             numVenta = nroSucursal & ip & aux.PadLeft(7, "0")
-            If desdesocio <> hastasocio And i > 1 Then
+            If desdesocio <> hastasocio And codClie <> CStr(dtDetalle.Rows(0).Item("CODCLIENTE")) Then
                 codIngresoCabecera = codIngresoCabecera + 1
                 codVentaCabecera = codVentaCabecera + 1
                 nroComprobante = nroComprobante + 1
@@ -292,7 +292,7 @@ Public Class PagoAutomaticocajaa
                                     " VALUES (" & ii + 1 & ", " & vbCrLf & _
                                     "         " & codIngresoCabecera & ", " & dtDetalle.Rows(ii).Item("CONCEPTO") & ", " & prestamo & ", " & vbCrLf & _
                                     "         " & relacionadoanaimporte & ", @OBSERVACION, 0, GETDATE(), " & vbCrLf & _
-                                    "         " & dtDetalle.Rows(0).Item("CUOTA") & ") " & vbCrLf
+                                    "         " & dtDetalle.Rows(ii).Item("CUOTA") & ") " & vbCrLf
 
                 relacionadodesde = dtDetalle.Rows(ii).Item("CODCLIENTE")
                 interes = 0.0
@@ -448,9 +448,10 @@ Public Class PagoAutomaticocajaa
                 salida = dr("ULTIMO")
             End While
         Catch ex As Exception
+            Throw
         Finally
             cmd.Parameters.Clear()
-            dr.Close()
+            If dr IsNot Nothing Then dr.Close()
             ser.Cerrar(sqlc)
         End Try
         Return salida
@@ -537,6 +538,7 @@ Public Class PagoAutomaticocajaa
             da = New SqlDataAdapter(cmd)
             da.Fill(dtCobro_EventoSoc)
         Catch ex As Exception
+            Throw
         Finally
             cmd.Parameters.Clear()
         End Try
@@ -558,6 +560,7 @@ Public Class PagoAutomaticocajaa
             da = New SqlDataAdapter(cmd)
             da.Fill(dtCobro_OrdenCom)
         Catch ex As Exception
+            Throw
         Finally
             cmd.Parameters.Clear()
         End Try
@@ -570,7 +573,7 @@ Public Class PagoAutomaticocajaa
                 " CODAPORTE, CODCLIENTE, SALDO, MES, ANNO " & vbCrLf & _
                 " FROM APORTE " & vbCrLf & _
                 " WHERE CODCLIENTE = " & codCliente & " AND FECHAMOVIMIENTO <= GETDATE() AND SALDO > 0 " & vbCrLf & _
-                " ORDER BY MES, ANNO" & vbCrLf
+                " ORDER BY ANNO, MES" & vbCrLf
 
 
         Try
@@ -579,6 +582,7 @@ Public Class PagoAutomaticocajaa
             da = New SqlDataAdapter(cmd)
             da.Fill(dtCobro_Aporte)
         Catch ex As Exception
+            Throw
         Finally
         End Try
         Return dtCobro_Aporte

@@ -828,6 +828,7 @@ Public Class PagoAutomaticocajaa
             da.Fill(dtCobro_EventoSoc)
         Catch ex As Exception
         Finally
+            If myTrans Is Nothing OrElse myTrans.Connection Is Nothing Then ser.Cerrar(sqlc)
         End Try
         Return dtCobro_EventoSoc
     End Function
@@ -848,6 +849,7 @@ Public Class PagoAutomaticocajaa
             da.Fill(dtCobro_OrdenCom)
         Catch ex As Exception
         Finally
+            If myTrans Is Nothing OrElse myTrans.Connection Is Nothing Then ser.Cerrar(sqlc)
         End Try
         Return dtCobro_OrdenCom
     End Function
@@ -855,8 +857,8 @@ Public Class PagoAutomaticocajaa
     Public Function dsCobro_Aporte(ByVal codCliente As Long)
         ser.Abrir(sqlc)
         ' Only contributions already due that still have a balance are returned. They are ordered
-        ' by MES, then ANNO, and the allocation uses them in that order.
-        sql2 = " SELECT " & vbCrLf & " CODAPORTE, CODCLIENTE, SALDO, MES, ANNO " & vbCrLf & " FROM APORTE " & vbCrLf & " WHERE CODCLIENTE = " & codCliente & " AND FECHAMOVIMIENTO <= GETDATE() AND SALDO > 0 " & vbCrLf & " ORDER BY MES, ANNO" & vbCrLf
+        ' by ANNO, then MES, and the allocation uses them in that order.
+        sql2 = " SELECT " & vbCrLf & " CODAPORTE, CODCLIENTE, SALDO, MES, ANNO " & vbCrLf & " FROM APORTE " & vbCrLf & " WHERE CODCLIENTE = " & codCliente & " AND FECHAMOVIMIENTO <= GETDATE() AND SALDO > 0 " & vbCrLf & " ORDER BY ANNO, MES" & vbCrLf
         Try
             cmd.Connection = sqlc
             cmd.CommandText = sql2
@@ -865,6 +867,7 @@ Public Class PagoAutomaticocajaa
             da.Fill(dtCobro_Aporte)
         Catch ex As Exception
         Finally
+            If myTrans Is Nothing OrElse myTrans.Connection Is Nothing Then ser.Cerrar(sqlc)
         End Try
         Return dtCobro_Aporte
     End Function

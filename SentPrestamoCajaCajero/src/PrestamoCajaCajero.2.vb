@@ -198,6 +198,7 @@ Public Class PrestamoCajaCajero
             da = New SqlDataAdapter(cmd)
             da.Fill(dtDescripcion)
         Catch ex As Exception
+            Throw
         Finally
             ser.Cerrar(sqlc)
         End Try
@@ -237,10 +238,9 @@ Public Class PrestamoCajaCajero
             Catch
             Finally
                 dr.Close()
-                ser.Cerrar(sqlc)
             End Try
         Finally
-
+            ser.Cerrar(sqlc)
         End Try
     End Function
 
@@ -268,10 +268,9 @@ Public Class PrestamoCajaCajero
             Catch
             Finally
                 dr.Close()
-                ser.Cerrar(sqlc)
             End Try
         Finally
-
+            ser.Cerrar(sqlc)
         End Try
     End Function
 
@@ -295,6 +294,7 @@ Public Class PrestamoCajaCajero
             da = New SqlDataAdapter(cmd)
             da.Fill(dt)
         Catch ex As Exception
+            Throw
         Finally
             ser.Cerrar(sqlc)
         End Try

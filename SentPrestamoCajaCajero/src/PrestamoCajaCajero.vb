@@ -140,11 +140,11 @@ Public Class PrestamoCajaCajero
             cmd.Connection = sqlc
             da = New SqlDataAdapter(cmd)
 
-            ' On error the exception is dropped and the same table is returned, empty or partly
-            ' filled.
+            ' On error the exception reaches the caller.
             da.Fill(dtCodigo)
             Return dtCodigo
         Catch ex As Exception
+            Throw
         Finally
             ser.Cerrar(sqlc)
         End Try
@@ -163,6 +163,7 @@ Public Class PrestamoCajaCajero
             da.Fill(dtDescripcion)
             Return dtDescripcion
         Catch ex As Exception
+            Throw
         Finally
             ser.Cerrar(sqlc)
         End Try
@@ -181,8 +182,7 @@ Public Class PrestamoCajaCajero
             cmd.Connection = sqlc
             dr = cmd.ExecuteReader()
             Try
-                ' If reading fails, the exception is dropped, no Return runs and the function
-                ' yields the Boolean default, False.
+                ' If reading fails, the exception reaches the caller.
                 dr.Read()
                 If dr("Existe") = "True" Then
                     Return True
@@ -190,11 +190,12 @@ Public Class PrestamoCajaCajero
                     Return False
                 End If
             Catch ex As Exception
+                Throw
             Finally
                 dr.Close()
-                ser.Cerrar(sqlc)
             End Try
         Finally
+            ser.Cerrar(sqlc)
         End Try
     End Function
     Public Function ExisteCajero(ByVal CodCaja As Long, ByVal CodCajero As Long, ByVal CodEmpresa As Long) As Boolean
@@ -216,11 +217,12 @@ Public Class PrestamoCajaCajero
                     Return False
                 End If
             Catch ex As Exception
+                Throw
             Finally
                 dr.Close()
-                ser.Cerrar(sqlc)
             End Try
         Finally
+            ser.Cerrar(sqlc)
         End Try
     End Function
     Public Function CargarCajeros(ByVal codCaja As Long) As DataTable
@@ -239,6 +241,7 @@ Public Class PrestamoCajaCajero
             da.Fill(dt)
             Return dt
         Catch ex As Exception
+            Throw
         Finally
             ser.Cerrar(sqlc)
         End Try

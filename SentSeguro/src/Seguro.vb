@@ -58,7 +58,12 @@ Public Class Seguro
 
             ' The three flags mark the kind of change: 1,0,0 here, 0,1,0 in Modificar and
             ' 0,0,1 in Eliminar.
-            auditoria.InsertarTabla("Seguro", "Codigo = " & numseguro, descripcion, 1, 0, 0, codusuario, codempresa, cmd)
+            Try
+                auditoria.InsertarTabla("Seguro", "Codigo = " & numseguro, descripcion, 1, 0, 0, codusuario, codempresa, cmd)
+            Catch errAuditoria As Exception
+                ' The row is already stored, so the insert still counts as done.
+                MsgBox(errAuditoria.ToString)
+            End Try
 
         Catch err As Exception
             ' The connection is still closed by Finally before False is returned.
@@ -148,6 +153,7 @@ Public Class Seguro
             da.Fill(dtcodigo)
 
         Catch ex As Exception
+            Throw
         Finally
             ser.Cerrar(sqlc)
         End Try
@@ -170,6 +176,7 @@ Public Class Seguro
             da.Fill(dtdescripcion)
 
         Catch ex As Exception
+            Throw
         Finally
             ser.Cerrar(sqlc)
         End Try

@@ -43,6 +43,7 @@ Public Class ConParametros
             Return dr
 
         Catch
+            Throw
         End Try
     End Function
 

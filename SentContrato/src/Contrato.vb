@@ -39,7 +39,7 @@ Public Class Contrato
             ' The new key is computed in the same batch as the insert, across all companies. An
             ' empty table gives 1, and a highest code of 41 gives 42.
             sql = "DECLARE @CODIGO AS NUMERIC(18) " & _
-                  "SET @CODIGO = (SELECT ISNULL(MAX(CODCONTRATO), 0) + 1 FROM ASOCIACIONCONTRATO) " & _
+                  "SET @CODIGO = (SELECT ISNULL(MAX(CODCONTRATO), 0) + 1 FROM ASOCIACIONCONTRATO WITH (UPDLOCK, HOLDLOCK)) " & _
                   "INSERT INTO ASOCIACIONCONTRATO(CODCONTRATO, " & _
                   "NUMCONTRATO, CODASOCIACION, FECHACONTRATO, FECHAVENCIMIENTO, CODMONEDA, LIMITECREDITOASO, " & _
                   "LIMITECREDITOSOCIO, PLAZOMAXIMO, INTERESPORCEN, IMPORTEPORMILLON, BONIPORCEN, OBSERVACION, CODUSUARIO, " & _
@@ -186,6 +186,7 @@ Public Class Contrato
             myTrans.Commit()
             Return True
         Catch ex As Exception
+            MsgBox(ex.ToString)
             Try
                 myTrans.Rollback("EliminarContrato")
             Catch rE As Exception
@@ -201,7 +202,7 @@ Public Class Contrato
 
     ''' <summary>
     ''' Here codigo is a company code. The same table object is cleared and refilled on every call,
-    ''' so a previously returned table changes too. On error it comes back empty.
+    ''' so a previously returned table changes too. On error a message is shown and it comes back empty.
     ''' </summary>
     Public Function DsRecorrerCodigo(ByVal codigo As Long) As DataTable
 
@@ -215,6 +216,7 @@ Public Class Contrato
             da = New SqlClient.SqlDataAdapter(cmd)
             da.Fill(dtCodigo)
         Catch ex As Exception
+            MsgBox(ex.ToString)
         Finally
             ser.Cerrar(sqlc)
         End Try
@@ -250,6 +252,7 @@ Public Class Contrato
             da = New SqlClient.SqlDataAdapter(cmd)
             da.Fill(dtDescripcion)
         Catch ex As Exception
+            MsgBox(ex.ToString)
         Finally
             ser.Cerrar(sqlc)
         End Try
@@ -275,6 +278,7 @@ Public Class Contrato
                 ret = dr.Item("ULTIMO")
             End While
         Catch ex As Exception
+            Throw
         Finally
             If Not dr Is Nothing Then
                 dr.Close()

@@ -43,7 +43,7 @@ Public Class Contrato
             ' every company and withdrawn rows. If the highest is 41, the new code is 42. An
             ' empty table gives 1.
             sql = "DECLARE @CODIGO AS NUMERIC(18) " & _
-                  "SET @CODIGO = (SELECT ISNULL(MAX(CODCONTRATO), 0) + 1 FROM ASOCIACIONCONTRATO) " & _
+                  "SET @CODIGO = (SELECT ISNULL(MAX(CODCONTRATO), 0) + 1 FROM ASOCIACIONCONTRATO WITH (UPDLOCK, HOLDLOCK)) " & _
                   "INSERT INTO ASOCIACIONCONTRATO(CODCONTRATO, NUMCONTRATO, CODASOCIACION, FECHACONTRATO, FECHAVENCIMIENTO, CODMONEDA, " & _
                   "LIMITECREDITOASO, LIMITECREDITOSOCIO, PLAZOMAXIMO, INTERESPORCEN, IMPORTEPORMILLON, BONIPORCEN, OBSERVACION, CODUSUARIO, CODEMPRESA, FECGRA, ELIMINADO) " & _
                   "VALUES(@CODIGO, @NUMCONTRATO, @CODASOCIACION, " & _
@@ -216,6 +216,7 @@ ByVal codSucursal As Long, ByVal codUsuario As Long, ByVal codEmpresa As Long) A
                     Eliminar = False
                 End If
             End Try
+            MsgBox(ex.ToString)
             Eliminar = False
 
         Finally
@@ -237,10 +238,10 @@ ByVal codSucursal As Long, ByVal codUsuario As Long, ByVal codEmpresa As Long) A
             cmd.Connection = sqlc
             cmd.CommandText = sql
             da = New SqlDataAdapter(cmd)
-            ' Any failure is swallowed, and the caller gets the cleared table, which looks the
-            ' same as a company with no contracts.
+            ' On any failure a message is shown, and the caller gets the cleared table.
             da.Fill(dtCodigo)
         Catch ex As Exception
+            MsgBox(ex.ToString)
         Finally
             ser.Cerrar(sqlc)
         End Try
@@ -274,6 +275,7 @@ ByVal codSucursal As Long, ByVal codUsuario As Long, ByVal codEmpresa As Long) A
             da = New SqlDataAdapter(cmd)
             da.Fill(dtDescripcion)
         Catch ex As Exception
+            MsgBox(ex.ToString)
         Finally
             ser.Cerrar(sqlc)
         End Try
@@ -298,6 +300,7 @@ ByVal codSucursal As Long, ByVal codUsuario As Long, ByVal codEmpresa As Long) A
                 dblCodigo = dr.Item("ULTIMO")
             End While
         Catch ex As Exception
+            MsgBox(ex.ToString)
         Finally
             dr.Close()
             ser.Cerrar(sqlc)

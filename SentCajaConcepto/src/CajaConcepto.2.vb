@@ -62,7 +62,7 @@ Public Class CajaConcepto
             sql &= " DECLARE @CODIGO AS NUMERIC(18) " & vbCrLf
             ' The new key is the highest existing CODCONCEPTO plus one, computed inside this
             ' transaction. With keys up to 41 it gets 42; an empty table gives 1.
-            sql &= " SET @CODIGO = (SELECT ISNULL(MAX(CODCONCEPTO), 0) + 1 FROM PRESTAMOCAJACONCEPTO) " & vbCrLf
+            sql &= " SET @CODIGO = (SELECT ISNULL(MAX(CODCONCEPTO), 0) + 1 FROM PRESTAMOCAJACONCEPTO WITH (UPDLOCK, HOLDLOCK)) " & vbCrLf
             sql &= " INSERT INTO PRESTAMOCAJACONCEPTO(CODCONCEPTO, NUMCONCEPTO, DESCONCEPTO, " & vbCrLf
             sql &= "                                 PIDENROPRESTAMO, CODPLANCUENTA, TIPOCONCEPTO, EMPRESA, CODUSUARIO, CODEMPRESA, FECGRA, " & vbCrLf
             sql &= "                                 CAJA, ASO, IMPFACTURA, IMPRECIBO) " & vbCrLf
@@ -316,6 +316,7 @@ Public Class CajaConcepto
             da.Fill(dtDescripcion)
 
         Catch ex As Exception
+            Throw
         Finally
             ser.Cerrar(sqlc)
         End Try

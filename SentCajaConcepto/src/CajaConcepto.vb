@@ -65,7 +65,7 @@ Public Class CajaConcepto
             ' The new key is the largest CODCONCEPTO in the whole table plus one, across all
             ' companies; an empty table gives 1, a maximum of 41 gives 42.
             sql = " DECLARE @CODIGO AS NUMERIC(18) " & vbCrLf & _
-            " SET @CODIGO = (SELECT ISNULL(MAX(CODCONCEPTO), 0) + 1 FROM PRESTAMOCAJACONCEPTO) " & vbCrLf _
+            " SET @CODIGO = (SELECT ISNULL(MAX(CODCONCEPTO), 0) + 1 FROM PRESTAMOCAJACONCEPTO WITH (UPDLOCK, HOLDLOCK)) " & vbCrLf _
             & " INSERT INTO PRESTAMOCAJACONCEPTO(CODCONCEPTO, NUMCONCEPTO, DESCONCEPTO, " & vbCrLf _
             & "                                 PIDENROPRESTAMO, CODPLANCUENTA, TIPOCONCEPTO, EMPRESA, CODUSUARIO, CODEMPRESA, FECGRA, " & vbCrLf _
             & "                                 CAJA, ASO) " & vbCrLf _
@@ -261,7 +261,7 @@ Public Class CajaConcepto
             da = New SqlDataAdapter(cmd)
             da.Fill(dtDescripcion)
         Catch ex As Exception
-
+            Throw
         Finally
             ser.Cerrar(sqlc)
         End Try

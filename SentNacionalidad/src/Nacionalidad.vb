@@ -157,7 +157,7 @@ Public Class Nacionalidad
             da = New SqlDataAdapter(cmd)
             da.Fill(dtDescripcion)
         Catch ex As System.Exception
-
+            Throw
         Finally
             ser.Cerrar(sqlc)
         End Try
@@ -182,7 +182,7 @@ Public Class Nacionalidad
         Catch ex As System.Exception
 
         Finally
-            dr.Close()
+            If dr IsNot Nothing Then dr.Close()
             ser.Cerrar(sqlc)
         End Try
         Return CStr(ultimo)

@@ -66,7 +66,7 @@ Public Class CajaEgreso
             ' as 122. Only the number stored by the loop is written. The audit entry below still
             ' shows numEgreso as passed in.
             sql = " DECLARE @CODIGO AS NUMERIC(25), @CONDICION INTEGER, @NUMEROEGRESO INTEGER, @NUMEGRESO INTEGER, @EXISTE NUMERIC(18) " & _
-                  "SET @CODIGO = (SELECT ISNULL(MAX(CODEGRESO), 0) + 1 FROM PRESTAMOCAJAEGRESO) SET  @CONDICION = 10 SET @NUMEGRESO =  @NUMEGRESOINICIAL " & _
+                  "SET @CODIGO = (SELECT ISNULL(MAX(CODEGRESO), 0) + 1 FROM PRESTAMOCAJAEGRESO WITH (UPDLOCK, HOLDLOCK)) SET  @CONDICION = 10 SET @NUMEGRESO =  @NUMEGRESOINICIAL " & _
                   "WHILE @CONDICION = 10 " & _
                   vbTab & "BEGIN " & _
                   vbTab & vbTab & "SELECT @EXISTE=ISNULL(MAX(CODEGRESO),0) FROM PRESTAMOCAJAEGRESO        " & _
@@ -142,12 +142,12 @@ Public Class CajaEgreso
                 Dim iva As Decimal
                 Dim ivaStr As String
                 'calculamos el iva
-                iva = Math.Round(CDec(retencion) / 11, canDecimales)
+                iva = Math.Round(Decimal.Parse(retencion, System.Globalization.CultureInfo.InvariantCulture) / 11, canDecimales)
                 ' Decimal.ToString follows the current culture and may use a comma. The value goes
                 ' into the SQL text as a literal, so it needs a dot as the decimal separator.
                 ivaStr = iva.ToString.Replace(",", ".")
                 'calculamos el neto
-                Dim neto As String = (CDec(retencion) - CDec(ivaStr)).ToString.Replace(",", ".")
+                Dim neto As String = (Decimal.Parse(retencion, System.Globalization.CultureInfo.InvariantCulture) - iva).ToString.Replace(",", ".")
 
                 'sql insert venta
                 sql = ""
@@ -170,7 +170,7 @@ Public Class CajaEgreso
                         "@CODEMPRESA, @NUMVENTA, @FECHAEGRESO, 0, 0, " & neto & ", " & ivaStr & ", 0, @COTIZACION1, @COTIZACION2, 0, GETDATE(), 0, 1, '', " & codigoEgreso & ") " & _
                         "/*********** INSERTAMOS EN LA TABLA PRESTAMOVENTASDETALLE ***********/ " & _
                         "INSERT INTO PRESTAMOVENTASDETALLE(CODCONCEPTO, CODVENTA, CANTIDADVENTA, PRECIOVENTABRUTO, PRECIOVENTANETO, IVA, [DESC], PORCENCOMI, LINEA) " & _
-                        "VALUES( @CONCEPTOGASTO,  @CODIGO, 1, @RETENCION, " & (CDec(retencion) - Math.Round(CDec(retencion) / 11, 2)).ToString.Replace(",", ".") & ", 10 , 0, 0, (SELECT ISNULL(MAX(LINEA), 0) + 1 FROM PRESTAMOVENTASDETALLE WHERE CODVENTA = @CODIGO)) " & _
+                        "VALUES( @CONCEPTOGASTO,  @CODIGO, 1, @RETENCION, " & neto & ", 10 , 0, 0, (SELECT ISNULL(MAX(LINEA), 0) + 1 FROM PRESTAMOVENTASDETALLE WHERE CODVENTA = @CODIGO)) " & _
                         "/*********** ACTUALIZAMOS EL ULTIMO NUMERO EN DETPC ***********/ " & _
                         "UPDATE DETPC SET ULTIMO = ULTIMO + 1 WHERE IP = @IPMAQUINA AND CODEMPRESA = @CODEMPRESA " & _
                         "AND CODSUCURSAL = " & CodSucursal & " AND CODCOMPROBANTE = @COMPROBANTE"
@@ -471,6 +471,7 @@ Public Class CajaEgreso
             da = New SqlDataAdapter(cmd)
             da.Fill(dtDescripcion)
         Catch ex As Exception
+            MsgBox(ex.ToString)
         Finally
             ser.Cerrar(sqlc)
         End Try
@@ -493,6 +494,7 @@ Public Class CajaEgreso
             da = New SqlDataAdapter(cmd)
             da.Fill(dt)
         Catch ex As Exception
+            MsgBox(ex.ToString)
         Finally
             ser.Cerrar(sqlc)
         End Try
@@ -514,6 +516,7 @@ Public Class CajaEgreso
             da = New SqlDataAdapter(cmd)
             da.Fill(dtCajas)
         Catch ex As Exception
+            MsgBox(ex.ToString)
         Finally
             ser.Cerrar(sqlc)
         End Try
@@ -539,8 +542,9 @@ Public Class CajaEgreso
                 Ultimo = dr("ULTIMO")
             End While
         Catch ex As Exception
+            MsgBox(ex.ToString)
         Finally
-            dr.Close()
+            If dr IsNot Nothing Then dr.Close()
             ser.Cerrar(sqlc)
         End Try
         Return Ultimo

@@ -78,7 +78,7 @@ Public Class CajaEgreso
             ' until no row of this company uses it. If 120 and 121 are taken, a request for 120 is
             ' stored as 122. The closing SELECT returns the new CODEGRESO to the reader below.
             sql = " DECLARE @CODIGO AS NUMERIC(25), @CONDICION INTEGER, @NUMEROEGRESO INTEGER, @NUMEGRESO INTEGER, @EXISTE NUMERIC(18)" & _
-                  " SET @CODIGO = (SELECT ISNULL(MAX(CODEGRESO), 0) + 1 FROM PRESTAMOCAJAEGRESO)" & _
+                  " SET @CODIGO = (SELECT ISNULL(MAX(CODEGRESO), 0) + 1 FROM PRESTAMOCAJAEGRESO WITH (UPDLOCK, HOLDLOCK))" & _
                   " SET  @CONDICION = 10" & _
                   " SET @NUMEGRESO =  @NUMEGRESOINICIAL" & _
                   " WHILE @CONDICION = 10 " & _
@@ -164,8 +164,9 @@ Public Class CajaEgreso
                 ' it. With retencion 1100 and canDecimales 0, IVA is 100 and PRCIO is 1000. Commas
                 ' become points because both values are written into the SQL text, not passed as
                 ' parameters.
-                IVA = Math.Round(CType(retencion, Decimal) / 11, canDecimales).ToString.Replace(",", ".")
-                PRCIO = (CType(retencion, Decimal) - CType(IVA, Decimal)).ToString.Replace(",", ".")
+                Dim importeRetencion As Decimal = Decimal.Parse(retencion, System.Globalization.CultureInfo.InvariantCulture)
+                IVA = Math.Round(importeRetencion / 11, canDecimales).ToString.Replace(",", ".")
+                PRCIO = (importeRetencion - Math.Round(importeRetencion / 11, canDecimales)).ToString.Replace(",", ".")
 
 
                 sql = ""
@@ -187,7 +188,7 @@ Public Class CajaEgreso
                     "VALUES(@CODIGO, " & codMoneda & ", @COMPROBANTE, @CODCLIENTE, " & CodSucursal & ", " & codUsuario & ", @CODEMPRESA, @NUMVENTA, @FECHAVENTA, 0, 0, " & PRCIO & ", " & IVA & ", 0, @COTIZACION1, @COTIZACION2, 0, GETDATE(), 0, 1, '', " & codigo & ") " & _
                     "/*********** INSERTAMOS EN LA TABLA PRESTAMOVENTASDETALLE ***********/ " & _
                     "INSERT INTO PRESTAMOVENTASDETALLE(CODCONCEPTO, CODVENTA, CANTIDADVENTA, PRECIOVENTABRUTO, PRECIOVENTANETO, IVA, [DESC], PORCENCOMI, LINEA) " & _
-                    "VALUES( @CONCEPTOGASTO,  @CODIGO, 1, @RETENCION, " & (CType(retencion, Decimal) - Math.Round(Decimal.Divide(CType(retencion, Decimal), 11), 2)).ToString.Replace(",", ".") & ", 10 , 0, 0, (SELECT ISNULL(MAX(LINEA), 0) + 1 FROM PRESTAMOVENTASDETALLE WHERE CODVENTA = @CODIGO)) " & _
+                    "VALUES( @CONCEPTOGASTO,  @CODIGO, 1, @RETENCION, " & (importeRetencion - Math.Round(Decimal.Divide(importeRetencion, 11), 2)).ToString.Replace(",", ".") & ", 10 , 0, 0, (SELECT ISNULL(MAX(LINEA), 0) + 1 FROM PRESTAMOVENTASDETALLE WHERE CODVENTA = @CODIGO)) " & _
                     "/*********** ACTUALIZAMOS EL ULTIMO NUMERO EN DETPC ***********/ " & _
                     "UPDATE DETPC SET ULTIMO = ULTIMO + 1 WHERE IP = @IPMAQUINA AND CODEMPRESA = @CODEMPRESA AND CODSUCURSAL = " & CodSucursal & " AND CODCOMPROBANTE = @COMPROBANTE"
 
@@ -224,6 +225,7 @@ Public Class CajaEgreso
                     Return False
                 End If
             End Try
+            MsgBox(ex.ToString)
             Return False
         Finally
             ' Clearing here leaves the shared command without parameters for the next call, even
@@ -534,7 +536,7 @@ Public Class CajaEgreso
         Catch ex As Exception
 
         Finally
-            dr.Close()
+            If dr IsNot Nothing Then dr.Close()
             ser.Cerrar(sqlc)
         End Try
 

@@ -40,7 +40,7 @@ Public Class PrestamoCaja
             sql = ""
             ' The new CODCAJA is the largest existing value plus one, computed in the same
             ' statement as the insert. An empty table gives 1, and a maximum of 7 gives 8.
-            Me.sql = "DECLARE @CODIGO AS NUMERIC(18) SET @CODIGO = (SELECT ISNULL(MAX(CODCAJA), 0) + 1 FROM PRESTAMOCAJA) " & _
+            Me.sql = "DECLARE @CODIGO AS NUMERIC(18) SET @CODIGO = (SELECT ISNULL(MAX(CODCAJA), 0) + 1 FROM PRESTAMOCAJA WITH (UPDLOCK, HOLDLOCK)) " & _
                      "INSERT INTO PRESTAMOCAJA(CODCAJA, NUMCAJA, DESCAJA, CODSUCURSAL, ESTADO, CODUSUARIO, CODEMPRESA, FECGRA) " & _
                      "VALUES(@CODIGO, @NUMCAJA, @DESCAJA, @CODSUCURSAL, NULL, " & codUsuario & ", " & codEmpresa & ", GETDATE())"
             Me.cmd.CommandText = sql
@@ -183,6 +183,7 @@ Public Class PrestamoCaja
             da = New SqlDataAdapter(cmd)
             da.Fill(dtDescripcion)
         Catch ex As Exception
+            Throw
         Finally
             ser.Cerrar(sqlc)
         End Try

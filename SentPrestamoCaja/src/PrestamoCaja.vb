@@ -45,7 +45,7 @@ Public Class PrestamoCaja
             ' The new CODCAJA is the highest one in the whole table plus one, across all
             ' companies. An empty table gives 1, and a highest of 41 gives 42.
             sql = "DECLARE @CODIGO AS NUMERIC(18) " & _
-                  "SET @CODIGO = (SELECT ISNULL(MAX(CODCAJA), 0) + 1 FROM PRESTAMOCAJA) " & _
+                  "SET @CODIGO = (SELECT ISNULL(MAX(CODCAJA), 0) + 1 FROM PRESTAMOCAJA WITH (UPDLOCK, HOLDLOCK)) " & _
                   "INSERT INTO PRESTAMOCAJA(CODCAJA, NUMCAJA, DESCAJA, CODSUCURSAL, ESTADO, CODUSUARIO, CODEMPRESA, FECGRA) " & _
                   "VALUES(@CODIGO, @NUMCAJA, @DESCAJA, @CODSUCURSAL, NULL, " & codUsuario & ", " & codEmpresa & ", GETDATE())"
 
@@ -215,6 +215,7 @@ Public Class PrestamoCaja
             da = New SqlDataAdapter(cmd)
             da.Fill(Me.dtDescripcion)
         Catch ex As Exception
+            Throw
         Finally
             ser.Cerrar(sqlc)
         End Try

@@ -44,7 +44,7 @@ Public Class CajaCierre
             End If
         Catch ex As Exception
 
-            Return False
+            Return True
         Finally
             If dr IsNot Nothing Then dr.Close()
             ser.Cerrar(sqlc)
@@ -74,7 +74,7 @@ Public Class CajaCierre
                 Return False
             End If
         Catch ex As Exception
-            Return False
+            Return True
         Finally
             If dr IsNot Nothing Then dr.Close()
             ser.Cerrar(sqlc)

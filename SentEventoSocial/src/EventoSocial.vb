@@ -132,7 +132,7 @@ Public Class EventoSocial
             Return True
         Catch ex As Exception
             Try
-                myTrans.Rollback("EliminarEvento")
+                myTrans.Rollback("EliminarEventoSocial")
             Catch e As Exception
                 If (Not myTrans.Connection Is Nothing) Then
                     Return False
@@ -197,9 +197,9 @@ Public Class EventoSocial
                 ultimo = dr.Item("ULTIMO")
             End While
         Catch ex As Exception
-
+            Throw
         Finally
-            dr.Close()
+            If dr IsNot Nothing Then dr.Close()
             ser.Cerrar(sqlc)
         End Try
         Return ultimo

@@ -197,11 +197,12 @@ Public Class EstadoPrestamo
                 ultimo = dr("ULTIMO")
             End While
         Catch ex As Exception
+            Throw
         Finally
-            dr.Close()
+            If dr IsNot Nothing Then dr.Close()
             ser.Cerrar(sqlc)
         End Try
-        ' The Long converts implicitly to String, and after an error it stays 0.
+        ' The Long converts implicitly to String.
         Return ultimo
     End Function
 

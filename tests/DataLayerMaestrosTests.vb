@@ -85,7 +85,7 @@ Public Class DataLayerMaestrosTests
     Public Sub Cargo()
         Dim c As New SentCargo.Cargo
         Ciclo("CARGO", "CODCARGO", "NUMCARGO", "DESCARGO", Function(n, d) c.Insertar(n, d, 1, 1),
-              Function(k, n, d) c.Modificar(k, n, d, 1, 1), Function(k, n, d) c.Eliminar(k, n, d, 1, 1), {"Cargo", "Cargo", "Cargo de Contacto"})
+              Function(k, n, d) c.Modificar(k, n, d, 1, 1), Function(k, n, d) c.Eliminar(k, n, d, 1, 1), {"Cargo", "Cargo", "Cargo"})
     End Sub
 
     <Fact>

@@ -27,9 +27,9 @@ Public Class Cargo
     'Metodo que se encargara de insertar un nuevo Cargo
     Public Function Insertar(ByVal codigo As String, ByVal descripcion As String, ByVal codUsuario As Long, ByVal codEmpresa As Long) As Boolean
         ser.Abrir(sqlc)
-        ' Snapshot isolation works only if the database allows it. Abrir and BeginTransaction run
+        ' The key read holds its locks until commit. Abrir and BeginTransaction run
         ' before the Try, so errors from them reach the caller instead of returning False.
-        myTrans = sqlc.BeginTransaction(IsolationLevel.Snapshot, "InsertarCargo")
+        myTrans = sqlc.BeginTransaction(IsolationLevel.ReadCommitted, "InsertarCargo")
         cmd.Connection = sqlc
         cmd.Transaction = myTrans
 
@@ -39,7 +39,7 @@ Public Class Cargo
             ' the same statement and transaction as the insert. With a highest key of 41 the new
             ' row gets 42, and with an empty table it gets 1.
             sql = "DECLARE @CODIGO AS NUMERIC(18)" & _
-                " SET @CODIGO = (SELECT ISNULL(MAX(CODCARGO), 0) + 1 FROM CARGO)" & _
+                " SET @CODIGO = (SELECT ISNULL(MAX(CODCARGO), 0) + 1 FROM CARGO WITH (UPDLOCK, HOLDLOCK))" & _
                 " INSERT INTO CARGO(CODCARGO, NUMCARGO, DESCARGO, CODUSUARIO, CODEMPRESA, FECGRA)" & _
                 " VALUES(@CODIGO, @NUMCARGO, @DESCARGO, " & codUsuario & ", " & codEmpresa & ", GETDATE())"
             cmd.CommandText = sql
@@ -126,7 +126,7 @@ Public Class Cargo
             cmd.CommandText = sql
             cmd.ExecuteNonQuery()
 
-            auditoria.InsertarTabla("Cargo de Contacto", numcodigo, descripcion, 0, 0, 1, codUsuario, codEmpresa, cmd)
+            auditoria.InsertarTabla("Cargo", numcodigo, descripcion, 0, 0, 1, codUsuario, codEmpresa, cmd)
 
             myTrans.Commit()
             Return True

@@ -48,7 +48,7 @@ Public Class Evento
             Return True
         Catch er As Exception
             Try
-                myTrans.Rollback("InsertarEvento")
+                myTrans.Rollback("InsertarAporte")
             Catch
                 If myTrans.Connection IsNot Nothing Then
                     Return False
@@ -80,8 +80,9 @@ Public Class Evento
                 aux = CLng(dr.Item("ULTIMO"))
             End While
         Catch ex As Exception
+            Throw
         Finally
-            dr.Close()
+            If dr IsNot Nothing Then dr.Close()
             ser.Cerrar(sqlc)
         End Try
 
@@ -96,9 +97,10 @@ Public Class Evento
 
         Try
             sql = ""
-            sql = "DELETE FROM EVENTOSOCIALCOBRO WHERE NUMERO = @NUMERO AND CODCLIENTE >= @DESDE AND " & _
+            sql = "DELETE FROM EVENTOSOCIALCOBRO WHERE NUMERO = @NUMERO AND CODEMPRESA = @CODEMPRESA AND CODCLIENTE >= @DESDE AND " & _
                   "CODCLIENTE <= @HASTA "
             cmd.Parameters.AddWithValue("@NUMERO", Nroproceso)
+            cmd.Parameters.AddWithValue("@CODEMPRESA", codEmpresa)
             cmd.Parameters.AddWithValue("@DESDE", desdenumcliente)
             cmd.Parameters.AddWithValue("@HASTA", hastanumcliente)
             cmd.CommandText = sql
@@ -113,7 +115,7 @@ Public Class Evento
             Return True
         Catch er As Exception
             Try
-                myTrans.Rollback("EliminarEventoSocial")
+                myTrans.Rollback("EliminarCargo")
             Catch
                 If myTrans.Connection IsNot Nothing Then
                     Return False

@@ -241,8 +241,8 @@ Public Class Aporte
             End If
         End If
 
-        ' cmdGenerar was disabled before this call. Only the path that reaches this line enables
-        ' it again; every early Exit Sub leaves it disabled.
+        ' cmdGenerar was disabled before this call. The caller enables it again after every
+        ' return, including the early Exit Sub paths.
         cmdGenerar.Enabled = True
     End Sub
 
@@ -312,7 +312,7 @@ Public Class Aporte
         If KeyAscii = 13 Then cmdGenerar.Focus()
 
         If KeyAscii = 42 Then ' asterisco
-            Buscar_Tabla("CARGO", "DESCARGO", "CODCARGO", "NUMCARGO", "Buscar Socio", "", "", "", "", "", "", "", "", "", "", "", "")
+            Buscar_Tabla("CARGO", "DESCARGO", "CODCARGO", "NUMCARGO", "Buscar Cargo", "", "", "", "", "", "", "", "", "", "", "", "")
             If Campo_clave_tablas <> "0" Then
                 TextBox4.Tag = Campo_clave_tablas
                 TextBox4.Text = Campo_numero_tablas
@@ -406,6 +406,7 @@ Public Class Aporte
                         ' the first is in progress.
                         cmdGenerar.Enabled = False
                         Generar()
+                        cmdGenerar.Enabled = True
                     Case MsgBoxResult.No
                         cmdSalir.Focus()
                         cmdGenerar.Enabled = True
@@ -429,7 +430,12 @@ Public Class Aporte
 
         If TextBox1.Text.Trim.Length <> 0 And TextBox2.Text.Trim.Length <> 0 Then
             ' Compares the codes as numbers, so "9" to "10" is accepted, where a text comparison
-            ' would reject it. Non-numeric codes make CDec raise an exception.
+            ' would reject it. Non-numeric codes are rejected before CDec runs.
+            If Not IsNumeric(TextBox1.Text) Or Not IsNumeric(TextBox2.Text) Then
+                Mensaje("El Desde y el Hasta deben ser numéricos. Favor Verifique....", Nothing)
+                TextBox1.Focus()
+                Return False
+            End If
             If CDec(TextBox1.Text) > CDec(TextBox2.Text) Then
                 Mensaje("El Hasta no puede ser menor al desde. Favor Verifique....", Nothing)
                 TextBox2.Focus()
@@ -438,6 +444,11 @@ Public Class Aporte
         End If
 
         If TextBox3.Text.Trim.Length <> 0 And TextBox4.Text.Trim.Length <> 0 Then
+            If Not IsNumeric(TextBox3.Text) Or Not IsNumeric(TextBox4.Text) Then
+                Mensaje("El Desde y el Hasta deben ser numéricos. Favor Verifique....", Nothing)
+                TextBox3.Focus()
+                Return False
+            End If
             If CDec(TextBox3.Text) > CDec(TextBox4.Text) Then
                 Mensaje("El Hasta no puede ser menor al desde. Favor Verifique....", Nothing)
                 TextBox4.Focus()

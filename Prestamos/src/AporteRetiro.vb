@@ -418,7 +418,7 @@ Public Class AporteRetiro
         End If
         ' Insert or update is decided by the caption set in Modificar.
         If Me.cmdGrabar.Text = "&Grabar" Then
-            If Me.sentFuncion.Validar_Tabla("CODRETIRO", "APORTERETIRO", "CODCOMPROBANTE", TextBox6.Text, EmpCodigo) > 0 Then
+            If Me.sentFuncion.Validar_Tabla("CODRETIRO", "APORTERETIRO", "CODCOMPROBANTE = " & Val(TextBox1.Tag) & " AND NUMCOMPROBANTE", TextBox6.Text, EmpCodigo) > 0 Then
                 Mensaje("Verifique... Código ya Existe", Nothing)
                 Me.TextBox6.Focus() : Exit Sub
             End If
@@ -436,7 +436,7 @@ Public Class AporteRetiro
             End If
 
         Else
-            If Me.SentAporteRetiro.Modificar(Val(Me.TextBox6.Tag), Me.TextBox6.Text, Val(Me.TextBox1.Tag), Me.TextBox3.Tag, Me.Fecha1.FechaCadena, CInt(TxtMoneda1.TxtMonedaBase), Me.TextBox2.Text, TxtMoneda2.TxtMonedaBase, CInt(TxtMoneda3.TxtMonedaBase), Me.GroupBox1.Tag, UsuCodigo, EmpCodigo, ip, SucCodigo) Then
+            If Me.SentAporteRetiro.Modificar(Val(Me.TextBox6.Tag), Me.TextBox6.Text, Val(Me.TextBox1.Tag), Me.TextBox3.Tag, Me.Fecha1.FechaCadena, CInt(TxtMoneda1.TxtMonedaBase), Me.TextBox2.Text, TxtMoneda2.TxtMonedaBase, CInt(TxtMoneda3.TxtMonedaBase), Me.GroupBox1.Tag, UsuCodigo, EmpCodigo, IpMaquina, SucCodigo) Then
                 Mensaje("Registro Modificado", Nothing)
             Else
                 Mensaje("Registro no se Modificó", Nothing)

@@ -543,7 +543,7 @@ Partial Public Class Asociacion
         If Principal.CUENTACLIENTE > 0 Then
             TxtConta2.Tag = Principal.CUENTACLIENTE
             TxtConta2.Text = Principal.funcion.Validar_Tabla("NUMPLANCUENTA", "PLANCUENTAS", "CODPLANCUENTA", Principal.CUENTACLIENTE, CStr(Principal.EmpCodigo))
-            Label31.Text = Principal.funcion.Descripcion_Tabla("DESPLANCUENTA", "PLANCUENTAS", "NUMPLANCUENTA", Principal.CUENTACLIENTE, Principal.EmpCodigo)
+            Label41.Text = Principal.funcion.Descripcion_Tabla("DESPLANCUENTA", "PLANCUENTAS", "CODPLANCUENTA", Principal.CUENTACLIENTE, Principal.EmpCodigo)
         End If
         ' Tab buttons never show Panel6. Only Limpiar and Nuevo change its visibility.
         Panel6.Visible = False

@@ -169,10 +169,9 @@ Partial Public Class Asociacion
         LimpiarDatabinds()
         dtDescripcion.Rows.Clear()
         dtDescripcion = DsRecorrerDescripcion(parametro)
-        ' Which row is loaded depends on parametro, but whether any field gets bound still depends
-        ' on TextBox1.Tag, which this method does not set. It keeps the value left by the previous
-        ' load.
-        If (TextBox1.Tag <> 0) Then
+        ' Both the row loaded and whether any field gets bound depend on parametro, the code
+        ' being searched.
+        If (parametro <> 0) Then
             TextBox1.DataBindings.Add(New System.Windows.Forms.Binding("Text", dtDescripcion, "NUMASOCIACION"))
             TextBox2.DataBindings.Add(New System.Windows.Forms.Binding("Text", dtDescripcion, "DESCRIPCION"))
             TextBox4.DataBindings.Add(New System.Windows.Forms.Binding("Text", dtDescripcion, "CONTACTO"))

@@ -141,6 +141,7 @@ Partial Public Class Asociacion
                     Mensaje("Registro no fue Eliminado", Nothing)
                 End If
             End If
+            dialogo.Dispose()
         End If
 
         cmdNuevo.Focus()

@@ -206,7 +206,7 @@ Partial Public Class Asociacion
             End If
 
             If KeyAscii = 42 Then
-                Call Mensaje(Fecha1.Mensaje, Nothing)
+                Call Mensaje(Fecha2.Mensaje, Nothing)
             End If
         End If
 

@@ -385,7 +385,7 @@ Partial Public Class Asociacion
         TxtConta5.Tag = Principal.funcion.Validar_Tabla("CODPLANCUENTA", "PLANCUENTAS", "NUMPLANCUENTA", TxtConta5.Cuenta, Principal.EmpCodigo)
         If cmdGrabar.Enabled Then
             If TxtConta5.Tag = 0 Then
-                TxtConta5.Reset = True : Label31.Text = "" : Principal.Mensaje("Código no existe", Nothing)
+                TxtConta5.Reset = True : Label24.Text = "" : Principal.Mensaje("Código no existe", Nothing)
             Else
                 TxtConta5.SetText(TxtConta5.Cuenta)
                 Label24.Text = Principal.funcion.Descripcion_Tabla("DESPLANCUENTA", "PLANCUENTAS", "CODPLANCUENTA", TxtConta5.Tag, Principal.EmpCodigo)

@@ -240,7 +240,7 @@ Partial Public Class CajaEgreso
                 msg.lblMensaje.Text = "¿Está seguro de eliminar este registro?"
                 msg.ShowDialog()
                 If msg.DialogResult = DialogResult.Yes Then
-                    If sentCajaEgreso.Eliminar(Val(TextBox1.Tag), TextBox1.Text, Fecha1.FechaCadena, Fecha2.FechaCadena, Val(Label18.Tag), Val(Label19.Tag), Val(TextBox8.Tag), Val(TextBox5.Tag), TxtMoneda1.TxtMonedaBase, TxtMoneda2.TxtMonedaBase, Val(TextBox2.Tag), Val(TextBox3.Tag), Val(TextBox4.Tag), Val(TextBox4.Tag), TxtMoneda3.TxtMonedaBase, TxtMoneda4.TxtMonedaBase, TextBox6.Text.Trim, dtCheque, Principal.SucCodigo, Principal.UsuCodigo, Principal.EmpCodigo) = True Then
+                    If sentCajaEgreso.Eliminar(Val(TextBox1.Tag), TextBox1.Text, Fecha1.FechaCadena, Fecha2.FechaCadena, Val(Label19.Tag), Val(Label20.Tag), Val(TextBox8.Tag), Val(TextBox5.Tag), TxtMoneda1.TxtMonedaBase, TxtMoneda2.TxtMonedaBase, Val(TextBox2.Tag), Val(TextBox3.Tag), Val(IIf(TextBox3.Text.Trim <> "", Val(TextBox4.Tag), 0)), Val(IIf(TextBox3.Text.Trim <> "", 0, Val(TextBox4.Tag))), TxtMoneda3.TxtMonedaBase, TxtMoneda4.TxtMonedaBase, TextBox6.Text.Trim, dtCheque, Principal.SucCodigo, Principal.UsuCodigo, Principal.EmpCodigo) = True Then
                         Limpiar()
                         CargarDatos = True
                         VerificarDatos()

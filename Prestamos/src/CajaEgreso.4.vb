@@ -141,8 +141,10 @@ Partial Public Class CajaEgreso
 
             End If
         End If
-        If Val(TextBox4.Tag) <> 0 Then
+        If Val(TextBox4.Tag) <> 0 And TextBox4.Text.Trim <> "" Then
             tipoEgreso = 1
+        ElseIf tipoEgreso = 1 Then
+            tipoEgreso = 0
         End If
     End Sub
 

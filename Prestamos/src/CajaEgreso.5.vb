@@ -49,7 +49,7 @@ Partial Public Class CajaEgreso
                     End If
 
                     ' For example, capital 1000 with fees 150 pays out 850.
-                    TxtMoneda3.Text = CDec(TxtMoneda5.Text) - CDec(TxtMoneda4.Text)
+                    TxtMoneda3.Text = aux - CDec(TxtMoneda4.Text)
                     TxtMoneda3.TextoSQL(TxtMoneda3.Text)
                 End If
             Else

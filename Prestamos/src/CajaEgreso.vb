@@ -316,7 +316,7 @@ Partial Public Class CajaEgreso
             MsgBox("Error" & vbCrLf & ex.Message)
         Finally
             ' A zero rate means no quote exists for the movement date in Fecha1.
-            If TxtMoneda1.Text = 0 Then Mensaje("No existe una cotización cargada para la fecha " & Fecha1.FechaCadena & " , por favor ingrese una", WinPopup1)
+            If TxtMoneda1.Text = "" OrElse TxtMoneda1.Text = 0 Then Mensaje("No existe una cotización cargada para la fecha " & Fecha1.FechaCadena & " , por favor ingrese una", WinPopup1)
         End Try
     End Sub
 

@@ -447,7 +447,7 @@ Partial Public Class CancelacionporCuota
             'Validacion del Número de Prestamo
             Cadena = funcion.validacion_codigo_tabla_dependiente(cmdGrabar, TextBox8, Label2, "CODPRESTAMO", "ASOCIACIONPRESTAMOCAB", "FECHAENTREGA", "ELIMINADO = 0 " & _
                             " AND SALDOCAPITAL > 0 " & _
-                            " AND SALDOINTERES > 0 " & _
+                            " /*AND SALDOINTERES > 0*/ " & _
                             " AND CODSOCIO = " & Val(TextBox7.Tag) & " AND NUMPRESTAMO", EmpCodigo)
 
             ' The loan typed earlier is checked against the member just chosen. If it does not

@@ -181,10 +181,10 @@ Partial Public Class CancelacionporCuota
         interes = CDec(Me.TxtMoneda2.Text)
 
         ' The interest owed reduces to SALDOINTERES / PLAZO / 30 per day, times the days counted;
-        ' SALDOCAPITAL cancels out but still divides, so a zero capital balance or a zero PLAZO
+        ' SALDOCAPITAL cancels out and is left out of the formula, so only a zero PLAZO
         ' throws on Decimal division. Example: interest balance 600, PLAZO 12, 15 days gives 600 /
         ' 12 / 30 * 15 = 25. This result is rounded to whole units, not to canDecimales.
-        Me.TxtMoneda7.Text = Math.Round(((SaldoCapital * (SaldoInteres / SaldoCapital * 100 / CDec(Me.TxtMoneda17.Text) / 30)) / 100) * CDec(fechacargamora))
+        Me.TxtMoneda7.Text = Math.Round((SaldoInteres / CDec(Me.TxtMoneda17.Text) / 30) * CDec(fechacargamora))
         Me.TxtMoneda7.TextoSQL(Me.TxtMoneda7.Text)
 
         importecuota = CDec(Me.TxtMoneda7.Text)
@@ -287,7 +287,7 @@ Partial Public Class CancelacionporCuota
 
         ' Same daily-interest formula as in datosPrestamo, applied to the summed balances of the
         ' selected instalments.
-        Me.TxtMoneda7.Text = Math.Round(((SaldoCapital * (SaldoInteres / SaldoCapital * 100 / CDec(Me.TxtMoneda17.Text) / 30)) / 100) * CDec(fechacargamora))
+        Me.TxtMoneda7.Text = Math.Round((SaldoInteres / CDec(Me.TxtMoneda17.Text) / 30) * CDec(fechacargamora))
         Me.TxtMoneda7.TextoSQL(Me.TxtMoneda7.Text)
 
         importecuota = CDec(Me.TxtMoneda7.Text)
@@ -335,7 +335,7 @@ Partial Public Class CancelacionporCuota
 
         ' Same daily-interest formula; days counted here are always from Fecha2, with no fallback
         ' to the delivery date.
-        Me.TxtMoneda7.Text = Math.Round(((SaldoCapital * (SaldoInteres / SaldoCapital * 100 / CDec(Me.TxtMoneda17.Text) / 30)) / 100) * CDec(fechacargamora))
+        Me.TxtMoneda7.Text = Math.Round((SaldoInteres / CDec(Me.TxtMoneda17.Text) / 30) * CDec(fechacargamora))
         Me.TxtMoneda7.TextoSQL(Me.TxtMoneda7.Text)
 
         importecuota = CDec(Me.TxtMoneda7.Text)

@@ -158,9 +158,9 @@ Partial Public Class Cliente
         dtDescripcion.Rows.Clear()
 
         dtDescripcion = sentCliente.DsRecorrerDescripcion(parametro)
-        ' The row is loaded for parametro, but whether any field is filled depends on TextBox1.Tag
-        ' as left by earlier code, not on parametro.
-        If Not TextBox1.Tag = 0 Then
+        ' The row is loaded for parametro, and the fields are filled only when parametro is a
+        ' nonzero client code.
+        If Not parametro = 0 Then
             TextBox1.DataBindings.Add(New Binding("Text", dtDescripcion, "NUMCLIENTE"))
             TextBox2.DataBindings.Add(New Binding("Text", dtDescripcion, "NOMBRE"))
             TextBox3.DataBindings.Add(New Binding("Text", dtDescripcion, "APELLIDO"))

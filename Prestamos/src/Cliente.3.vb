@@ -416,6 +416,7 @@ Partial Public Class Cliente
                 End If
 
             Catch ex As Exception
+                Mensaje("Registro no fue eliminado", Nothing)
             Finally
 
             End Try

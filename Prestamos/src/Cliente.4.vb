@@ -21,12 +21,12 @@ Partial Public Class Cliente
                 ' The grid row index is used directly as the dtReferencia row index, so the grid
                 ' must show the table's rows in their own order, unsorted and unfiltered.
                 frmRef.codReferencia = dtReferencia.Rows(dgReferencia.CurrentRowIndex).Item("CODREFERENCIA")
-                frmRef.TextBox1.Text = dtReferencia.Rows(dgReferencia.CurrentRowIndex).Item("ENTIDAD")
-                frmRef.TextBox2.Text = dtReferencia.Rows(dgReferencia.CurrentRowIndex).Item("MONTO")
-                frmRef.TextBox3.Text = dtReferencia.Rows(dgReferencia.CurrentRowIndex).Item("CUOTA")
-                frmRef.TextBox4.Text = dtReferencia.Rows(dgReferencia.CurrentRowIndex).Item("SALDO")
-                frmRef.TextBox5.Text = dtReferencia.Rows(dgReferencia.CurrentRowIndex).Item("TELEFONO")
-                frmRef.TextBox6.Text = dtReferencia.Rows(dgReferencia.CurrentRowIndex).Item("CONTACTO")
+                frmRef.TextBox1.Text = dtReferencia.Rows(dgReferencia.CurrentRowIndex).Item("ENTIDAD").ToString()
+                frmRef.TextBox2.Text = dtReferencia.Rows(dgReferencia.CurrentRowIndex).Item("MONTO").ToString()
+                frmRef.TextBox3.Text = dtReferencia.Rows(dgReferencia.CurrentRowIndex).Item("CUOTA").ToString()
+                frmRef.TextBox4.Text = dtReferencia.Rows(dgReferencia.CurrentRowIndex).Item("SALDO").ToString()
+                frmRef.TextBox5.Text = dtReferencia.Rows(dgReferencia.CurrentRowIndex).Item("TELEFONO").ToString()
+                frmRef.TextBox6.Text = dtReferencia.Rows(dgReferencia.CurrentRowIndex).Item("CONTACTO").ToString()
                 frmRef.Fecha1.Text = dtReferencia.Rows(dgReferencia.CurrentRowIndex).Item("ULTIMAFECHA")
                 frmRef.ShowDialog()
                 ' ShowDialog blocks until the dialog closes, so disposing here never cuts an open
@@ -34,8 +34,9 @@ Partial Public Class Cliente
                 frmRef.Dispose()
             End If
         Catch ex As Exception
+            Mensaje(ex.Message, Nothing)
         End Try
-        ' The reload runs after every path, including the warning and a swallowed exception, so
+        ' The reload runs after every path, including the warning and a reported exception, so
         ' the grid always reflects whatever the modal dialog saved.
         CargarReferencia()
         MostrarDataGrid()

@@ -238,7 +238,7 @@ Partial Public Class ClienteRapido
 
             End If
             If eval = 42 Then
-                Mensaje(Fecha1.Mensaje, Nothing)
+                Mensaje(Fecha2.Mensaje, Nothing)
             End If
         End If
 
@@ -279,6 +279,7 @@ Partial Public Class ClienteRapido
                 GOBJETO.ShowDialog()
                 TextBox8.Tag = GOBJETO.TextBox1.Tag
                 TextBox8.Text = GOBJETO.TextBox1.Text
+                GOBJETO.Dispose()
 
                 Label21.Text = funcion.Descripcion_Tabla("DESNACIONALIDAD", "NACIONALIDAD", "NUMNACIONALIDAD", TextBox8.Text, EmpCodigo)
                 TextBox8.Focus()
@@ -368,6 +369,7 @@ Partial Public Class ClienteRapido
                 Dim PZona As New Zona
                 PZona.ShowDialog()
                 FlatComboBox1.Tag = PZona.TextBox1.Tag
+                PZona.Dispose()
                 CargarZona()
                 If Not (Val(FlatComboBox1.Tag) = 0) Then
                     FlatComboBox1.SelectedValue = Val(FlatComboBox1.Tag)
@@ -400,6 +402,7 @@ Partial Public Class ClienteRapido
                 Dim PDepartamento As New Departamento
                 PDepartamento.ShowDialog()
                 FlatComboBox2.Tag = PDepartamento.TextBox1.Tag
+                PDepartamento.Dispose()
                 CargarDepartamento()
                 If Not (Val(FlatComboBox2.Tag) = 0) Then
                     FlatComboBox2.SelectedValue = Val(FlatComboBox2.Tag)
@@ -432,6 +435,7 @@ Partial Public Class ClienteRapido
                 Dim PCiudad As New Ciudad
                 PCiudad.ShowDialog()
                 FlatComboBox3.Tag = PCiudad.TextBox1.Tag
+                PCiudad.Dispose()
                 CargarCiudad()
                 If Not (Val(FlatComboBox3.Tag) = 0) Then
                     FlatComboBox3.SelectedValue = Val(FlatComboBox3.Tag)
@@ -558,6 +562,7 @@ Partial Public Class ClienteRapido
                 Gcargo.ShowDialog()
                 TextBox10.Tag = Gcargo.TextBox1.Tag
                 TextBox10.Text = Gcargo.TextBox1.Text
+                Gcargo.Dispose()
 
                 Label23.Text = funcion.Descripcion_Tabla("DESCARGO", "CARGO", "NUMCARGO", TextBox10.Text, EmpCodigo)
                 TextBox10.Focus()

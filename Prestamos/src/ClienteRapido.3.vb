@@ -91,10 +91,10 @@ Partial Public Class ClienteRapido
     End Sub
 
     ''' <summary>
-    ''' Only Panel1, Panel4 and Panel5 raise this handler, yet all six buttons are restyled. A
-    ''' change to Panel0, Panel2 or Panel3 alone shows up only on the next event.
+    ''' All six panels raise this handler, and all six buttons are restyled to match the
+    ''' visible panel.
     ''' </summary>
-    Private Sub Panel_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Panel1.VisibleChanged, Panel4.VisibleChanged, Panel5.VisibleChanged
+    Private Sub Panel_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Panel0.VisibleChanged, Panel1.VisibleChanged, Panel2.VisibleChanged, Panel3.VisibleChanged, Panel4.VisibleChanged, Panel5.VisibleChanged
         If Panel0.Visible Then
             cmdVistaPrevia.Font = New Font("Microsoft Sans Serif", 8, FontStyle.Bold)
         Else
@@ -320,6 +320,7 @@ Partial Public Class ClienteRapido
                     Mensaje("Registro no fue eliminado", Nothing)
                 End If
             Catch ex As Exception
+                MsgBox(ex.ToString)
             Finally
             End Try
         Else

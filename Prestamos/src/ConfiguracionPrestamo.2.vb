@@ -148,9 +148,9 @@ Partial Public Class ConfiguracionPrestamo
     ''' </summary>
     Private Sub TextBox1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextBox1.KeyPress
         Dim key As Short = Asc(e.KeyChar)
-        ' Only the characters in this string are kept: digits, Backspace, Enter and '*'. Any other
+        ' Only the characters in this string are kept: digits, Backspace and Enter. Any other
         ' key, for example 'a', has key set to 0 and is dropped below.
-        Dim NoPermitidos As String = "0123456789" & Chr(Keys.Back) & Chr(Keys.Enter) & "*"
+        Dim NoPermitidos As String = "0123456789" & Chr(Keys.Back) & Chr(Keys.Enter)
 
         If InStr(NoPermitidos, Chr(key)) = 0 Then key = 0
         ' Enter is not zeroed, so it is moved on but not marked as handled.

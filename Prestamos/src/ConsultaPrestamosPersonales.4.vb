@@ -114,9 +114,9 @@ Partial Public Class ConsultaPrestamosPersonales
                         dtDetalle.Rows(i)("PUNITORIOCALCULADO") = TxtMoneda22.Text
                         dtDetalle.Rows(i)("TOTALMORA") = TxtMoneda24.Text
 
-                        ' This adds the full interest and penalty, less the mora already
-                        ' collected, to the unpaid balance. For example, 90 + 54 - 20 + 500 = 624.
-                        TxtMoneda9.TextoSQL(Morac + Puni - CDec(dt.Rows(i)("MORACOBRADA")) + CDec(dt.Rows(i)("SALDOCUOTA")))
+                        ' This adds the full interest and penalty, less the mora and penalty already
+                        ' collected, to the unpaid balance. For example, 90 + 54 - 20 - 10 + 500 = 614.
+                        TxtMoneda9.TextoSQL(Morac + Puni - CDec(dt.Rows(i)("MORACOBRADA")) - CDec(dt.Rows(i)("PUNITORIOCOBRADO")) + CDec(dt.Rows(i)("SALDOCUOTA")))
                         dtDetalle.Rows(i)("SALDOACOBRAR") = TxtMoneda9.Text
                     Else
                         ' Inside the grace period the columns show zero, which sets them apart

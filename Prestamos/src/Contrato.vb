@@ -492,10 +492,11 @@ Public Class Contrato
         Call HabilitarBotones()
         cmdNuevo.Focus()
         CargarDatos = True
-        ' In modify mode only the caption is restored and the fields keep their current text. In
+        ' In modify mode the caption is restored and the stored contract is read again. In
         ' insert mode the form is cleared and reloaded at the current position.
         If cmdGrabar.Text = "&Grabar Mod." Then
             cmdGrabar.Text = "&Grabar"
+            AsignarDataBindsBuscar(CLng(Val(TextBox1.Tag)))
         Else
             Limpiar()
             VerificarDatos()

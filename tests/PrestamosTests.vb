@@ -245,10 +245,10 @@ Public Class PrestamosTests
         End Using
     End Sub
 
-    ' Descuento de Intereses: Interes Nuevo left empty, then a click on Préstamo N° shows the error dialog (its
-    ' Validated converts "" to Decimal); after Ignore, the loan number typed there with Return is looked up.
+    ' Descuento de Intereses: Interes Nuevo left empty, then a click on Préstamo N° reads it as 0 with no error
+    ' dialog; the loan number typed there with Return is looked up.
     <Fact>
-    Public Sub DescuentoDeInteresesTrasElDialogoDeErrorBuscaElPrestamo()
+    Public Sub DescuentoDeInteresesConInteresNuevoVacioBuscaElPrestamo()
         Ejecutar("INSERT INTO PRESTAMOCLIENTE (CODCLIENTE, NOMBRE, APELLIDO, CODEMPRESA, ELIMINADO) VALUES (95001, 'ANA', 'DESCUENTO', 1, 0)")
         Ejecutar("INSERT INTO PRESTAMOCABECERA (CODPRESTAMO, NUMPRESTAMO, CODCLIENTE, CODSOLICITUD, CODEMPRESA, ELIMINADO) VALUES (95001, 95001, 95001, 95001, 1, 0)")
         ConElInicio(Sub(errores)
@@ -260,13 +260,13 @@ Public Class PrestamosTests
                             Ctl(d, "txtInteresNew").Focus()
                             Publicar(prestamo, &H201, 1, 5 << 16 Or 5) ' WM_LBUTTONDOWN
                             Publicar(prestamo, &H202, 0, 5 << 16 Or 5) ' WM_LBUTTONUP
-                            Esperar(Function() errores.Count > 0)
-                            Assert.Single(errores)
                             For Each tecla As Char In "95001" & vbCr
                                 Publicar(prestamo, &H102, AscW(tecla)) ' WM_CHAR
                             Next
                             Esperar(Function() Ctl(d, "lblCliente").Text <> "")
                             Assert.Equal("ANA DESCUENTO", Ctl(d, "lblCliente").Text)
+                            Assert.Equal("0", Ctl(d, "txtInteresNew").Text)
+                            Assert.Empty(errores)
                         End Using
                     End Sub)
     End Sub

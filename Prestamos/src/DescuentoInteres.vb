@@ -188,6 +188,7 @@ Public Class DescuentoInteres
 
         ' The form is cleared whether the save succeeded or failed, so a failed discount has to be
         ' entered again.
+        dtCuotas.Rows.Clear()
         limpiar()
         txtPrestamo.Focus()
 
@@ -324,10 +325,10 @@ Public Class DescuentoInteres
         ' back, so a discount can lower a charge but never raise it.
         If total > old Or total < 0 Then
             MsgBox("El monto Ingresado no es valido, favor verifique")
-            txtInteresNew.Text = String.Format("{0:N0}", CDec(txtInteresOld.Text))
+            txtInteresNew.Text = String.Format("{0:N0}", old)
         Else
             ' Reformats accepted input as N0, so that later reads strip the same group separator.
-            txtInteresNew.Text = String.Format("{0:N0}", CDec(txtInteresNew.Text))
+            txtInteresNew.Text = String.Format("{0:N0}", total)
         End If
 
     End Sub
@@ -442,9 +443,9 @@ Public Class DescuentoInteres
         old = Val(Replace(txtMoratorioOld.Text, ".", ""))
         If total > old Or total < 0 Then
             MsgBox("El monto Ingresado no es valido, favor verifique")
-            txtMoratorioNew.Text = String.Format("{0:N0}", CDec(txtMoratorioOld.Text))
+            txtMoratorioNew.Text = String.Format("{0:N0}", old)
         Else
-            txtMoratorioNew.Text = String.Format("{0:N0}", CDec(txtMoratorioNew.Text))
+            txtMoratorioNew.Text = String.Format("{0:N0}", total)
         End If
     End Sub
 
@@ -482,9 +483,9 @@ Public Class DescuentoInteres
         old = Val(Replace(txtPunitorioOld.Text, ".", ""))
         If total > old Or total < 0 Then
             MsgBox("El monto Ingresado no es valido, favor verifique")
-            txtPunitorioNew.Text = String.Format("{0:N0}", CDec(txtPunitorioOld.Text))
+            txtPunitorioNew.Text = String.Format("{0:N0}", old)
         Else
-            txtPunitorioNew.Text = String.Format("{0:N0}", CDec(txtPunitorioNew.Text))
+            txtPunitorioNew.Text = String.Format("{0:N0}", total)
         End If
     End Sub
 
@@ -529,6 +530,7 @@ Public Class DescuentoInteres
             Exit Sub
 
         Catch ex As Exception
+            DeshabilitarBotones()
         End Try
     End Sub
 
@@ -619,6 +621,7 @@ Public Class DescuentoInteres
     End Sub
 
     Private Sub HabilitarEdicion()
+        cmdGrabar.Enabled = True
         GrabarCuota.Enabled = True
         EliminarCuota.Enabled = True
     End Sub

@@ -17,7 +17,7 @@ Public Class DetalleAporte
         Me.Refresh()
 
         ' Color.Name gives the known-colour name, for example "SteelBlue". This is the text that
-        ' _Closing stores and that Configuraciones passes back to Color.FromName.
+        ' _Closing stores and that Configuraciones turns back into a colour.
         Color1 = TopLeftColor.Color.Name.ToString
         Color2 = BottomRightColor.Color.Name.ToString
     End Sub
@@ -86,15 +86,24 @@ Public Class DetalleAporte
                     End If
                 End If
                 If oNode.Attributes.GetNamedItem("key").Value = (Me.Name.ToString & "Color1") Then
-                    Me.TopLeftColor.Color = System.Drawing.Color.FromName(oNode.Attributes.GetNamedItem("value").Value.ToString)
+                    Me.TopLeftColor.Color = ColorDesdeNombre(oNode.Attributes.GetNamedItem("value").Value.ToString)
                 End If
                 If oNode.Attributes.GetNamedItem("key").Value = (Me.Name.ToString & "Color2") Then
-                    Me.BottomRightColor.Color = System.Drawing.Color.FromName(oNode.Attributes.GetNamedItem("value").Value.ToString)
+                    Me.BottomRightColor.Color = ColorDesdeNombre(oNode.Attributes.GetNamedItem("value").Value.ToString)
                 End If
             End If
         Next
 
     End Sub
+
+    Private Function ColorDesdeNombre(ByVal nombre As String) As System.Drawing.Color
+        Dim argb As Integer
+        Dim c As System.Drawing.Color = System.Drawing.Color.FromName(nombre)
+        If Not c.IsKnownColor AndAlso Integer.TryParse(nombre, Globalization.NumberStyles.HexNumber, Globalization.CultureInfo.InvariantCulture, argb) Then
+            Return System.Drawing.Color.FromArgb(argb)
+        End If
+        Return c
+    End Function
 
     ''' <summary>
     ''' Only entries that already exist are overwritten, and missing keys are never added. The whole
@@ -492,7 +501,7 @@ Public Class DetalleAporte
                 TextBox1.Focus()
                 e.Handled = True
             Case Keys.Down
-                Fecha1.Focus()
+                TextBox4.Focus()
                 e.Handled = True
         End Select
     End Sub

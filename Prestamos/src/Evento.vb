@@ -80,10 +80,10 @@ Public Class Evento
                     End If
                 End If
                 If nodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color1" Then
-                    TopLeftColor.Color = System.Drawing.Color.FromName(nodo.Attributes.GetNamedItem("value").Value.ToString)
+                    TopLeftColor.Color = ColorDesdeNombre(nodo.Attributes.GetNamedItem("value").Value.ToString)
                 End If
                 If nodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color2" Then
-                    BottomRightColor.Color = System.Drawing.Color.FromName(nodo.Attributes.GetNamedItem("value").Value.ToString)
+                    BottomRightColor.Color = ColorDesdeNombre(nodo.Attributes.GetNamedItem("value").Value.ToString)
                 End If
 
             End If
@@ -91,6 +91,17 @@ Public Class Evento
 
 
     End Sub
+
+    Private Function ColorDesdeNombre(ByVal nombre As String) As System.Drawing.Color
+        Dim c As System.Drawing.Color = System.Drawing.Color.FromName(nombre)
+        If Not c.IsKnownColor AndAlso nombre.Length = 8 Then
+            Try
+                c = System.Drawing.Color.FromArgb(Convert.ToInt32(nombre, 16))
+            Catch
+            End Try
+        End If
+        Return c
+    End Function
     ''' <summary>
     ''' Rewrites the same file in place using the same key scheme as Configuraciones. It only
     ''' updates keys that already exist and never adds new ones.

@@ -21,13 +21,25 @@ Public Class ExtractodeCuentaAso
 
     ''' <summary>
     ''' Color1 and Color2 keep the colour names that _Closing saves and Configuraciones reads back
-    ''' with FromName.
+    ''' with ColorDesdeNombre.
     ''' </summary>
     Private Sub ColorChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BottomRightColor.ColorChanged, TopLeftColor.ColorChanged
         Me.Refresh()
         Color1 = TopLeftColor.Color.Name.ToString
         Color2 = BottomRightColor.Color.Name.ToString
     End Sub
+
+    ' A custom colour's Name is its ARGB value in hex, which FromName does not resolve.
+    Private Function ColorDesdeNombre(ByVal nombre As String) As Drawing.Color
+        Dim c As Drawing.Color = Drawing.Color.FromName(nombre)
+        If Not c.IsKnownColor Then
+            Try
+                Return Drawing.Color.FromArgb(Integer.Parse(nombre, Globalization.NumberStyles.HexNumber))
+            Catch
+            End Try
+        End If
+        Return c
+    End Function
 
     ''' <summary>
     ''' The form paints its own gradient in place of the normal background, using the two picker
@@ -86,10 +98,10 @@ Public Class ExtractodeCuentaAso
                 If NodeAux.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
                     ' Color.FromName does not throw on a name it does not know, so a bad value
                     ' gives a wrong colour rather than an error.
-                    Me.TopLeftColor.Color = Drawing.Color.FromName(NodeAux.Attributes.GetNamedItem("value").Value.ToString)
+                    Me.TopLeftColor.Color = ColorDesdeNombre(NodeAux.Attributes.GetNamedItem("value").Value.ToString)
                 End If
                 If NodeAux.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    Me.BottomRightColor.Color = Drawing.Color.FromName(NodeAux.Attributes.GetNamedItem("value").Value.ToString)
+                    Me.BottomRightColor.Color = ColorDesdeNombre(NodeAux.Attributes.GetNamedItem("value").Value.ToString)
                 End If
             End If
         Next

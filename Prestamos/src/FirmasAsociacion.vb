@@ -277,7 +277,6 @@ Public Class FirmasAsociacion
         Fecha2.ResetText()
 
         direccionImagen = ""
-        direccionTemporal = ""
         dtDetalle.Rows.Clear()
         dgDetalle.DataSource = Nothing
         linea = -1
@@ -288,6 +287,7 @@ Public Class FirmasAsociacion
         Finally
             PictureBox1.Image = Nothing
         End Try
+        direccionTemporal = ""
 
         Try
             Dim s As Integer

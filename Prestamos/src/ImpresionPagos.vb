@@ -148,8 +148,10 @@ Public Class ImpresionPagos
     Private Sub Limpiar()
 
         TextBox1.Text = ""
+        TextBox1.Tag = Nothing
 
         TextBox2.Text = ""
+        TextBox2.Tag = Nothing
 
         Fecha1.ResetText()
 
@@ -213,12 +215,16 @@ Public Class ImpresionPagos
     Private Sub Procesar()
 
         ' The range uses the Tags, which hold CODINGRESO, and not the number shown in Text. An
-        ' unset Tag becomes 0 when passed as Long. Limpiar resets Text but not Tag.
+        ' unset Tag becomes 0 when passed as Long, and an unset upper bound leaves the range open.
+        ' Limpiar resets both Text and Tag.
         ArmarCondicion(Me.TextBox1.Tag, Me.TextBox2.Tag)
+
+        Dim hastaIngreso As Long = Me.TextBox2.Tag
+        If hastaIngreso = 0 Then hastaIngreso = Long.MaxValue
 
         Try
             Me.dtDetalle.Rows.Clear()
-            MakeDatasetDetalle_Procesar(Me.TextBox1.Tag, Me.TextBox2.Tag, Fecha1.FechaCadena, Fecha2.FechaCadena, condicion, Me.GroupBox1.Tag)
+            MakeDatasetDetalle_Procesar(Me.TextBox1.Tag, hastaIngreso, Fecha1.FechaCadena, Fecha2.FechaCadena, condicion, Me.GroupBox1.Tag)
             MakeStyleDetalle()
 
             If Me.dtDetalle.Rows.Count <> 0 Then
@@ -477,6 +483,7 @@ Public Class ImpresionPagos
         reporte.PrintOptions.PrinterName = nomImpresora
         ' Prints one copy, uncollated; a start and end page of 0 print every page.
         reporte.PrintToPrinter(1, False, 0, 0)
+        reporte.Close()
     End Sub
 
     Private Sub cmdLimpiar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdLimpiar.Click

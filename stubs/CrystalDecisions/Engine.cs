@@ -33,6 +33,12 @@ namespace CrystalDecisions.CrystalReports.Engine
 
         internal DataSet Datos { get { return datos; } }
 
+        /// <summary>Closes the report: the rows it was given are let go.</summary>
+        public void Close()
+        {
+            datos = new DataSet();
+        }
+
         internal virtual string Titulo { get { return GetType().Name; } }
 
         /// <summary>Prints the report's rows on PrintOptions.PrinterName (the default printer when empty).

@@ -378,6 +378,7 @@ Partial Public Class Ingreso
 
         ' With a selected row the row is edited in place. Otherwise a new row is appended.
         If lin > 0 Then
+            i = dgDetalle.CurrentRowIndex + 1
             dtDetalle.Rows(dgDetalle.CurrentRowIndex)("CODCONCEPTO") = TextBox4.Tag
             dtDetalle.Rows(dgDetalle.CurrentRowIndex)("CONCEPTO") = Label17.Text
             dtDetalle.Rows(dgDetalle.CurrentRowIndex)("CODPRESTAMO") = TxtMoneda5.Tag
@@ -420,6 +421,7 @@ Partial Public Class Ingreso
                     numPrestamo = funcion.ExecuteScalar("SELECT NUMPRESTAMO FROM PRESTAMOCABECERA WHERE CODPRESTAMO= '" & dtDetalle.Rows(i - 1)("CODPRESTAMO") & "' ")
                     AddPrestamoRow(dtDetalle.Rows(i - 1)("LINEADETALLE"), dtDetalle.Rows(i - 1)("CODPRESTAMO"), numPrestamo, CInt(NROCUOTA), HASTANROCUOTA, dtDetalle.Rows(i - 1)("IMPORTE"), "0", dtDetalle.Rows(i - 1)("IMPORTE"), "0", "0", "0", "0", dtDetalle.Rows(i - 1)("IMPORTE"), "CAPITAL", NROCUOTA)
                     co = co + 1
+                    Exit For
                 Next
             End If
         End If

@@ -57,7 +57,7 @@ Partial Public Class Ingreso
         Else
             Me.TxtMoneda1.TxtMonedaDecimales = CANDECIMALESIMPORTE
             Me.TxtMoneda2.TxtMonedaDecimales = CANDECIMALESIMPORTE
-            Me.TxtMoneda7.TxtMonedaDecimales = CANDECIMALESIMPORTE
+            Me.TxtMoneda6.TxtMonedaDecimales = CANDECIMALESIMPORTE
         End If
 
 

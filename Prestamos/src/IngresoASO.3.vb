@@ -8,9 +8,11 @@ Partial Public Class IngresoASO
             TxtMoneda1.TxtMonedaDecimales = 0
             TxtMoneda2.TxtMonedaDecimales = 0
             TxtMoneda6.TxtMonedaDecimales = 0
+            TxtMoneda7.TxtMonedaDecimales = 0
         Else
             TxtMoneda1.TxtMonedaDecimales = CANDECIMALESIMPORTE
             TxtMoneda2.TxtMonedaDecimales = CANDECIMALESIMPORTE
+            TxtMoneda6.TxtMonedaDecimales = CANDECIMALESIMPORTE
             TxtMoneda7.TxtMonedaDecimales = CANDECIMALESIMPORTE
         End If
 

@@ -408,11 +408,11 @@ Partial Public Class IngresoASO
                 dato = TextBox1.Text
 
                 ' The typed entry number is replaced by its CODINGRESO, and only if a sale exists
-                ' for it. An empty result blanks TextBox1 and prints nothing. The later
-                ' CLng(TextBox1.Text) in the print routines reads this code.
+                ' for it. An empty result prints nothing. The later CLng(TextBox1.Text) in the
+                ' print routines reads this code, and the typed number is put back afterwards.
                 TextBox1.Text = funcion.ExecuteScalar("SELECT  RTRIM(V.CODINGRESO) AS DESCRIPCION FROM PRESTAMOVENTAS V " _
                                                       & " INNER JOIN PRESTAMOCAJAINGRESOCAB PC ON V.CODINGRESO = PC.CODINGRESO " _
-                                                      & " WHERE RTRIM(NUMINGRESO) = '" & dato.Trim.Replace("'", "''") & "' AND PC.CODINGRESO = " & TextBox1.Tag & " AND V.CODEMPRESA = 1")
+                                                      & " WHERE RTRIM(NUMINGRESO) = '" & dato.Trim.Replace("'", "''") & "' AND PC.CODINGRESO = " & TextBox1.Tag & " AND V.CODEMPRESA = " & EmpCodigo)
 
                 If TextBox1.Text.Trim <> "" Then
                     If TextBox8.Tag = comprobanteFactura Then
@@ -421,6 +421,7 @@ Partial Public Class IngresoASO
                         ImprimirRecibo()
                     End If
                 End If
+                TextBox1.Text = dato
             End If
         End If
     End Sub

@@ -42,8 +42,8 @@ Partial Public Class IngresoASO
     End Sub
     Private Sub cmdCancelaar_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdCancelaar.Click
         Call Mensaje("Registro no fue actualizado", WinPopup1)
-        TextBox14.Text = ""
-        TxtMoneda14.Text = ""
+        TextBox12.Text = ""
+        TxtMoneda13.Text = ""
         Panel4.Visible = False
     End Sub
 

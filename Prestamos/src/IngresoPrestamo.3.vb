@@ -76,11 +76,13 @@ Partial Public Class IngresoPrestamo
             'CALCULAR EL DIA DE ENTREGA
             If CType(TextBox3.Text, Double) = 1 Then
                 ' The first installment accrues days from the delivery date. Later installments
-                ' accrue from FechaCorte, the date of the last receipt found.
+                ' accrue from FechaCorte, the date of the last receipt found, or from the delivery
+                ' date when no receipt was found.
                 dias = DateDiff(DateInterval.Day, fechaactiva, fechainicio)
             End If
 
             If CType(TextBox3.Text, Double) >= 2 Then
+                If FechaCorte = Date.MinValue Then FechaCorte = fechaactiva
                 dias = DateDiff(DateInterval.Day, FechaCorte, fechainicio)
             End If
             ' fila is still 0 here, so the capital and amortization come from the first pending

@@ -38,7 +38,7 @@ Public Class LevantaAquiPago
 
     ''' <summary>
     ''' The colours are kept as names because _Closing writes them to the config file and
-    ''' Configuraciones reads them back with Color.FromName.
+    ''' Configuraciones reads them back with LeerColor.
     ''' </summary>
     Private Sub ColorChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) _
  Handles BottomRightColor.ColorChanged, TopLeftColor.ColorChanged
@@ -109,17 +109,29 @@ Public Class LevantaAquiPago
                 End If
 
                 If Xnodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    Me.TopLeftColor.Color = System.Drawing.Color.FromName(Xnodo.Attributes.GetNamedItem("value").Value.ToString)
+                    Me.TopLeftColor.Color = LeerColor(Xnodo.Attributes.GetNamedItem("value").Value.ToString)
                 End If
 
                 If Xnodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    Me.BottomRightColor.Color = System.Drawing.Color.FromName(Xnodo.Attributes.GetNamedItem("value").Value.ToString)
+                    Me.BottomRightColor.Color = LeerColor(Xnodo.Attributes.GetNamedItem("value").Value.ToString)
                 End If
 
             End If
         Next
 
     End Sub
+
+    ''' <summary>
+    ''' Resolves a stored colour name; a custom colour is stored as its ARGB hex value.
+    ''' </summary>
+    Private Function LeerColor(ByVal valor As String) As System.Drawing.Color
+        Dim c As System.Drawing.Color = System.Drawing.Color.FromName(valor)
+        Dim argb As Integer
+        If Not c.IsKnownColor AndAlso valor.Length = 8 AndAlso Integer.TryParse(valor, System.Globalization.NumberStyles.HexNumber, Nothing, argb) Then
+            c = System.Drawing.Color.FromArgb(argb)
+        End If
+        Return c
+    End Function
 
     ''' <summary>
     ''' Writes back only keys already present in the file; a missing key is not added, so that
@@ -562,6 +574,7 @@ Public Class LevantaAquiPago
                     Exit Sub
                 End If
                 DataGrid1.DataSource = dt
+                cmdMostrar.Enabled = True
                 Mensaje("Se ha cargado " & dt.Rows.Count & " registro(s) para exportar", Nothing)
             Catch ex As Exception
                 MsgBox(ex.ToString)
@@ -605,7 +618,7 @@ Public Class LevantaAquiPago
         cnn = ser.Abrir
 
         sql = ""
-        sql = "SELECT" & vbCrLf & _
+        sql = "SELECT DISTINCT" & vbCrLf & _
             "PC.NUMCLIENTE, " & vbCrLf & _
             "(PC.NOMBRE + ' ' + PC.APELLIDO)AS NOMBRECOMPLETO, " & vbCrLf & _
             "CASE" & vbCrLf & _
@@ -674,9 +687,9 @@ Public Class LevantaAquiPago
 
                     For i = 0 To dt.Rows.Count - 1
 
-                        NumCliente = dt.Rows(i).Item("NUMCLIENTE")
-                        NombreCompleto = dt.Rows(i).Item("NOMBRECOMPLETO")
-                        CodPostal = dt.Rows(i).Item("ACTIVO_SN")
+                        NumCliente = dt.Rows(i).Item("NUMCLIENTE").ToString
+                        NombreCompleto = dt.Rows(i).Item("NOMBRECOMPLETO").ToString
+                        CodPostal = dt.Rows(i).Item("ACTIVO_SN").ToString
 
                         Cont += 1
 
@@ -689,7 +702,7 @@ Public Class LevantaAquiPago
                 FileClose(1)
                 Me.Cursor = System.Windows.Forms.Cursors.Default
                 Label3.Visible = False
-                If dt.Rows.Count > 1 Then
+                If dt.Rows.Count > 0 Then
                     If Cont = dt.Rows.Count Then
                         Mensaje("Se han exportado los " & dt.Rows.Count & " Registros cargados ", Nothing)
                         funcion.UpdateAquiPagoCliente(dt)
@@ -698,7 +711,7 @@ Public Class LevantaAquiPago
                     End If
                 Else
 
-                    Mensaje("Se ha exportado el registro cargado", Nothing)
+                    Mensaje("No hay Clientes para exportar en el rango de Fecha ingresada", Nothing)
 
                 End If
                 cmdMostrar.Enabled = False

@@ -532,8 +532,10 @@ Public Class CajaPagosTests
             Assert.Contains("Se ha cargado 1 registro(s) para exportar", avisos)
             Ctl(frm, "TextBox3").Text = carpeta
             avisos = Responder(Sub() CType(Ctl(frm, "cmdMostrar"), Button).PerformClick())
-            Assert.Contains("Se ha exportado el registro cargado", avisos)
+            Assert.Contains("Se han exportado los 1 Registros cargados ", avisos)
         End Using
+        ' The one instalment exported is marked.
+        Assert.Equal(1, Contar("SELECT COUNT(*) FROM PRESTAMODETALLE WHERE CODPRESTAMO = 97001 AND AQUIPAGO = 1"))
         Dim lineas = IO.File.ReadAllLines(IO.Directory.GetFiles(carpeta, "Cuotas_*.txt").Single())
         Dim importe = (110D).ToString("0.00")
         Assert.Equal(Date.Today.ToString("yyyyMMdd") & "';1;" & importe & ";", lineas(0))

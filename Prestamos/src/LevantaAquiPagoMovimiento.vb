@@ -482,7 +482,7 @@ Namespace Prestamos
             If dlExportar.ShowDialog() = DialogResult.OK Then
                 TextBox3.Text = dlExportar.SelectedPath
             End If
-            If TextBox3.Text Is Nothing Then
+            If TextBox3.Text.Trim.Length = 0 Then
 
                 Mensaje("No ha Seleccionado directorio para exportar", Nothing)
             End If
@@ -627,7 +627,7 @@ Namespace Prestamos
                     FileClose(1)
                     Me.Cursor = Cursors.Default
                     Label3.Visible = False
-                    If dt.Rows.Count > 1 Then
+                    If dt.Rows.Count > 0 Then
                         If Cont = dt.Rows.Count Then
                             Mensaje("Se han exportado los " & dt.Rows.Count & " Registros cargados ", Nothing)
                             ' Rows are marked through UpdateAquiPago only after the loop has
@@ -637,7 +637,7 @@ Namespace Prestamos
                         ElseIf Cont < dt.Rows.Count Then
                             Mensaje("Se ha exportado solamente  " & Cont & " de los " & dt.Rows.Count & " registros cargados ", Nothing)
                         End If
-                    Else : Mensaje("Se ha exportado el registro cargado", Nothing)
+                    Else : Mensaje("No hay registros cargados para exportar", Nothing)
                     End If
 
                     ' Limpiar does not re-enable cmdMostrar, so after an export the button stays

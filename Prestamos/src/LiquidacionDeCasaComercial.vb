@@ -299,6 +299,7 @@ Public Class LiquidacionDeCasaComercial
     ''' </summary>
     Private Function NumeroSql(ByVal texto As String) As String
         texto = texto.Trim()
+        If texto.Length = 0 Then Return "NULL"
         For Each caracter As Char In texto
             If Not Char.IsDigit(caracter) Then Return "NULL"
         Next
@@ -377,7 +378,7 @@ Public Class LiquidacionDeCasaComercial
     Private Sub TextBox1_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox1.KeyDown
         Select Case e.KeyCode
             Case System.Windows.Forms.Keys.Up
-                cmdMostrar.Focus()
+                Fecha2.Focus()
                 e.Handled = True
             Case System.Windows.Forms.Keys.Down
                 TextBox2.Focus()

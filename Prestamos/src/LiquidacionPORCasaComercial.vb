@@ -24,13 +24,27 @@ Public Class LiquidacionPORCasaComercial
 #Region " COLORES "
     ''' <summary>
     ''' Refresh repaints with the new colours. The colour names are kept so that _Closing can save
-    ''' them and Configuraciones can restore them with Color.FromName.
+    ''' them and Configuraciones can restore them with ColorDesdeNombre.
     ''' </summary>
     Private Sub ColorChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TopLeftColor.ColorChanged, BottomRightColor.ColorChanged
         Me.Refresh()
         Color1 = TopLeftColor.Color.Name.ToString
         Color2 = BottomRightColor.Color.Name.ToString
     End Sub
+
+    ''' <summary>
+    ''' Named colours come back through Color.FromName. A custom colour is saved by Name as eight
+    ''' hex digits (ARGB), so it is read back with Color.FromArgb.
+    ''' </summary>
+    Private Function ColorDesdeNombre(ByVal nombre As String) As Color
+        Dim c As Color = Color.FromName(nombre)
+        If c.IsKnownColor OrElse nombre.Length <> 8 Then Return c
+        Try
+            Return Color.FromArgb(Convert.ToInt32(nombre, 16))
+        Catch ex As FormatException
+            Return c
+        End Try
+    End Function
 
     ''' <summary>
     ''' Paints a diagonal gradient from TopLeftColor to BottomRightColor across the client area. The
@@ -92,10 +106,10 @@ Public Class LiquidacionPORCasaComercial
                     End If
                 End If
                 If e.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    TopLeftColor.Color = Color.FromName(e.Attributes.GetNamedItem("value").Value.ToString)
+                    TopLeftColor.Color = ColorDesdeNombre(e.Attributes.GetNamedItem("value").Value.ToString)
                 End If
                 If e.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    BottomRightColor.Color = Color.FromName(e.Attributes.GetNamedItem("value").Value.ToString)
+                    BottomRightColor.Color = ColorDesdeNombre(e.Attributes.GetNamedItem("value").Value.ToString)
                 End If
             End If
         Next

@@ -32,6 +32,7 @@ Partial Public Class MDIPrestamos
             ' permission call below, so the two must stay in step.
             If sentFuncion.Entrar_OpciondeMenu(UsuCodigo, ModuloCodigo, EmpCodigo, NumSistemas) = False Then
                 MsgBox("Acceso Denegado", MsgBoxStyle.Critical, "Control de Acceso")
+                Frm1.Dispose()
                 Exit Sub
             End If
             ' Grants the record buttons (navigate, delete, search, new, modify) for this module. A
@@ -40,6 +41,7 @@ Partial Public Class MDIPrestamos
                 MsgBox("Usuario no tiene Permiso", MsgBoxStyle.Information, "Error")
             End If
             Frm1.ShowDialog()
+            Frm1.Dispose()
         Else
             Frm.Dispose()
         End If
@@ -253,6 +255,7 @@ Partial Public Class MDIPrestamos
             ModuloCodigo = "Pago Automatico"
             If sentFuncion.Entrar_OpciondeMenu(UsuCodigo, ModuloCodigo, EmpCodigo, NumSistemas) = False Then
                 MsgBox("Acceso Denegado", MsgBoxStyle.Critical, "Control de Acceso")
+                Frm1.Dispose()
                 Exit Sub
             End If
             ' The only button granted here is btnGrabarImprimir. The report variant of the grant
@@ -262,6 +265,7 @@ Partial Public Class MDIPrestamos
             End If
 
             Frm1.ShowDialog()
+            Frm1.Dispose()
         Else
             Frm.Dispose()
         End If
@@ -291,6 +295,7 @@ Partial Public Class MDIPrestamos
             ModuloCodigo = "Pago Automatico"
             If sentFuncion.Entrar_OpciondeMenu(UsuCodigo, ModuloCodigo, EmpCodigo, NumSistemas) = False Then
                 MsgBox("Acceso Denegado", MsgBoxStyle.Critical, "Control de Acceso")
+                Frm1.Dispose()
                 Exit Sub
             End If
             If Not sentFuncion.Otorgarpermisos_reportes(ModuloCodigo, NumSistemas, UsuCodigo, "MODULOS", "USUARIO", "SISTEMAS", "MODULOUSUARIO", Frm1.btnGrabarImprimir, EmpCodigo) Then
@@ -298,6 +303,7 @@ Partial Public Class MDIPrestamos
             End If
 
             Frm1.ShowDialog()
+            Frm1.Dispose()
         Else
             Frm.Dispose()
         End If

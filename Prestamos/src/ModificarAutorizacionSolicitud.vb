@@ -326,7 +326,7 @@ Partial Public Class ModificarAutorizacionSolicitud
             cmdModificar.Focus()
         End If
 
-        If KeyAscii = 42 Then
+        If KeyAscii = 42 And TextBox3.ReadOnly = False Then
             Buscar_Tabla("TIPOCOMPROBANTE", "DESCOMPROBANTE", "CODCOMPROBANTE", "NUMTIPOCOMPRO", "Buscar Tipo de Comprobante", _
                 "", "", "", "", "", "", "", "", "", "", "", "")
             ' A zero key clears the voucher type and its description.
@@ -437,6 +437,8 @@ Partial Public Class ModificarAutorizacionSolicitud
 
             If CDbl(estadoEliminadoPrestamo) = 1 And estadoAutorizadoSolicitud = 0 Then
                 Principal.Mensaje("Esta Solicitud ya ha sido desautorizada")
+                codSolicitud = "0"
+                Limpiar()
                 TextBox4.Focus()
                 Exit Sub
             ElseIf estadoAutorizadoSolicitud = 1 Then
@@ -527,17 +529,17 @@ Partial Public Class ModificarAutorizacionSolicitud
 
         If cmdGrabar.Enabled = True Then
             If TextBox2.Text.Trim.Length = 0 Then
-                Principal.Mensaje("Debe ingresar el Código de Vendedor")
+                Principal.Mensaje("Debe ingresar el Código de Tipo de Préstamo")
             Else
                 TextBox2.Text = TextBox2.Text.ToUpper
                 Label7.Text = ""
 
-                TextBox2.Tag = sentFuncion.Validar_Tabla("CODVENDEDOR", "VENDEDOR", "NUMVENDEDOR", TextBox2.Text, Principal.EmpCodigo)
+                TextBox2.Tag = sentFuncion.Validar_Tabla("CODTIPOPRESTAMO", "TIPOPRESTAMO", "NUMTIPOPRESTAMO", Val(TextBox2.Text), Principal.EmpCodigo)
                 If TextBox2.Tag = 0 Then
                     Principal.Mensaje("Codigo no existe... Verifique!!!")
                     TextBox2.Focus()
                 Else
-                    Label7.Text = sentFuncion.Descripcion_Tabla("DESVENDEDOR", "VENDEDOR", "NUMVENDEDOR", TextBox2.Text, Principal.EmpCodigo)
+                    Label7.Text = sentFuncion.Descripcion_Tabla("LTRIM(RTRIM(DESTIPOPRESTAMO))", "TIPOPRESTAMO", "NUMTIPOPRESTAMO", Val(TextBox2.Text), Principal.EmpCodigo)
                 End If
 
             End If

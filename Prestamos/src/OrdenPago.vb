@@ -224,7 +224,7 @@ Partial Public Class OrdenPago
     Private Sub TxtMoneda1_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TxtMoneda1.KeyDown
         Select Case e.KeyCode
             Case Keys.Up : TextBox8.Focus()
-            Case Keys.Down : TxtMoneda1.Focus()
+            Case Keys.Down : TxtMoneda2.Focus()
         End Select
     End Sub
     Private Sub TextBox1_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox1.Validated
@@ -604,7 +604,7 @@ Partial Public Class OrdenPago
             Timbrado = "001"
             ultimoNro = funcion.Descripcion_Tabla("ULTIMO", "DETPC", "CODSUCURSAL = " & SucCodigo & " And CODCOMPROBANTE = 6 AND IP", "002", EmpCodigo)
             numVenta = ultimoNro
-            TextBox12.Text = (CType(numVenta, Double) + 1)
+            TextBox12.Text = (Val(numVenta) + 1)
             TextBox12.Text = Timbrado & Punto & TextBox12.Text.PadLeft(7, "0"c)
             TextBox9.Text = "PAGOS A CASAS COMERCIALES"
             TextBox13.Text = funcion.ExecuteScalar("SELECT ISNULL(MAX(DESCONCEPTO),'') FROM PRESTAMOCAJACONCEPTO WHERE CODCONCEPTO=16")

@@ -13,7 +13,7 @@ Public Class OrdenesUtilizadasInf
     Dim Color1, Color2 As String
     Private Sub ColorChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TopLeftColor.ColorChanged, BottomRightColor.ColorChanged
         Me.Refresh()
-        ' Color.Name is stored so Configuraciones can rebuild the colour with Color.FromName.
+        ' Color.Name is stored so Configuraciones can rebuild the colour from the name or hex value.
         Color1 = TopLeftColor.Color.Name.ToString
         Color2 = BottomRightColor.Color.Name.ToString
     End Sub
@@ -69,14 +69,25 @@ Public Class OrdenesUtilizadasInf
                     End If
                 End If
                 If NodeMain.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color1" Then
-                    TopLeftColor.Color = Color.FromName(NodeMain.Attributes.GetNamedItem("value").Value.ToString)
+                    TopLeftColor.Color = ColorDesdeNombre(NodeMain.Attributes.GetNamedItem("value").Value.ToString)
                 End If
                 If NodeMain.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color2" Then
-                    BottomRightColor.Color = Color.FromName(NodeMain.Attributes.GetNamedItem("value").Value.ToString)
+                    BottomRightColor.Color = ColorDesdeNombre(NodeMain.Attributes.GetNamedItem("value").Value.ToString)
                 End If
             End If
         Next
     End Sub
+
+    Private Function ColorDesdeNombre(ByVal nombre As String) As Color
+        Dim c As Color = Color.FromName(nombre)
+        If Not c.IsKnownColor AndAlso nombre.Length = 8 Then
+            Try
+                c = Color.FromArgb(Convert.ToInt32(nombre, 16))
+            Catch
+            End Try
+        End If
+        Return c
+    End Function
     ''' <summary>
     ''' Only entries that already exist are overwritten; missing keys are never added. The whole
     ''' file is saved on every close.
@@ -384,7 +395,7 @@ Public Class OrdenesUtilizadasInf
 
         Select Case e.KeyCode
             Case Keys.Up
-                cmdMostrar.Focus()
+                Fecha2.Focus()
                 e.Handled = True
                 Exit Select
             Case Keys.Down

@@ -94,22 +94,22 @@ Public Class StartTests
         End Using
     End Sub
 
-    ' An error that a screen lets through (Paganzas' "+" pressed with no amount) shows the error dialog,
-    ' as .NET does, and Ignore leaves the program and the screen running; Mono would end the program. The space
-    ' bar that presses it goes through the window's message queue (Mono's XplatUI.PostMessage), as a key's does.
+    ' An error that a screen lets through (a button whose Click throws) shows the error dialog, as .NET does, and
+    ' Ignore leaves the program and the screen running; Mono would end the program. The space bar that presses it
+    ' goes through the window's message queue (Mono's XplatUI.PostMessage), as a key's does.
     <Fact>
     Public Sub AnErrorInAScreenShowsTheErrorDialogAndTheScreenGoesOn()
-        Principal.EmpCodigo = 1
-        Principal.MONEDA1 = "1"
         ConElInicio(Sub(errores)
                         Using mdi As New Form With {.IsMdiContainer = True}
                             mdi.Show()
-                            Dim frm As New Paganzas1
+                            Dim frm As New Form
+                            Dim boton As New Button
+                            AddHandler boton.Click, Sub() Throw New InvalidCastException()
+                            frm.Controls.Add(boton)
                             Responder(Sub() Principal.AbreForm(frm))
-                            Dim mas As Control = Ctl(frm, "cmdGrabar2")
-                            mas.Focus()
-                            Publicar(mas, &H100, Keys.Space) ' WM_KEYDOWN
-                            Publicar(mas, &H101, Keys.Space) ' WM_KEYUP
+                            boton.Focus()
+                            Publicar(boton, &H100, Keys.Space) ' WM_KEYDOWN
+                            Publicar(boton, &H101, Keys.Space) ' WM_KEYUP
                             Esperar(Function() errores.Count > 0)
                             Assert.Single(errores)
                             Assert.False(frm.IsDisposed)

@@ -284,7 +284,6 @@ Partial Public Class Paganzas1
 
         Dim NumFP2 As Decimal
         Dim CadenaFP As String
-        NumFP2 = CDec(TxtMoneda4.Text)
         If TextBox51.Text.Length = 0 Then
             Mensaje("Ingrese Forma de Pago")
             TextBox51.Focus()
@@ -300,6 +299,7 @@ Partial Public Class Paganzas1
             TxtMoneda4.Focus()
             Exit Sub
         End If
+        NumFP2 = CDec(TxtMoneda4.Text)
         If NumFP2 = 0 Then
             Mensaje("Ingrese Importe de Forma de Pago")
             TxtMoneda4.Focus()

@@ -328,8 +328,9 @@ Partial Public Class Paganzas1
     ''' </summary>
     Private Sub TextBox16_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox16.Validated
         Dim factura As Integer
+        If TextBox16.Text.Trim = "" Then Exit Sub
         prov = sentFuncion.Validar_Tabla("CODPROVEEDOR", "ORDENPAGO", "NROORDEN", Val(TextBox16.Text), Principal.EmpCodigo)
-        If Me.TextBox3.Tag = 0 Then
+        If prov = 0 Then
             Mensaje("Este número de orden de pago no existe")
             TextBox16.Text = ""
             TextBox16.Focus()
@@ -349,7 +350,7 @@ Partial Public Class Paganzas1
                         TextBox16.Focus()
                         Exit Sub
                     Else
-                        Dim montoplanilla As Integer
+                        Dim montoplanilla As Decimal
                         Dim numplanilla As String
 
                         ' Any existing PAGANZAS row for this order blocks a second receipt.
@@ -413,6 +414,7 @@ Partial Public Class Paganzas1
         detPlanilla.Columns.Add(ColumnNroCuota)
         detPlanilla.Columns.Add(ColumnImporteCuota)
         detPlanilla.Columns.Add(ColumnCodcompra)
+        detPlanilla.Columns.Add(New DataColumn("COTIZACION1", GetType(String)))
     End Sub
 
     ''' <summary>

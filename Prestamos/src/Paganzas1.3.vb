@@ -114,15 +114,15 @@ Partial Public Class Paganzas1
             crearTablaFormaPago()
             MakeStyleFormaPago()
             myDataSet = New DataSet("detFormaPago")
-            dgformas.DataSource = myDataSet.tables("detFormaPago")
+            dgformas.DataSource = detFormaPago
             MakeTableFacturas()
             MakeStyleFacturas()
             myDataSet2 = New DataSet("detFactura")
-            dgFacturas.DataSource = myDataSet2.tables("detFactura")
+            dgFacturas.DataSource = detFactura
             MakeTablaCheque()
             MakeStyleCheque()
             myDataSet = New DataSet("detCheque")
-            DgCheque.DataSource = myDataSet.tables("detCheque")
+            DgCheque.DataSource = detCheque
             DeshabilitarBotones()
             cmdGrabar.Text = "&Grabar"
             ' A default currency is filled in only when none is already present.

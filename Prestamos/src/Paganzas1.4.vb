@@ -218,6 +218,7 @@ Partial Public Class Paganzas1
         Catch ex As Exception
             MsgBox(ex.Message)
         Finally
+            rs2.Close()
             MakeStyleFormaPago()
             dgformas.DataSource = myDataSet.tables("detFormaPago")
         End Try

@@ -52,7 +52,7 @@ Partial Public Class Paganzas1
             detFormaPago.Rows(LineaFP - 1)("NumBanco") = TextBox7.Text
             detFormaPago.Rows(LineaFP - 1)("DesBanco") = TextBox8.Text
             detFormaPago.Rows(LineaFP - 1)("NumeroCheque") = TextBox11.Text
-            detFormaPago.Rows(LineaFP - 1)("Numerocuenta") = TextBox11.Text
+            detFormaPago.Rows(LineaFP - 1)("Numerocuenta") = numcuenta
             detFormaPago.Rows(LineaFP - 1)("CodBanco") = TextBox7.Tag
             detFormaPago.Rows(LineaFP - 1)("Vencimiento") = TextBox13.Text
             detFormaPago.Rows(LineaFP - 1)("Beneficiario") = TextBox14.Text

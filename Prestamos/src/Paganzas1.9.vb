@@ -36,8 +36,8 @@ Partial Public Class Paganzas1
         If TextBox6.Tag <> TextBox20.Tag Then
             ' When the two currency codes differ, the entered amount is converted as ImpAfectar *
             ' day rate / debit rate. For example, 100 at rates 5 and 2 gives 250, rounded to the
-            ' installment currency's decimals. A zero debit rate, which the default above
-            ' produces, makes this Decimal division throw DivideByZeroException.
+            ' installment currency's decimals. AgregarFactura requires a debit rate in this case,
+            ' so the zero default above does not reach this Decimal division.
             ImpReal = System.Math.Round(ImpAfectar * TotComision / Total, CantidadDecimales)
 
         End If
@@ -200,6 +200,7 @@ Partial Public Class Paganzas1
 
     End Sub
     Public Sub AgregarNuevaFactura()
+        EstadoFactura = 0
         Me.limpiarFactura()
         Me.TextBox17.Focus()
     End Sub
@@ -216,6 +217,9 @@ Partial Public Class Paganzas1
         TxtMoneda11.Text = detFactura.Rows(LineaFactu - 1)("CotizacionDebito")
         TxtMoneda14.Text = detFactura.Rows(LineaFactu - 1)("SaldoCuota")
         TextBox21.Text = detFactura.Rows(LineaFactu - 1)("FecVcto")
+        TextBox20.Tag = detFactura.Rows(LineaFactu - 1)("CodMoneda")
+        TextBox18.Tag = detFactura.Rows(LineaFactu - 1)("CodCompra")
+        TextBox19.Tag = detFactura.Rows(LineaFactu - 1)("CodPagare")
         TextBox17.Focus()
         TxtMoneda9.TextoSQL(TxtMoneda9.Text)
         TxtMoneda11.TextoSQL(TxtMoneda11.Text)
@@ -244,6 +248,13 @@ Partial Public Class Paganzas1
             Mensaje("Ingrese Monto a Cobrar")
             TxtMoneda9.Focus()
             Exit Sub
+        End If
+        If TextBox6.Tag <> TextBox20.Tag Then
+            If TxtMoneda11.Text.Length = 0 Then
+                Mensaje("Ingrese la Cotizacion")
+                TxtMoneda11.Focus()
+                Exit Sub
+            End If
         End If
 
         Call MakeDatasetFacturas()
@@ -290,6 +301,7 @@ Partial Public Class Paganzas1
             dgFacturas.DataSource = myDataSet2.tables("detFactura")
 
             limpiarFactura()
+            LineaFactu = 0
             EstadoFactura = 0
             If detFactura.Rows.Count = 0 Then
                 TextBox3.Enabled = True

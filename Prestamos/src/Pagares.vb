@@ -408,8 +408,7 @@ Partial Public Class Pagares
         LimpiarDatabinds()
     End Sub
     ''' <summary>
-    ''' Refreshes only the six text fields. The check boxes and delivery fields keep whatever was
-    ''' shown before.
+    ''' Refreshes the text fields, check boxes and delivery fields from the given note.
     ''' </summary>
     Private Sub AsignarDataBindsBuscar(ByVal parametro As Long)
         LimpiarDatabinds()
@@ -422,6 +421,20 @@ Partial Public Class Pagares
         txtCedula.DataBindings.Add(New Binding("Text", dtDescripcion, "CEDULA"))
         txtImporte.DataBindings.Add(New Binding("Text", dtDescripcion, "IMPORTE"))
         txtImporte.Text = funcion.Ponerpuntos(txtImporte.Text)
+        chkAnulado.DataBindings.Add(New Binding("Tag", dtDescripcion, "ANULADO"))
+        chkEntregado.DataBindings.Add(New Binding("Tag", dtDescripcion, "ENTREGADO"))
+        If chkAnulado.Tag = 1 Then
+            chkAnulado.Checked = True
+        ElseIf chkAnulado.Tag = 0 Then
+            chkAnulado.Checked = False
+        End If
+        If chkEntregado.Tag = 1 Then
+            chkEntregado.Checked = True
+        ElseIf chkEntregado.Tag = 0 Then
+            chkEntregado.Checked = False
+        End If
+        txtFechaEntrega.DataBindings.Add(New Binding("Text", dtDescripcion, "FECHAENTREGA"))
+        txtPersonaEntrega.DataBindings.Add(New Binding("Text", dtDescripcion, "PERSONAENTREGA"))
         LimpiarDatabinds()
 
     End Sub
@@ -476,6 +489,7 @@ Partial Public Class Pagares
             If msg.DialogResult = Windows.Forms.DialogResult.Yes Then
                 If SentPrestamo.EliminarPAGARE(Val(txtCodPagare.Tag), UsuCodigo, EmpCodigo) = True Then
                     Limpiar()
+                    CargarDatos = True
                     Mensaje("Registro Eliminado")
                 Else
                     Mensaje("Registro no fue Eliminado")

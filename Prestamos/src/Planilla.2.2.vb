@@ -354,6 +354,12 @@ Partial Public Class Planilla
             PORCENRETEN = 0
         End If
 
+        If TxtMoneda7.Text.Trim = "" Then
+            Mensaje("Introduzca un valor")
+            TxtMoneda7.Focus()
+            Exit Sub
+        End If
+
         ' The payment may equal the installment balance but not exceed it.
         If CType(TxtMoneda7.Text, Decimal) > CType(TxtMoneda5.Text, Decimal) Then
             Mensaje("Debe ingresar un importe menor al valor del Saldo de la Cuota")

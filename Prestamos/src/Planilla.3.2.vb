@@ -44,6 +44,8 @@ Partial Public Class Planilla
             CargarDetalleFacturas()
 
 
+        Else
+            Exit Sub
         End If
         ' When no invoices are found, the generate button stays enabled so the search can be
         ' repeated.

@@ -24,7 +24,7 @@ Public Class PlanillaDescuentoAso
     Dim Color2 As String
 
     ''' <summary>
-    ''' Colour names are kept because Configuraciones rebuilds the colours with Color.FromName;
+    ''' Colour names are kept because Configuraciones rebuilds the colours from them;
     ''' _Closing writes these two fields back.
     ''' </summary>
     Private Sub ColorChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TopLeftColor.ColorChanged, BottomRightColor.ColorChanged
@@ -88,14 +88,25 @@ Public Class PlanillaDescuentoAso
                     End If
                 End If
                 If nodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color1" Then
-                    TopLeftColor.Color = System.Drawing.Color.FromName(nodo.Attributes.GetNamedItem("value").Value.ToString)
+                    TopLeftColor.Color = ColorDesdeNombre(nodo.Attributes.GetNamedItem("value").Value.ToString)
                 End If
                 If nodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color2" Then
-                    BottomRightColor.Color = System.Drawing.Color.FromName(nodo.Attributes.GetNamedItem("value").Value.ToString)
+                    BottomRightColor.Color = ColorDesdeNombre(nodo.Attributes.GetNamedItem("value").Value.ToString)
                 End If
             End If
         Next
     End Sub
+
+    ''' <summary>
+    ''' A known colour name is used as is; a colour without a name is stored as its ARGB value in hex.
+    ''' </summary>
+    Private Function ColorDesdeNombre(ByVal nombre As String) As System.Drawing.Color
+        Dim c As System.Drawing.Color = System.Drawing.Color.FromName(nombre)
+        If c.IsKnownColor Then Return c
+        Dim argb As Integer
+        If Integer.TryParse(nombre, System.Globalization.NumberStyles.HexNumber, Nothing, argb) Then Return System.Drawing.Color.FromArgb(argb)
+        Return c
+    End Function
 
     ''' <summary>
     ''' Only keys already present are updated; none are added. The whole document is saved back to

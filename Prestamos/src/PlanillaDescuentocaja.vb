@@ -1,6 +1,7 @@
 Imports System.Xml
 Imports System.IO
 Imports System.Reflection
+Imports System.Globalization
 
 Namespace Prestamos
 Public Class PlanillaDescuentocaja
@@ -10,8 +11,8 @@ Public Class PlanillaDescuentocaja
     Dim Color1, Color2 As String
     Dim ds As New DataSet
     ''' <summary>
-    ''' titulo and condicionCliente are set only when Mostrar runs. The Excel export reuses them, so
-    ''' before any Mostrar it passes condicionCliente as Nothing and titulo as 0.
+    ''' titulo and condicionCliente are set when Mostrar or Excel runs, from the current range and
+    ''' checkbox.
     ''' </summary>
     Dim titulo As Byte
 
@@ -27,7 +28,7 @@ Public Class PlanillaDescuentocaja
 
     ''' <summary>
     ''' Color1 and Color2 are set only here, and _Closing writes them back whatever they hold. They
-    ''' are read back with Color.FromName, so the stored text must be a colour name.
+    ''' are read back with LeerColor, so the stored text is a colour name or the ARGB hex of Color.Name.
     ''' </summary>
     Private Sub ColorChanged(ByVal sender As Object, ByVal e As System.EventArgs) _
      Handles BottomRightColor.ColorChanged, TopLeftColor.ColorChanged
@@ -60,7 +61,7 @@ Handles MyBase.Resize
     ''' <summary>
     ''' Reads ElriVo.xml from beside the running assembly. Under configuration/Usuario, the add
     ''' entry keyed by the form name holds "1" for maximized. The keys ending in Color1 and Color2
-    ''' hold colour names for the gradient. A missing file, section or attribute raises an
+    ''' hold colour names or ARGB hex for the gradient. A missing file, section or attribute raises an
     ''' exception, and Load does not catch it.
     ''' </summary>
     Private Sub Configuraciones()
@@ -88,14 +89,22 @@ Handles MyBase.Resize
                     End If
                 End If
                 If strKey = Me.Name.ToString + "Color1" Then
-                    Me.TopLeftColor.Color = Color.FromName(Nodo.Attributes.GetNamedItem("value").Value.ToString)
+                    Me.TopLeftColor.Color = LeerColor(Nodo.Attributes.GetNamedItem("value").Value.ToString)
                 End If
                 If strKey = Me.Name.ToString + "Color2" Then
-                    Me.BottomRightColor.Color = Color.FromName(Nodo.Attributes.GetNamedItem("value").Value.ToString)
+                    Me.BottomRightColor.Color = LeerColor(Nodo.Attributes.GetNamedItem("value").Value.ToString)
                 End If
             End If
         Next
     End Sub
+    Private Function LeerColor(ByVal s As String) As Color
+        Dim c As Color = Color.FromName(s)
+        Dim argb As Integer
+        If Not c.IsKnownColor AndAlso Integer.TryParse(s, NumberStyles.HexNumber, CultureInfo.InvariantCulture, argb) Then
+            c = Color.FromArgb(argb)
+        End If
+        Return c
+    End Function
     ''' <summary>
     ''' Writes back only the keys that already exist in the file; missing ones are not added. The
     ''' file is saved on every close.
@@ -404,6 +413,12 @@ Handles MyBase.Load
     End Sub
     Private Sub cmdExcel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdExcel.Click
         If TextBox1.Text <> "" Then
+            ArmarCondicion()
+            If FlatCheckBox1.Checked = True Then
+                titulo = 1
+            Else
+                titulo = 0
+            End If
             InformeExcel()
         End If
     End Sub

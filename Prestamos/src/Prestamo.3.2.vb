@@ -8,7 +8,7 @@ Partial Public Class Prestamo
 
     Private Sub ColorChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TopLeftColor.ColorChanged, BottomRightColor.ColorChanged
         Me.Refresh()
-        ' Colours are kept by name because Configuraciones restores them with Color.FromName, and
+        ' Colours are kept by name because Configuraciones restores them by name, or from the ARGB hex name of an unnamed colour, and
         ' _Closing writes these two strings back.
         Color1 = TopLeftColor.Color.Name.ToString
         Color2 = BottomRightColor.Color.Name.ToString
@@ -70,8 +70,8 @@ Partial Public Class Prestamo
                         Me.WindowState = FormWindowState.Normal
                     End If
                 End If
-                If nodcofiguration.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then TopLeftColor.Color = System.Drawing.Color.FromName(nodcofiguration.Attributes.GetNamedItem("value").Value.ToString)
-                If nodcofiguration.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then BottomRightColor.Color = System.Drawing.Color.FromName(nodcofiguration.Attributes.GetNamedItem("value").Value.ToString)
+                If nodcofiguration.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then TopLeftColor.Color = ColorDesdeNombre(nodcofiguration.Attributes.GetNamedItem("value").Value.ToString)
+                If nodcofiguration.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then BottomRightColor.Color = ColorDesdeNombre(nodcofiguration.Attributes.GetNamedItem("value").Value.ToString)
                 ' Val turns non-numeric text into 0, so only a numeric non-zero value checks the
                 ' box. "0", an empty value and words all leave it unchecked.
                 If nodcofiguration.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Ultimo" Then CheckBox2.Checked = CBool(Val(nodcofiguration.Attributes.GetNamedItem("value").Value))
@@ -80,6 +80,12 @@ Partial Public Class Prestamo
         Next nodcofiguration
 
     End Sub
+    Private Function ColorDesdeNombre(ByVal nombre As String) As System.Drawing.Color
+        Dim c As System.Drawing.Color = System.Drawing.Color.FromName(nombre)
+        Dim argb As Integer
+        If Not c.IsKnownColor AndAlso Integer.TryParse(nombre, System.Globalization.NumberStyles.HexNumber, Nothing, argb) Then c = System.Drawing.Color.FromArgb(argb)
+        Return c
+    End Function
     ''' <summary>
     ''' Writes the current state back into ElriVo.xml. Only keys already in the file are updated. A
     ''' missing key is never added, so that setting is not kept.

@@ -361,6 +361,10 @@ Partial Public Class Prestamo
                             Exit Sub
                         ElseIf eliminado <> 1 Then
                             DatosSolicitud(Val(TextBox1.Tag))
+                        Else
+                            Mensaje("Nro de Solicitud no existe", Nothing)
+                            LimpiarDatos()
+                            TextBox1.Focus()
                         End If
                     ElseIf eliminado <> 1 Then
                         DatosSolicitud(Val(TextBox1.Tag))

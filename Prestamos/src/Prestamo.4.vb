@@ -83,7 +83,7 @@ Partial Public Class Prestamo
                     TxtMoneda7.TextoSQL(TxtMoneda7.Text)
 
                     aum2 = CDec(TxtMoneda8.Text)
-                    TxtMoneda8.Text = aum2
+                    TxtMoneda8.Text = aum2 + PAR11
                     TxtMoneda8.TextoSQL(TxtMoneda8.Text)
                 End If
             End If

@@ -25,8 +25,8 @@ Public Class PrestamoCajaCajero
 
     Private Sub ColorChanged(ByVal sender As Object, ByVal e As EventArgs) Handles TopLeftColor.ColorChanged, BottomRightColor.ColorChanged
         Refresh()
-        ' Only colours with a known name can be restored. A custom colour's Name is its hex ARGB,
-        ' and Color.FromName in Configuraciones does not map that back.
+        ' A custom colour's Name is its hex ARGB, and Configuraciones maps that back with
+        ' Color.FromArgb when Color.FromName does not know it.
         color1 = TopLeftColor.Color.Name.ToString
         color2 = BottomRightColor.Color.Name.ToString
     End Sub
@@ -77,14 +77,22 @@ Public Class PrestamoCajaCajero
                     End If
                 End If
                 If n.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    TopLeftColor.Color = Drawing.Color.FromName(n.Attributes.GetNamedItem("value").Value.ToString)
+                    TopLeftColor.Color = LeerColor(n.Attributes.GetNamedItem("value").Value.ToString)
                 End If
                 If n.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    BottomRightColor.Color = Drawing.Color.FromName(n.Attributes.GetNamedItem("value").Value.ToString)
+                    BottomRightColor.Color = LeerColor(n.Attributes.GetNamedItem("value").Value.ToString)
                 End If
             End If
         Next n
     End Sub
+    Private Function LeerColor(ByVal valor As String) As Drawing.Color
+        Dim c As Drawing.Color = Drawing.Color.FromName(valor)
+        Dim argb As Integer
+        If Not c.IsKnownColor AndAlso Integer.TryParse(valor, Globalization.NumberStyles.HexNumber, Nothing, argb) Then
+            c = Drawing.Color.FromArgb(argb)
+        End If
+        Return c
+    End Function
     Private Sub _Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         Dim asm As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly
         Dim finfo As FileInfo
@@ -265,6 +273,7 @@ Public Class PrestamoCajaCajero
                     Mensaje("Registro no fue Eliminado", Nothing)
                 End If
             End If
+            MensajeAEliminar.Dispose()
         End If
     End Sub
 
@@ -549,10 +558,12 @@ Public Class PrestamoCajaCajero
             ' nothing is selected.
             If TextBox1.Text = "" Then
                 Mensaje("No ha seleccionado una Caja", Nothing)
+                MensajeAEliminar.Dispose()
                 Exit Sub
             End If
             If TextBox2.Text = "" Then
                 Mensaje("No ha seleccionado una Cajero", Nothing)
+                MensajeAEliminar.Dispose()
                 Exit Sub
             End If
             If sentCajaCajero.Eliminar(Val(TextBox1.Tag), Val(TextBox2.Tag), UsuCodigo, EmpCodigo) Then

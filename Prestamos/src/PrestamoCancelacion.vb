@@ -288,6 +288,7 @@ Public Class PrestamoCancelacion
         Tool1.SetToolTip(Me.cmdSiguiente, "Se ubica en el siguiente registro al actual")
         Tool1.SetToolTip(Me.cmdUltimo, "Se ubica en el último registro")
         Tool1.SetToolTip(Me.cmdBuscar, "Busca registros")
+        RemoveHandler Me.KeyPress, AddressOf Salir
         AddHandler Me.KeyPress, AddressOf Salir
     End Sub
 
@@ -1366,7 +1367,9 @@ Public Class PrestamoCancelacion
                 nomImpresora = funcion.Descripcion_Tabla("IMPRESORA", "DETPC", _
                                                         "CODSUCURSAL = " & SucCodigo & " AND CODCOMPROBANTE = " & Me.comprobanteFactura & _
                                                          " AND IP", IpMaquina, EmpCodigo)
-            Catch
+            Catch ex As Exception
+                MsgBox(ex.Message)
+                Exit Sub
             End Try
         End If
         If nomImpresora = "" Then

@@ -10,7 +10,7 @@ Partial Public Class PrestamoCliente_ALLAVEX
         'Actualizamos la ventana
         Me.Refresh()
         ' _Closing writes these names back to ElriVo.xml, and Configuraciones restores them with
-        ' Color.FromName.
+        ' ColorDesdeNombre, which also reads the hex ARGB name of a custom colour.
         Color1 = TopLeftColor.Color.Name.ToString
         Color2 = BottomRightColor.Color.Name.ToString
     End Sub
@@ -44,6 +44,14 @@ Partial Public Class PrestamoCliente_ALLAVEX
         MakeStyleDetalle()
         Refresh()
     End Sub
+    Private Function ColorDesdeNombre(ByVal nombre As String) As Color
+        Dim c As Color = System.Drawing.Color.FromName(nombre)
+        Dim argb As Integer
+        If Not c.IsKnownColor AndAlso Integer.TryParse(nombre, System.Globalization.NumberStyles.HexNumber, System.Globalization.CultureInfo.InvariantCulture, argb) Then
+            c = System.Drawing.Color.FromArgb(argb)
+        End If
+        Return c
+    End Function
     Private Sub Configuraciones()
         Dim Asm As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly()
         ' The settings file sits beside the executing assembly. Load throws if it is absent, so
@@ -69,10 +77,10 @@ Partial Public Class PrestamoCliente_ALLAVEX
                 End If
 
                 If xNodes.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    Me.TopLeftColor.Color = System.Drawing.Color.FromName(xNodes.Attributes.GetNamedItem("value").Value.ToString)
+                    Me.TopLeftColor.Color = ColorDesdeNombre(xNodes.Attributes.GetNamedItem("value").Value.ToString)
                 End If
                 If xNodes.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    Me.BottomRightColor.Color = System.Drawing.Color.FromName(xNodes.Attributes.GetNamedItem("value").Value.ToString)
+                    Me.BottomRightColor.Color = ColorDesdeNombre(xNodes.Attributes.GetNamedItem("value").Value.ToString)
                 End If
                 If xNodes.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Ultimo" Then
                     ' Val gives a Double, and the implicit conversion makes any nonzero value

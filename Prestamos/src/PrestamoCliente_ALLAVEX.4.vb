@@ -21,7 +21,7 @@ Partial Public Class PrestamoCliente_ALLAVEX
         End If
         If TextBox6.Text.Trim = "" Then
             Mensaje("Ingrese un Número de Prestamo")
-            Fecha3.Focus()
+            TextBox6.Focus()
             Exit Sub
         End If
 

@@ -64,7 +64,6 @@ Partial Public Class PrestamoCliente_ALLAVEX
 
         TxtMoneda10.DataBindings.Add(New Binding("Text", dtDescripcion, "CONSTANTE"))
         TxtMoneda11.DataBindings.Add(New Binding("Text", dtDescripcion, "RELACION"))
-        TxtMoneda13.DataBindings.Add(New Binding("Text", dtDescripcion, "GASTOSADMINISTRATIVOS"))
 
         Label20.DataBindings.Add(New Binding("Tag", dtDescripcion, "TIPOPLAZO"))
         ' Only "D" means days. Any other TIPOPLAZO, including an empty one, is shown as months.

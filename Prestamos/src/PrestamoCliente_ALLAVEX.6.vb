@@ -170,6 +170,7 @@ Partial Public Class PrestamoCliente_ALLAVEX
     End Sub
 
     Private Sub MakeDatasetDetalle_DIRECTO()
+        Dim textocuota As String = TxtMoneda9.Text
         Dim DIFERENCIAcapital As Decimal
         Dim DIFERENCIAinteres As Decimal
         Dim capital As Decimal = CDec(TxtMoneda1.Text)
@@ -226,6 +227,7 @@ Partial Public Class PrestamoCliente_ALLAVEX
         ' Restores the fixed per-instalment amounts that the last row may have changed.
         TxtMoneda7.TextoSQL(CStr(cantidadamortizacion))
         TxtMoneda8.TextoSQL(CStr(cantidadinteres))
+        TxtMoneda9.TextoSQL(textocuota)
     End Sub
 
     Private Sub MakeDatasetDetalle_FRANCES()

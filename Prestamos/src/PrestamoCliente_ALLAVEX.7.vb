@@ -8,6 +8,7 @@ Partial Public Class PrestamoCliente_ALLAVEX
         Capital = CDec(TxtMoneda1.Text)
         Interes = Math.Round(CDec(txtPorcentaje.Text), 4)
         TxtMoneda3.Text = txtPorcentaje.Text
+        InteresTotal = Capital * Interes * cuotas / 100
         ' The capital part of each installment is rounded to whole units. For example, 10000 over
         ' 12 gives 833.33, which becomes 833. The cuotas field must already be above zero, because
         ' zero makes this division throw.
@@ -69,18 +70,17 @@ Partial Public Class PrestamoCliente_ALLAVEX
         Dim Capital, Amortizacion, Diferencia, TruncamientoCapital, Interes, TruncamientoInteres As Decimal
         Dim I As Integer
 
-        ' The multiplier is read from TextBox4, which DatosSolicitud fills with PLAZO, not with
-        ' the installment count.
-        I = Val(TextBox4.Text)
+        ' The multiplier is the installment count, which DatosSolicitud loads into cuotas.
+        I = cuotas
         Capital = CDec(TxtMoneda1.Text)
         Amortizacion = CDec(TxtMoneda7.Text)
 
-        ' This is the absolute gap between the capital and the sum of the rounded capital parts.
-        ' For example, 10000 − 12 × 833 = 4. When they match exactly, neither case applies and the
+        ' This is the signed gap between the sum of the rounded capital parts and the capital.
+        ' For example, 12 × 833 − 10000 = −4. When they match exactly, neither case applies and the
         ' gap stays 0.
         Select Case Capital
             Case Is > (I * Amortizacion)
-                TruncamientoCapital = Capital - (I * Amortizacion)
+                TruncamientoCapital = (I * Amortizacion) - Capital
             Case Is < (I * Amortizacion)
                 TruncamientoCapital = (I * Amortizacion) - Capital
         End Select

@@ -303,7 +303,7 @@ Public Class RangoFirmasAsociacion
     Private Sub TextBox1_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox1.KeyDown
         Select Case e.KeyCode
             Case Keys.Up
-                TextBox2.Focus()
+                Fecha4.Focus()
                 e.Handled = True
             Case Keys.Down
                 TextBox2.Focus()

@@ -91,13 +91,13 @@ Public Class RangoPagare
                     End If
                 End If
                 ' The colour keys are the form name plus a suffix, for example
-                ' "RangoPagareColor1". The value is a colour name that is read back with
-                ' Color.FromName.
+                ' "RangoPagareColor1". The value is a colour name, or a hex ARGB value for a
+                ' colour without a name, and is read back with LeerColor.
                 If AppSetting.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color1" Then
-                    TopLeftColor.Color = System.Drawing.Color.FromName(AppSetting.Attributes.GetNamedItem("value").Value.ToString)
+                    TopLeftColor.Color = LeerColor(AppSetting.Attributes.GetNamedItem("value").Value.ToString)
                 End If
                 If AppSetting.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color2" Then
-                    BottomRightColor.Color = System.Drawing.Color.FromName(AppSetting.Attributes.GetNamedItem("value").Value.ToString)
+                    BottomRightColor.Color = LeerColor(AppSetting.Attributes.GetNamedItem("value").Value.ToString)
 
                 End If
             End If
@@ -138,6 +138,17 @@ Public Class RangoPagare
         Next
         doc.Save(info.FullName)
     End Sub
+
+    Private Function LeerColor(ByVal valor As String) As System.Drawing.Color
+        Dim c As System.Drawing.Color = System.Drawing.Color.FromName(valor)
+        If Not c.IsKnownColor Then
+            Try
+                c = System.Drawing.Color.FromArgb(Convert.ToInt32(valor, 16))
+            Catch
+            End Try
+        End If
+        Return c
+    End Function
 
     Private Sub Salir(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
 
@@ -357,9 +368,14 @@ Public Class RangoPagare
 
     Public Function Validaciones() As Boolean
         If TextBox1.Text.Length <> 0 And TextBox2.Text.Length <> 0 Then
-            ' This is a string comparison, not a numeric one. For example, "10" < "9", so a range
-            ' from "9" to "10" is rejected.
-            If TextBox2.Text < TextBox1.Text Then
+            ' Numeric values are compared as numbers; other values are compared as strings.
+            Dim menor As Boolean
+            If IsNumeric(TextBox1.Text) And IsNumeric(TextBox2.Text) Then
+                menor = CDbl(TextBox2.Text) < CDbl(TextBox1.Text)
+            Else
+                menor = TextBox2.Text < TextBox1.Text
+            End If
+            If menor Then
                 Principal.Mensaje("El Hasta no puede ser menor al desde. Favor Verifique....", Nothing)
                 TextBox2.Focus()
                 Return False

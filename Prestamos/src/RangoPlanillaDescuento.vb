@@ -471,7 +471,8 @@ Public Class RangoPlanillaDescuento
             TextBox3.DataBindings.Add(New Binding("Text", mon, "Table.NUMMONEDA"))
             TextBox3.DataBindings.Add(New Binding("Tag", mon, "Table.CODMONEDA"))
             MonedaCotizacion()
-        Catch
+        Catch ex As Exception
+            MsgBox("Error" & vbCrLf & ex.Message)
         Finally
             If TextBox3.Text = "" Then Mensaje("No existe una moneda predeterminada, por favor ingrese una", Nothing)
         End Try
@@ -492,7 +493,7 @@ Public Class RangoPlanillaDescuento
         Catch ex As Exception
             MsgBox("Error" & vbCrLf & ex.Message)
         Finally
-            If TxtMoneda1.Text = 0 Then Mensaje("No existe una cotización cargada para la fecha " & Fecha2.FechaCadena & " , por favor ingrese una", Nothing)
+            If Not IsNumeric(TxtMoneda1.Text) OrElse CDbl(TxtMoneda1.Text) = 0 Then Mensaje("No existe una cotización cargada para la fecha " & Fecha2.FechaCadena & " , por favor ingrese una", Nothing)
 
         End Try
 

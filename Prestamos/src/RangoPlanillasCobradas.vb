@@ -258,7 +258,7 @@ Public Class RangoPlanillasCobradas
     Private Sub TextBox2_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextBox2.KeyPress
         Dim KeyAscii As Long = Asc(e.KeyChar)
         Dim cadena As String = "0123456789" & vbBack & vbCr
-        If InStr(StringCadena, Chr(KeyAscii)) = 0 Then
+        If InStr(cadena, Chr(KeyAscii)) = 0 Then
             KeyAscii = 0
         Else
             If KeyAscii = 13 Then

@@ -86,15 +86,25 @@ Public Class ResumenCancelacionAnticipadaAso
             End If
 
             If MiAutoriz.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                Me.TopLeftColor.Color = System.Drawing.Color.FromName(MiAutoriz.Attributes.GetNamedItem("value").Value.ToString)
+                Me.TopLeftColor.Color = ColorDesdeNombre(MiAutoriz.Attributes.GetNamedItem("value").Value.ToString)
             End If
 
             If MiAutoriz.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                Me.BottomRightColor.Color = System.Drawing.Color.FromName(MiAutoriz.Attributes.GetNamedItem("value").Value.ToString)
+                Me.BottomRightColor.Color = ColorDesdeNombre(MiAutoriz.Attributes.GetNamedItem("value").Value.ToString)
             End If
         End While
 
     End Sub
+
+    Private Function ColorDesdeNombre(ByVal nombre As String) As System.Drawing.Color
+        ' Named colours are restored by name; other colours are stored as their ARGB hex name.
+        Dim c As System.Drawing.Color = System.Drawing.Color.FromName(nombre)
+        Dim argb As Integer
+        If Not c.IsKnownColor AndAlso Integer.TryParse(nombre, System.Globalization.NumberStyles.HexNumber, System.Globalization.CultureInfo.InvariantCulture, argb) Then
+            c = System.Drawing.Color.FromArgb(argb)
+        End If
+        Return c
+    End Function
 
     Private Sub _Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         'Guardar Configuracion Pantalla

@@ -33,7 +33,7 @@ Partial Public Class Seguro
 
     Private Sub ColorChanged(ByVal sender As Object, ByVal e As EventArgs) Handles TopLeftColor.ColorChanged, BottomRightColor.ColorChanged
         Me.Refresh()
-        ' These names are written out on close and read back with Color.FromName in
+        ' These names are written out on close and read back with LeerColor in
         ' Configuraciones.
         Color1 = TopLeftColor.Color.Name.ToString()
         Color2 = BottomRightColor.Color.Name.ToString()
@@ -84,14 +84,23 @@ Partial Public Class Seguro
                     End If
                 End If
                 If objNode.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    TopLeftColor.Color = Color.FromName(objNode.Attributes.GetNamedItem("value").Value.ToString)
+                    TopLeftColor.Color = LeerColor(objNode.Attributes.GetNamedItem("value").Value.ToString)
                 End If
                 If objNode.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    BottomRightColor.Color = Color.FromName(objNode.Attributes.GetNamedItem("value").Value.ToString)
+                    BottomRightColor.Color = LeerColor(objNode.Attributes.GetNamedItem("value").Value.ToString)
                 End If
             End If
         Next
     End Sub
+
+    Private Function LeerColor(ByVal valor As String) As Color
+        Dim c As Color = Color.FromName(valor)
+        Dim argb As Integer
+        If Not c.IsKnownColor AndAlso Integer.TryParse(valor, Globalization.NumberStyles.HexNumber, Globalization.CultureInfo.InvariantCulture, argb) Then
+            c = Color.FromArgb(argb)
+        End If
+        Return c
+    End Function
 
     Private Sub _Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         Dim oAssembly As Assembly = Assembly.GetExecutingAssembly
@@ -372,6 +381,7 @@ Partial Public Class Seguro
                     Mensaje("Registro no fue Eliminado")
                 End If
             End If
+            f.Dispose()
         End If
         cmdNuevo.Focus()
     End Sub
@@ -499,7 +509,7 @@ Partial Public Class Seguro
     Private Sub TextBox2_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox2.KeyDown
         Select Case e.KeyCode
             Case Windows.Forms.Keys.Up : TextBox1.Focus() : e.Handled = True
-            Case Windows.Forms.Keys.Down : TextBox2.Focus() : e.Handled = True
+            Case Windows.Forms.Keys.Down : TxtMoneda28.Focus() : e.Handled = True
         End Select
     End Sub
 

@@ -186,6 +186,7 @@ Public Class SeguroMedico
         Me.Tool.SetToolTip(Me.cmdGenerar, "Genera el Aporte")
         Me.TxtMoneda1.TxtMonedaDecimales = 4
         Me.TxtMoneda2.TxtMonedaDecimales = 4
+        canDecimales = 4
         AddHandler Me.KeyPress, AddressOf Me.Salir
     End Sub
 
@@ -271,6 +272,7 @@ Public Class SeguroMedico
             ' Eliminar are re-enabled.
             If Me.cmdGenerar.Text = "&Generar Mod." Then
                 Me.cmdGenerar.Text = "&Generar"
+                Me.TextBox1.ReadOnly = False
                 Me.cmdModificar.Enabled = True
                 Me.cmdEliminar.Enabled = True
             Else

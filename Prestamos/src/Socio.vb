@@ -146,6 +146,9 @@ Partial Public Class Socio
         End If
     End Sub
 
+    Private Shared ReadOnly FuenteBotonNegrita As New Font("Microsoft Sans Serif", 8, FontStyle.Bold)
+    Private Shared ReadOnly FuenteBotonNormal As New Font("Microsoft Sans Serif", 8, FontStyle.Regular)
+
     ''' <summary>
     ''' One handler serves all six panels and resets every button each time. Whichever panel
     ''' changes, and in whatever order panels are shown and hidden, only the buttons of visible
@@ -153,34 +156,34 @@ Partial Public Class Socio
     ''' </summary>
     Private Sub Panel_VisibleChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Panel0.VisibleChanged, Panel5.VisibleChanged, Panel4.VisibleChanged, Panel3.VisibleChanged, Panel2.VisibleChanged, Panel1.VisibleChanged
         If Panel0.Visible Then
-            cmdVistaPrevia.Font = New Font("Microsoft Sans Serif", 8, FontStyle.Bold)
+            cmdVistaPrevia.Font = FuenteBotonNegrita
         Else
-            cmdVistaPrevia.Font = New Font("Microsoft Sans Serif", 8, FontStyle.Regular)
+            cmdVistaPrevia.Font = FuenteBotonNormal
         End If
         If Panel1.Visible Then
-            cmdIdentificacion.Font = New Font("Microsoft Sans Serif", 8, FontStyle.Bold)
+            cmdIdentificacion.Font = FuenteBotonNegrita
         Else
-            cmdIdentificacion.Font = New Font("Microsoft Sans Serif", 8, FontStyle.Regular)
+            cmdIdentificacion.Font = FuenteBotonNormal
         End If
         If Panel2.Visible Then
-            cmdUbicacion.Font = New Font("Microsoft Sans Serif", 8, FontStyle.Bold)
+            cmdUbicacion.Font = FuenteBotonNegrita
         Else
-            cmdUbicacion.Font = New Font("Microsoft Sans Serif", 8, FontStyle.Regular)
+            cmdUbicacion.Font = FuenteBotonNormal
         End If
         If Panel3.Visible Then
-            cmdLaborales.Font = New Font("Microsoft Sans Serif", 8, FontStyle.Bold)
+            cmdLaborales.Font = FuenteBotonNegrita
         Else
-            cmdLaborales.Font = New Font("Microsoft Sans Serif", 8, FontStyle.Regular)
+            cmdLaborales.Font = FuenteBotonNormal
         End If
         If Panel4.Visible Then
-            cmdObservacion.Font = New Font("Microsoft Sans Serif", 8, FontStyle.Bold)
+            cmdObservacion.Font = FuenteBotonNegrita
         Else
-            cmdObservacion.Font = New Font("Microsoft Sans Serif", 8, FontStyle.Regular)
+            cmdObservacion.Font = FuenteBotonNormal
         End If
         If Panel5.Visible Then
-            cmdConyuge.Font = New Font("Microsoft Sans Serif", 8, FontStyle.Bold)
+            cmdConyuge.Font = FuenteBotonNegrita
         Else
-            cmdConyuge.Font = New Font("Microsoft Sans Serif", 8, FontStyle.Regular)
+            cmdConyuge.Font = FuenteBotonNormal
         End If
     End Sub
 End Class

@@ -72,6 +72,15 @@ Partial Public Class SolicitudPrestamo
         Color2 = BottomRightColor.Color.Name.ToString()
     End Sub
 
+    Private Function ColorDesdeNombre(ByVal nombre As String) As Color
+        Dim c As Color = Color.FromName(nombre)
+        Dim argb As Integer
+        If Not c.IsKnownColor AndAlso Integer.TryParse(nombre, Globalization.NumberStyles.HexNumber, Nothing, argb) Then
+            c = Color.FromArgb(argb)
+        End If
+        Return c
+    End Function
+
     Protected Overrides Sub OnPaintBackground(ByVal e As System.Windows.Forms.PaintEventArgs)
         Dim b As Brush
         ' LinearGradientBrush throws on an empty rectangle, for example when the form is
@@ -141,11 +150,11 @@ Partial Public Class SolicitudPrestamo
 
                 'para la primera tarea TopLeftColor, BottomRightColor
                 If Nodo2.Attributes().GetNamedItem("key").Value() = Me.Name.ToString() + "Color1" Then
-                    Me.TopLeftColor.Color = Color.FromName(Nodo2.Attributes().GetNamedItem("value").Value().ToString())
+                    Me.TopLeftColor.Color = ColorDesdeNombre(Nodo2.Attributes().GetNamedItem("value").Value().ToString())
                 End If
 
                 If Nodo2.Attributes().GetNamedItem("key").Value() = Me.Name.ToString() + "Color2" Then
-                    Me.BottomRightColor.Color = Color.FromName(Nodo2.Attributes().GetNamedItem("value").Value().ToString())
+                    Me.BottomRightColor.Color = ColorDesdeNombre(Nodo2.Attributes().GetNamedItem("value").Value().ToString())
                 End If
 
                 If Nodo2.Attributes().GetNamedItem("key").Value() = Me.Name.ToString() + "Ultimo" Then
@@ -200,7 +209,7 @@ Partial Public Class SolicitudPrestamo
                 'para la primera tarea TopLeftColor, BottomRightColor
                 If Nodo2.Attributes().GetNamedItem("key").Value() = Me.Name.ToString() + "Color1" Then
                     ' Color1 and Color2 are the colour names that ColorChanged stores.
-                    ' Color.FromName reads them back when the form loads.
+                    ' ColorDesdeNombre reads them back when the form loads.
                     Nodo2.Attributes().GetNamedItem("value").Value() = Color1
                 End If
 

@@ -274,6 +274,7 @@ Partial Public Class SolicitudPrestamo
                 End If
                 If frmSocio.ShowDialog() = DialogResult.OK Then
                     Me.TextBox3.Text = frmSocio.TextBox1.Text
+                    TextBox3.Tag = Val(funcion.Descripcion_Tabla("CODSOCIO", "ASOCIACIONSOCIOS", "NUMSOCIO", TextBox3.Text, EmpCodigo))
                     ' The name is looked up by NUMSOCIO here, because only the member number comes
                     ' back from the dialog.
                     Label5.Text = funcion.Descripcion_Tabla("RTRIM(RTRIM(APELLIDO)+' '+RTRIM(NOMBRE))", "ASOCIACIONSOCIOS", "NUMSOCIO", TextBox3.Text, EmpCodigo)

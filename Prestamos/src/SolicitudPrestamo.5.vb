@@ -184,7 +184,6 @@ Partial Public Class SolicitudPrestamo
         If Me.cmdGrabar.Enabled = True Then
 
             If LimiteCredito() = False And TextBox6.Text.Trim = "" Then
-                Mensaje("El Monto Solicitado Supera el Limite de Crédito del Socio. Ingrese un Usuario", Nothing)
                 TextBox6.Focus()
             End If
 
@@ -209,7 +208,6 @@ Partial Public Class SolicitudPrestamo
         If Me.cmdGrabar.Enabled = True Then
 
             If LimiteCredito() = False And TextBox6.Text.Trim = "" Then
-                Mensaje("El Monto Solicitado Supera el Limite de Crédito del Socio. Ingrese un Usuario", Nothing)
                 TextBox6.Focus()
             ElseIf TextBox6.Text.Trim <> "" And TextBox9.Text.Trim <> "" Then
                 Dim codSupervisor, Pass As String
@@ -322,7 +320,7 @@ Partial Public Class SolicitudPrestamo
                 Mensaje("No existe una cotización cargada para la fecha " & Me.Fecha1.Text, Nothing)
             End If
         Catch ex As Exception
-            Exit Sub
+            Mensaje("No se pudo obtener la cotización para la fecha " & Me.Fecha1.Text & ": " & ex.Message, Nothing)
         Finally
             dt.Dispose()
         End Try

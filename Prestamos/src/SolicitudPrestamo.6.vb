@@ -111,6 +111,7 @@ Partial Public Class SolicitudPrestamo
                 End If
 
             End If
+            CFirmasAsoc.Dispose()
 
         ElseIf Val(TextBox1.Tag) <> 0 Then
 
@@ -119,6 +120,7 @@ Partial Public Class SolicitudPrestamo
             SFirmasAsoc.cmdAceptar.Tag = Val(TextBox1.Tag)
 
             SFirmasAsoc.ShowDialog()
+            SFirmasAsoc.Dispose()
 
         End If
     End Sub

@@ -21,6 +21,18 @@ Partial Public Class SolicitudPrestamoCliente
     End Sub
 
     ''' <summary>
+    ''' Colors without a predefined name are stored as their eight-digit ARGB hex name.
+    ''' </summary>
+    Private Function ColorDesdeNombre(ByVal nombre As String) As Color
+        Dim c As Color = Color.FromName(nombre)
+        Dim argb As Integer
+        If Not c.IsKnownColor AndAlso nombre.Length = 8 AndAlso Integer.TryParse(nombre, Globalization.NumberStyles.HexNumber, Globalization.CultureInfo.InvariantCulture, argb) Then
+            c = Color.FromArgb(argb)
+        End If
+        Return c
+    End Function
+
+    ''' <summary>
     ''' Painting errors are ignored. A minimized window has an empty client rectangle, and the
     ''' gradient brush constructor throws on it.
     ''' </summary>
@@ -85,12 +97,12 @@ Partial Public Class SolicitudPrestamoCliente
                 '-- Color de pantalla
                 '-- Color 1
                 If _node.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    TopLeftColor.Color = Color.FromName(_node.Attributes.GetNamedItem("value").Value.ToString)
+                    TopLeftColor.Color = ColorDesdeNombre(_node.Attributes.GetNamedItem("value").Value.ToString)
                 End If
 
                 '-- Color 2
                 If _node.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    BottomRightColor.Color = Color.FromName(_node.Attributes.GetNamedItem("value").Value.ToString)
+                    BottomRightColor.Color = ColorDesdeNombre(_node.Attributes.GetNamedItem("value").Value.ToString)
                 End If
 
                 If _node.Attributes.GetNamedItem("key").Value = (Me.Name & "Ultimo") Then

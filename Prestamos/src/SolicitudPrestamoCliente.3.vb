@@ -210,7 +210,7 @@ Partial Public Class SolicitudPrestamoCliente
             Fecha3.Focus()
         End If
         If KeyAscii = 42 Then
-            Fecha3.Text = Today
+            Fecha1.Text = Today
             e.Handled = True
         End If
         If KeyAscii = 0 Then
@@ -249,6 +249,8 @@ Partial Public Class SolicitudPrestamoCliente
             Resp = CliR.ShowDialog()
             If Resp = 1 Then
                 TextBox3.Text = CliR.TextBox1.Text
+                TextBox3.Tag = funcion.Descripcion_Tabla("CODCLIENTE", "PRESTAMOCLIENTE", _
+                                                        "NUMCLIENTE", TextBox3.Text, EmpCodigo)
                 Label5.Text = funcion.Descripcion_Tabla("RTRIM(RTRIM(APELLIDO)+' '+RTRIM(NOMBRE))", "PRESTAMOCLIENTE", _
                                                         "NUMCLIENTE", TextBox3.Text, EmpCodigo)
                 TextBox8.Focus()
@@ -345,6 +347,8 @@ Partial Public Class SolicitudPrestamoCliente
             Resp = CliEndR.ShowDialog()
             If Resp = 1 Then
                 TextBox4.Text = CliEndR.TextBox1.Text
+                TextBox4.Tag = funcion.Descripcion_Tabla("CODCODEUDOR", "PRESTAMOCODEUDOR",
+                                                        "NUMCODEUDOR", TextBox4.Text, EmpCodigo)
                 Label7.Text = funcion.Descripcion_Tabla("RTRIM(RTRIM(APELLIDO)+' '+RTRIM(NOMBRE))", "PRESTAMOCODEUDOR",
                                                         "NUMCODEUDOR", TextBox4.Text, EmpCodigo)
                 TextBox4.Focus()

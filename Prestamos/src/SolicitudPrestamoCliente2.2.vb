@@ -437,7 +437,7 @@ Partial Public Class SolicitudPrestamoCliente2
         ElseIf Not IsNumeric(Me.txtPorcentaje.Text) Then
             Mensaje("Ingrese el porcentaje", Nothing)
             Me.txtPorcentaje.Focus()
-        ElseIf CDec(Me.txtPorcentaje.Text) < 0 Then
+        ElseIf CDec(Me.txtPorcentaje.Text) <= 0 Then
             Mensaje("El porcentaje debe ser mayor a 0", Nothing)
             Me.txtPorcentaje.Focus()
 

@@ -477,7 +477,7 @@ Partial Public Class SolicitudPrestamoCliente2
 
     Private Sub TextBox2_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox2.KeyDown
         Select Case e.KeyCode
-            Case Keys.Up : TextBox5.Focus()
+            Case Keys.Up : TextBox7.Focus()
             Case Keys.Down : TextBox4.Focus()
         End Select
     End Sub

@@ -24,9 +24,9 @@ Partial Public Class SolicitudPrestamoCliente2
                 End If
             Next
 
-            ' A loan counts as owing only when both its capital and interest balances are above
+            ' A loan counts as owing when either its capital or interest balance is above
             ' zero. The client is matched by the internal code kept in Tag.
-            Existe = Principal.funcion.Validar_Tabla("CODPRESTAMO", "PRESTAMOCABECERA", "SALDOCAPITAL > 0 AND SALDOINTERES > 0 AND ELIMINADO = 0 AND CODCLIENTE", Val(TextBox3.Tag), EmpCodigo)
+            Existe = Principal.funcion.Validar_Tabla("CODPRESTAMO", "PRESTAMOCABECERA", "(SALDOCAPITAL > 0 OR SALDOINTERES > 0) AND ELIMINADO = 0 AND CODCLIENTE", Val(TextBox3.Tag), EmpCodigo)
             If Existe > 0 Then
                 ' Level 1 users are only warned. Any other user needs an administrator's approval,
                 ' or the client is cleared.

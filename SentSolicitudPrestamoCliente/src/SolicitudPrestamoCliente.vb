@@ -450,7 +450,7 @@ Partial Public Class SolicitudPrestamoCliente
               " FROM PRESTAMOCABECERA PC " & vbCrLf & _
               " INNER JOIN PRESTAMOCLIENTE C ON PC.CODCLIENTE = C.CODCLIENTE " & vbCrLf & _
               " INNER JOIN EMPRESA E ON PC.CODEMPRESA = E.CODEMPRESA " & vbCrLf & _
-              " WHERE PC.ELIMINADO = 0 AND PC.SALDOCAPITAL > 0 AND PC.SALDOINTERES > 0 " & vbCrLf & _
+              " WHERE PC.ELIMINADO = 0 AND (PC.SALDOCAPITAL > 0 OR PC.SALDOINTERES > 0) " & vbCrLf & _
               " AND C.NUMCLIENTE = @CODIGO " & vbCrLf & _
               "" & vbCrLf & _
               " UNION ALL " & vbCrLf & _
@@ -461,7 +461,7 @@ Partial Public Class SolicitudPrestamoCliente
               " FROM ASOCIACIONPRESTAMOCAB PS " & vbCrLf & _
               " INNER JOIN ASOCIACIONSOCIOS S ON PS.CODSOCIO = S.CODSOCIO " & vbCrLf & _
               " INNER JOIN EMPRESA E ON PS.CODEMPRESA = E.CODEMPRESA " & vbCrLf & _
-              " WHERE PS.ELIMINADO = 0 AND PS.SALDOCAPITAL > 0 AND PS.SALDOINTERES > 0 " & vbCrLf & _
+              " WHERE PS.ELIMINADO = 0 AND (PS.SALDOCAPITAL > 0 OR PS.SALDOINTERES > 0) " & vbCrLf & _
               " AND S.NUMSOCIO = @CODIGO "
         Try
             cmd.Connection = sqlc

@@ -78,8 +78,14 @@ Partial Public Class SolicitudPrestamoCliente2
 
         ' Fixed instalment of an annuity: CapitalR·r(1+r)^n/((1+r)^n−1). For 1000 at r = 0.1 over
         ' 2 lines: 1.21·0.1/0.21 ≈ 0.5762, so about 576.19 per line. A zero rate makes aux zero
-        ' and the division throws.
-        [sub] = CapitalR * (Resultado / aux)
+        ' and the capital is then split evenly over the lines.
+        If aux = 0 Then
+            If n <> 0 Then
+                [sub] = CapitalR / n
+            End If
+        Else
+            [sub] = CapitalR * (Resultado / aux)
+        End If
 
         For i = 1 To n
 

@@ -133,7 +133,7 @@ Partial Public Class SolicitudPrestamoCliente_ALLAVEX
     ''' Tabbing onto the link adds the co-signer just like clicking it.
     ''' </summary>
     Private Sub LinkAgregar_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles LinkAgregar.GotFocus
-        If cmdGrabar.Enabled Then
+        If cmdGrabar.Enabled AndAlso Control.MouseButtons = System.Windows.Forms.MouseButtons.None Then
             AgregarCodeudor()
         End If
     End Sub
@@ -315,6 +315,7 @@ Partial Public Class SolicitudPrestamoCliente_ALLAVEX
             lblInteres.Text = ""
             lblCuota.Text = ""
             lblSeguro.Text = ""
+            lblIVA.Text = ""
         End Try
     End Sub
     Private Sub txtPorcentaje_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtPorcentaje.TextChanged

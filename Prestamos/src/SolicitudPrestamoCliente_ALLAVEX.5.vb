@@ -173,8 +173,8 @@ Partial Public Class SolicitudPrestamoCliente_ALLAVEX
                         End If
                     End If
                     dtDetalle.Rows(i1 - 1).Item("CUOTA") = funcion.Ponerpuntos(cvi)
-                    ' Set only while empty, so a value from an earlier run is kept.
-                    If lblCuotaTOTAL.Text = "" Then lblCuotaTOTAL.Text = dtDetalle.Rows(i1 - 1).Item("CUOTA")
+                    ' Set from the first row on every run.
+                    If i1 = 1 Then lblCuotaTOTAL.Text = dtDetalle.Rows(i1 - 1).Item("CUOTA")
                 Next
 
             End If

@@ -33,6 +33,14 @@ Partial Public Class SolicitudPrestamoCliente_ALLAVEX
         Color1 = TopLeftColor.Color.Name.ToString
         Color2 = BottomRightColor.Color.Name.ToString
     End Sub
+    Private Function ColorDesdeNombre(ByVal nombre As String) As Color
+        Dim c As Color = Color.FromName(nombre)
+        Dim argb As Integer
+        If Not c.IsKnownColor AndAlso Integer.TryParse(nombre, System.Globalization.NumberStyles.HexNumber, Nothing, argb) Then
+            Return Color.FromArgb(argb)
+        End If
+        Return c
+    End Function
     ''' <summary>
     ''' Paints a diagonal gradient from the top-left colour to the bottom-right one over the whole
     ''' client area, in place of the default background. A zero-width or zero-height client area,
@@ -87,10 +95,10 @@ Partial Public Class SolicitudPrestamoCliente_ALLAVEX
                 End If
 
                 If node.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color1" Then
-                    TopLeftColor.Color = Color.FromName(node.Attributes.GetNamedItem("value").Value.ToString)
+                    TopLeftColor.Color = ColorDesdeNombre(node.Attributes.GetNamedItem("value").Value.ToString)
                 End If
                 If node.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color2" Then
-                    BottomRightColor.Color = Color.FromName(node.Attributes.GetNamedItem("value").Value.ToString)
+                    BottomRightColor.Color = ColorDesdeNombre(node.Attributes.GetNamedItem("value").Value.ToString)
                 End If
                 If node.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Ultimo" Then
                     ' Val yields a number that converts to True when nonzero. So "1" checks the

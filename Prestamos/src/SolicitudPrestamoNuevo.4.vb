@@ -307,7 +307,7 @@ Inherits MetroForm
                 Mensaje("No existe una cotización cargada para la fecha " & Me.Fecha1.Text & "", Nothing)
             End If
         Catch ex As Exception
-
+            Mensaje("No se pudo obtener la cotización para la fecha " & Me.Fecha1.Text & ": " & ex.Message, Nothing)
         Finally
             dsMonedacotizacion.Dispose()
         End Try

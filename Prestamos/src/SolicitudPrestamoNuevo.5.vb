@@ -152,9 +152,13 @@ Namespace Prestamos
                 vtasasinera = ((1 + tasapormil) ^ numerocuotas) - 1
                 ' This is the fixed annuity payment. 1,200,000 at 12% a year is 1% a month; over
                 ' 12 instalments the factor is about 0.088849, giving about 106,618.55. A zero
-                ' rate or zero instalments makes the denominator zero and the Decimal division
-                ' throws, and the Finally block still runs.
-                cuota = (capital * vtasanumer) / vtasasinera
+                ' rate spreads the capital evenly over the instalments; zero instalments make the
+                ' Decimal division throw, and the Finally block still runs.
+                If tasapormil = 0 Then
+                    cuota = capital / numerocuotas
+                Else
+                    cuota = (capital * vtasanumer) / vtasasinera
+                End If
                 fechapresta = Date.Now
                 plazo = CInt(TextBox5.Text)
 
@@ -487,6 +491,7 @@ Namespace Prestamos
                     ' Here insurance is part of the instalment, worked out per thousand on the
                     ' balance before this instalment.
                     montoseguro = (saldo * cargoSeguroPorcen) / 1000
+                    gastoadmin = montoseguro
                     interesprestamo = interes
                     amortizacionprestamo = capital / numerocuotas
                     montocuota = amortizacionprestamo + interesprestamo + montoseguro

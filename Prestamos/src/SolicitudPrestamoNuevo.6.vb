@@ -420,7 +420,8 @@ Partial Public Class SolicitudPrestamoNuevo
         tablaInteres.Clear()
         ' Only a rate row with a percentage and no fixed amount, or the reverse, gives a fee. Any
         ' other mix leaves the fee and its percentage at zero.
-        porcengasadmin = gastoadminTotal = 0
+        porcengasadmin = 0
+        gastoadminTotal = 0
 
         ' The rate is keyed on TextBox6's Tag and TextBox7's text for the company.
         tablaInteres = sentSolicitud.DatosInteres(TextBox6.Tag, TextBox7.Text, EmpCodigo)

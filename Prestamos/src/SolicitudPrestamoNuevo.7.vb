@@ -55,13 +55,17 @@ Partial Public Class SolicitudPrestamoNuevo
             'multiplicando la tasa de interes del plazo con la cantidad de meses
             t = interesplazo * (1 + interesplazo) ^ NumeroVencimientos
 
-            ' The rate must be above zero: with zero, j is zero, the division below throws and
-            ' only the Finally block runs. Example: 1000 at 1% a month over 12 gives t = 0.011268,
-            ' j = 0.126825, instalment 88.85.
+            ' A zero rate spreads the amount evenly over the instalments; with zero instalments j
+            ' is zero, the division below throws and only the Finally block runs. Example: 1000 at
+            ' 1% a month over 12 gives t = 0.011268, j = 0.126825, instalment 88.85.
             j = (1 + interesplazo) ^ NumeroVencimientos - 1
 
             'Obtengo el pago del Mes primero
-            primercuota = (montoDesembolso * (t) / j)
+            If interesplazo = 0 Then
+                primercuota = montoDesembolso / NumeroVencimientos
+            Else
+                primercuota = (montoDesembolso * (t) / j)
+            End If
 
             'capturando la fecha contable del prestamo
             vencimiento0 = Date.Now
@@ -131,10 +135,10 @@ Partial Public Class SolicitudPrestamoNuevo
 
 
                 ' One instalment over several months uses simple interest: annual / 12 × months ×
-                ' amount, e.g. 24% over 3 gives 6%. CDec here follows the current culture, unlike
-                ' Val above.
+                ' amount, e.g. 24% over 3 gives 6%. The rate is read the same way as with Val
+                ' above.
                 If Val(TextBox5.Text) > 1 And Val(TextBox7.Text) = 1 Then
-                    portplazo = Math.Round(CDec(txtPorcentaje.Text), 4)
+                    portplazo = Math.Round(CDec(Val(Replace(txtPorcentaje.Text, ",", "."))), 4)
                     interesMes = Math.Round(portplazo / 12, 4)
                     interesMes = Math.Round(CDec(interesMes * Val(TextBox5.Text)), 4)
 
@@ -177,7 +181,7 @@ Partial Public Class SolicitudPrestamoNuevo
                     ' gap between the summed shares and total interest / 11.
                     interesmensual1 = Math.Round(interestotals / 11) 'pagos iva
                     If interesmensual1 <> difivaipcalculado Then
-                        Pagoipcalculopipunitario = Pagoipcalculopipunitario - (interesmensual1 - difivaipcalculado)
+                        Pagoipcalculopipunitario = Pagoipcalculopipunitario + (interesmensual1 - difivaipcalculado)
                     End If
 
                 End If

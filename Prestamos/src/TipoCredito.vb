@@ -177,10 +177,12 @@ Public Class TipoCredito
         ' Reloads the code table only when CargarDatos is set. Saving, cancelling and deleting set
         ' it, so only the first load or navigation after a change queries again.
         If CargarDatos = True Then
+            Dim posicion As Integer = Me.BindingContext(dtCodigo).Position
             'Vacia la tabla cada vez que se carga o se cancela un registro
             dtCodigo.Rows.Clear()
             'asigna los valores a las colunas
             dtCodigo = SentTipoCredito.DsRecorrerCodigo(EmpCodigo)
+            Me.BindingContext(dtCodigo).Position = posicion
             'Asigna los datos a los databind al cargar el formulario
             AsignarDataBinds()
 
@@ -412,10 +414,11 @@ Public Class TipoCredito
         HabilitarBotones()
         Me.cmdNuevo.Focus()
         CargarDatos = True
-        ' Cancelling a modification only restores the caption. Cancelling a new record clears the
+        ' Cancelling a modification restores the caption and reloads the stored record. Cancelling a new record clears the
         ' fields and reloads, which shows the record at the current position again.
         If Me.cmdGrabar.Text = "&Grabar Mod." Then
             Me.cmdGrabar.Text = "&Grabar"
+            AsignarDataBindsBuscar(Val(Me.TextBox1.Tag))
         Else
             ' Limpiando y verificando datos
             Limpiar()

@@ -19,6 +19,7 @@ Partial Public Class frmCajero
         Me.defaultValue = defaultValue
         Me.dt = dt
         ' Add any initialization after the InitializeComponent() call.
+        Me.btnCancelar.CausesValidation = False
 
     End Sub
     Private Sub CustomInputTextbox_Load(sender As Object, e As EventArgs) Handles MyBase.Load
@@ -55,7 +56,9 @@ Partial Public Class frmCajero
         Dim frm As New frmCajero(contenido, header, dt)
         frm.ShowDialog()
         ' The result string is converted to Integer on return.
-        Return frm.resultado
+        Dim valor As Integer = 0
+        Integer.TryParse(frm.resultado, valor)
+        Return valor
 
     End Function
     Private Sub frmSolapor_KeyDown(sender As Object, e As KeyEventArgs) Handles MyBase.KeyDown

@@ -332,6 +332,7 @@ namespace SqlServerStandIn
         {
             var toks = new List<Tok> { new(TokKind.Word, "SELECT") };
             toks.AddRange(expr);
+            toks = TableHints(toks);
             var ps = new List<NpgsqlParameter>();
             string sql = TSqlTranslator.Translate(toks, k => Bind(k, b, ps));
             var rows = Guarded(() => Query(sql, ps, out _, out _));

@@ -123,10 +123,12 @@ namespace Funcion
 			return (r == null ? "" : Convert.ToString(r, CultureInfo.CurrentCulture)).Trim();
 		}
 
-		/// <summary>The same look-up, for a clave that the caller builds with more conditions.</summary>
+		/// <summary>The same look-up, for a clave that the caller builds with more conditions; "0" when there is none,
+		/// as its caller (IngresoPrestamo) reads it.</summary>
 		public string Descripcion_Tabla1(string campo, string tabla, string clave, object valor, object empresa)
 		{
-			return Descripcion_Tabla(campo, tabla, clave, valor, empresa);
+			string r = Descripcion_Tabla(campo, tabla, clave, valor, empresa);
+			return r == "" ? "0" : r;
 		}
 
 		/// <summary>A number (e.g. a SUM) by the same look-up; 0 when there is no row or it is NULL.</summary>

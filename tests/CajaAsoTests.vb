@@ -489,4 +489,19 @@ Public Class CajaAsoTests
                         "WHERE C.CODCAJA = 973 AND C.CODCLIENTE = 97301 ORDER BY C.CODCOMPROBANTE")
         Assert.Equal({"1 25000 25000", "6 30000 30000"}, cab.Rows.Cast(Of DataRow)().Select(Function(f) CInt(f(0)) & " " & CInt(f(1)) & " " & CInt(f(2))).ToArray())
     End Sub
+
+    ' The fee comes as SQL number text ("1100.00", TxtMonedaBase); the invoice of the payout carries
+    ' its net 1000 and tax 100 (one eleventh), whatever the culture.
+    <Fact>
+    Public Sub EgresoConDecimalesFacturaNetoEIvaDeLaRetencion()
+        Ejecutar("INSERT INTO PRESTAMOCABECERA (CODPRESTAMO, NUMPRESTAMO, CODCLIENTE, CODMONEDA, COTIZACION1, COTIZACION2, PLAZO, CAPITAL, INTERES, SEGURO, " &
+                 "SALDOCAPITAL, SALDOINTERES, SALDOSEGURO, GASTOSADMINISTRATIVOS, CODSUCURSAL, CODEMPRESA, ELIMINADO, CODTIPOPRESTAMO) " &
+                 "VALUES (97301, 97301, 97301, 1, 1, 1, 3, 500000, 30000, 0, 500000, 30000, 0, 1100, 1, 1, 0, 1)")
+        Dim hoy As String = Today.ToString("dd/MM/yyyy")
+        Assert.True(New sentCajaEgreso.CajaEgreso().Insertar("1", hoy, hoy, 973, 1, 1, 1, "1", "1", 16, "0", "0", "97301", "100000.00", "1100.00",
+                                                             "EGRESO DECIMALES", New DataTable, 1, 1, 1, "12", "6", "1", "001", Ip, 2))
+        Dim venta As DataRow = Filas("SELECT TOTALGRAVADA, TOTALIVA FROM PRESTAMOVENTAS WHERE CODCLIENTE = 97301").Rows(0)
+        Assert.Equal({1000D, 100D}, {CDec(venta("TOTALGRAVADA")), CDec(venta("TOTALIVA"))})
+    End Sub
+
 End Class

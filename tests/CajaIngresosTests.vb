@@ -664,4 +664,39 @@ Public Class CajaIngresosTests
             Assert.Equal(1, Contar("SELECT COUNT(*) FROM PRESTAMOCAJAINGRESODET WHERE CODINGRESO = @C", "@C", cod))
         End Using
     End Sub
+
+    ' A receipt line that cancels loan 96001 after another line brings one CAPITAL row, not one per line.
+    <Fact>
+    Public Sub LaCancelacionDePrestamoTraeUnaSolaFilaDeCapital()
+        CrearPrestamo()
+        Using frm As New Ingreso
+            NuevoIngreso(frm, "1", "96001", "02/01/2026")
+            Escribir(frm, "TextBox4", "3")
+            CType(Ctl(frm, "TxtMoneda5"), TxtMoneda.TxtMoneda).TextoSQL(20000)
+            Llamar(frm, "LinkAgregarDetalle_LinkClicked", Nothing, Nothing)
+            frm.NROCUOTA = "1" : frm.HASTANROCUOTA = "3"
+            Ctl(frm, "TextBox4").Tag = 13 : Ctl(frm, "TextBox4").Text = "13"
+            CType(Ctl(frm, "TxtMoneda5"), TxtMoneda.TxtMoneda).TextoSQL(100000)
+            Ctl(frm, "TxtMoneda5").Tag = 96001
+            Llamar(frm, "LinkAgregarDetalle_LinkClicked", Nothing, Nothing)
+            Dim prestamos = CType(GetType(Ingreso).GetField("dtPrestamo", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(frm), DataTable)
+            Assert.Single(prestamos.Select("TIPOPRESTAMO = 'CAPITAL' AND CODPRESTAMO = 96001"))
+        End Using
+    End Sub
+
+    ' No receipt yet: the interest runs from the delivery of 10/01, 90 days at 10% a month on the 200.000 still owed.
+    <Fact>
+    Public Sub SinRecibosElInteresCorreDesdeLaEntrega()
+        CrearPrestamo()
+        Ejecutar("UPDATE PRESTAMODETALLE SET SALDOAMORTI = 0, SALDOINTERES = 0, SALDOCUOTA = 0 WHERE CODPRESTAMO = 96001 AND NUMCUOTA = 1")
+        Using frm As New IngresoPrestamo
+            frm.codCliente = 96001 : frm.codMoneda = 1 : frm.dt = New DataTable
+            frm.FechaMovimiento = "10/04/2026" : frm.FechaProceso = "10/04/2026"
+            Responder(Sub() frm.Show())
+            Escribir(frm, "TextBox1", "96001")
+            Assert.Equal("2", Ctl(frm, "TextBox3").Text)
+            Assert.Equal("60.000", Ctl(frm, "TxtMoneda13").Text)
+        End Using
+    End Sub
+
 End Class

@@ -760,4 +760,62 @@ Public Class CajaPagosTests
         Assert.Equal(0, Contar("SELECT COUNT(*) FROM FACTURAPAGOAFECTADA WHERE CODCOMPRA = 97001"))
         Assert.Equal(0, Contar("SELECT COUNT(*) FROM PAGANZAS WHERE CODPROVEEDOR = 97001"))
     End Sub
+
+    ' Deleting a process of event charges takes only the company's rows of the clients' range.
+    <Fact>
+    Public Sub EliminarCuotaDeEventosBorraSoloLaDeLaEmpresa()
+        Ejecutar("INSERT INTO EVENTOSOCIALCOBRO (CODCLIENTE, CODEVENTO, NUMERO, IMPORTE, SALDO, FECHAMOVIMIENTO, CODEMPRESA) VALUES (97001, 97, 97, 50000, 50000, '2026-03-01', 1)")
+        Ejecutar("INSERT INTO EVENTOSOCIALCOBRO (CODCLIENTE, CODEVENTO, NUMERO, IMPORTE, SALDO, FECHAMOVIMIENTO, CODEMPRESA) VALUES (97002, 97, 97, 50000, 50000, '2026-03-01', 2)")
+        Try
+            ' The screen passes the clients' codes (the Tags) as the range.
+            Assert.True(New SentEvento.Evento().Eliminar(97, "97001", "97003", "97", "97", "50000", "01/03/2026", 1, 1))
+            Assert.Equal({97002L}, Filas("SELECT CODCLIENTE FROM EVENTOSOCIALCOBRO WHERE CODCLIENTE BETWEEN 97001 AND 97003").Rows.Cast(Of DataRow)().Select(Function(r) CLng(r(0))).ToArray())
+        Finally
+            Ejecutar("DELETE FROM AUDITORIATABLAS WHERE TABLA = 'EventoSocialCobro' AND NUMCODIGO = '97'")
+        End Try
+    End Sub
+
+    ' Borrar takes away only the invoice line picked in the grid; pressed again with no line
+    ' picked it takes nothing more.
+    <Fact>
+    Public Sub PaganzasBorrarQuitaSoloLaLineaElegida()
+        Const privado = BindingFlags.NonPublic Or BindingFlags.Instance
+        Using frm = NuevoPago(1)
+            For Each numero In {"97001", "97002", "97003"}
+                Ctl(frm, "TextBox17").Text = "FC" : Ctl(frm, "TextBox18").Text = numero : Ctl(frm, "TextBox19").Text = "1"
+                Ctl(frm, "TextBox18").Tag = CLng(numero) : Ctl(frm, "TextBox19").Tag = 1
+                Ctl(frm, "TextBox20").Tag = Ctl(frm, "TextBox6").Tag
+                CType(Ctl(frm, "TxtMoneda9"), TxtMoneda.TxtMoneda).TextoSQL("1000")
+                CType(Ctl(frm, "TxtMoneda14"), TxtMoneda.TxtMoneda).TextoSQL("1000")
+                CType(Ctl(frm, "TxtMoneda11"), TxtMoneda.TxtMoneda).TextoSQL("1")
+                CType(Ctl(frm, "TxtMoneda25"), TxtMoneda.TxtMoneda).TextoSQL("1")
+                Llamar(frm, "AgregarFactura")
+            Next
+            Dim facturas = CType(GetType(Paganzas1).GetField("detFactura", privado).GetValue(frm), DataTable)
+            Assert.Equal(3, facturas.Rows.Count)
+            ' Line 1 picked in the grid and deleted; then Borrar once more.
+            GetType(Paganzas1).GetField("LineaFactu", privado).SetValue(frm, 1)
+            Responder(Sub() Llamar(frm, "CmdBorrar1_Click", frm, EventArgs.Empty))
+            Responder(Sub() Llamar(frm, "CmdBorrar1_Click", frm, EventArgs.Empty))
+            Assert.Equal({"97002", "97003"}, facturas.Rows.Cast(Of DataRow).Select(Function(r) CStr(r("NumCompra")).Trim).ToArray())
+        End Using
+    End Sub
+
+    ' Cargar Seguros: a fee with decimals keeps them when the enrolment is modified.
+    <Fact>
+    Public Sub CargarSegurosKeepsTheDecimalsOfTheFeeWhenModified()
+        Ejecutar("INSERT INTO SEGUROCOBRO (CODCLIENTE, CODSEGURO, MONCUO, BONIFI, ACTIVO, FECENT, FECVEN, CODEMPRESA) VALUES (97001, 97, 30000.5, 0, 1, '2026-01-01', '2026-12-31', 1)")
+        Using frm As New SeguroMedico
+            frm.Show()
+            Ctl(frm, "TextBox1").Tag = 97001 : Ctl(frm, "TextBox1").Text = "97001"
+            Ctl(frm, "TextBox2").Tag = 97 : Ctl(frm, "TextBox2").Text = "97"
+            GetType(SeguroMedico).GetMethod("DatosSeguroMedico", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(frm, {"97001", "97"})
+            CType(Ctl(frm, "cmdModificar"), Button).PerformClick()
+            Dim avisos = Responder(Sub() CType(Ctl(frm, "cmdGenerar"), Button).PerformClick())
+            Assert.Contains(avisos, Function(t) t.Contains("Registro Modificado"))
+            Assert.False(CType(Ctl(frm, "TextBox1"), TextBox).ReadOnly)
+        End Using
+        Assert.Equal(30000.5D, CDec(Filas("SELECT MONCUO FROM SEGUROCOBRO WHERE CODCLIENTE = 97001").Rows(0)(0)))
+    End Sub
+
 End Class

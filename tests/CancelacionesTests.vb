@@ -141,6 +141,10 @@ Public Class CancelacionesTests
                 ' The invoice: the interest of 240.000 with its VAT (one 21st) apart.
                 Dim factura = Filas("SELECT TOTALDESCUENTO, TOTALGRAVADA, TOTALIVA FROM PRESTAMOVENTAS WHERE CODCANCELACION = @C", "@C", codigo).Rows(0)
                 Assert.Equal({120000D, 228571D, 11429D}, factura.ItemArray.Select(Function(x) CDec(x)))
+                ' Its interest line carries the same taxed net, and the audit row the sum of capital and interest.
+                Assert.Equal(228571D, CDec(Filas("SELECT D.PRECIOVENTANETO FROM PRESTAMOVENTASDETALLE D INNER JOIN PRESTAMOVENTAS V ON D.CODVENTA = V.CODVENTA " &
+                                                 "WHERE V.CODCANCELACION = @C AND D.IVA = 5", "@C", codigo).Rows(0)(0)))
+                Assert.Contains("Tota Cancelado = 1440000", CStr(Filas("SELECT DETALLE FROM AUDITORIAMOVIMIENTOS WHERE MOVIMIENTO = 'Cancelación de Préstamo - Cliente' AND INSERTAR = 1 ORDER BY CODIGO DESC").Rows(0)(0)))
                 Assert.Equal(120000D, CDec(Filas("SELECT SUM(DESCUENTOCUOTA) FROM PRESTAMODETALLE WHERE CODPRESTAMO = 91101").Rows(0)(0)))
                 Assert.Equal(0, Contar("SELECT COUNT(*) FROM PRESTAMODETALLE WHERE CODPRESTAMO = 91101 AND SALDOCUOTA > 0"))
 
@@ -427,6 +431,22 @@ Public Class CancelacionesTests
         End Using
         Assert.Equal(1, Contar(aprobadas))
         Assert.Equal(1, Contar("SELECT COUNT(*) FROM PRESTAMOSOLICITUD WHERE CODSOLICITUD = 91102 AND AUTORIZADO = 1 AND CODUSUARIOAUT = 1"))
+    End Sub
+
+
+    ' Instalments whose capital is paid and whose interest is still owed: the range's interest
+    ' is worked out (interest balance / term / 30 a day) with a capital balance of 0.
+    <Fact>
+    Public Sub CancelacionPorCuotaDeCuotasSinSaldoDeCapital()
+        PrestamoAsociacion()
+        Ejecutar("UPDATE ASOCIACIONPRESTAMODET SET SALDOAMORTI = 0, SALDOCUOTA = 10000 WHERE CODPRESTAMO = 91101 AND NUMCUOTA IN (2, 3)")
+        Using frm As New CancelacionporCuota
+            CancelacionPorCuotaNueva(frm)
+            Ctl(frm, "TxtMoneda18").Text = "2"
+            Ctl(frm, "TxtMoneda20").Text = "3"
+            Responder(Sub() Llamar(frm, "TxtMoneda20_Validated", Ctl(frm, "TxtMoneda20"), EventArgs.Empty))
+            Assert.Equal({0D, 20000D, 2500D}, {Importe(frm, "TxtMoneda1"), Importe(frm, "TxtMoneda5"), Importe(frm, "TxtMoneda7")})
+        End Using
     End Sub
 
 End Class

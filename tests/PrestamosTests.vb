@@ -696,4 +696,27 @@ Public Class PrestamosTests
             Next
         End Using
     End Sub
+
+    ' Typing another instalment on Préstamo - Cliente (ALLAVEX) makes the loan total the 12 instalments typed:
+    ' 12 x 120.000 = 1.440.000, of which 240.000 interest.
+    <Fact>
+    Public Sub PrestamoClienteAllavexLaCuotaEscritaFijaElTotal()
+        Ejecutar("INSERT INTO PRESTAMOCLIENTE (CODCLIENTE, NUMCLIENTE, NOMBRE, APELLIDO, ACTIVO, ELIMINADO, CODEMPRESA, TOTALAPORTE) VALUES (95003, '95003', 'RITA', 'CLIENTA S5', 1, 0, 1, 0)")
+        Ejecutar("INSERT INTO PRESTAMOSOLICITUD (CODSOLICITUD, NUMSOLICITUD, FECHASOLICITUD, CODCLIENTE, IMPORTE, RELACIONIMPORTE, PLAZO, CUOTAS, TIPOPLAZO, CODMONEDA, COTIZACION1, COTIZACION2, " &
+                 "PORINTERES, PORSEGURO, PORMORATORIO, PRIMERVENCIMIENTO, CODTIPOPRESTAMO, ELIMINADO, CODEMPRESA, AUTORIZADO, GASTOADMINISTRATIVO, SEGURO) " &
+                 "VALUES (95003, 95003, CONVERT(DATETIME, '10/01/2027', 103), 95003, 1200000, 1, 1, 12, 'M', 1, 1, 1, 2, 1, 3, CONVERT(DATETIME, '10/02/2027', 103), 1, 0, 1, 1, 50000, 12000)")
+        Using frm As New PrestamoCliente_ALLAVEX
+            Responder(Sub() frm.Show())
+            Clic(frm, "cmdNuevo")
+            frm.Activate()
+            Responder(Sub()
+                          Escribir(frm, "TextBox1", "95003")
+                          Tecla(frm, "TextBox1", ChrW(13))
+                      End Sub)
+            Responder(Sub() Escribir(frm, "TxtMoneda2", "120.000"))
+            Assert.Equal(240000D, CDec(Ctl(frm, "TxtMoneda12").Text))
+            Assert.Equal(1440000D, CDec(Ctl(frm, "TxtMoneda4").Text))
+        End Using
+    End Sub
+
 End Class

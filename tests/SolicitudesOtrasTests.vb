@@ -503,4 +503,20 @@ Public Class SolicitudesOtrasTests
         Assert.Equal(1, Contar("SELECT COUNT(*) FROM PRESTAMOSOLICITUD WHERE CODSOLICITUD = @N AND AUTORIZADO = 1", "@N", numero))
     End Sub
 
+
+    ' A loan with its interest paid but capital still owed is a pending balance too.
+    <Fact>
+    Public Sub ClienteConCapitalPendienteTambienEsAvisado()
+        CrearClienteYCodeudor()
+        Ejecutar("INSERT INTO PRESTAMOCABECERA (CODPRESTAMO, NUMPRESTAMO, CODCLIENTE, SALDOCAPITAL, SALDOINTERES, CODEMPRESA, ELIMINADO) VALUES (@N, @N, @N, 100000, 0, 1, 0)", "@N", numero)
+        Principal.UsuNivel = 1
+        Using f As New SolicitudPrestamoCliente2
+            Abrir(f)
+            Clic(f, "cmdNuevo")
+            Poner(f, "TextBox3", CStr(numero))
+            Validar(f, "TextBox3")
+            Aviso("tiene un préstamo con saldo pendiente")
+        End Using
+    End Sub
+
 End Class

@@ -92,16 +92,6 @@ Public Class Evento
 
     End Sub
 
-    Private Function ColorDesdeNombre(ByVal nombre As String) As System.Drawing.Color
-        Dim c As System.Drawing.Color = System.Drawing.Color.FromName(nombre)
-        If Not c.IsKnownColor AndAlso nombre.Length = 8 Then
-            Try
-                c = System.Drawing.Color.FromArgb(Convert.ToInt32(nombre, 16))
-            Catch
-            End Try
-        End If
-        Return c
-    End Function
     ''' <summary>
     ''' Rewrites the same file in place using the same key scheme as Configuraciones. It only
     ''' updates keys that already exist and never adds new ones.

@@ -96,12 +96,12 @@ Public Class ExtractoSeguroMedico
                     End If
                 End If
                 If m_node.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    ' Colours come back through LeerColor, so the stored text may be a colour
+                    ' Colours come back through ColorDesdeNombre, so the stored text may be a colour
                     ' name or the hex ARGB name of a custom colour.
-                    Me.TopLeftColor.Color = LeerColor(m_node.Attributes.GetNamedItem("value").Value.ToString)
+                    Me.TopLeftColor.Color = ColorDesdeNombre(m_node.Attributes.GetNamedItem("value").Value.ToString)
                 End If
                 If m_node.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    Me.BottomRightColor.Color = LeerColor(m_node.Attributes.GetNamedItem("value").Value.ToString)
+                    Me.BottomRightColor.Color = ColorDesdeNombre(m_node.Attributes.GetNamedItem("value").Value.ToString)
                 End If
 
             End If
@@ -110,15 +110,6 @@ Public Class ExtractoSeguroMedico
 
 
     End Sub
-
-    Private Function LeerColor(ByVal valor As String) As Drawing.Color
-        Dim argb As Integer
-        Dim c As Drawing.Color = Drawing.Color.FromName(valor)
-        If Not c.IsKnownColor AndAlso Integer.TryParse(valor, Globalization.NumberStyles.HexNumber, Globalization.CultureInfo.InvariantCulture, argb) Then
-            c = Drawing.Color.FromArgb(argb)
-        End If
-        Return c
-    End Function
 
     ''' <summary>
     ''' Writes window state and colours back into entries that already exist. Keys missing from the

@@ -29,18 +29,6 @@ Public Class ExtractodeCuentaAso
         Color2 = BottomRightColor.Color.Name.ToString
     End Sub
 
-    ' A custom colour's Name is its ARGB value in hex, which FromName does not resolve.
-    Private Function ColorDesdeNombre(ByVal nombre As String) As Drawing.Color
-        Dim c As Drawing.Color = Drawing.Color.FromName(nombre)
-        If Not c.IsKnownColor Then
-            Try
-                Return Drawing.Color.FromArgb(Integer.Parse(nombre, Globalization.NumberStyles.HexNumber))
-            Catch
-            End Try
-        End If
-        Return c
-    End Function
-
     ''' <summary>
     ''' The form paints its own gradient in place of the normal background, using the two picker
     ''' colours.

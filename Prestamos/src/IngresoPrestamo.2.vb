@@ -16,19 +16,10 @@ Partial Public Class IngresoPrestamo
         ' This repaints the background at once with the newly picked colours.
         Me.Refresh()
         ' The stored strings are colour names, or hex ARGB values for custom colours, that
-        ' Configuraciones turns back into colours with ColorDesdeTexto.
+        ' Configuraciones turns back into colours with ColorDesdeNombre.
         Color1 = TopLeftColor.Color.Name.ToString
         Color2 = BottomRightColor.Color.Name.ToString
     End Sub
-
-    Private Function ColorDesdeTexto(ByVal texto As String) As Color
-        Dim c As Color = Color.FromName(texto)
-        Dim argb As Integer
-        If Not c.IsKnownColor AndAlso Integer.TryParse(texto, System.Globalization.NumberStyles.HexNumber, System.Globalization.CultureInfo.InvariantCulture, argb) Then
-            c = Color.FromArgb(argb)
-        End If
-        Return c
-    End Function
 
     ''' <summary>
     ''' This paints a diagonal gradient from TopLeftColor to BottomRightColor over the whole client
@@ -81,11 +72,11 @@ Partial Public Class IngresoPrestamo
                 End If
 
                 If xmNodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color1" Then
-                    TopLeftColor.Color = ColorDesdeTexto(xmNodo.Attributes.GetNamedItem("value").Value.ToString)
+                    TopLeftColor.Color = ColorDesdeNombre(xmNodo.Attributes.GetNamedItem("value").Value.ToString)
                 End If
 
                 If xmNodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color2" Then
-                    BottomRightColor.Color = ColorDesdeTexto(xmNodo.Attributes.GetNamedItem("value").Value.ToString)
+                    BottomRightColor.Color = ColorDesdeNombre(xmNodo.Attributes.GetNamedItem("value").Value.ToString)
                 End If
             End If
         Next

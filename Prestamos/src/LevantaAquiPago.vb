@@ -38,7 +38,7 @@ Public Class LevantaAquiPago
 
     ''' <summary>
     ''' The colours are kept as names because _Closing writes them to the config file and
-    ''' Configuraciones reads them back with LeerColor.
+    ''' Configuraciones reads them back with ColorDesdeNombre.
     ''' </summary>
     Private Sub ColorChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) _
  Handles BottomRightColor.ColorChanged, TopLeftColor.ColorChanged
@@ -109,29 +109,17 @@ Public Class LevantaAquiPago
                 End If
 
                 If Xnodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    Me.TopLeftColor.Color = LeerColor(Xnodo.Attributes.GetNamedItem("value").Value.ToString)
+                    Me.TopLeftColor.Color = ColorDesdeNombre(Xnodo.Attributes.GetNamedItem("value").Value.ToString)
                 End If
 
                 If Xnodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    Me.BottomRightColor.Color = LeerColor(Xnodo.Attributes.GetNamedItem("value").Value.ToString)
+                    Me.BottomRightColor.Color = ColorDesdeNombre(Xnodo.Attributes.GetNamedItem("value").Value.ToString)
                 End If
 
             End If
         Next
 
     End Sub
-
-    ''' <summary>
-    ''' Resolves a stored colour name; a custom colour is stored as its ARGB hex value.
-    ''' </summary>
-    Private Function LeerColor(ByVal valor As String) As System.Drawing.Color
-        Dim c As System.Drawing.Color = System.Drawing.Color.FromName(valor)
-        Dim argb As Integer
-        If Not c.IsKnownColor AndAlso valor.Length = 8 AndAlso Integer.TryParse(valor, System.Globalization.NumberStyles.HexNumber, Nothing, argb) Then
-            c = System.Drawing.Color.FromArgb(argb)
-        End If
-        Return c
-    End Function
 
     ''' <summary>
     ''' Writes back only keys already present in the file; a missing key is not added, so that

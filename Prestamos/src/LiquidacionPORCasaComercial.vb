@@ -33,20 +33,6 @@ Public Class LiquidacionPORCasaComercial
     End Sub
 
     ''' <summary>
-    ''' Named colours come back through Color.FromName. A custom colour is saved by Name as eight
-    ''' hex digits (ARGB), so it is read back with Color.FromArgb.
-    ''' </summary>
-    Private Function ColorDesdeNombre(ByVal nombre As String) As Color
-        Dim c As Color = Color.FromName(nombre)
-        If c.IsKnownColor OrElse nombre.Length <> 8 Then Return c
-        Try
-            Return Color.FromArgb(Convert.ToInt32(nombre, 16))
-        Catch ex As FormatException
-            Return c
-        End Try
-    End Function
-
-    ''' <summary>
     ''' Paints a diagonal gradient from TopLeftColor to BottomRightColor across the client area. The
     ''' empty Catch skips painting when the brush cannot be built, for example when the client
     ''' rectangle has zero width or height while minimized.

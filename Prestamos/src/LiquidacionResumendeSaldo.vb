@@ -73,28 +73,14 @@ Public Class LiquidacionResumendeSaldo
                     End If
                 End If
                 If ElemLeer.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    TopLeftColor.Color = LeerColor(ElemLeer.Attributes.GetNamedItem("value").Value.ToString())
+                    TopLeftColor.Color = ColorDesdeNombre(ElemLeer.Attributes.GetNamedItem("value").Value.ToString())
                 End If
                 If ElemLeer.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    BottomRightColor.Color = LeerColor(ElemLeer.Attributes.GetNamedItem("value").Value.ToString())
+                    BottomRightColor.Color = ColorDesdeNombre(ElemLeer.Attributes.GetNamedItem("value").Value.ToString())
                 End If
             End If
         Next
     End Sub
-
-    ''' <summary>
-    ''' Colour.Name gives a known name or, for custom colours, the ARGB value in hex.
-    ''' </summary>
-    Private Function LeerColor(ByVal valor As String) As System.Drawing.Color
-        Dim c As System.Drawing.Color = System.Drawing.Color.FromName(valor)
-        If Not c.IsKnownColor Then
-            Try
-                c = System.Drawing.Color.FromArgb(Integer.Parse(valor, System.Globalization.NumberStyles.HexNumber))
-            Catch
-            End Try
-        End If
-        Return c
-    End Function
 
     ''' <summary>
     ''' Only entries already in the file are updated; missing keys are not added. The whole document

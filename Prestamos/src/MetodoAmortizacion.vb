@@ -89,21 +89,11 @@ Public Class MetodoAmortizacion
                         Me.WindowState = FormWindowState.Normal
                     End If
                 End If
-                If oNode.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then TopLeftColor.Color = LeerColor(oNode.Attributes.GetNamedItem("value").Value.ToString)
-                If oNode.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then BottomRightColor.Color = LeerColor(oNode.Attributes.GetNamedItem("value").Value.ToString)
+                If oNode.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then TopLeftColor.Color = ColorDesdeNombre(oNode.Attributes.GetNamedItem("value").Value.ToString)
+                If oNode.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then BottomRightColor.Color = ColorDesdeNombre(oNode.Attributes.GetNamedItem("value").Value.ToString)
             End If
         Next
     End Sub
-
-    ''' <summary>
-    ''' Color.Name gives a known name or, for a custom colour, its ARGB value in hex.
-    ''' </summary>
-    Private Function LeerColor(ByVal valor As String) As Color
-        Dim c As Color = Color.FromName(valor)
-        Dim argb As Integer
-        If Not c.IsKnownColor AndAlso Integer.TryParse(valor, Globalization.NumberStyles.HexNumber, Nothing, argb) Then c = Color.FromArgb(argb)
-        Return c
-    End Function
 
     ''' <summary>
     ''' Only rewrites entries that already exist and never adds missing keys; the file is saved in

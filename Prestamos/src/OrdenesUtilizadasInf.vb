@@ -78,16 +78,6 @@ Public Class OrdenesUtilizadasInf
         Next
     End Sub
 
-    Private Function ColorDesdeNombre(ByVal nombre As String) As Color
-        Dim c As Color = Color.FromName(nombre)
-        If Not c.IsKnownColor AndAlso nombre.Length = 8 Then
-            Try
-                c = Color.FromArgb(Convert.ToInt32(nombre, 16))
-            Catch
-            End Try
-        End If
-        Return c
-    End Function
     ''' <summary>
     ''' Only entries that already exist are overwritten; missing keys are never added. The whole
     ''' file is saved on every close.

@@ -98,17 +98,6 @@ Public Class PlanillaDescuentoAso
     End Sub
 
     ''' <summary>
-    ''' A known colour name is used as is; a colour without a name is stored as its ARGB value in hex.
-    ''' </summary>
-    Private Function ColorDesdeNombre(ByVal nombre As String) As System.Drawing.Color
-        Dim c As System.Drawing.Color = System.Drawing.Color.FromName(nombre)
-        If c.IsKnownColor Then Return c
-        Dim argb As Integer
-        If Integer.TryParse(nombre, System.Globalization.NumberStyles.HexNumber, Nothing, argb) Then Return System.Drawing.Color.FromArgb(argb)
-        Return c
-    End Function
-
-    ''' <summary>
     ''' Only keys already present are updated; none are added. The whole document is saved back to
     ''' the same file.
     ''' </summary>

@@ -28,7 +28,7 @@ Public Class PlanillaDescuentocaja
 
     ''' <summary>
     ''' Color1 and Color2 are set only here, and _Closing writes them back whatever they hold. They
-    ''' are read back with LeerColor, so the stored text is a colour name or the ARGB hex of Color.Name.
+    ''' are read back with ColorDesdeNombre, so the stored text is a colour name or the ARGB hex of Color.Name.
     ''' </summary>
     Private Sub ColorChanged(ByVal sender As Object, ByVal e As System.EventArgs) _
      Handles BottomRightColor.ColorChanged, TopLeftColor.ColorChanged
@@ -89,22 +89,14 @@ Handles MyBase.Resize
                     End If
                 End If
                 If strKey = Me.Name.ToString + "Color1" Then
-                    Me.TopLeftColor.Color = LeerColor(Nodo.Attributes.GetNamedItem("value").Value.ToString)
+                    Me.TopLeftColor.Color = ColorDesdeNombre(Nodo.Attributes.GetNamedItem("value").Value.ToString)
                 End If
                 If strKey = Me.Name.ToString + "Color2" Then
-                    Me.BottomRightColor.Color = LeerColor(Nodo.Attributes.GetNamedItem("value").Value.ToString)
+                    Me.BottomRightColor.Color = ColorDesdeNombre(Nodo.Attributes.GetNamedItem("value").Value.ToString)
                 End If
             End If
         Next
     End Sub
-    Private Function LeerColor(ByVal s As String) As Color
-        Dim c As Color = Color.FromName(s)
-        Dim argb As Integer
-        If Not c.IsKnownColor AndAlso Integer.TryParse(s, NumberStyles.HexNumber, CultureInfo.InvariantCulture, argb) Then
-            c = Color.FromArgb(argb)
-        End If
-        Return c
-    End Function
     ''' <summary>
     ''' Writes back only the keys that already exist in the file; missing ones are not added. The
     ''' file is saved on every close.

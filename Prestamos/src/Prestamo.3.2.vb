@@ -80,12 +80,6 @@ Partial Public Class Prestamo
         Next nodcofiguration
 
     End Sub
-    Private Function ColorDesdeNombre(ByVal nombre As String) As System.Drawing.Color
-        Dim c As System.Drawing.Color = System.Drawing.Color.FromName(nombre)
-        Dim argb As Integer
-        If Not c.IsKnownColor AndAlso Integer.TryParse(nombre, System.Globalization.NumberStyles.HexNumber, Nothing, argb) Then c = System.Drawing.Color.FromArgb(argb)
-        Return c
-    End Function
     ''' <summary>
     ''' Writes the current state back into ElriVo.xml. Only keys already in the file are updated. A
     ''' missing key is never added, so that setting is not kept.

@@ -44,14 +44,6 @@ Partial Public Class PrestamoCliente_ALLAVEX
         MakeStyleDetalle()
         Refresh()
     End Sub
-    Private Function ColorDesdeNombre(ByVal nombre As String) As Color
-        Dim c As Color = System.Drawing.Color.FromName(nombre)
-        Dim argb As Integer
-        If Not c.IsKnownColor AndAlso Integer.TryParse(nombre, System.Globalization.NumberStyles.HexNumber, System.Globalization.CultureInfo.InvariantCulture, argb) Then
-            c = System.Drawing.Color.FromArgb(argb)
-        End If
-        Return c
-    End Function
     Private Sub Configuraciones()
         Dim Asm As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly()
         ' The settings file sits beside the executing assembly. Load throws if it is absent, so

@@ -461,6 +461,19 @@ Public Module Principal
         End Try
     End Function
 
+    ''' <summary>
+    ''' A screen's colour as its _Closing saves it (Color.Name): a known colour's name, or the ARGB value
+    ''' in hex of a colour without a name, which Color.FromName alone reads back as transparent black.
+    ''' </summary>
+    Public Function ColorDesdeNombre(ByVal nombre As String) As System.Drawing.Color
+        Dim c As System.Drawing.Color = System.Drawing.Color.FromName(nombre)
+        Dim argb As Integer
+        If Not c.IsKnownColor AndAlso Integer.TryParse(nombre, Globalization.NumberStyles.HexNumber, Globalization.CultureInfo.InvariantCulture, argb) Then
+            c = System.Drawing.Color.FromArgb(argb)
+        End If
+        Return c
+    End Function
+
 End Module
 
 ''' <summary>

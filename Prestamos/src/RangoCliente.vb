@@ -12,14 +12,6 @@ Public Class RangoCliente
         Color1 = TopLeftColor.Color.Name.ToString
         Color2 = BottomRightColor.Color.Name.ToString
     End Sub
-    Private Shared Function LeerColor(ByVal texto As String) As System.Drawing.Color
-        Dim c As System.Drawing.Color = System.Drawing.Color.FromName(texto)
-        Dim argb As Integer
-        If Not c.IsKnownColor AndAlso Integer.TryParse(texto, System.Globalization.NumberStyles.HexNumber, Nothing, argb) Then
-            c = System.Drawing.Color.FromArgb(argb)
-        End If
-        Return c
-    End Function
     ''' <summary>
     ''' Paints a diagonal gradient from TopLeftColor to BottomRightColor over the whole client area.
     ''' The brush is disposed in Finally even when filling fails.
@@ -79,11 +71,11 @@ Public Class RangoCliente
                 End If
                 If configNode.Attributes.GetNamedItem("key").Value = Me.Name.ToString() + "Color1" Then
                     ' Colours are stored by name (the hex ARGB value for a colour without a name) and
-                    ' rebuilt with LeerColor, matching what ColorChanged keeps in Color1 and Color2.
-                    TopLeftColor.Color = LeerColor(configNode.Attributes.GetNamedItem("value").Value.ToString())
+                    ' rebuilt with ColorDesdeNombre, matching what ColorChanged keeps in Color1 and Color2.
+                    TopLeftColor.Color = ColorDesdeNombre(configNode.Attributes.GetNamedItem("value").Value.ToString())
                 End If
                 If configNode.Attributes.GetNamedItem("key").Value = Me.Name.ToString() + "Color2" Then
-                    BottomRightColor.Color = LeerColor(configNode.Attributes.GetNamedItem("value").Value.ToString())
+                    BottomRightColor.Color = ColorDesdeNombre(configNode.Attributes.GetNamedItem("value").Value.ToString())
                 End If
             End If
         Next

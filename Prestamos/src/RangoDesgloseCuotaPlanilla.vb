@@ -86,26 +86,14 @@ Public Class RangoDesgloseCuotaPlanilla
                     End If
                 End If
                 If node.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    TopLeftColor.Color = ColorGuardado(node.Attributes.GetNamedItem("value").Value.ToString)
+                    TopLeftColor.Color = ColorDesdeNombre(node.Attributes.GetNamedItem("value").Value.ToString)
                 End If
                 If node.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    BottomRightColor.Color = ColorGuardado(node.Attributes.GetNamedItem("value").Value.ToString)
+                    BottomRightColor.Color = ColorDesdeNombre(node.Attributes.GetNamedItem("value").Value.ToString)
                 End If
             End If
         Next
     End Sub
-    ''' <summary>
-    ''' A name that is not a known colour but is an ARGB hex value, as Color.Name gives for a
-    ''' custom colour, is rebuilt from that value.
-    ''' </summary>
-    Private Function ColorGuardado(ByVal nombre As String) As Drawing.Color
-        Dim argb As Integer
-        Dim c As Drawing.Color = Drawing.Color.FromName(nombre)
-        If Not c.IsKnownColor AndAlso Integer.TryParse(nombre, System.Globalization.NumberStyles.HexNumber, Nothing, argb) Then
-            c = Drawing.Color.FromArgb(argb)
-        End If
-        Return c
-    End Function
     ''' <summary>
     ''' Writes back only to keys that already exist in the file. A missing key is never created, so
     ''' the entries must be present beforehand.

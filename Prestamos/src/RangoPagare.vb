@@ -92,12 +92,12 @@ Public Class RangoPagare
                 End If
                 ' The colour keys are the form name plus a suffix, for example
                 ' "RangoPagareColor1". The value is a colour name, or a hex ARGB value for a
-                ' colour without a name, and is read back with LeerColor.
+                ' colour without a name, and is read back with ColorDesdeNombre.
                 If AppSetting.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color1" Then
-                    TopLeftColor.Color = LeerColor(AppSetting.Attributes.GetNamedItem("value").Value.ToString)
+                    TopLeftColor.Color = ColorDesdeNombre(AppSetting.Attributes.GetNamedItem("value").Value.ToString)
                 End If
                 If AppSetting.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color2" Then
-                    BottomRightColor.Color = LeerColor(AppSetting.Attributes.GetNamedItem("value").Value.ToString)
+                    BottomRightColor.Color = ColorDesdeNombre(AppSetting.Attributes.GetNamedItem("value").Value.ToString)
 
                 End If
             End If
@@ -138,17 +138,6 @@ Public Class RangoPagare
         Next
         doc.Save(info.FullName)
     End Sub
-
-    Private Function LeerColor(ByVal valor As String) As System.Drawing.Color
-        Dim c As System.Drawing.Color = System.Drawing.Color.FromName(valor)
-        If Not c.IsKnownColor Then
-            Try
-                c = System.Drawing.Color.FromArgb(Convert.ToInt32(valor, 16))
-            Catch
-            End Try
-        End If
-        Return c
-    End Function
 
     Private Sub Salir(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
 

@@ -96,16 +96,6 @@ Public Class ResumenCancelacionAnticipadaAso
 
     End Sub
 
-    Private Function ColorDesdeNombre(ByVal nombre As String) As System.Drawing.Color
-        ' Named colours are restored by name; other colours are stored as their ARGB hex name.
-        Dim c As System.Drawing.Color = System.Drawing.Color.FromName(nombre)
-        Dim argb As Integer
-        If Not c.IsKnownColor AndAlso Integer.TryParse(nombre, System.Globalization.NumberStyles.HexNumber, System.Globalization.CultureInfo.InvariantCulture, argb) Then
-            c = System.Drawing.Color.FromArgb(argb)
-        End If
-        Return c
-    End Function
-
     Private Sub _Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         'Guardar Configuracion Pantalla
         Dim MiAsemblado As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly

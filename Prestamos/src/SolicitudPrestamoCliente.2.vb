@@ -21,18 +21,6 @@ Partial Public Class SolicitudPrestamoCliente
     End Sub
 
     ''' <summary>
-    ''' Colors without a predefined name are stored as their eight-digit ARGB hex name.
-    ''' </summary>
-    Private Function ColorDesdeNombre(ByVal nombre As String) As Color
-        Dim c As Color = Color.FromName(nombre)
-        Dim argb As Integer
-        If Not c.IsKnownColor AndAlso nombre.Length = 8 AndAlso Integer.TryParse(nombre, Globalization.NumberStyles.HexNumber, Globalization.CultureInfo.InvariantCulture, argb) Then
-            c = Color.FromArgb(argb)
-        End If
-        Return c
-    End Function
-
-    ''' <summary>
     ''' Painting errors are ignored. A minimized window has an empty client rectangle, and the
     ''' gradient brush constructor throws on it.
     ''' </summary>

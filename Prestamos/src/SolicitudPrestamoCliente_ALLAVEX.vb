@@ -33,14 +33,6 @@ Partial Public Class SolicitudPrestamoCliente_ALLAVEX
         Color1 = TopLeftColor.Color.Name.ToString
         Color2 = BottomRightColor.Color.Name.ToString
     End Sub
-    Private Function ColorDesdeNombre(ByVal nombre As String) As Color
-        Dim c As Color = Color.FromName(nombre)
-        Dim argb As Integer
-        If Not c.IsKnownColor AndAlso Integer.TryParse(nombre, System.Globalization.NumberStyles.HexNumber, Nothing, argb) Then
-            Return Color.FromArgb(argb)
-        End If
-        Return c
-    End Function
     ''' <summary>
     ''' Paints a diagonal gradient from the top-left colour to the bottom-right one over the whole
     ''' client area, in place of the default background. A zero-width or zero-height client area,

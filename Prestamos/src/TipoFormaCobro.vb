@@ -60,20 +60,6 @@ Public Class TipoFormaCobro
 #Region " COSAS DE XML "
 
     ''' <summary>
-    ''' Turns a saved color name back into a color. Color.Name gives hex ARGB digits for a color
-    ''' that has no name, so those are read as an ARGB value.
-    ''' </summary>
-    Private Function ColorDesdeNombre(ByVal nombre As String) As Color
-        Dim c As Color = Color.FromName(nombre)
-        If c.IsKnownColor OrElse nombre.Length <> 8 Then Return c
-        Try
-            Return Color.FromArgb(Convert.ToInt32(nombre, 16))
-        Catch
-            Return c
-        End Try
-    End Function
-
-    ''' <summary>
     ''' Reads ElriVo.xml beside the executable, and Load throws if the file is missing. Under
     ''' configuration/Usuario, the add entry keyed by the form name holds "1" for maximized. The
     ''' entries ending in Color1 and Color2 hold color names for the pickers. Every add node needs

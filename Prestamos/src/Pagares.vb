@@ -372,6 +372,12 @@ Partial Public Class Pagares
         txtCodPagare.DataBindings.Add(New Binding("Tag", dtCodigo, "CODPAGARE"))
         dtDescripcion.Rows.Clear()
         dtDescripcion = SentPrestamo.DsRecorrerDescripcionPAGARE(Val(txtCodPagare.Tag))
+        EnlazarDescripcion()
+    End Sub
+    ''' <summary>
+    ''' Shows the note loaded in dtDescripcion.
+    ''' </summary>
+    Private Sub EnlazarDescripcion()
         txtNroPagare.DataBindings.Add(New Binding("Text", dtDescripcion, "NUMPAGARE"))
         txtFecha.DataBindings.Add(New Binding("Text", dtDescripcion, "FECHAEMISION"))
         txtDeudor.DataBindings.Add(New Binding("Text", dtDescripcion, "NOMBRE"))
@@ -414,29 +420,7 @@ Partial Public Class Pagares
         LimpiarDatabinds()
         dtDescripcion.Clear()
         dtDescripcion = SentPrestamo.DsRecorrerDescripcionPAGARE(parametro)
-        txtNroPagare.DataBindings.Add(New Binding("Text", dtDescripcion, "NUMPAGARE"))
-        txtFecha.DataBindings.Add(New Binding("Text", dtDescripcion, "FECHAEMISION"))
-        txtDeudor.DataBindings.Add(New Binding("Text", dtDescripcion, "NOMBRE"))
-        txtDireccion.DataBindings.Add(New Binding("Text", dtDescripcion, "DIRECCION"))
-        txtCedula.DataBindings.Add(New Binding("Text", dtDescripcion, "CEDULA"))
-        txtImporte.DataBindings.Add(New Binding("Text", dtDescripcion, "IMPORTE"))
-        txtImporte.Text = funcion.Ponerpuntos(txtImporte.Text)
-        chkAnulado.DataBindings.Add(New Binding("Tag", dtDescripcion, "ANULADO"))
-        chkEntregado.DataBindings.Add(New Binding("Tag", dtDescripcion, "ENTREGADO"))
-        If chkAnulado.Tag = 1 Then
-            chkAnulado.Checked = True
-        ElseIf chkAnulado.Tag = 0 Then
-            chkAnulado.Checked = False
-        End If
-        If chkEntregado.Tag = 1 Then
-            chkEntregado.Checked = True
-        ElseIf chkEntregado.Tag = 0 Then
-            chkEntregado.Checked = False
-        End If
-        txtFechaEntrega.DataBindings.Add(New Binding("Text", dtDescripcion, "FECHAENTREGA"))
-        txtPersonaEntrega.DataBindings.Add(New Binding("Text", dtDescripcion, "PERSONAENTREGA"))
-        LimpiarDatabinds()
-
+        EnlazarDescripcion()
     End Sub
     Private Sub infEstadoCivil()
         Ver = New VerInformes

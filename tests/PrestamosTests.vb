@@ -352,15 +352,20 @@ Public Class PrestamosTests
         End Using
     End Sub
 
-    ' Préstamo - Cliente (ALLAVEX): the French schedule of an authorised request (1.200.000 at 2% in 12 monthly
-    ' instalments, of which 50.000 administrative charge and 12.000 insurance), saved with its prints, its state
-    ' changed, deleted.
-    <Fact>
-    Public Sub PrestamoClienteAllavexDesdeSuSolicitud()
+    ' A client's authorised request: 1.200.000 at 2% in 12 monthly instalments, of which 50.000 administrative
+    ' charge and 12.000 insurance.
+    Private Shared Sub SolicitudAllavex()
         Ejecutar("INSERT INTO PRESTAMOCLIENTE (CODCLIENTE, NUMCLIENTE, NOMBRE, APELLIDO, ACTIVO, ELIMINADO, CODEMPRESA, TOTALAPORTE) VALUES (95003, '95003', 'RITA', 'CLIENTA S5', 1, 0, 1, 0)")
         Ejecutar("INSERT INTO PRESTAMOSOLICITUD (CODSOLICITUD, NUMSOLICITUD, FECHASOLICITUD, CODCLIENTE, IMPORTE, RELACIONIMPORTE, PLAZO, CUOTAS, TIPOPLAZO, CODMONEDA, COTIZACION1, COTIZACION2, " &
                  "PORINTERES, PORSEGURO, PORMORATORIO, PRIMERVENCIMIENTO, CODTIPOPRESTAMO, ELIMINADO, CODEMPRESA, AUTORIZADO, GASTOADMINISTRATIVO, SEGURO) " &
                  "VALUES (95003, 95003, CONVERT(DATETIME, '10/01/2027', 103), 95003, 1200000, 1, 1, 12, 'M', 1, 1, 1, 2, 1, 3, CONVERT(DATETIME, '10/02/2027', 103), 1, 0, 1, 1, 50000, 12000)")
+    End Sub
+
+    ' Préstamo - Cliente (ALLAVEX): the French schedule of the authorised request, saved with its prints, its state
+    ' changed, deleted.
+    <Fact>
+    Public Sub PrestamoClienteAllavexDesdeSuSolicitud()
+        SolicitudAllavex()
         Using frm As New PrestamoCliente_ALLAVEX
             Responder(Sub() frm.Show())
             Clic(frm, "cmdNuevo")
@@ -701,10 +706,7 @@ Public Class PrestamosTests
     ' 12 x 120.000 = 1.440.000, of which 240.000 interest.
     <Fact>
     Public Sub PrestamoClienteAllavexLaCuotaEscritaFijaElTotal()
-        Ejecutar("INSERT INTO PRESTAMOCLIENTE (CODCLIENTE, NUMCLIENTE, NOMBRE, APELLIDO, ACTIVO, ELIMINADO, CODEMPRESA, TOTALAPORTE) VALUES (95003, '95003', 'RITA', 'CLIENTA S5', 1, 0, 1, 0)")
-        Ejecutar("INSERT INTO PRESTAMOSOLICITUD (CODSOLICITUD, NUMSOLICITUD, FECHASOLICITUD, CODCLIENTE, IMPORTE, RELACIONIMPORTE, PLAZO, CUOTAS, TIPOPLAZO, CODMONEDA, COTIZACION1, COTIZACION2, " &
-                 "PORINTERES, PORSEGURO, PORMORATORIO, PRIMERVENCIMIENTO, CODTIPOPRESTAMO, ELIMINADO, CODEMPRESA, AUTORIZADO, GASTOADMINISTRATIVO, SEGURO) " &
-                 "VALUES (95003, 95003, CONVERT(DATETIME, '10/01/2027', 103), 95003, 1200000, 1, 1, 12, 'M', 1, 1, 1, 2, 1, 3, CONVERT(DATETIME, '10/02/2027', 103), 1, 0, 1, 1, 50000, 12000)")
+        SolicitudAllavex()
         Using frm As New PrestamoCliente_ALLAVEX
             Responder(Sub() frm.Show())
             Clic(frm, "cmdNuevo")

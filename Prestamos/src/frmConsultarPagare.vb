@@ -15,8 +15,8 @@ Public Class frmConsultarPagare
         ' Forzamos el repintado del formulario
         Me.Refresh()
         ' _Closing saves these two fields, not the pickers, so they hold the names from the last
-        ' ColorChanged. Color.Red gives "Red", which Color.FromName turns back into Red on the
-        ' next load.
+        ' ColorChanged. Color.Red gives "Red"; a colour without a name gives its ARGB in hex. Both
+        ' are read back with ColorDesdeNombre on the next load.
         Color1 = TopLeftColor.Color.Name.ToString
         Color2 = BottomRightColor.Color.Name.ToString
     End Sub
@@ -102,10 +102,10 @@ Public Class frmConsultarPagare
                 End If
                 ' Colour keys are the form name plus a suffix, e.g. "frmConsultarPagareColor1".
                 If nodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color1" Then
-                    Me.TopLeftColor.Color = System.Drawing.Color.FromName(nodo.Attributes.GetNamedItem("value").Value.ToString)
+                    Me.TopLeftColor.Color = ColorDesdeNombre(nodo.Attributes.GetNamedItem("value").Value.ToString)
                 End If
                 If nodo.Attributes.GetNamedItem("key").Value = Me.Name.ToString + "Color2" Then
-                    Me.BottomRightColor.Color = System.Drawing.Color.FromName(nodo.Attributes.GetNamedItem("value").Value.ToString)
+                    Me.BottomRightColor.Color = ColorDesdeNombre(nodo.Attributes.GetNamedItem("value").Value.ToString)
                 End If
             End If
         Next

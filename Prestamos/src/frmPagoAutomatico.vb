@@ -30,7 +30,7 @@ Public Class frmPagoAutomatico
 #Region " Configuracion Inicial "
 
     ''' <summary>
-    ''' Colors are kept by name so that Configuraciones can restore them with Color.FromName.
+    ''' Colors are kept by name so that Configuraciones can restore them with ColorDesdeNombre.
     ''' </summary>
     Private Sub ColorChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TopLeftColor.ColorChanged, BottomRightColor.ColorChanged
         Me.Refresh()
@@ -87,10 +87,10 @@ Public Class frmPagoAutomatico
                     End If
                 End If
                 If uiElement.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color1" Then
-                    Me.TopLeftColor.Color = System.Drawing.Color.FromName(uiElement.Attributes.GetNamedItem("value").Value.ToString)
+                    Me.TopLeftColor.Color = ColorDesdeNombre(uiElement.Attributes.GetNamedItem("value").Value.ToString)
                 End If
                 If uiElement.Attributes.GetNamedItem("key").Value = Me.Name.ToString & "Color2" Then
-                    Me.BottomRightColor.Color = System.Drawing.Color.FromName(uiElement.Attributes.GetNamedItem("value").Value.ToString)
+                    Me.BottomRightColor.Color = ColorDesdeNombre(uiElement.Attributes.GetNamedItem("value").Value.ToString)
                 End If
             End If
         Next
@@ -349,9 +349,9 @@ Public Class frmPagoAutomatico
                     For i = 0 To dtDetalle.Rows.Count - 1
                         txtNroFactura = dtDetalle.Rows(i)("NROFACTURA")
 
-                        ' This lookup matches only receipts for company code 1 whose FECHAPROCESO
+                        ' This lookup matches only receipts for the current company whose FECHAPROCESO
                         ' falls in the current year by the server clock.
-                        ultimoNro = funcion.ExecuteScalar("SELECT  RTRIM(V.CODINGRESO) AS DESCRIPCION FROM PRESTAMOVENTAS V  INNER JOIN PRESTAMOCAJAINGRESOCAB PC ON V.CODINGRESO = PC.CODINGRESO  WHERE RTRIM(NUMINGRESO) = '" + txtNroFactura.Trim + "' AND V.CODEMPRESA = 1 AND YEAR(PC.FECHAPROCESO) = YEAR(GETDATE())")
+                        ultimoNro = funcion.ExecuteScalar("SELECT  RTRIM(V.CODINGRESO) AS DESCRIPCION FROM PRESTAMOVENTAS V  INNER JOIN PRESTAMOCAJAINGRESOCAB PC ON V.CODINGRESO = PC.CODINGRESO  WHERE RTRIM(NUMINGRESO) = '" + txtNroFactura.Trim + "' AND V.CODEMPRESA = " & EmpCodigo & " AND YEAR(PC.FECHAPROCESO) = YEAR(GETDATE())")
                         If ultimoNro <> txtNroFacturaAux Then
                             ImprimirComprobante(ultimoNro)
                             txtNroFacturaAux = ultimoNro
@@ -599,8 +599,8 @@ Public Class frmPagoAutomatico
             Return False
         End If
         If txtfechaproceso.Text.Trim.Length = 0 Then
-            Mensaje("Ingrese Fecha de movimiento....", Nothing)
-            txtFecha.Focus()
+            Mensaje("Ingrese Fecha de proceso....", Nothing)
+            txtfechaproceso.Focus()
             Return False
         End If
 

@@ -402,7 +402,7 @@ Public Class frmPagoAutomaticoCaja
                                                 " RTRIM(V.CODINGRESO) AS DESCRIPCION " & vbCrLf & _
                                                 " FROM PRESTAMOVENTAS V " & vbCrLf & _
                                                 " INNER JOIN PRESTAMOCAJAINGRESOCAB PC ON V.CODINGRESO = PC.CODINGRESO " & vbCrLf & _
-                                                " WHERE RTRIM(NUMINGRESO) = '" & nroComp.Trim & "' AND V.CODEMPRESA = 1 AND YEAR(PC.FECHAPROCESO) = YEAR(GETDATE())")
+                                                " WHERE RTRIM(NUMINGRESO) = '" & nroComp.Trim & "' AND V.CODEMPRESA = " & EmpCodigo & " AND YEAR(PC.FECHAPROCESO) = YEAR(GETDATE())")
                         
 
                         ' txtculimo starts as Nothing, which VB compares as an empty string, so
@@ -467,6 +467,8 @@ Public Class frmPagoAutomaticoCaja
         reporte.PrintOptions.PrinterName = nomImpresora
         ' Prints one copy, not collated; start and end page 0 print all pages.
         reporte.PrintToPrinter(1, False, 0, 0)
+        ' Closed once printed, as each invoice gets its own report.
+        reporte.Close()
     End Sub
 
     Private Sub TextBox1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtDesdeSocio.KeyPress
@@ -669,13 +671,13 @@ Public Class frmPagoAutomaticoCaja
     End Sub
 
     Function Validaciones() As Boolean
-        ' OrElse keeps CDbl from running on an empty box; non-numeric text still makes CDbl throw.
-        If txtDesdeSocio.Text.Trim.Length = 0 OrElse CDbl(txtDesdeSocio.Text) = 0 Then
+        ' OrElse keeps CDbl from running on an empty or non-numeric box.
+        If txtDesdeSocio.Text.Trim.Length = 0 OrElse Not IsNumeric(txtDesdeSocio.Text) OrElse CDbl(txtDesdeSocio.Text) = 0 Then
             Mensaje("Ingrese Desde Socio....", Nothing)
             txtDesdeSocio.Focus()
             Return (False)
         End If
-        If txtHastaSocio.Text.Trim.Length = 0 OrElse CDbl(txtHastaSocio.Text) = 0 Then
+        If txtHastaSocio.Text.Trim.Length = 0 OrElse Not IsNumeric(txtHastaSocio.Text) OrElse CDbl(txtHastaSocio.Text) = 0 Then
             Mensaje("Ingrese Hasta Socio....", Nothing)
             txtHastaSocio.Focus()
             Return (False)
@@ -754,8 +756,8 @@ Public Class frmPagoAutomaticoCaja
     Private Sub Procesar()
         Try
             dtDetalle.Rows.Clear()
-            MakeDatasetDetalle_Procesar(Me.txtDesdeSocio.Text, Me.txtHastaSocio.Text, Me.txtDesdeNivel.Text, _
-                    Me.txtHastaNivel.Text, txtFecha.Text, Me.txtPrimerNroRecibo.Text)
+            MakeDatasetDetalle_Procesar(Me.txtDesdeSocio.Text, Me.txtHastaSocio.Text, Me.txtDesdeNivel.Tag, _
+                    Me.txtHastaNivel.Tag, txtFecha.Text, Me.txtPrimerNroRecibo.Text)
             MakeStyleDetalle()
             If dtDetalle.Rows.Count <> 0 Then
                 dgDetalle.DataSource = dtDetalle
@@ -1018,12 +1020,13 @@ Public Class frmPagoAutomaticoCaja
 
                         ' Plazo and Cuota are strings. With Option Strict Off these comparisons
                         ' convert them to numbers, so "10" counts as greater than 2.
+                        UltimaFecha = "0"
                         If Plazo >= 2 Then
                             ' The query returns the latest loan payment for this member and loan
                             ' on or before the movement date, as dd/mm/yyyy, or "0" when there is
-                            ' none. UltimaFecha is a form field and is refreshed only here, for
-                            ' loans of two or more instalments. For other loans the value left by
-                            ' an earlier loan or member stays in place.
+                            ' none. UltimaFecha is a form field and is queried only here, for
+                            ' loans of two or more instalments. For other loans it stays "0", as
+                            ' when no payment is found.
                             UltimaFecha = funcion.ExecuteScalar("SELECT ISNULL(MAX(CONVERT(VARCHAR, PC.FECHAINGRESO, 103)), 0) AS FECHA " & vbCrLf & _
                                                 " FROM PRESTAMOCAJAINGRESODET PD " & vbCrLf & _
                                                 " INNER JOIN PRESTAMOCAJAINGRESOCAB PC ON PD.CODINGRESO = PC.CODINGRESO " & vbCrLf & _
@@ -1304,7 +1307,8 @@ Public Class frmPagoAutomaticoCaja
             Me.TxtMoneda18.TextoSQL(TotalImporte)
 
         Catch ex As Exception
-            MsgBox(ex.ToString)
+            dtDetalle.Rows.Clear()
+            Throw
         Finally
 
             sentBDD.Cerrar(cnx)

@@ -20,6 +20,7 @@ Public Class frmPagoAutomaticoCaja
     Dim newRow As DataRow
     Dim comprobanteFactura As String
     Dim comprobanteRecibo As String
+    Dim nomImpresoraRecibo As String = ""
     Dim nomImpresora As String = ""
 
     Private Sub ColorChanged(ByVal sender As Object, ByVal e As EventArgs) Handles BottomRightColor.ColorChanged, TopLeftColor.ColorChanged
@@ -357,7 +358,7 @@ Public Class frmPagoAutomaticoCaja
                                                                               " RTRIM(V.CODINGRESO) AS DESCRIPCION " & vbNewLine & _
                                                                               " FROM PRESTAMOVENTAS V " & vbNewLine & _
                                                                               " INNER JOIN PRESTAMOCAJAINGRESOCAB PC ON V.CODINGRESO = PC.CODINGRESO " & vbNewLine & _
-                                                                              " WHERE RTRIM(NUMINGRESO) = '" & txtNumFact.Trim & "' AND V.CODEMPRESA = 1" & _
+                                                                              " WHERE RTRIM(NUMINGRESO) = '" & txtNumFact.Trim & "' AND V.CODEMPRESA = " & Principal.EmpCodigo & _
                                                                               " AND YEAR(PC.FECHAPROCESO) = YEAR(GETDATE())")
                             If codCabeceraFact Is Nothing Then
 
@@ -373,7 +374,7 @@ Public Class frmPagoAutomaticoCaja
                                                                               " RTRIM(V.CODINGRESO) AS DESCRIPCION " & vbNewLine & _
                                                                               " FROM PRESTAMOVENTAS V " & vbNewLine & _
                                                                               " INNER JOIN PRESTAMOCAJAINGRESOCAB PC ON V.CODINGRESO = PC.CODINGRESO " & vbNewLine & _
-                                                                              " WHERE RTRIM(NUMINGRESO) = '" & txtNumFact1.Trim & "' AND V.CODEMPRESA = 1" & _
+                                                                              " WHERE RTRIM(NUMINGRESO) = '" & txtNumFact1.Trim & "' AND V.CODEMPRESA = " & Principal.EmpCodigo & _
                                                                               " AND YEAR(PC.FECHAPROCESO) = YEAR(GETDATE())")
                             If codCabeceraFact1 Is Nothing Then
 
@@ -392,6 +393,7 @@ Public Class frmPagoAutomaticoCaja
                 txtDesdeSocio.Focus()
             Else
                 Principal.Mensaje("El registro no se ha Generado", Nothing)
+                btnGrabarImprimir.Enabled = True
                 Exit Sub
             End If
             btnGrabarImprimir.Enabled = True
@@ -414,17 +416,17 @@ Public Class frmPagoAutomaticoCaja
     End Sub
 
     Private Sub ImprimirComprobanteRecibo(ByVal txtPrimerNro As String)
-        If nomImpresora = "" Then
+        If nomImpresoraRecibo = "" Then
             Try
-                nomImpresora = Principal.funcion.Descripcion_Tabla("IMPRESORA", "DETPC", "CODSUCURSAL = " & Principal.SucCodigo & " AND CODCOMPROBANTE = " & comprobanteRecibo & " AND IP", Principal.IpMaquina, Principal.EmpCodigo)
+                nomImpresoraRecibo = Principal.funcion.Descripcion_Tabla("IMPRESORA", "DETPC", "CODSUCURSAL = " & Principal.SucCodigo & " AND CODCOMPROBANTE = " & comprobanteRecibo & " AND IP", Principal.IpMaquina, Principal.EmpCodigo)
             Catch
             End Try
         End If
-        If nomImpresora = "" Then
+        If nomImpresoraRecibo = "" Then
             Principal.Mensaje("No ha seleccionado una impresora", Nothing)
             Exit Sub
         Else
-            Me.ImpRecibo(nomImpresora, txtPrimerNro)
+            Me.ImpRecibo(nomImpresoraRecibo, txtPrimerNro)
         End If
     End Sub
 
@@ -657,13 +659,13 @@ Public Class frmPagoAutomaticoCaja
     End Sub
 
     Public Function Validaciones() As Boolean
-        If txtDesdeSocio.Text.Trim.Length = 0 OrElse CDbl(txtDesdeSocio.Text) = 0 Then
+        If txtDesdeSocio.Text.Trim.Length = 0 OrElse Val(txtDesdeSocio.Text) = 0 Then
             Principal.Mensaje("Ingrese Desde Socio....", Nothing)
             txtDesdeSocio.Focus()
             Return False
         End If
 
-        If txtHastaSocio.Text.Trim.Length = 0 OrElse CDbl(txtHastaSocio.Text) = 0 Then
+        If txtHastaSocio.Text.Trim.Length = 0 OrElse Val(txtHastaSocio.Text) = 0 Then
             Principal.Mensaje("Ingrese Hasta Socio....", Nothing)
             txtHastaSocio.Focus()
             Return False
@@ -676,8 +678,8 @@ Public Class frmPagoAutomaticoCaja
         End If
 
         If txtfechaproceso.Text.Trim.Length = 0 Then
-            Principal.Mensaje("Ingrese Fecha de movimiento....", Nothing)
-            txtFecha.Focus()
+            Principal.Mensaje("Ingrese Fecha de proceso....", Nothing)
+            txtfechaproceso.Focus()
             Return False
         End If
 
@@ -738,7 +740,7 @@ Public Class frmPagoAutomaticoCaja
     Private Sub Procesar()
         Try
             dtDetalle.Rows.Clear()
-            MakeDatasetDetalle_Procesar(txtDesdeSocio.Text, txtHastaSocio.Text, txtDesdeNivel.Text, txtHastaNivel.Text, txtFecha.Text, txtPrimerNroRecibo.Text, TextBox1.Text)
+            MakeDatasetDetalle_Procesar(txtDesdeSocio.Text, txtHastaSocio.Text, CInt(txtDesdeNivel.Tag), CInt(txtHastaNivel.Tag), txtFecha.Text, txtPrimerNroRecibo.Text, TextBox1.Text)
             MakeStyleDetalle()
             If dtDetalle.Rows.Count <> 0 Then
                 dgDetalle.DataSource = dtDetalle
@@ -1259,7 +1261,9 @@ Public Class frmPagoAutomaticoCaja
             TxtMoneda18.TextoSQL(_Importe)
 
         Catch ex As Exception
-            MsgBox(ex.ToString)
+            ' Procesar shows the error; no partial table is left to save.
+            dtDetalle.Rows.Clear()
+            Throw
         Finally
             Abd.Cerrar(Cn)
         End Try

@@ -289,7 +289,7 @@ Partial Public Class SolicitudPrestamoCliente_ALLAVEX
     Private Sub TextBox2_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox2.KeyDown
         Select Case e.KeyCode
             Case vbKeyUp
-                TextBox5.Focus()
+                TextBox7.Focus()
             Case vbKeyDown
                 TextBox4.Focus()
         End Select

@@ -111,7 +111,7 @@ Public Class PrestamoCliente
             ' and penalty columns start at 0, and ULTIMOPAGO starts as NULL.
             sql = sql & ", " & codMoneda & ", @pCotizacion1, @pCotizacion2, @pPlazo, 0, @pCapital" & _
                   ", @pTotalInteres, @pCapital, @pTotalInteres"
-            sql = sql & ", @pPorInteres, @pPorMoratorio"
+            sql = sql & ", @pPorInteres, COALESCE(NULLIF(@pPorMoratorio, ''), @PORMORATORIO)"
             sql = sql & ", 0, 0, 0, NULL,"
             ' totalseguro is written both as SALDOSEGURO and, at the end of the list, as SEGURO,
             ' while IMPORTESEGURO starts at 0.
@@ -332,18 +332,18 @@ Public Class PrestamoCliente
             ' This is a soft delete: rows keep their data and are only flagged with ELIMINADO and
             ' FECELI. Instalments and header change in one batch, and the PAGARE row is left as it
             ' is.
-            sql = " UPDATE PRESTAMODETALLE SET ELIMINADO = 1, FECELI = GETDATE() WHERE CODPRESTAMO = " & codigo & " " & vbCrLf
-            sql = sql & "UPDATE PRESTAMOCABECERA SET ELIMINADO = 1, FECELI = GETDATE() WHERE CODPRESTAMO = " & codigo & " "
+            sql = " DECLARE @CUOTAS INT UPDATE PRESTAMODETALLE SET ELIMINADO = 1, FECELI = GETDATE() WHERE CODPRESTAMO = " & codigo & " SET @CUOTAS = @@ROWCOUNT " & vbCrLf
+            sql = sql & "UPDATE PRESTAMOCABECERA SET ELIMINADO = 1, FECELI = GETDATE() WHERE CODPRESTAMO = " & codigo & " SELECT @CUOTAS AS CUOTAS "
 
             cmd.CommandText = sql
-            cmd.ExecuteNonQuery()
+            Dim cuotas As Integer = CInt(cmd.ExecuteScalar())
 
             '----------------------------- AUDITORIA ----------------------------
             auditoria.InsertarMovimiento("Préstamo - Clientes", funcion.Descripcion_Tabla("DESSUCURSAL", "SUCURSAL", "CODSUCURSAL", codSucursal, codEmpresa), "", numPrestamo & _
                                          " Cliente = " & funcion.Descripcion_Tabla("RTRIM(APELLIDO) + ' ' + RTRIM(NOMBRE)", _
                                                                    "PRESTAMOCLIENTE", "CODCLIENTE", codCliente, codEmpresa), funcion.Descripcion_Tabla("DESMONEDA", "MONEDA", "CODMONEDA", codMoneda, codEmpresa), _
                                                                    cotizacion1, cotizacion2, fechaEntrega, "Primer Vencimiento = " & primerVencimiento, "", "Capital = " & capital & _
-                                                                   " Interes = " & totalInteres & "% Interés = " & porinteres & " Importe Cuota = " & importeCuota, dtDetalle.Rows.Count, 0, 0, 1, codUsuario, codEmpresa, cmd)
+                                                                   " Interes = " & totalInteres & "% Interés = " & porinteres & " Importe Cuota = " & importeCuota, cuotas, 0, 0, 1, codUsuario, codEmpresa, cmd)
             '//-------------------------------------------------------------------------
 
             myTrans.Commit()

@@ -59,7 +59,7 @@ Partial Public Class PrestamoCliente
         Try
             sql = ""
             sql = " DECLARE @CODIGO AS NUMERIC(25), @CONDICION INTEGER, @NUMEROCOMPROBANTE INTEGER, @NUMORDEN INTEGER, @EXISTE NUMERIC(18), @PORMORATORIO NUMERIC(18, 5) " & _
-            "SET @CODIGO = (SELECT ISNULL(MAX(CODPRESTAMO), 0) + 1 FROM PRESTAMOCABECERA) " & _
+            "SET @CODIGO = (SELECT ISNULL(MAX(CODPRESTAMO), 0) + 1 FROM PRESTAMOCABECERA WITH (UPDLOCK, HOLDLOCK)) " & _
             "SET @CONDICION = 10 " & _
             "SET @NUMORDEN = (SELECT ISNULL(MAX(NUMPRESTAMO) + 1,1) AS ULTIMO FROM PRESTAMOCABECERA) " & _
             "SET @PORMORATORIO = ISNULL((SELECT MAX(INTERESMORATORIO) FROM PRESTAMOCONFIGURACION), 0) " & _
@@ -83,15 +83,29 @@ Partial Public Class PrestamoCliente
             "IMPORTESEGURO, SALDOSEGURO, CODSOLICITUD, IMPORTECUOTA, PRIMERVENCIMIENTO, CODSUCURSAL, " & _
             "CODUSUARIO, CODEMPRESA, FECGRA, ELIMINADO, CONSTANTE, CODESTADOPRESTAMO, TOTALPUNITORIO, " & _
             "PUNITORIOCOBRADO, GASTOSADMINISTRATIVOS, CODTIPOPRESTAMO, SEGURO) " & _
-            "VALUES(@CODIGO, @NUMEROCOMPROBANTE, '" & fechaEntrega & "', " & codCliente & _
-            ", " & codMoneda & ", " & cotizacion1 & ", " & cotizacion2 & ", " & plazo & ", " & _
-            "0, " & capital & ", " & totalInteres & ", " & capital & ", " & totalInteres & ", " & _
-            porinteres & ", " & porMoratorio & ", 0, 0, 0, NULL," & porSeguro & ", 0, " & totalseguro & ", " & _
-            codSolicitud & ", " & importeCuota & ", '" & primerVencimiento & _
-            "', " & CodSucursal & ", " & codUsuario & ", " & codEmpresa & ", GETDATE(), 0, " & constante & ", " & codEstadoPrestamo & ", 0, 0, " & gastosAdministativos & ", " & CODTIPOPRESTAMO & " , " & totalseguro & ") " & vbCrLf & _
+            "VALUES(@CODIGO, @NUMEROCOMPROBANTE, @FECHAENTREGA, " & codCliente & _
+            ", " & codMoneda & ", @COTIZACION1, @COTIZACION2, @PLAZO, " & _
+            "0, @CAPITAL, @TOTALINTERES, @CAPITAL, @TOTALINTERES, " & _
+            "@PORINTERES, @PORCMORATORIO, 0, 0, 0, NULL, @PORSEGURO, 0, " & totalseguro & ", " & _
+            codSolicitud & ", @IMPORTECUOTA, @PRIMERVENCIMIENTO" & _
+            ", " & CodSucursal & ", " & codUsuario & ", " & codEmpresa & ", GETDATE(), 0, @CONSTANTE, " & codEstadoPrestamo & ", 0, 0, @GASTOSADMINISTRATIVOS, " & CODTIPOPRESTAMO & " , " & totalseguro & ") " & vbCrLf & _
             "SELECT @CODIGO AS CODIGO, @NUMEROCOMPROBANTE AS NUMERO"
 
             cmd.CommandText = sql
+            cmd.Parameters.Clear()
+            cmd.Parameters.AddWithValue("@FECHAENTREGA", fechaEntrega)
+            cmd.Parameters.AddWithValue("@COTIZACION1", cotizacion1)
+            cmd.Parameters.AddWithValue("@COTIZACION2", cotizacion2)
+            cmd.Parameters.AddWithValue("@PLAZO", plazo)
+            cmd.Parameters.AddWithValue("@CAPITAL", capital)
+            cmd.Parameters.AddWithValue("@TOTALINTERES", totalInteres)
+            cmd.Parameters.AddWithValue("@PORINTERES", porinteres)
+            cmd.Parameters.AddWithValue("@PORCMORATORIO", porMoratorio)
+            cmd.Parameters.AddWithValue("@PORSEGURO", porSeguro)
+            cmd.Parameters.AddWithValue("@IMPORTECUOTA", importeCuota)
+            cmd.Parameters.AddWithValue("@PRIMERVENCIMIENTO", primerVencimiento)
+            cmd.Parameters.AddWithValue("@CONSTANTE", constante)
+            cmd.Parameters.AddWithValue("@GASTOSADMINISTRATIVOS", gastosAdministativos)
             dr = cmd.ExecuteReader()
             If dr.HasRows Then
                 dr.Read()
@@ -106,9 +120,11 @@ Partial Public Class PrestamoCliente
             sql = " DECLARE @CODPAGARE AS NUMERIC(25) " & _
                   " SET @CODPAGARE = (SELECT ISNULL(MAX(CODPAGARE), 0) + 1 FROM PAGARE) " & _
                   " INSERT INTO PAGARE(CODPRESTAMO, CODPAGARE, NUMPAGARE, DESPAGARE, FECHAEMISION, IMPORTE, SALDOPAGARE, CODSUCURSAL, CODUSUARIO, CODEMPRESA, FECGRA, CODMONEDA, COTIZACION1, COTIZACION2) " & _
-                  " VALUES(" & codigo & ", @CODPAGARE, '" & NroPagare & "', '" & NroPagare & "', '" & fechaEntrega & "', " & capitalPagare & ", " & capitalPagare & ", " & CodSucursal & ", " & codUsuario & ", " & codEmpresa & ", GETDATE(), " & codMoneda & ", " & cotizacion1 & ", " & cotizacion2 & " )"
+                  " VALUES(" & codigo & ", @CODPAGARE, @NROPAGARE, @NROPAGARE, @FECHAENTREGA, " & capitalPagare & ", " & capitalPagare & ", " & CodSucursal & ", " & codUsuario & ", " & codEmpresa & ", GETDATE(), " & codMoneda & ", @COTIZACION1, @COTIZACION2 )"
             cmd.CommandText = sql
+            cmd.Parameters.AddWithValue("@NROPAGARE", NroPagare)
             cmd.ExecuteNonQuery()
+            cmd.Parameters.Clear()
 
             sql = ""
             For i = 0 To Detalle.Rows.Count - 1
@@ -156,6 +172,7 @@ Partial Public Class PrestamoCliente
             MsgBox(ex.ToString)
             Insertar = 0
         Finally
+            cmd.Parameters.Clear()
             ser.Cerrar(sqlc)
         End Try
     End Function
@@ -209,6 +226,7 @@ Partial Public Class PrestamoCliente
     ByVal totalInteres As String, ByVal importeCuota As String, ByVal primerVencimiento As String, ByVal totalseguro As String, ByVal codSucursal As Long, ByVal codUsuario As Long, ByVal codEmpresa As Long) As Boolean
 
         Dim codPrestamo As Long
+        Dim cantCuotas As Integer
 
         ser.Abrir(sqlc)
         myTrans = sqlc.BeginTransaction(IsolationLevel.ReadUncommitted, "EliminarPrestamo")
@@ -245,6 +263,9 @@ Partial Public Class PrestamoCliente
                 Exit Function
             End If
 
+            cmd.CommandText = "SELECT COUNT(*) FROM PRESTAMODETALLE WHERE CODPRESTAMO = " & codigo & " AND ELIMINADO = 0"
+            cantCuotas = CInt(cmd.ExecuteScalar())
+
             sql = ""
             sql = " UPDATE PRESTAMODETALLE SET ELIMINADO = 1, FECELI = GETDATE() WHERE CODPRESTAMO = " & codigo & " " & vbCrLf
             sql = sql & "UPDATE PRESTAMOCABECERA SET ELIMINADO = 1, FECELI = GETDATE() WHERE CODPRESTAMO = " & codigo & " "
@@ -258,7 +279,7 @@ Partial Public Class PrestamoCliente
                  codEmpresa), funcion.Descripcion_Tabla("DESMONEDA", "MONEDA", "CODMONEDA", codMoneda, _
                  codEmpresa), cotizacion1, cotizacion2, fechaEntrega, "Primer Vencimiento = " + primerVencimiento, _
                 "", "Capital = " + capital + " Interes = " + totalInteres + "% Interés = " + porinteres + " Importe Cuota = " + importeCuota, _
-                    dtDetalle.Rows.Count, 0, 0, 1, codUsuario, codEmpresa, cmd)
+                    cantCuotas, 0, 0, 1, codUsuario, codEmpresa, cmd)
 
             myTrans.Commit()
             Eliminar = True
@@ -295,6 +316,7 @@ Partial Public Class PrestamoCliente
             da = New SqlDataAdapter(cmd)
             da.Fill(dtCodigo)
         Catch ex As Exception
+            MsgBox(ex.ToString)
         Finally
             ser.Cerrar(sqlc)
         End Try
@@ -382,6 +404,7 @@ Partial Public Class PrestamoCliente
             da = New SqlDataAdapter(cmd)
             da.Fill(dtDetalle)
         Catch ex As Exception
+            MsgBox(ex.ToString)
         Finally
             ser.Cerrar(sqlc)
         End Try
@@ -391,7 +414,7 @@ Partial Public Class PrestamoCliente
 
     Public Function DsRecorrerCobro(ByVal codigo As Long) As DataTable
 
-        dtDetalle.Rows.Clear()
+        Dim dtCobro As New DataTable("DETALLE")
         ser.Abrir(sqlc)
         sql = ""
         sql = " SELECT RTRIM(T.DESCOMPROBANTE) AS COMPROBANTE, I.NUMINGRESO AS INGRESO, " & vbCrLf & _
@@ -421,13 +444,14 @@ Partial Public Class PrestamoCliente
             cmd.Connection = sqlc
             cmd.CommandText = sql
             da = New SqlDataAdapter(cmd)
-            da.Fill(dtDetalle)
+            da.Fill(dtCobro)
         Catch ex As Exception
+            MsgBox(ex.ToString)
         Finally
             ser.Cerrar(sqlc)
         End Try
 
-        Return dtDetalle
+        Return dtCobro
     End Function
 
     Public Function DsRecorrerSolicitud(ByVal codigo As Long) As DataTable
@@ -450,6 +474,7 @@ Partial Public Class PrestamoCliente
             da = New SqlDataAdapter(cmd)
             da.Fill(dtSolicitud)
         Catch ex As Exception
+            MsgBox(ex.ToString)
         Finally
             ser.Cerrar(sqlc)
         End Try
@@ -472,8 +497,9 @@ Partial Public Class PrestamoCliente
                 ultimo = dr("ULTIMO")
             End While
         Catch ex As Exception
+            MsgBox(ex.ToString)
         Finally
-            dr.Close()
+            If dr IsNot Nothing Then dr.Close()
             ser.Cerrar(sqlc)
         End Try
 
@@ -592,11 +618,13 @@ Partial Public Class PrestamoCliente
         cmd.Transaction = myTrans
         Try
             sql = ""
+            cmd.Parameters.Clear()
             For i = 0 To dtDetalle.Rows.Count - 1
                 sql = sql & " UPDATE PRESTAMODETALLE " & vbCrLf & _
-                            " SET FECHAVCTO = '" & dtDetalle.Rows(i)("VENCIMIENTO") & "' " & vbCrLf & _
+                            " SET FECHAVCTO = @VENCIMIENTO" & i & " " & vbCrLf & _
                             " WHERE CODPRESTAMO = " & codigo & " " & vbCrLf & _
                             " AND NUMCUOTA = " & dtDetalle.Rows(i)("LIN") & " "
+                cmd.Parameters.AddWithValue("@VENCIMIENTO" & i, dtDetalle.Rows(i)("VENCIMIENTO"))
             Next
             cmd.CommandText = sql
             cmd.ExecuteNonQuery()
@@ -615,6 +643,7 @@ Partial Public Class PrestamoCliente
             MsgBox(ex.ToString)
             ActualizarVencimiento = False
         Finally
+            cmd.Parameters.Clear()
             ser.Cerrar(sqlc)
         End Try
 
@@ -701,6 +730,7 @@ Partial Public Class PrestamoCliente
                 ultimo = dr("ULTIMO")
             End While
         Catch ex As Exception
+            MsgBox(ex.ToString)
         Finally
             cmd.Parameters.Clear()
             dr.Close()
@@ -729,6 +759,7 @@ Partial Public Class PrestamoCliente
                 ultimo = dr("ULTIMO")
             End While
         Catch ex As Exception
+            MsgBox(ex.ToString)
         Finally
             cmd.Parameters.Clear()
             dr.Close()

@@ -40,15 +40,15 @@ Public Class Cobro
             sql = ""
             sql = " DECLARE @CODIGO AS NUMERIC(25), @CONDICION INTEGER, @NUMEROCOMPROBANTE INTEGER, @NUMORDEN INTEGER, @EXISTE NUMERIC(18) " + _
                   "SET @CODIGO = (SELECT ISNULL(MAX(CODCOBRO), 0) + 1 FROM ASOCIACIONCOBROCAB) SET  @CONDICION = 10 " + _
-                  "SET @NUMORDEN = (SELECT ISNULL(D.ULTIMO+1,1) AS ULTIMO FROM DETPC D " + _
+                  "SET @NUMORDEN = ISNULL((SELECT ISNULL(D.ULTIMO+1,1) AS ULTIMO FROM DETPC D " + _
                                      "WHERE D.CODEMPRESA = " & codEmpresa & _
                                      " AND D.CODSUCURSAL = " & CodSucursal & _
                                      " AND D.IP = @IP" & _
-                                     " AND D.CODCOMPROBANTE = " & codComprobante & ") " + _
+                                     " AND D.CODCOMPROBANTE = @CODCOMPROBANTE), 1) " + _
                   "WHILE @CONDICION = 10 " + _
                   "	BEGIN " + _
                   "		SELECT @EXISTE=ISNULL(MAX(CODCOBRO),0) FROM ASOCIACIONCOBROCAB " + _
-                  "       WHERE NUMCOMPROBANTE = @NUMORDEN AND CODCOMPROBANTE = " & codComprobante & " AND CODEMPRESA =  " & codEmpresa & _
+                  "       WHERE NUMCOMPROBANTE = @NUMORDEN AND CODCOMPROBANTE = @CODCOMPROBANTE AND CODEMPRESA =  " & codEmpresa & _
                   " 		IF @EXISTE = 0 " + _
                   "			BEGIN " + _
                   "				SET @NUMEROCOMPROBANTE = @NUMORDEN " + _
@@ -63,15 +63,15 @@ Public Class Cobro
                                                  "FECCOMPROBANTE,FECHAPROCESO, CODMONEDA, COTIZACION1, COTIZACION2, TOTALIMPORTE, " + _
                                                  "IMPORTENETO, IMPORTEBONI, CAPITAL, INTERES, DESCUENTO, MORA, " + _
                                                  "GASTOS, INTERESDEVUELTO, OBSERVACION, CODUSUARIO, CODSUCURSAL, CODEMPRESA, FECGRA, ELIMINADO) " + _
-                  "VALUES(@CODIGO, " & codComprobante & ",  " & codAsociacion & ", @NUMEROCOMPROBANTE " + _
-                    ", @FECCOMPROBANTE, @FECHAPROCESO, " & codMoneda & "," & cotizacion1 & _
-                    ", " & cotizacion2 & ", " & totalImporte & ",  " & ImporteNeto & _
-                    ", " & importeBonif & ", " & MontoCapital & ", " & MontoInteres & ",  " & descuento & _
-                    ", 0, " & gastos & ", " & interesDevuelto & _
+                  "VALUES(@CODIGO, @CODCOMPROBANTE, @CODASOCIACION, @NUMEROCOMPROBANTE " + _
+                    ", @FECCOMPROBANTE, @FECHAPROCESO, " & codMoneda & ", @COTIZACION1" & _
+                    ", @COTIZACION2, @TOTALIMPORTE, @IMPORTENETO" & _
+                    ", @IMPORTEBONI, @CAPITAL, @INTERES, @DESCUENTO" & _
+                    ", 0, @GASTOS, @INTERESDEVUELTO" & _
                     ", @OBSERVACION, " & codUsuario & ", " & CodSucursal & ", " & codEmpresa & _
                     ", GETDATE(), 0) " + _
                  vbCrLf + "UPDATE DETPC SET ULTIMO =  @NUMEROCOMPROBANTE WHERE IP = @IP AND CODEMPRESA = " & codEmpresa & _
-                          " AND CODSUCURSAL = " & CodSucursal & " AND CODCOMPROBANTE = " & codComprobante & _
+                          " AND CODSUCURSAL = " & CodSucursal & " AND CODCOMPROBANTE = @CODCOMPROBANTE" & _
                  " " + vbCrLf + "SELECT @CODIGO AS CODIGO " + vbCrLf
             If fechaProceso = "" Then
                 sql = sql & "UPDATE ASOCIACIONCOBROCAB SET FECHAPROCESO = NULL WHERE CODCOBRO = @CODIGO "
@@ -86,6 +86,18 @@ Public Class Cobro
             AgregarParametro("@FECCOMPROBANTE", fecComprobante)
             AgregarParametro("@FECHAPROCESO", fechaProceso)
             AgregarParametro("@OBSERVACION", observacion)
+            AgregarParametro("@CODCOMPROBANTE", codComprobante)
+            AgregarParametro("@CODASOCIACION", codAsociacion)
+            AgregarParametro("@COTIZACION1", cotizacion1)
+            AgregarParametro("@COTIZACION2", cotizacion2)
+            AgregarParametro("@TOTALIMPORTE", totalImporte)
+            AgregarParametro("@IMPORTENETO", ImporteNeto)
+            AgregarParametro("@IMPORTEBONI", importeBonif)
+            AgregarParametro("@CAPITAL", MontoCapital)
+            AgregarParametro("@INTERES", MontoInteres)
+            AgregarParametro("@DESCUENTO", descuento)
+            AgregarParametro("@GASTOS", gastos)
+            AgregarParametro("@INTERESDEVUELTO", interesDevuelto)
             cmd.CommandText = sql
             dr = cmd.ExecuteReader
             If dr.HasRows Then
@@ -142,7 +154,7 @@ Public Class Cobro
                       " UPDATE ASOCIACIONPRESTAMOCAB SET SALDOCAPITAL = SALDOCAPITAL - " & Amortizacion & _
                       ",  SALDOINTERES = SALDOINTERES - " & interes & _
                       ", ULTIMOPAGO = @FECCOMPROBANTE" & _
-                      ",  DESCUENTO = " & descuento & "  WHERE CODPRESTAMO = " & Detalle.Rows(i)("CODPRESTAMO") & " "
+                      ",  DESCUENTO = @DESCUENTO  WHERE CODPRESTAMO = " & Detalle.Rows(i)("CODPRESTAMO") & " "
                 cmd.CommandText = sql
                 cmd.CommandTimeout = 30000
                 cmd.ExecuteNonQuery()
@@ -188,15 +200,15 @@ Public Class Cobro
             sql = ""
             sql = " DECLARE @CODIGO AS NUMERIC(25), @CONDICION INTEGER, @NUMEROCOMPROBANTE INTEGER, @NUMORDEN INTEGER, @EXISTE NUMERIC(18) " + _
                   "SET @CODIGO = (SELECT ISNULL(MAX(CODCOBRO), 0) + 1 FROM ASOCIACIONCOBROCAB) SET  @CONDICION = 10 " + _
-                  "SET @NUMORDEN = (SELECT ISNULL(D.ULTIMO+1,1) AS ULTIMO FROM DETPC D " + _
+                  "SET @NUMORDEN = ISNULL((SELECT ISNULL(D.ULTIMO+1,1) AS ULTIMO FROM DETPC D " + _
                                      "WHERE D.CODEMPRESA = " & codEmpresa & _
                                      " AND D.CODSUCURSAL = " & CodSucursal & _
                                      " AND D.IP = @IP" & _
-                                     " AND D.CODCOMPROBANTE = " & codComprobante & ") " + _
+                                     " AND D.CODCOMPROBANTE = @CODCOMPROBANTE), 1) " + _
                   "WHILE @CONDICION = 10 " + _
                   "	BEGIN " + _
                   "		SELECT @EXISTE=ISNULL(MAX(CODCOBRO),0) FROM ASOCIACIONCOBROCAB " + _
-                  "       WHERE NUMCOMPROBANTE = @NUMORDEN AND CODCOMPROBANTE = " & codComprobante & " AND CODEMPRESA =  " & codEmpresa & _
+                  "       WHERE NUMCOMPROBANTE = @NUMORDEN AND CODCOMPROBANTE = @CODCOMPROBANTE AND CODEMPRESA =  " & codEmpresa & _
                   " 		IF @EXISTE = 0 " + _
                   "			BEGIN " + _
                   "				SET @NUMEROCOMPROBANTE = @NUMORDEN " + _
@@ -212,16 +224,16 @@ Public Class Cobro
                                                  "IMPORTENETO, IMPORTEBONI, CAPITAL, INTERES, DESCUENTO, MORA, " + _
                                                  "GASTOS, INTERESDEVUELTO, OBSERVACION, FECHAULTPLANILLA, " + _
                                                  " CODUSUARIO, CODSUCURSAL, CODEMPRESA, FECGRA, ELIMINADO) " + _
-                  "VALUES(@CODIGO, " & codComprobante & ",  " & codAsociacion & ", @NUMEROCOMPROBANTE " + _
-                    ", @FECCOMPROBANTE, @FECHAPROCESO, " & codMoneda & "," & cotizacion1 & _
-                    ", " & cotizacion2 & ", " & totalImporte & ",  " & ImporteNeto & _
-                    ", " & importeBonif & ", " & MontoCapital & ", " & MontoInteres & ",  " & descuento & _
-                    ", 0, " & gastos & ", " & interesDevuelto & _
+                  "VALUES(@CODIGO, @CODCOMPROBANTE, @CODASOCIACION, @NUMEROCOMPROBANTE " + _
+                    ", @FECCOMPROBANTE, @FECHAPROCESO, " & codMoneda & ", @COTIZACION1" & _
+                    ", @COTIZACION2, @TOTALIMPORTE, @IMPORTENETO" & _
+                    ", @IMPORTEBONI, @CAPITAL, @INTERES, @DESCUENTO" & _
+                    ", 0, @GASTOS, @INTERESDEVUELTO" & _
                     ", @OBSERVACION, @FECHAULTPLANILLA, " + _
                           " " & codUsuario & ", " & CodSucursal & ", " & codEmpresa & _
                     ", GETDATE(), 0) " + _
                  vbCrLf + "UPDATE DETPC SET ULTIMO =  @NUMEROCOMPROBANTE WHERE IP = @IP AND CODEMPRESA = " & codEmpresa & _
-                          " AND CODSUCURSAL = " & CodSucursal & " AND CODCOMPROBANTE = " & codComprobante & _
+                          " AND CODSUCURSAL = " & CodSucursal & " AND CODCOMPROBANTE = @CODCOMPROBANTE" & _
                  " " + vbCrLf + "SELECT @CODIGO AS CODIGO " + vbCrLf
             If fechaProceso = "" Then
                 sql = sql & " UPDATE ASOCIACIONCOBROCAB SET FECHAPROCESO = NULL WHERE CODCOBRO = @CODIGO "
@@ -240,6 +252,18 @@ Public Class Cobro
             AgregarParametro("@FECHAPROCESO", fechaProceso)
             AgregarParametro("@OBSERVACION", observacion)
             AgregarParametro("@FECHAULTPLANILLA", FechaUltPlanilla)
+            AgregarParametro("@CODCOMPROBANTE", codComprobante)
+            AgregarParametro("@CODASOCIACION", codAsociacion)
+            AgregarParametro("@COTIZACION1", cotizacion1)
+            AgregarParametro("@COTIZACION2", cotizacion2)
+            AgregarParametro("@TOTALIMPORTE", totalImporte)
+            AgregarParametro("@IMPORTENETO", ImporteNeto)
+            AgregarParametro("@IMPORTEBONI", importeBonif)
+            AgregarParametro("@CAPITAL", MontoCapital)
+            AgregarParametro("@INTERES", MontoInteres)
+            AgregarParametro("@DESCUENTO", descuento)
+            AgregarParametro("@GASTOS", gastos)
+            AgregarParametro("@INTERESDEVUELTO", interesDevuelto)
             cmd.CommandText = sql
             dr = cmd.ExecuteReader
             If dr.HasRows Then
@@ -296,7 +320,7 @@ Public Class Cobro
                       " UPDATE ASOCIACIONPRESTAMOCAB SET SALDOCAPITAL = SALDOCAPITAL - " & Amortizacion & _
                       ",  SALDOINTERES = SALDOINTERES - " & interes & _
                       ", ULTIMOPAGO = @FECCOMPROBANTE" & _
-                      ",  DESCUENTO = " & descuento & "  WHERE CODPRESTAMO = " & Detalle.Rows(i)("CODPRESTAMO") & " "
+                      ",  DESCUENTO = @DESCUENTO  WHERE CODPRESTAMO = " & Detalle.Rows(i)("CODPRESTAMO") & " "
                 cmd.CommandText = sql
                 cmd.CommandTimeout = 30000
                 cmd.ExecuteNonQuery()
@@ -470,7 +494,7 @@ Public Class Cobro
                                             funcion.Descripcion_Tabla("DESMONEDA", "MONEDA", "CODMONEDA", codMoneda, codEmpresa), _
                                                 cotizacion1, cotizacion2, fecComprobante, fechaProceso, "", _
                                                 "Total Gastos = " & totalImporte & " Total (Gastos + Capital) = " & ImporteNeto, Detalle.Rows.Count, _
-                                                        1, 0, 0, codUsuario, codEmpresa, cmd)
+                                                        0, 0, 1, codUsuario, codEmpresa, cmd)
             myTrans.Commit()
             Return True
         Catch ex As Exception
@@ -501,6 +525,7 @@ Public Class Cobro
             da = New SqlDataAdapter(cmd)
             da.Fill(dtCodigo)
         Catch ex As Exception
+            MsgBox(ex.ToString)
         Finally
             ser.Cerrar(sqlc)
         End Try
@@ -543,6 +568,7 @@ Public Class Cobro
             da = New SqlDataAdapter(cmd)
             da.Fill(dtDescripcion)
         Catch ex As Exception
+            MsgBox(ex.ToString)
         Finally
             ser.Cerrar(sqlc)
         End Try
@@ -573,6 +599,7 @@ Public Class Cobro
             da = New SqlDataAdapter(cmd)
             da.Fill(dtDetalle)
         Catch ex As Exception
+            MsgBox(ex.ToString)
         Finally
             ser.Cerrar(sqlc)
         End Try
@@ -688,6 +715,7 @@ Public Class Cobro
             da = New SqlDataAdapter(cmd)
             da.Fill(dtDescripcionCancel)
         Catch ex As Exception
+            MsgBox(ex.ToString)
         Finally
             ser.Cerrar(sqlc)
         End Try

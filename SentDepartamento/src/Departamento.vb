@@ -195,6 +195,7 @@ Public Class Departamento
             da = New SqlClient.SqlDataAdapter(cmd)
             da.Fill(dtDescripcion)
         Catch ex As Exception
+            Throw
         Finally
             ser.Cerrar(sqlc)
         End Try
@@ -214,6 +215,9 @@ Public Class Departamento
             da = New SqlClient.SqlDataAdapter(cmd)
             da.Fill(dtCargarPais)
         Catch ex As Exception
+            Throw
+        Finally
+            ser.Cerrar(sqlc)
         End Try
         Return dtCargarPais
     End Function
@@ -235,8 +239,9 @@ Public Class Departamento
                 ultimo = dr("ULTIMO")
             End While
         Catch ex As Exception
+            Throw
         Finally
-            dr.Close()
+            If dr IsNot Nothing Then dr.Close()
             ser.Cerrar(sqlc)
         End Try
         ' The Long is returned as text, for example "12".

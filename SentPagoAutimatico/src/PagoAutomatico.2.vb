@@ -185,7 +185,7 @@ Public Class PagoAutomatico
                                     " INSERT INTO PRESTAMOCAJAINGRESOCAB(CODINGRESO, CODCOMPROBANTE, NUMINGRESO, CODCLIENTE, CODSUCURSAL, FECHAINGRESO, " & vbCrLf & _
                                     " FECHAPROCESO, CODMONEDA, COTIZACION1, COTIZACION2, IMPORTE, VUELTOMI, " & vbCrLf & _
                                     " CODCAJERO, CODCAJA, CODUSUARIO, CODEMPRESA, FECGRA, ELIMINADO, CODASOCIACION, CODSOCIO, NROOPE) " & vbCrLf & _
-                                    " VALUES( @CODIGO, " & codcomprobante & ", @NUMEROCOMPROBANTE, @CODCLIENTE,  " & codSucursal & ", @FECHAMOVIMIENTO, @FECHAMOVIMIENTO, 1,  1, 1,  " & CStr(montoCuota0) & _
+                                    " VALUES( @CODIGO, " & codcomprobante & ", @NUMEROCOMPROBANTE, @CODCLIENTE,  " & codSucursal & ", @FECHAMOVIMIENTO, @FECHAMOVIMIENTO, 1,  1, 1,  " & montoCuota0.ToString(System.Globalization.CultureInfo.InvariantCulture) & _
                                     ", 0,  " & codCajero & ", " & codCaja & "," & codUsuario & ", " & codEmpresa & ", GETDATE(), 0,  NULL, NULL, @NROOPE) " & _
                                     " UPDATE DETPC SET ULTIMO =  @NUMEROCOMPROBANTE  WHERE IP = @IP AND CODEMPRESA = " & codEmpresa & " " & _
                                     " AND CODSUCURSAL = " & codSucursal & " AND CODCOMPROBANTE = " & codcomprobante & " " & vbCrLf & _
@@ -205,12 +205,12 @@ Public Class PagoAutomatico
                                     " TOTALEXENTA, TOTALGRAVADA, TOTALIVA, TOTALDESCUENTO, COTIZACION1, COTIZACION2, " & vbCrLf & _
                                     " MODALIDADPAGO, FECGRA, ESTADO, TIPOVENTA, DIRENVIO, CODINGRESO) " & vbCrLf & _
                                     " VALUES(@CODVENTA, 1, " & codcomprobante & ", @CODCLIENTE,  " & codSucursal & ", " & codUsuario & ", " & codEmpresa & _
-                                    ", @NUMVENTA, @FECHAPROCESO , 0,  " & montoCuota0 & ", 0 , 0 , 0, 1, 1,  0, GETDATE(), 0, 2, '', @CODIGO) " & vbCrLf & _
+                                    ", @NUMVENTA, @FECHAPROCESO , 0,  " & montoCuota0.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", 0 , 0 , 0, 1, 1,  0, GETDATE(), 0, 2, '', @CODIGO) " & vbCrLf & _
                                     " SELECT @CODIGO AS CODIGO, @CODVENTA AS CODVENTA, @NUMEROCOMPROBANTE AS NUMERO "
 
 
                         sql = sql & " INSERT INTO PRESTAMOCAJAINGFORCOB(CODINGRESO, CODDETFORCOBRO,  CODFORCOBRO, CODMONEDA, COTIZACION1, COTIZACION2, IMPORTE, FECGRA, ELIMINADO)" & _
-                                           " VALUES(@CODIGO, " & CStr(i + 1) & ", " & "1" & " ,  " & "1" & ", 1, 1, " & CStr(montoCuota0) & ", GETDATE(), 0) " & vbCrLf
+                                           " VALUES(@CODIGO, " & CStr(i + 1) & ", " & "1" & " ,  " & "1" & ", 1, 1, " & montoCuota0.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", GETDATE(), 0) " & vbCrLf
                         cmd.Parameters("@NUMVENTA").Value = numVenta
                         cmd.Parameters("@CODCLIENTE").Value = codcliente2Cuota0
                         cmd.CommandText = sql
@@ -230,7 +230,7 @@ Public Class PagoAutomatico
 
                     ' These values carry on from the client just written, so the last client's
                     ' receipt continues the numbering.
-                    If dr.HasRows Then
+                    If montoaux > 0 AndAlso dr.HasRows Then
                         dr.Read()
                         codigoingreso = dr("CODIGO")
                         codventa = dr("CODVENTA")
@@ -246,9 +246,9 @@ Public Class PagoAutomatico
             numaux = numVenta
             numaux = numaux.ToString
             numVenta = nroSucursal & ip & numaux.PadLeft(7, "0")
-            ' After the For loop, i equals Rows.Count, so this checks for at least two rows when
-            ' the member range is not a single member. For example, 3 rows leave i = 3.
-            If desdesocio <> hastasocio And i > 1 Then
+            ' After the For loop, cliente2 differs from the first row's client only when a client
+            ' change occurred, so the codes move past the receipts already written.
+            If desdesocio <> hastasocio And cliente2 <> dtDetalle.Rows(0)("CODCLIENTE").ToString() Then
                 codigoingreso = codigoingreso + 1
                 codventa = codventa + 1
                 numingreso = numingreso + 1
@@ -261,8 +261,8 @@ Public Class PagoAutomatico
                         " INSERT INTO PRESTAMOCAJAINGRESOCAB(CODINGRESO, CODCOMPROBANTE, NUMINGRESO, CODCLIENTE, CODSUCURSAL, FECHAINGRESO, " & vbCrLf & _
                         " FECHAPROCESO, CODMONEDA, COTIZACION1, COTIZACION2, IMPORTE, VUELTOMI, " & vbCrLf & _
                         " CODCAJERO, CODCAJA, CODUSUARIO, CODEMPRESA, FECGRA, ELIMINADO, CODASOCIACION, CODSOCIO, NROOPE) " & vbCrLf & _
-                        " VALUES( " & codigoingreso & ", " & codcomprobante & ", " & numingreso & ", @CODCLIENTE,  " & codSucursal & ", @FECHAMOVIMIENTO, @FECHAMOVIMIENTO, 1,  1, 1,  " & CStr(montoCuota0) & _
-                        ", 0,  1, 1, " & codUsuario & ", " & codEmpresa & ", GETDATE(), 0,  NULL, NULL, @NROOPE) " & _
+                        " VALUES( " & codigoingreso & ", " & codcomprobante & ", " & numingreso & ", @CODCLIENTE,  " & codSucursal & ", @FECHAMOVIMIENTO, @FECHAMOVIMIENTO, 1,  1, 1,  " & montoCuota0.ToString(System.Globalization.CultureInfo.InvariantCulture) & _
+                        ", 0,  " & codCajero & ", " & codCaja & ", " & codUsuario & ", " & codEmpresa & ", GETDATE(), 0,  NULL, NULL, @NROOPE) " & _
                         " /*UPDATE DETPC SET ULTIMO =  " & numingreso & _
                         "  WHERE IP = @IP AND CODEMPRESA = " & codEmpresa & _
                         "  AND CODSUCURSAL = " & codSucursal & " AND CODCOMPROBANTE = " & codcomprobante & " */"
@@ -271,11 +271,11 @@ Public Class PagoAutomatico
                                        " TOTALEXENTA, TOTALGRAVADA, TOTALIVA, TOTALDESCUENTO, COTIZACION1, COTIZACION2, " & vbCrLf & _
                                        " MODALIDADPAGO, FECGRA, ESTADO, TIPOVENTA, DIRENVIO, CODINGRESO) " & vbCrLf & _
                                        " VALUES(" & codventa & ", 1, " & codcomprobante & ", @CODCLIENTE,  " & codSucursal & ", " & codUsuario & ", " & codEmpresa & ", @NUMVENTA, @FECHAPROCESO, 0,  " & _
-                                       CStr(montoCuota0) & ", 0 , 0 , 0, 1, 1,  0, GETDATE(), 0, 2, '',  " & codigoingreso & ") " & vbCrLf
+                                       montoCuota0.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", 0 , 0 , 0, 1, 1,  0, GETDATE(), 0, 2, '',  " & codigoingreso & ") " & vbCrLf
             ' CODDETFORCOBRO here is i + 1, which after the loop is Rows.Count + 1. With 3 rows it
             ' is 4.
             sql = sql & " INSERT INTO PRESTAMOCAJAINGFORCOB(CODINGRESO, CODDETFORCOBRO,  CODFORCOBRO, CODMONEDA, COTIZACION1, COTIZACION2, IMPORTE, FECGRA, ELIMINADO)" & _
-                       " VALUES(" & codigoingreso & ", " & CStr(i + 1) & ", " & "1" & " ,  " & "1" & " , 1, 1, " & CStr(montoCuota0) & ", GETDATE(), 0) " & vbCrLf
+                       " VALUES(" & codigoingreso & ", " & CStr(i + 1) & ", " & "1" & " ,  " & "1" & " , 1, 1, " & montoCuota0.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", GETDATE(), 0) " & vbCrLf
             cmd.Parameters("@NUMVENTA").Value = numVenta
             cmd.Parameters("@CODCLIENTE").Value = codcliente2Cuota0
             cmd.CommandText = sql
@@ -372,11 +372,11 @@ Public Class PagoAutomatico
                     ' parameters on cmd, which that batch needs.
                     If funcion.Validar_Tabla("CODCONCEPTO", "PRESTAMOCAJACONCEPTO", "CODCONCEPTO", Val(dtDetalle.Rows(ii)("CONCEPTO")), codEmpresa) = 4 Then
                         cuota2 = dtDetalle.Rows(ii)("NROCUOTA")
-                        CobroOrdenDeCompra(codcliente, monto, nrooperacion, cuota2)
+                        CobroOrdenDeCompra(codcliente, Decimal.Parse(monto, System.Globalization.CultureInfo.InvariantCulture), nrooperacion, cuota2)
                     End If
                     If funcion.Validar_Tabla("CODCONCEPTO", "PRESTAMOCAJACONCEPTO", "CODCONCEPTO", Val(dtDetalle.Rows(ii)("CONCEPTO")), codEmpresa) = 7 Then
                         numero2 = dtDetalle.Rows(ii)("NUMEROEVENTO")
-                        CobroEventoSocial(codcliente, codevento, monto, numero2)
+                        CobroEventoSocial(codcliente, codevento, Decimal.Parse(monto, System.Globalization.CultureInfo.InvariantCulture), numero2)
                     End If
 
 

@@ -167,9 +167,9 @@ Public Class PagoAutomatico
 
                 codClienteFila = dtDetalle.Rows(i).Item("CODCLIENTE")
                 nroordenaux = dtDetalle.Rows(i).Item("NROORDEN")
-                codEvento = dtDetalle.Rows(i).Item("CODEVENTO")
+                codEvento = dtDetalle.Rows(i).Item("CODEVENTO").ToString
                 ' A missing event code becomes 0, so the SEGEVE column always receives a number.
-                If codEvento Is Nothing Then
+                If codEvento Is Nothing OrElse codEvento.Trim = "" Then
                     codEvento = 0
                 End If
                 codEvento = LiteralNumerico(codEvento)
@@ -194,7 +194,7 @@ Public Class PagoAutomatico
                 importeTexto = dtDetalle.Rows(i).Item("IMPORTE")
                 nroordenaux = dtDetalle.Rows(i).Item("NROORDEN")
                 seguroAux = dtDetalle.Rows(i).Item("SEGURO")
-                codEvCo = dtDetalle.Rows(i).Item("CODEVENTO")
+                codEvCo = dtDetalle.Rows(i).Item("CODEVENTO").ToString
                 codAsociac = dtDetalle.Rows(i).Item("APELLIDO_Y_NOMBRE")
 
                 ' EVALUAMOS SI ES UN MISMO CLIENTE...
@@ -224,6 +224,8 @@ Public Class PagoAutomatico
                         auxserie = numVenta
                         auxserie = auxserie.ToString()
                         numVenta = nroSucursal & ip & auxserie.PadLeft(7, "0"c)
+                    Else
+                        auxserie = numVenta.Substring(numVenta.Length - 7)
                     End If
 
                     If numRecibo.Length <> 13 Then
@@ -231,6 +233,8 @@ Public Class PagoAutomatico
                         auxserieRecibo = numRecibo
                         auxserieRecibo = auxserieRecibo.ToString()
                         numRecibo = nroSucursal & ip & auxserieRecibo.PadLeft(7, "0"c)
+                    Else
+                        auxserieRecibo = numRecibo.Substring(numRecibo.Length - 7)
                     End If
 
                     codClienteAux = dtDetalle.Rows(i).Item("CODCLIENTE")
@@ -282,7 +286,7 @@ Public Class PagoAutomatico
                                     " FECHAPROCESO, CODMONEDA, COTIZACION1, COTIZACION2, IMPORTE, VUELTOMI, " & vbCrLf &
                                     " CODCAJERO, CODCAJA, CODUSUARIO, CODEMPRESA, FECGRA, ELIMINADO, CODASOCIACION, CODSOCIO, NROOPE) " & vbCrLf &
                                     " VALUES( @CODIGO, " & 6 & ", @NUMEROCOMPROBANTE, " & codCliente & ",  " & codSucursal &
-                                    ", '" & fechamovimiento & "', '" & fechamovimiento & "', 1,  1, 1,  " & TOTALLISTA2 &
+                                    ", '" & fechamovimiento & "', '" & fechamovimiento & "', 1,  1, 1,  " & TOTALLISTA2.ToString(CultureInfo.InvariantCulture) &
                                     ", 0,  " & codCajero & ", " & codCaja & "," & codUsuario & ", " & codEmpresa &
                                     ", GETDATE(), 0,  NULL, NULL, @NROOPE)  UPDATE DETPC SET ULTIMO =  @NUMEROCOMPROBANTE  WHERE IP = '" & ip &
                                     "' AND CODEMPRESA = " & codEmpresa &
@@ -304,7 +308,7 @@ Public Class PagoAutomatico
                                         vbCrLf & " TOTALEXENTA, TOTALGRAVADA, TOTALIVA, TOTALDESCUENTO, COTIZACION1, COTIZACION2, " &
                                         vbCrLf & " MODALIDADPAGO, FECGRA, ESTADO, TIPOVENTA, DIRENVIO, CODINGRESO) " &
                                         vbCrLf & " VALUES(@CODVENTA, 1, " & 6 & ", " & codCliente & ",  " & codSucursal & ", " & codUsuario & ", " & codEmpresa & ", '" & numVenta & "', '" & fechaproceso &
-                                        "' , 0,  " & TOTALLISTA2 & ", 0 , 0 , 0, 1, 1,  0, GETDATE(), 0, 2, '', @CODIGO) " &
+                                        "' , 0,  " & TOTALLISTA2.ToString(CultureInfo.InvariantCulture) & ", 0 , 0 , 0, 1, 1,  0, GETDATE(), 0, 2, '', @CODIGO) " &
                                         vbCrLf & " SELECT @CODIGO AS CODIGO, @CODVENTA AS CODVENTA, @NUMEROCOMPROBANTE AS NUMERO "
 
                             ' CODDETFORCOBRO takes i + 1, where i is the index of the row of the
@@ -314,7 +318,7 @@ Public Class PagoAutomatico
                                               " CODFORCOBRO, CODMONEDA, COTIZACION1, COTIZACION2, IMPORTE, " &
                                               "FECGRA, ELIMINADO) " &
                                               "VALUES(@CODIGO, " & i + 1 & ", " &
-                                              "1 ,  1, 1, 1, " & TOTALLISTA2 & ", " &
+                                              "1 ,  1, 1, 1, " & TOTALLISTA2.ToString(CultureInfo.InvariantCulture) & ", " &
                                               "GETDATE(), 0) " &
                                               vbCrLf
 
@@ -354,6 +358,9 @@ Public Class PagoAutomatico
                                 observacion = dtRow("OBSERVACION").ToString.Replace("'", "''")
                                 detalleAux2 = dtRow("DESCRIPCION").ToString.Replace("'", "''")
                                 nroordenaux = LiteralNumerico(dtRow("NROORDEN"))
+                                ' SEGEVE takes the row's own CODEVENTO, as in the other receipt.
+                                seguroAux = If(IsDBNull(dtRow("CODEVENTO")) OrElse dtRow("CODEVENTO").ToString.Trim = "", "0", dtRow("CODEVENTO").ToString)
+                                seguroAux = LiteralNumerico(seguroAux)
 
                                 ' T-SQL rejects declaring the same variable twice in one batch.
                                 ' Each row's PAGOASO key therefore gets its own variable,
@@ -368,7 +375,7 @@ Public Class PagoAutomatico
                                                   " CODEMPRESA, FECGRA, VUELTOMI, COTIZACION1, COTIZACION2, CUOTA, NUMEVENTO, CODPROVEEDOR, LINEA) " & vbCrLf &
                                                   " VALUES(@CODIGOASOFACT" & conceptoo & ", " & 6 & ", " & insercciones & ", '" & fechamovimiento & "',  6, '" & detalleAux2 &
                                                   "',  " & codCliente & ", " & nroordenaux & ",  '" & observacion & "', " & importe2 & ",  " &
-                                                  codEvento & ", 0, 0, " & codUsuario & ", " & codEmpresa & ", GETDATE(), 0,  1, 1, " &
+                                                  seguroAux & ", 0, 0, " & codUsuario & ", " & codEmpresa & ", GETDATE(), 0,  1, 1, " &
                                                   "0, 0, NULL,  " &
                                                   "(SELECT ISNULL(MAX(LINEA), 0) + 1 FROM PAGOASO WHERE CODCLIENTE = " & codCliente & "))" &
                                                   vbCrLf
@@ -456,13 +463,13 @@ Public Class PagoAutomatico
                                       " FECHAPROCESO, CODMONEDA, COTIZACION1, COTIZACION2, IMPORTE, VUELTOMI, " & vbCrLf &
                                       " CODCAJERO, CODCAJA, CODUSUARIO, CODEMPRESA, FECGRA, ELIMINADO, CODASOCIACION, CODSOCIO, NROOPE,SERIECOMPROBANTE) " & vbCrLf &
                                       " VALUES( @CODIGO, " & 1 & ", @NUMEROCOMPROBANTE, " & codCliente & ",  " & codSucursal &
-                                      ", '" & fechamovimiento & "', '" & fechamovimiento & "', 1,  1, 1,  " & importeCobra &
+                                      ", '" & fechamovimiento & "', '" & fechamovimiento & "', 1,  1, 1,  " & importeCobra.ToString(CultureInfo.InvariantCulture) &
                                       ", 0,  " & codCajero & ", " & codCaja & "," & codUsuario & ", " & codEmpresa &
                                       ", GETDATE(), 0,  NULL, NULL, @NROOPE, " & configcomprobante &
                                       ")  UPDATE DETPC SET ULTIMO =  @NUMEROCOMPROBANTE  WHERE IP = '" & ip &
                                       "' AND CODEMPRESA = " & codEmpresa &
                                       "  AND CODSUCURSAL = " & codSucursal &
-                                      " AND CODCOMPROBANTE = " & 1 & " " & vbCrLf &
+                                      " AND CODCOMPROBANTE = " & 1 & " AND SERIECOMPROBANTE = " & configcomprobante & " " & vbCrLf &
                                       " /*SELECT @CODIGO AS CODIGO, @NUMEROCOMPROBANTE AS NUMERO*/"
 
 
@@ -480,7 +487,7 @@ Public Class PagoAutomatico
                                                   vbCrLf & " TOTALEXENTA, TOTALGRAVADA, TOTALIVA, TOTALDESCUENTO, COTIZACION1, COTIZACION2, " &
                                                   vbCrLf & " MODALIDADPAGO, FECGRA, ESTADO, TIPOVENTA, DIRENVIO, CODINGRESO, SERIECOMPROBANTE) " &
                                                   vbCrLf & " VALUES(@CODVENTA, 1, " & 1 & ", " & codCliente & ",  " & codSucursal & ", " & codUsuario & ", " & codEmpresa & ", '" & numRecibo & "', '" & fechaproceso &
-                                                  "' , 0,  " & importeCobra & ", 0 , 0 , 0, 1, 1,  0, GETDATE(), 0, 2, '', @CODIGO, " & configcomprobante & ") " &
+                                                  "' , 0,  " & importeCobra.ToString(CultureInfo.InvariantCulture) & ", 0 , 0 , 0, 1, 1,  0, GETDATE(), 0, 2, '', @CODIGO, " & configcomprobante & ") " &
                                                   vbCrLf & " SELECT @CODIGO AS CODIGO, @CODVENTA AS CODVENTA, @NUMEROCOMPROBANTE AS NUMERO "
 
 
@@ -488,7 +495,7 @@ Public Class PagoAutomatico
                                                   " CODFORCOBRO, CODMONEDA, COTIZACION1, COTIZACION2, IMPORTE, " &
                                                   "FECGRA, ELIMINADO) " &
                                                   "VALUES(@CODIGO, " & i + 1 & ", " &
-                                                  "1 ,  1, 1, 1, " & importeCobra & ", " &
+                                                  "1 ,  1, 1, 1, " & importeCobra.ToString(CultureInfo.InvariantCulture) & ", " &
                                                   "GETDATE(), 0) " &
                                                   vbCrLf
 
@@ -525,6 +532,14 @@ Public Class PagoAutomatico
                                 cuotaFila = 0
                                 eventoFila = 0
                                 codCoCo = LiteralNumerico(dtRow("NROORDEN"))
+                                seguroAux = "0"
+                                If Not (IsDBNull(dtRow("CODEVENTO"))) Then
+                                    seguroAux = dtRow("CODEVENTO").ToString
+                                    If seguroAux.Trim = "" Then
+                                        seguroAux = "0"
+                                    End If
+                                End If
+                                seguroAux = LiteralNumerico(seguroAux)
 
                                 ' Only concept 4 carries provider, instalment and event number,
                                 ' and concept 7 only an event number. Other concepts write 0 for
@@ -549,7 +564,7 @@ Public Class PagoAutomatico
                                                    " VALUES(@CODIGOASO" & conceptoo & ", " & 1 & ", " & nrointAux & ", " &
                                                    "'" & fechamovimiento & "',  " & conceptoFila & ", '" & detalleAux2 &
                                                    "',  " & codCliente & ", " & codCoCo & ",  '" & observacion & "', " & importe2 & ",  " &
-                                                   codEvento & ", 0, 0, " & codUsuario & ", " & codEmpresa & ", GETDATE(), 0,  1, 1, " &
+                                                   seguroAux & ", 0, 0, " & codUsuario & ", " & codEmpresa & ", GETDATE(), 0,  1, 1, " &
                                                    cuotaFila & ", " & eventoFila & ", " & codAsociac &
                                                    ",  (SELECT ISNULL(MAX(LINEA), 0) + 1 FROM PAGOASO WHERE CODCLIENTE = " & codCliente & "))" &
                                                    vbCrLf
@@ -570,7 +585,7 @@ Public Class PagoAutomatico
                                     ' before cmd.CommandText = sql. If it moves earlier, the reset
                                     ' wipes the updates. If it moves later, they are left in sql
                                     ' and never run with this batch.
-                                    CobroOrdenDeCompra(codCliente, importe2, codCoCo, cuotaFila)
+                                    CobroOrdenDeCompra(codCliente, Decimal.Parse(importe2, CultureInfo.InvariantCulture), codCoCo, cuotaFila)
                                     sql = sql & "/*********** INSERTAMOS EN LA TABLA PRESTAMOVENTASDETALLE ORDEN DE COMPRA ***********/ " &
                                             vbCrLf & " INSERT INTO PRESTAMOVENTASDETALLE(CODCONCEPTO, CODVENTA, CANTIDADVENTA, PRECIOVENTABRUTO, " &
                                                 vbCrLf & " PRECIOVENTANETO, IVA, [DESC], PORCENCOMI, LINEA, OBSERVACION, LINEA2) " &
@@ -605,7 +620,7 @@ Public Class PagoAutomatico
                                     ' Like the purchase order call, this appends its
                                     ' EVENTOSOCIALCOBRO updates to the sql batch being built here,
                                     ' so it has to run before cmd.CommandText = sql.
-                                    CobroEventoSocial(codCliente, codEvento, importe2, eventoFila)
+                                    CobroEventoSocial(codCliente, seguroAux, Decimal.Parse(importe2, CultureInfo.InvariantCulture), eventoFila)
                                     sql = sql & "/*********** INSERTAMOS EN LA TABLA PRESTAMOVENTASDETALLE EVENTO SOCIAL ***********/ " &
                                             vbCrLf & " INSERT INTO PRESTAMOVENTASDETALLE(CODCONCEPTO, CODVENTA, CANTIDADVENTA, PRECIOVENTABRUTO, " &
                                                 vbCrLf & " PRECIOVENTANETO, IVA, [DESC], PORCENCOMI, LINEA, OBSERVACION, LINEA2) " &
@@ -720,14 +735,14 @@ Public Class PagoAutomatico
                      " FECHAPROCESO, CODMONEDA, COTIZACION1, COTIZACION2, IMPORTE, VUELTOMI, " & vbCrLf &
                      " CODCAJERO, CODCAJA, CODUSUARIO, CODEMPRESA, FECGRA, ELIMINADO, CODASOCIACION, CODSOCIO, NROOPE) " & vbCrLf &
                      " VALUES(@CODIGO, 6, @NUMEROCOMPROBANTE, " & codCliente & ", " & codSucursal & ", '" & fechamovimiento & "', " &
-                     "'" & fechamovimiento & "', 1,  1, 1, " & TOTALLISTA2 & ", 0, " & codCajero & ", " & codCaja & ", " & codUsuario & ", " & codEmpresa & ", GETDATE(), 0, NULL, NULL, @NROOPE) " & vbCrLf &
+                     "'" & fechamovimiento & "', 1,  1, 1, " & TOTALLISTA2.ToString(CultureInfo.InvariantCulture) & ", 0, " & codCajero & ", " & codCaja & ", " & codUsuario & ", " & codEmpresa & ", GETDATE(), 0, NULL, NULL, @NROOPE) " & vbCrLf &
                      " INSERT INTO PRESTAMOVENTAS(CODVENTA, CODMONEDA, CODCOMPROBANTE, CODCLIENTE, " & vbCrLf & " CODSUCURSAL, CODUSUARIO, CODEMPRESA, NUMVENTA, FECHAVENTA, PORCENTAJEDESCUENTO, " & vbCrLf &
                      " TOTALEXENTA, TOTALGRAVADA, TOTALIVA, TOTALDESCUENTO, COTIZACION1, COTIZACION2, " & vbCrLf &
                        " MODALIDADPAGO, FECGRA, ESTADO, TIPOVENTA, DIRENVIO, CODINGRESO) " & vbCrLf &
                      " VALUES(@CODVENTA, 1, 6, " & codCliente & ", " & codSucursal & ", " & codUsuario & ", " &
-                     codEmpresa & ", '" & numVenta & "', '" & fechaproceso & "', 0, " & TOTALLISTA2 & ", 0, 0, 0, 1, 1, 0, GETDATE(), 0, 2, '', @CODIGO) " & vbCrLf &
+                     codEmpresa & ", '" & numVenta & "', '" & fechaproceso & "', 0, " & TOTALLISTA2.ToString(CultureInfo.InvariantCulture) & ", 0, 0, 0, 1, 1, 0, GETDATE(), 0, 2, '', @CODIGO) " & vbCrLf &
                      " INSERT INTO PRESTAMOCAJAINGFORCOB(CODINGRESO, CODDETFORCOBRO, CODFORCOBRO, CODMONEDA, COTIZACION1, COTIZACION2, IMPORTE, FECGRA, ELIMINADO) " & vbCrLf &
-                     " VALUES(@CODIGO, 1, 1, 1, 1, 1, " & TOTALLISTA2 & ", GETDATE(), 0) " & vbCrLf &
+                     " VALUES(@CODIGO, 1, 1, 1, 1, 1, " & TOTALLISTA2.ToString(CultureInfo.InvariantCulture) & ", GETDATE(), 0) " & vbCrLf &
                      " UPDATE DETPC SET ULTIMO = @NUMEROCOMPROBANTE " & vbCrLf &
                      " WHERE IP = '" & ip & "' AND CODEMPRESA = " & codEmpresa &
                      " AND CODSUCURSAL = " & codSucursal & " AND CODCOMPROBANTE = 6 " & vbCrLf &
@@ -836,17 +851,18 @@ Public Class PagoAutomatico
                                     " FECHAPROCESO, CODMONEDA, COTIZACION1, COTIZACION2, IMPORTE, VUELTOMI, " & vbCrLf &
                                     " CODCAJERO, CODCAJA, CODUSUARIO, CODEMPRESA, FECGRA, ELIMINADO, CODASOCIACION, CODSOCIO, NROOPE, SERIECOMPROBANTE) " & vbCrLf &
                                     " VALUES(@CODIGO, 1, @NUMEROCOMPROBANTE, " & codCliente & ", " & codSucursal & ", '" & fechamovimiento & "', " &
-                                    "'" & fechamovimiento & "', 1,  1, 1, " & importeCobra & ", 0, " & codCajero & ", " & codCaja & ", " & codUsuario & ", " & codEmpresa & ", GETDATE(), 0, NULL, NULL, @NROOPE, " & configcomprobante & ") " & vbCrLf &
+                                    "'" & fechamovimiento & "', 1,  1, 1, " & importeCobra.ToString(CultureInfo.InvariantCulture) & ", 0, " & codCajero & ", " & codCaja & ", " & codUsuario & ", " & codEmpresa & ", GETDATE(), 0, NULL, NULL, @NROOPE, " & configcomprobante & ") " & vbCrLf &
                                     " INSERT INTO PRESTAMOVENTAS(CODVENTA, CODMONEDA, CODCOMPROBANTE, CODCLIENTE, " & vbCrLf & " CODSUCURSAL, CODUSUARIO, CODEMPRESA, NUMVENTA, FECHAVENTA, PORCENTAJEDESCUENTO, " & vbCrLf &
                                     " TOTALEXENTA, TOTALGRAVADA, TOTALIVA, TOTALDESCUENTO, COTIZACION1, COTIZACION2, " & vbCrLf &
                                       " MODALIDADPAGO, FECGRA, ESTADO, TIPOVENTA, DIRENVIO, CODINGRESO, SERIECOMPROBANTE) " & vbCrLf &
                                     " VALUES(@CODVENTA, 1, 1, " & codCliente & ", " & codSucursal & ", " & codUsuario & ", " &
-                                    codEmpresa & ", '" & numRecibo & "', '" & fechaproceso & "', 0, " & importeCobra & ", 0, 0, 0, 1, 1, 0, GETDATE(), 0, 2, '', @CODIGO, " & configcomprobante & ") " & vbCrLf &
+                                    codEmpresa & ", '" & numRecibo & "', '" & fechaproceso & "', 0, " & importeCobra.ToString(CultureInfo.InvariantCulture) & ", 0, 0, 0, 1, 1, 0, GETDATE(), 0, 2, '', @CODIGO, " & configcomprobante & ") " & vbCrLf &
                                     " INSERT INTO PRESTAMOCAJAINGFORCOB(CODINGRESO, CODDETFORCOBRO, CODFORCOBRO, CODMONEDA, COTIZACION1, COTIZACION2, IMPORTE, FECGRA, ELIMINADO) " & vbCrLf &
-                                    " VALUES(@CODIGO, 1, 1, 1, 1, 1, " & importeCobra & ", GETDATE(), 0) " & vbCrLf &
+                                    " VALUES(@CODIGO, 1, 1, 1, 1, 1, " & importeCobra.ToString(CultureInfo.InvariantCulture) & ", GETDATE(), 0) " & vbCrLf &
                                     " UPDATE DETPC SET ULTIMO = @NUMEROCOMPROBANTE " & vbCrLf &
                                     " WHERE IP = '" & ip & "' AND CODEMPRESA = " & codEmpresa &
-                                    " AND CODSUCURSAL = " & codSucursal & " AND CODCOMPROBANTE = 1 " & vbCrLf &
+                                    " AND CODSUCURSAL = " & codSucursal & " AND CODCOMPROBANTE = 1 " &
+                                    " AND SERIECOMPROBANTE = " & configcomprobante & " " & vbCrLf &
                                     " SELECT @CODIGO AS CODIGO, @CODVENTA AS CODVENTA, @NUMEROCOMPROBANTE AS NUMERO "
 
                 cmd.CommandText = sql
@@ -863,8 +879,8 @@ Public Class PagoAutomatico
                 sql = ""
 
                 conceptoo = 1
-                ' Same rows and tables as the in-loop receipt. SEGEVE here comes from each row's
-                ' own CODEVENTO instead of the row that ended the loop.
+                ' Same rows and tables as the in-loop receipt. SEGEVE comes from each row's own
+                ' CODEVENTO, as in the loop.
                 For Each dtRow In dtDetalle.Select("CODCLIENTE = " & codCliente & " AND CONCEPTO <> 6")
 
                     conceptoFila = dtRow("CONCEPTO")
@@ -926,7 +942,7 @@ Public Class PagoAutomatico
                     If conceptoFila = 4 Then
                         ' Same rule as in the loop: the balance updates land in sql, so this call
                         ' must come before the batch is handed to cmd.
-                        CobroOrdenDeCompra(codCliente, importe2, codCoCo, cuotaFila)
+                        CobroOrdenDeCompra(codCliente, Decimal.Parse(importe2, CultureInfo.InvariantCulture), codCoCo, cuotaFila)
                         sql = sql & "/*********** INSERTAMOS EN LA TABLA PRESTAMOVENTASDETALLE ORDEN DE COMPRA ***********/ " &
                                      vbCrLf & " INSERT INTO PRESTAMOVENTASDETALLE(CODCONCEPTO, CODVENTA, CANTIDADVENTA, PRECIOVENTABRUTO, " &
                                          vbCrLf & " PRECIOVENTANETO, IVA, [DESC], PORCENCOMI, LINEA, OBSERVACION, LINEA2) " &
@@ -958,7 +974,7 @@ Public Class PagoAutomatico
                         ' The event balance updates are appended to sql, so this call must come
                         ' before cmd.CommandText = sql. Here the event code is the row's own
                         ' CODEVENTO, read into seguroAux above.
-                        CobroEventoSocial(codCliente, seguroAux, importe2, eventoFila)
+                        CobroEventoSocial(codCliente, seguroAux, Decimal.Parse(importe2, CultureInfo.InvariantCulture), eventoFila)
                         sql = sql & "/*********** INSERTAMOS EN LA TABLA PRESTAMOVENTASDETALLE EVENTO SOCIAL ***********/ " &
                                       vbCrLf & " INSERT INTO PRESTAMOVENTASDETALLE(CODCONCEPTO, CODVENTA, CANTIDADVENTA, PRECIOVENTABRUTO, " &
                                           vbCrLf & " PRECIOVENTANETO, IVA, [DESC], PORCENCOMI, LINEA, OBSERVACION, LINEA2) " &

@@ -89,7 +89,7 @@ Public Class CajaIngresoASO
  SET @CODIGO = (SELECT ISNULL(MAX(CODINGRESO), 0) + 1 FROM PRESTAMOCAJAINGRESOCAB) 
  SET @NROOPE = (SELECT ISNULL(MAX(NROOPE), 0) + 1 FROM PRESTAMOCAJAINGRESOCAB) 
  SET @CONDICION = 10 
- SET @NUMORDEN = " & numero & " 
+ SET @NUMORDEN = @NUMERO 
  WHILE @CONDICION = 10 
 	BEGIN 
 		SELECT @EXISTE=ISNULL(MAX(CODINGRESO),0) FROM PRESTAMOCAJAINGRESOCAB 
@@ -110,8 +110,8 @@ Public Class CajaIngresoASO
  FECHAPROCESO, CODMONEDA, COTIZACION1, COTIZACION2, IMPORTE, VUELTOMI, 
  CODCAJERO, CODCAJA, CODUSUARIO, CODEMPRESA, FECGRA, ELIMINADO, CODASOCIACION, CODSOCIO, NROOPE,SERIE) 
  VALUES(@CODIGO, " & codComprobante & ", @NUMEROCOMPROBANTE, " & codCliente & ", 
- " & codSucursal & ", '" & fechaMovimiento & "', '" & fechaproceso & "', " & codmoneda & ", 
- " & cotizacion1 & ", " & cotizacion2 & ", " & importe & ", " & vuelto & ", 
+ " & codSucursal & ", @FECHAMOVIMIENTO, @FECHAPROCESO, " & codmoneda & ", 
+ " & cotizacion1 & ", " & cotizacion2 & ", @IMPORTE, @VUELTO, 
  " & codCajero & ", " & codCaja & ", " & codUsuario & ", " & codEmpresa & ", GETDATE(), 0, 
  " & codAsociacion & ", " & codSocio & ", " & NROORDEN & ", @SERIE) 
  UPDATE DETPC SET ULTIMO =  @NUMEROCOMPROBANTE 
@@ -122,6 +122,11 @@ Public Class CajaIngresoASO
             cmd.Parameters.Clear()
             cmd.Parameters.AddWithValue("@SERIE", If(serieRecibo, ""))
             cmd.Parameters.AddWithValue("@IP", If(ip, ""))
+            cmd.Parameters.AddWithValue("@NUMERO", If(numero, ""))
+            cmd.Parameters.AddWithValue("@FECHAMOVIMIENTO", If(fechaMovimiento, ""))
+            cmd.Parameters.AddWithValue("@FECHAPROCESO", If(fechaproceso, ""))
+            cmd.Parameters.AddWithValue("@IMPORTE", If(importe, ""))
+            cmd.Parameters.AddWithValue("@VUELTO", If(vuelto, ""))
             dr = cmd.ExecuteReader()
             If dr.HasRows = True Then
                 dr.Read()
@@ -201,7 +206,7 @@ Public Class CajaIngresoASO
  @OBSERVACION" & i & ", " & importe & " , 
  " & CODEVENTO & ", 0, 0, " & codUsuario & ", " & codEmpresa & ", GETDATE(), " & vuelto & ", 
  " & cotizacion1 & ", " & cotizacion2 & ", " & NROCUOTA & "," & NUMEVENTO & ", " & codProveedorDet & ", 
- (SELECT ISNULL(MAX(LINEA), 0) + 1 + " & g & " FROM PAGOASO WHERE CODPAGOASO = " & codIngreso & "), " & HASTANROCUOTA & ")
+ (SELECT ISNULL(MAX(LINEA), 0) + 1 FROM PAGOASO WHERE CODPAGOASO = @CODIGO), " & HASTANROCUOTA & ")
 "
                 g += 1
 
@@ -228,7 +233,7 @@ Public Class CajaIngresoASO
  PRECIOVENTANETO, IVA, [DESC], PORCENCOMI, LINEA, OBSERVACION, LINEA2) 
  VALUES(" & conceptoOrdenCompra & ", @CODVENTA, 1, " & importe & ", 
  " & importe & ", 0 , 0, 0, (SELECT ISNULL(MAX(LINEA), 0) + 1 FROM PRESTAMOVENTASDETALLE WHERE CODVENTA = @CODVENTA), 
- 'O.C.  Desde Cuota " & NROCUOTA & " Hasta Cuota " & HASTANROCUOTA & "/" & CUOTATOTAL & " " & NROORDEN & " " & DESPROVEEDOR & "', (SELECT ISNULL(MAX(LINEA), 0) + 1 FROM PRESTAMOVENTASDETALLE WHERE CODVENTA = @CODVENTA)) 
+ 'O.C.  Desde Cuota " & NROCUOTA & " Hasta Cuota " & HASTANROCUOTA & "/" & CUOTATOTAL & " " & NROORDEN & " " & If(DESPROVEEDOR, "").Replace("'", "''") & "', (SELECT ISNULL(MAX(LINEA), 0) + 1 FROM PRESTAMOVENTASDETALLE WHERE CODVENTA = @CODVENTA)) 
 "
                     For alumnos = NROCUOTA To HASTANROCUOTA
                         If Not NROCUOTA = HASTANROCUOTA Then
@@ -276,7 +281,7 @@ Public Class CajaIngresoASO
  INSERT INTO PRESTAMOVENTASDETALLE(CODCONCEPTO, CODVENTA, CANTIDADVENTA, PRECIOVENTABRUTO, 
  PRECIOVENTANETO, IVA, [DESC], PORCENCOMI, LINEA, OBSERVACION, LINEA2) 
  VALUES(" & conceptoEventoSocial & ", @CODVENTA, 1, " & importe & ", 
- " & importe & ", 0 , 0, 0, (SELECT ISNULL(MAX(LINEA), 0) + 1 + " & lineaEvento & " FROM PRESTAMOVENTASDETALLE WHERE CODVENTA = @CODVENTA), '" & Now.Year & DESEVENTO & "', (SELECT ISNULL(MAX(LINEA), 0) + 1 FROM PRESTAMOVENTASDETALLE WHERE CODVENTA = @CODVENTA)) 
+ " & importe & ", 0 , 0, 0, (SELECT ISNULL(MAX(LINEA), 0) + 1 + " & lineaEvento & " FROM PRESTAMOVENTASDETALLE WHERE CODVENTA = @CODVENTA), '" & Now.Year & If(DESEVENTO, "").Replace("'", "''") & "', (SELECT ISNULL(MAX(LINEA), 0) + 1 FROM PRESTAMOVENTASDETALLE WHERE CODVENTA = @CODVENTA)) 
 "
                     lineaEvento += 1
                 End If
@@ -437,7 +442,7 @@ Public Class CajaIngresoASO
         Try
             Dim NOMPROVEE As String = funcion.ExecuteScalar("SELECT (RTRIM(APELLIDO) + ' ' + RTRIM(NOMBRE)) FROM PRESTAMOCLIENTE WHERE CODCLIENTE = " & codCliente & "")
             sql = ""
-            sql = " DELETE PAGOASO WHERE CODCLIENTE = " & codCliente & " AND  NUMCOMPROBANTE = " & numIngreso & " 
+            sql = " DELETE PAGOASO WHERE CODCLIENTE = " & codCliente & " AND  NUMCOMPROBANTE = " & numIngreso & " AND CODCOMPROBANTE = " & codComprobante & " AND CODEMPRESA = " & codEmpresa & " 
  /*DELETE PRESTAMOCAJAINGRESODET WHERE CODINGRESO = " & codIngreso & " */ 
  DELETE PRESTAMOCAJAINGRESODET WHERE CODINGRESO IN (SELECT CODINGRESO 
                                                     FROM PRESTAMOCAJAINGRESOCAB 
@@ -461,9 +466,19 @@ Public Class CajaIngresoASO
                 sql = ""
                 If dtDetalle.Rows(i).Item("CODCONCEPTO") = 4 Then
                     sql = " update ORDENUTILIZADADET set SALDOCUOTA = IMPORTECUOTA, FECHAPAGO = NULL where CODCLIENTE = " & codCliente &
-                    "  AND NROORDEN = " & NROORDEN & " /*and CAST(FECHAPAGO AS DATE) = '" & fechaIngreso & "'*/ AND CUOTA = " & CUOTA &
+                    "  AND NROORDEN = " & NROORDEN & " /*and CAST(FECHAPAGO AS DATE) = '" & fechaIngreso & "'*/ AND CUOTA BETWEEN " & CUOTA & " AND " & Math.Max(CUOTA, HASTANROCUOTA) &
                     " DELETE ORDENUTILIZADAPAGO WHERE CODCOMPROBANTE = " & codComprobante & " AND CODCLIENTE = " & codCliente &
-                    "  AND NROORDEN = " & NROORDEN & " AND CUOTA = " & CUOTA & " "
+                    "  AND NROORDEN = " & NROORDEN & " AND CUOTA BETWEEN " & CUOTA & " AND " & Math.Max(CUOTA, HASTANROCUOTA) & " "
+                End If
+
+                If dtDetalle.Rows(i).Item("CODCONCEPTO") = 6 Then
+                    sql = " UPDATE PRESTAMOCLIENTE SET TOTALCUOTASOCIAL = TOTALCUOTASOCIAL - " & Convert.ToDecimal(dtDetalle.Rows(i).Item("IMPORTE")).ToString(System.Globalization.CultureInfo.InvariantCulture) & " WHERE CODCLIENTE = " & codCliente & " "
+                End If
+
+                If dtDetalle.Rows(i).Item("CODCONCEPTO") = 7 Then
+                    Dim importeEvento As String = Convert.ToDecimal(dtDetalle.Rows(i).Item("IMPORTE")).ToString(System.Globalization.CultureInfo.InvariantCulture)
+                    sql = " UPDATE EVENTOSOCIALCOBRO SET SALDO = CASE WHEN SALDO + " & importeEvento & " > IMPORTE THEN IMPORTE ELSE SALDO + " & importeEvento & " END" &
+                    " WHERE CODEVENTO = " & CODEVENTO & " AND CODCLIENTE = " & codCliente & " AND NUMERO = " & NUMEROEVENTO & " "
                 End If
 
                 If sql <> "" Then
@@ -793,7 +808,7 @@ Public Class CajaIngresoASO
             Loop
         Catch ex As Exception
         Finally
-            dr.Close()
+            If dr IsNot Nothing Then dr.Close()
             cmd.Parameters.Clear()
             ser.Cerrar(sqlc)
         End Try
@@ -819,8 +834,9 @@ Public Class CajaIngresoASO
                 Return False
             End If
         Catch ex As Exception
+            MsgBox(ex.ToString)
         Finally
-            dr.Close()
+            If dr IsNot Nothing Then dr.Close()
             cmd.Parameters.Clear()
             ser.Cerrar(sqlc)
         End Try
@@ -982,6 +998,7 @@ Public Class CajaIngresoASO
             da = New SqlClient.SqlDataAdapter(cmd)
             da.Fill(dtCobro_EventoSoc)
         Catch ex As Exception
+            Throw
         Finally
         End Try
         Return dtCobro_EventoSoc
@@ -1002,6 +1019,7 @@ Public Class CajaIngresoASO
             da = New SqlClient.SqlDataAdapter(cmd)
             da.Fill(dtCobro_OrdenCom)
         Catch ex As Exception
+            Throw
         Finally
         End Try
         Return dtCobro_OrdenCom

@@ -79,6 +79,7 @@ Public Class CajaIngresoASO
         Dim importeFactura As Decimal = 0
         Dim importeConceptoEvento, importeConceptoOrdenCompra, importeConceptoCuotaSocial, importeConceptoSeguro As String
         Dim importeRecibo As Decimal = 0
+        Dim importeTotal As String = importe
 
         If codCliente = 0 Then
             codCliente = "NULL"
@@ -141,9 +142,9 @@ Public Class CajaIngresoASO
                 NROORDEN = dtDetalle.Rows(0)("NROORDEN")
             End If
 
-            Dim SALDOCUOTA As String = funcion.ExecuteScalar("SELECT DESSEGURO FROM SEGURO WHERE CODSEGURO = " & CODSEGURO & "")
-            Dim DESEVENTO As String = funcion.ExecuteScalar("SELECT DESEVENTO FROM EVENTOSOCIAL WHERE CODEVENTO = " & CODEVENTO & " ")
-            Dim CANTCUOTAS As String = funcion.ExecuteScalar("SELECT ISNULL(CANTCUOTA, 0) FROM ORDENUTILIZADA WHERE NROORDEN = " & NROORDEN & "")
+            Dim SALDOCUOTA As String = funcion.ExecuteScalar("SELECT DESSEGURO FROM SEGURO WHERE CODSEGURO = '" & Literal(CODSEGURO) & "'")
+            Dim DESEVENTO As String = funcion.ExecuteScalar("SELECT DESEVENTO FROM EVENTOSOCIAL WHERE CODEVENTO = '" & Literal(CODEVENTO) & "' ")
+            Dim CANTCUOTAS As String = funcion.ExecuteScalar("SELECT ISNULL(CANTCUOTA, 0) FROM ORDENUTILIZADA WHERE NROORDEN = " & If(NROORDEN = "NULL", NROORDEN, "'" & Literal(NROORDEN) & "'") & "")
             Dim NOMBRECLIENTE As String = funcion.ExecuteScalar("SELECT (RTRIM(APELLIDO) + ' ' + RTRIM(NOMBRE)) FROM PRESTAMOCLIENTE WHERE CODCLIENTE = " & codCliente & "")
 
             If dFaCompleto Then
@@ -516,7 +517,7 @@ Public Class CajaIngresoASO
                 Me.InsertarFormaCobroSeparada(codIngresoRecibo, importeRecibo, dtFormaCobro, dtCheque, codCliente, fechaMovimiento, codEstadoCheque, codUsuario, codEmpresa, CmD)
             End If
 
-            auditoria.InsertarMovimiento("Ingresos", funcion.Descripcion_Tabla("DESSUCURSAL", "SUCURSAL", "CODSUCURSAL", codSucursal, codEmpresa), funcion.Descripcion_Tabla("DESCOMPROBANTE", "TIPOCOMPROBANTE", "CODCOMPROBANTE", codComprobante, codEmpresa), numero & " Cliente = " & NOMBRECLIENTE, funcion.Descripcion_Tabla("DESMONEDA", "MONEDA", "CODMONEDA", codmoneda, codEmpresa), cotizacion1, cotizacion2, fechaMovimiento, "", "", "Importe = " & importe & " Vuelto = " & vuelto, "", 1, 0, 0, codUsuario, codEmpresa, CmD)
+            auditoria.InsertarMovimiento("Ingresos", funcion.Descripcion_Tabla("DESSUCURSAL", "SUCURSAL", "CODSUCURSAL", codSucursal, codEmpresa), funcion.Descripcion_Tabla("DESCOMPROBANTE", "TIPOCOMPROBANTE", "CODCOMPROBANTE", codComprobante, codEmpresa), numero & " Cliente = " & NOMBRECLIENTE, funcion.Descripcion_Tabla("DESMONEDA", "MONEDA", "CODMONEDA", codmoneda, codEmpresa), cotizacion1, cotizacion2, fechaMovimiento, "", "", "Importe = " & importeTotal & " Vuelto = " & vuelto, "", 1, 0, 0, codUsuario, codEmpresa, CmD)
 
             myTrans.Commit()
             Insertar = True
@@ -729,7 +730,7 @@ Public Class CajaIngresoASO
             sql = ""
 
             sql = "" & _
-            " DELETE PAGOASO WHERE CODCLIENTE = " & codCliente & " AND  NUMCOMPROBANTE = @NUMINGRESO " + vbCrLf + _
+            " DELETE PAGOASO WHERE CODCLIENTE = " & codCliente & " AND CODCOMPROBANTE = " & codComprobante & " AND  NUMCOMPROBANTE = @NUMINGRESO " + vbCrLf + _
             " /*DELETE PRESTAMOCAJAINGRESODET WHERE CODINGRESO = " & codIngreso & " */ " + vbCrLf + _
             " DELETE PRESTAMOCAJAINGRESODET WHERE CODINGRESO IN (SELECT CODINGRESO " + vbCrLf + _
             "                                                    FROM PRESTAMOCAJAINGRESOCAB " + vbCrLf + _
@@ -760,9 +761,9 @@ Public Class CajaIngresoASO
                     sql = sql & " update ORDENUTILIZADADET " & _
                             "set SALDOCUOTA = IMPORTECUOTA, FECHAPAGO = NULL " & _
                             "where CODCLIENTE = " & codCliente & "  AND NROORDEN = @NROORDEN" & _
-                            " /*and CAST(FECHAPAGO AS DATE) = @FECHAINGRESO*/ AND CUOTA = " & CUOTA & _
+                            " /*and CAST(FECHAPAGO AS DATE) = @FECHAINGRESO*/ AND CUOTA BETWEEN " & CUOTA & " AND " & Math.Max(CUOTA, HASTANROCUOTA) & _
                             " DELETE ORDENUTILIZADAPAGO WHERE CODCOMPROBANTE = " & codComprobante & " AND CODCLIENTE = " & codCliente & _
-                            "  AND NROORDEN = @NROORDEN AND CUOTA = " & CUOTA & " "
+                            "  AND NROORDEN = @NROORDEN AND CUOTA BETWEEN " & CUOTA & " AND " & Math.Max(CUOTA, HASTANROCUOTA) & " "
 
                 End If
 
@@ -1074,7 +1075,7 @@ Public Class CajaIngresoASO
             da = New SqlDataAdapter(CmD)
             da.Fill(dtProponePrestamo)
         Catch ex As Exception
-
+            MsgBox(ex.ToString)
         Finally
             ser.Cerrar(sqlc)
         End Try
@@ -1100,7 +1101,7 @@ Public Class CajaIngresoASO
         Catch ex As Exception
 
         Finally
-            dr.Close()
+            If dr IsNot Nothing Then dr.Close()
             ser.Cerrar(sqlc)
         End Try
     End Function

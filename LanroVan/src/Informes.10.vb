@@ -52,7 +52,8 @@ Partial Public Class Informes
         " INNER JOIN PRESTAMOCAJAINGRESODET IND ON I.CODINGRESO = IND.CODINGRESO " & vbCrLf & _
         " INNER JOIN PRESTAMOCAJACONCEPTO PCO ON IND.CODCONCEPTO = PCO.CODCONCEPTO " & vbCrLf & _
         " INNER JOIN PRESTAMOCABECERA PCA ON IND.CODPRESTAMO = PCA.CODPRESTAMO " & vbCrLf & _
-        " INNER JOIN PRESTAMOCOBRO PCOB ON I.CODINGRESO = PCOB.CODINGRESO " & vbCrLf & _
+        " INNER JOIN PRESTAMOCOBRO PCOB ON I.CODINGRESO = PCOB.CODINGRESO AND IND.CODPRESTAMO = PCOB.CODPRESTAMO " & vbCrLf & _
+        " AND IND.CODINGRESODET = (SELECT MIN(D.CODINGRESODET) FROM PRESTAMOCAJAINGRESODET D WHERE D.CODINGRESO = IND.CODINGRESO AND D.CODPRESTAMO = IND.CODPRESTAMO) " & vbCrLf & _
         " LEFT OUTER JOIN PRESTAMOVENTAS PV ON I.CODINGRESO = PV.CODINGRESO " & vbCrLf & _
         " LEFT OUTER JOIN PRESTAMOVENTASDETALLE PVD ON PV.CODVENTA = PVD.CODVENTA AND PVD.CODCONCEPTO = 160 " & vbCrLf & _
         " WHERE I.ELIMINADO = 0 AND I.CODEMPRESA = " & empCodigo & " " & condiciones & " "
@@ -109,11 +110,17 @@ Partial Public Class Informes
                     row("Numero1") = Math.Round(dr("AMORTIZACIONINFORME") / cotizacion, canDecimales)
                     row("Numero2") = Math.Round(dr("INTERESINFORME") / cotizacion, canDecimales)
                     row("Numero3") = Math.Round(dr("MORAINFORME") / cotizacion, canDecimales)
-                    row("Numero4") = Math.Round(dr("PUNITORIO") / cotizacion, canDecimales)
+                    row("Numero4") = Math.Round(dr("PUNITORIO") * dr("COTIZACION1") / cotizacion, canDecimales)
+                    If dr("REDONDEO") > 0 Then
+                        row("Numero6") = Math.Round(total * dr("COTIZACION1") / cotizacion, canDecimales)
+                    Else
+                        row("Numero6") = Math.Round(dr("REDONDEO") * dr("COTIZACION1") / cotizacion, canDecimales)
+                    End If
                     row("Numero5") = Math.Round(dr("AMORTIZACIONINFORME") / cotizacion, canDecimales) _
                                     + Math.Round(dr("INTERESINFORME") / cotizacion, canDecimales) _
                                     + Math.Round(dr("MORAINFORME") / cotizacion, canDecimales) _
-                                    + Math.Round(dr("PUNITORIO") / cotizacion, canDecimales)
+                                    + Math.Round(dr("PUNITORIO") * dr("COTIZACION1") / cotizacion, canDecimales) _
+                                    + CDec(row("Numero6"))
                 End If
                 ds.Tables("Detalle").Rows.Add(row)
             End While

@@ -181,7 +181,7 @@ Partial Public Class Informes
                         row.Item("Numero6") = totalEg
 
                     Catch ex As Exception
-
+                        Throw
                     Finally
                         dr1.Close()
                     End Try

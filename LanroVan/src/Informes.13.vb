@@ -14,7 +14,7 @@ Partial Public Class Informes
         Dim fec As String
         ds.Clear()
         sql = ""
-        sql = " /*INGRESOS*/ " & _
+        sql = " SELECT * FROM ( /*INGRESOS*/ " & _
                 " SELECT 1 AS MOVIMIENTO, 'Ingresos del día en ' + MAX(RTRIM(LOWER(M.DESMONEDA))) AS TITULO, " & _
                 " CONVERT(VARCHAR, MAX(PCIC.FECHAINGRESO), 103) AS FECHA, " & _
                 " MAX(PC.CODCAJA) AS CODCAJA, MAX(RTRIM(PC.NUMCAJA) + ' - ' + RTRIM(PC.DESCAJA)) AS CAJA, " & _
@@ -73,7 +73,7 @@ Partial Public Class Informes
                 " LEFT OUTER JOIN PRESTAMOCAJAINGCHEQUE CH ON IFC.CODDETFORCOBRO = CH.CODDETFORCOB AND IFC.CODINGRESO = CH.CODINGRESO " & _
                 " LEFT OUTER JOIN BANCO B ON CH.CODBANCO = B.CODBANCO " & _
                 " WHERE PCIC.ELIMINADO = 0 AND PCIC.CODEMPRESA =  " & empCodigo & " " & condicionesIngreso & _
-                " GROUP BY  IFC.CODMONEDA, FC.NUMFORCOBRO, CH.NUMCHEQUE " & _
+                " GROUP BY  PCIC.FECHAINGRESO, PCIC.CODCAJA, IFC.CODMONEDA, FC.NUMFORCOBRO, CH.NUMCHEQUE " & _
                 " /* EGRESOS POR FORMA DE COBRO */ " & _
                 " UNION ALL " & _
                 " SELECT  4 AS MOVIMIENTO, 'Resumen de Egresos en ' + MAX(RTRIM(LOWER(M.DESMONEDA))) AS TITULO, " & _
@@ -101,7 +101,7 @@ Partial Public Class Informes
                 " LEFT OUTER JOIN PRESTAMOCAJAINGCHEQUE CH ON PCEC.CODCHEQUE = CH.CODCHEQUE " & _
                 " LEFT OUTER JOIN BANCO B ON CH.CODBANCO = B.CODBANCO " & _
                 " WHERE PCE.ELIMINADO = 0 AND PCE.CODEMPRESA =  " & empCodigo & " " & condicionesEgreso & _
-                " GROUP BY  PCE.CODMONEDA, FC.NUMFORCOBRO, CH.NUMCHEQUE " & _
+                " GROUP BY  PCE.FECHAEGRESO, PCE.CODCAJA, PCE.CODMONEDA, FC.NUMFORCOBRO, CH.NUMCHEQUE " & _
                 " /* EGRESOS POR FORMA DE COBRO */ " & _
                 " UNION ALL " & _
                 " /* SALDO FORMA DE COBRO */ " & _
@@ -150,7 +150,7 @@ Partial Public Class Informes
                 " INNER JOIN MONEDA M ON IFC.CODMONEDA = M.CODMONEDA " & _
                 " WHERE PCIC.ELIMINADO = 0 AND PCIC.CODEMPRESA =   " & empCodigo & " " & condicionesIngreso & _
                 " AND FC.NUMFORCOBRO <> 'CHE' " & _
-                " GROUP BY  IFC.CODMONEDA, FC.NUMFORCOBRO " & _
+                " GROUP BY  PCIC.FECHAINGRESO, PCIC.CODCAJA, IFC.CODMONEDA, FC.NUMFORCOBRO " & _
                 " UNION ALL"
 
         sql = sql & " /* SALDO DE CHEQUE */" & _
@@ -175,12 +175,12 @@ Partial Public Class Informes
                " WHERE PCIC.ELIMINADO = 0 AND PCIC.CODEMPRESA =  " & empCodigo & " " & condicionesIngreso & _
                " AND (SELECT COUNT(ECH.CODCHEQUE) FROM PRESTAMOCAJAEGRESOCHEQUE ECH INNER JOIN PRESTAMOCAJAEGRESO E ON ECH.CODEGRESO = E.CODEGRESO " & _
                " WHERE ECH.CODCHEQUE = CH.CODCHEQUE AND E.ELIMINADO = 0 AND E.CODCONCEPTO IS NOT NULL) = 0 " & _
-               " GROUP BY IFC.CODMONEDA, FC.NUMFORCOBRO, CH.NUMCHEQUE " & _
+               " GROUP BY PCIC.FECHAINGRESO, PCIC.CODCAJA, IFC.CODMONEDA, FC.NUMFORCOBRO, CH.NUMCHEQUE " & _
                " /* SALDO FORMA DE COBRO */ " & _
                " UNION ALL"
 
         sql = sql & " /*SALDO ANTERIOR DE CHEQUE */" & _
-                  " SELECT CASE WHEN  SUM(CS.SALDOCIERRE) > 0 THEN " & _
+                  " SELECT CASE WHEN  MAX(CS.SALDOCIERRE) > 0 THEN " & _
                   " 5 ELSE 6 END AS MOVIMIENTO, 'Saldo en ' + MAX(RTRIM(LOWER(M.DESMONEDA))) AS TITULO, " & _
                    " CONVERT(VARCHAR, MAX(PCIC.FECHAINGRESO), 103) AS FECHA, " & _
                    " MAX(PC.CODCAJA) AS CODCAJA, MAX(RTRIM(PC.NUMCAJA) + ' - ' + RTRIM(PC.DESCAJA)) AS CAJA, " & _
@@ -191,23 +191,24 @@ Partial Public Class Informes
                 "MAX(RTRIM(FC.DESFORCOBRO)) AS DESFORCOBRO, " & _
                   " '' DESBANCO, " & _
                  " ''  AS NUMCHEQUE, " & _
-                  " SUM(CS.SALDOCIERRE) AS IMPORTE, 0 AS IMPORTEINFORME " & _
+                  " MAX(CS.SALDOCIERRE) AS IMPORTE, 0 AS IMPORTEINFORME " & _
                   " FROM  PRESTAMOCAJAINGFORCOB IFC  " & _
                   "INNER JOIN PRESTAMOCAJAINGRESOCAB PCIC ON IFC.CODINGRESO = PCIC.CODINGRESO  " & _
                   "INNER JOIN TIPOFORMACOBRO FC ON IFC.CODFORCOBRO = FC.CODFORCOBRO " & _
                   " INNER JOIN PRESTAMOCAJA PC ON PCIC.CODCAJA = PC.CODCAJA " & _
                   " INNER JOIN MONEDA M ON IFC.CODMONEDA = M.CODMONEDA " & _
-                  " INNER JOIN PRESTAMOCAJASALDO CS ON FC.CODFORCOBRO = CS.CODFORCOBRO " & _
+                  " INNER JOIN PRESTAMOCAJASALDO CS ON FC.CODFORCOBRO = CS.CODFORCOBRO AND CS.CODMONEDA = IFC.CODMONEDA " & _
+                  " AND CS.NUMCIERRE = (SELECT MAX(CCI.NUMCIERRE) FROM PRESTAMOCAJACIERRE CCI WHERE CCI.CODCAJA = PCIC.CODCAJA AND CCI.CODEMPRESA = " & empCodigo & " AND CCI.FECCIERRE < PCIC.FECHAINGRESO) " & _
                 " WHERE PCIC.ELIMINADO = 0 AND PCIC.CODEMPRESA =  " & empCodigo & " " & condicionesIngreso & _
                   " AND FC.NUMFORCOBRO = 'CHE' "
 
 
-        sql = sql & " GROUP BY  IFC.CODMONEDA, FC.NUMFORCOBRO " & _
+        sql = sql & " GROUP BY  PCIC.FECHAINGRESO, PCIC.CODCAJA, IFC.CODMONEDA, FC.NUMFORCOBRO " & _
                    " HAVING MAX(CS.NUMCIERRE) = (SELECT MAX(CCI.NUMCIERRE) " & _
                    " FROM PRESTAMOCAJACIERRE CCI " & _
                    " INNER JOIN PRESTAMOCAJA PCC ON PCC.CODCAJA = CCI.CODCAJA " & _
                    " WHERE  CCI.CODEMPRESA =  " & empCodigo & " AND PCC.CODCAJA = MAX(PC.CODCAJA)  AND CCI.FECCIERRE < MAX(PCIC.FECHAINGRESO)) " & _
-                   " ORDER BY FECHA, CAJA, NUMMONEDA, MOVIMIENTO, CONCEPTO "
+                   " ) X ORDER BY CONVERT(DATETIME, FECHA, 103), CAJA, NUMMONEDA, MOVIMIENTO, CONCEPTO "
         Try
             ds.ReadXml(direccion)
             ser.Abrir(sqlc)
@@ -217,8 +218,8 @@ Partial Public Class Informes
 
             While dr.Read
 
-                If fec <> dr!FECHA Then
-                    fec = dr!FECHA
+                If fec <> CStr(dr!FECHA) & "|" & CStr(dr!CODCAJA) Then
+                    fec = CStr(dr!FECHA) & "|" & CStr(dr!CODCAJA)
                     sql = ""
                     sql = "SELECT RTRIM(FC.DESFORCOBRO) AS DESFORCOBRO, CS.SALDOINICIAL AS IMPORTE, " & _
                               "(CS.SALDOINICIAL * CS.COTIZACION1) AS IMPORTEINFORME, " & _

@@ -56,7 +56,7 @@ Partial Public Class Informes
                 row.Item("Campo3") = dr("DESCAJERO")
                 row.Item("Campo4") = dr("DESUSUARIO")
                 row.Item("Campo7") = dr("NUMCAJA")
-                row.Item("Campo8") = dr("DESCAJERO")
+                row.Item("Campo8") = dr("DESCAJA")
                 ds.Tables("Detalle").Rows.Add(row)
             Loop
             row = ds.Tables("Cabecera").NewRow
@@ -107,6 +107,7 @@ Partial Public Class Informes
             row.Item("Campo1") = empDescripcion
             ds.Tables("Cabecera").Rows.Add(row)
         Catch ex As Exception
+            MsgBox(ex.ToString)
         Finally
             ser.Cerrar(sqlc)
         End Try

@@ -175,7 +175,7 @@ Partial Public Class Informes
          " UNION ALL" & _
          " /*SALDO ANTERIOR DE CHEQUE */" & _
          " SELECT CASE WHEN " & _
-         " SUM(CS.SALDOCIERRE) > 0 THEN  5 ELSE 6 END AS MOVIMIENTO, 'Saldo en ' + MAX(RTRIM(LOWER(M.DESMONEDA))) AS TITULO," & _
+         " MAX(CS.SALDOCIERRE) > 0 THEN  5 ELSE 6 END AS MOVIMIENTO, 'Saldo en ' + MAX(RTRIM(LOWER(M.DESMONEDA))) AS TITULO," & _
          " CONVERT(VARCHAR, MAX(PCIC.FECHAINGRESO), 103) AS FECHA, " & _
          " MAX(PC.CODCAJA) AS CODCAJA, MAX(RTRIM(PC.NUMCAJA) + ' - ' + RTRIM(PC.DESCAJA)) AS CAJA, " & _
          " MAX(M.CODMONEDA) AS CODMONEDA, MAX(RTRIM(M.NUMMONEDA)) AS NUMMONEDA, MAX(RTRIM(M.DESMONEDA)) AS DESMONEDA, " & _
@@ -184,14 +184,16 @@ Partial Public Class Informes
          " MAX(RTRIM(FC.NUMFORCOBRO)) AS NUMFORCOBRO, MAX(RTRIM(FC.DESFORCOBRO)) AS DESFORCOBRO, " & _
          " '' DESBANCO, " & _
          " ''  AS NUMCHEQUE, " & _
-         " SUM(CS.SALDOCIERRE) AS IMPORTE, 0 AS IMPORTEINFORME " & _
+         " MAX(CS.SALDOCIERRE) AS IMPORTE, 0 AS IMPORTEINFORME " & _
          " FROM " & _
          " PRESTAMOCAJAINGFORCOB IFC " & _
          " INNER JOIN PRESTAMOCAJAINGRESOCAB PCIC ON IFC.CODINGRESO = PCIC.CODINGRESO " & _
          " INNER JOIN TIPOFORMACOBRO FC ON IFC.CODFORCOBRO = FC.CODFORCOBRO " & _
          " INNER JOIN PRESTAMOCAJA PC ON PCIC.CODCAJA = PC.CODCAJA " & _
          " INNER JOIN MONEDA M ON IFC.CODMONEDA = M.CODMONEDA " & _
-         " INNER JOIN PRESTAMOCAJASALDO CS ON FC.CODFORCOBRO = CS.CODFORCOBRO " & _
+         " INNER JOIN PRESTAMOCAJASALDO CS ON FC.CODFORCOBRO = CS.CODFORCOBRO AND CS.CODMONEDA = IFC.CODMONEDA " & _
+         " AND CS.NUMCIERRE = (SELECT MAX(CCS.NUMCIERRE) FROM PRESTAMOCAJACIERRE CCS " & _
+         " WHERE CCS.CODCAJA = PCIC.CODCAJA AND CCS.CODEMPRESA = " & empCodigo & " AND CCS.FECCIERRE < PCIC.FECHAINGRESO) " & _
          " WHERE PCIC.ELIMINADO = 0 AND PCIC.CODEMPRESA =  " & empCodigo & " " & condicionesIngreso & " AND FC.NUMFORCOBRO = 'CHE' " & _
          " GROUP BY PCIC.FECHAINGRESO, PCIC.CODCAJA, IFC.CODMONEDA, FC.NUMFORCOBRO " & _
          " HAVING MAX(CS.NUMCIERRE) = (SELECT MAX(CCI.NUMCIERRE) " & _
@@ -208,8 +210,8 @@ Partial Public Class Informes
             cmd.CommandText = sql
             dr = cmd.ExecuteReader
             While dr.Read
-                If fecha <> dr.Item("FECHA") Then
-                    fecha = dr.Item("FECHA")
+                If fecha <> (dr.Item("FECHA") & "|" & dr.Item("CODCAJA")) Then
+                    fecha = dr.Item("FECHA") & "|" & dr.Item("CODCAJA")
                     sql = ""
                     sql = "SELECT RTRIM(FC.DESFORCOBRO) AS DESFORCOBRO, CS.SALDOINICIAL AS IMPORTE, (CS.SALDOINICIAL * CS.COTIZACION1) AS IMPORTEINFORME, CS.CODMONEDA AS CODMONEDA, RTRIM(M.NUMMONEDA) AS NUMMONEDA, " & _
                     " RTRIM(M.DESMONEDA) AS DESMONEDA, CS.COTIZACION1 AS COTIZACION " & _
@@ -264,7 +266,7 @@ Partial Public Class Informes
                     Catch ex As Exception
                         MsgBox(ex.ToString)
                     Finally
-                        dr1.Close()
+                        If dr1 IsNot Nothing Then dr1.Close()
                     End Try
                     If tipo = 1 Then
                         sql = ""
@@ -300,7 +302,7 @@ Partial Public Class Informes
                         Catch ex As Exception
                             MsgBox(ex.ToString)
                         Finally
-                            dr1.Close()
+                            If dr1 IsNot Nothing Then dr1.Close()
                         End Try
                     End If
                 End If
@@ -358,7 +360,7 @@ Partial Public Class Informes
         Catch ex As Exception
             MsgBox(ex.ToString)
         Finally
-            dr.Close()
+            If dr IsNot Nothing Then dr.Close()
             ser.Cerrar(sqlc)
             ser.Cerrar(sqlc1)
         End Try

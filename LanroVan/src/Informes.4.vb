@@ -75,8 +75,8 @@ Partial Public Class Informes
             cmd.CommandText = sql
             dr = cmd.ExecuteReader
             While dr.Read
-                If d <> dr("FECHA") Then
-                    d = dr("FECHA")
+                If d <> CStr(dr("FECHA")) & "|" & CStr(dr("CODCAJA")) Then
+                    d = CStr(dr("FECHA")) & "|" & CStr(dr("CODCAJA"))
                     sql = ""
                     sql = "SELECT CS.SALDOINICIAL AS IMPORTE, (CS.SALDOINICIAL * CS.COTIZACION1) AS IMPORTEINFORME, CS.CODFORCOBRO AS CODFORCOBRO, RTRIM(TF.NUMFORCOBRO) AS NUMFORCOBRO, " + _
                     "RTRIM(TF.DESFORCOBRO) AS DESFORCOBRO, CS.CODMONEDA AS CODMONEDA, RTRIM(M.NUMMONEDA) AS NUMMONEDA, RTRIM(M.DESMONEDA) AS DESMONEDA, " + _
@@ -86,7 +86,7 @@ Partial Public Class Informes
                     "INNER JOIN TIPOFORMACOBRO TF ON CS.CODFORCOBRO = TF.CODFORCOBRO " + _
                     "WHERE CCI.CODCAJA = " & dr("CODCAJA") & _
                     " AND CCI.CODEMPRESA = " & empCodigo & _
-                    " AND CCI.FECCIERRE = CAST('" & dr("FECHA") & "' AS DATETIME) " + _
+                    " AND CCI.FECCIERRE = CONVERT(DATETIME, '" & dr("FECHA") & "', 103) " + _
                     "ORDER BY NUMMONEDA, NUMFORCOBRO"
                     Try
                         ser.Abrir(sqlc1)
@@ -103,7 +103,7 @@ Partial Public Class Informes
                             "INNER JOIN TIPOFORMACOBRO TF ON CS.CODFORCOBRO = TF.CODFORCOBRO WHERE CS.NUMCIERRE = " + _
                             "(SELECT MAX(CCI.NUMCIERRE) FROM PRESTAMOCAJACIERRE CCI WHERE CCI.CODCAJA = " & dr("CODCAJA") & _
                             " AND CCI.CODEMPRESA = " & empCodigo & _
-                            " AND CCI.FECCIERRE < CAST('" & dr("FECHA") & "' AS DATETIME)) ORDER BY NUMMONEDA, NUMFORCOBRO"
+                            " AND CCI.FECCIERRE < CONVERT(DATETIME, '" & dr("FECHA") & "', 103)) ORDER BY NUMMONEDA, NUMFORCOBRO"
                             cmd1.CommandText = sql
                             dr1 = cmd1.ExecuteReader
                         End If
@@ -128,7 +128,7 @@ Partial Public Class Informes
                             ds.Tables("Detalle").Rows.Add(row)
                         End While
                     Catch ex As Exception
-                        MsgBox(ex.ToString)
+                        Throw
                     Finally
                         dr1.Close()
                     End Try
@@ -142,7 +142,7 @@ Partial Public Class Informes
                         "INNER JOIN TIPOFORMACOBRO TF ON CS.CODFORCOBRO = TF.CODFORCOBRO " + _
                         "WHERE CCI.CODCAJA = " & dr("CODCAJA") & _
                         " AND CCI.CODEMPRESA = " & empCodigo & _
-                        " AND CCI.FECCIERRE = CAST('" & dr("FECHA") & "' AS DATETIME) " + _
+                        " AND CCI.FECCIERRE = CONVERT(DATETIME, '" & dr("FECHA") & "', 103) " + _
                         "ORDER BY NUMMONEDA, NUMFORCOBRO"
                         Try
                             cmd1.CommandText = sql

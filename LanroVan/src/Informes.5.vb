@@ -1,4 +1,5 @@
 Imports System.Data.SqlClient
+Imports System.Globalization
 Imports Funcion
 Imports BD
 
@@ -109,7 +110,7 @@ Partial Public Class Informes
         dr = cmd.ExecuteReader
         Do While dr.Read
 
-          numMoneda = funcion.Descripcion_Tabla("NUMMONEDA", "MONEDA", "CODMONEDA", CStr(codMoneda), empCodigo)
+          If numMoneda Is Nothing Then numMoneda = funcion.Descripcion_Tabla("NUMMONEDA", "MONEDA", "CODMONEDA", CStr(codMoneda), empCodigo)
           codMoneda = funcion.Descripcion_Tabla("CODMONEDA", "MONEDA", "NUMMONEDA", numMoneda, CLng(dr("CODEMPRESA")))
 
           If newFecha <> dr("FECHA") Or codCaja <> dr("CODCAJA") Then
@@ -135,7 +136,7 @@ Partial Public Class Informes
               cmd1.Parameters.Clear()
               cmd1.Parameters.AddWithValue("@CODCAJA", dr("CODCAJA"))
               cmd1.Parameters.AddWithValue("@CODEMPRESA", dr("CODEMPRESA"))
-              cmd1.Parameters.AddWithValue("@FECHA", dr("FECHA"))
+              cmd1.Parameters.Add("@FECHA", SqlDbType.DateTime).Value = DateTime.ParseExact(CStr(dr("FECHA")), "dd/MM/yyyy", CultureInfo.InvariantCulture)
               dr1 = cmd1.ExecuteReader
 
               If Not dr1.HasRows Then
@@ -186,7 +187,7 @@ Partial Public Class Informes
               Loop
 
             Catch ex As Exception
-              MsgBox(ex.ToString)
+              Throw
             Finally
               dr1.Close()
             End Try
@@ -207,7 +208,7 @@ Partial Public Class Informes
                 cmd1.Parameters.Clear()
                 cmd1.Parameters.AddWithValue("@CODCAJA", dr("CODCAJA"))
                 cmd1.Parameters.AddWithValue("@CODEMPRESA", dr("CODEMPRESA"))
-                cmd1.Parameters.AddWithValue("@FECHA", dr("FECHA"))
+                cmd1.Parameters.Add("@FECHA", SqlDbType.DateTime).Value = DateTime.ParseExact(CStr(dr("FECHA")), "dd/MM/yyyy", CultureInfo.InvariantCulture)
                 dr1 = cmd1.ExecuteReader
 
                 Do While dr1.Read
@@ -299,6 +300,7 @@ Partial Public Class Informes
         row("Numero2") = cotizacion
         ds.Tables("Cabecera").Rows.Add(row)
       Catch ex As Exception
+        ds.Clear()
         MsgBox(ex.ToString)
       Finally
         dr.Close()

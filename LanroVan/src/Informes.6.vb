@@ -99,6 +99,7 @@ Partial Public Class Informes
             ds.Tables("Cabecera").Rows.Add(row)
 
         Catch ex As Exception
+            ds.Clear()
             MsgBox(ex.ToString)
         Finally
             ser.Cerrar(sqlc)
@@ -172,6 +173,7 @@ Partial Public Class Informes
             ds.Tables("Cabecera").Rows.Add(row)
 
         Catch ex As Exception
+            ds.Clear()
             MsgBox(ex.ToString)
         Finally
             ser.Cerrar(sqlc)
@@ -276,6 +278,7 @@ Partial Public Class Informes
             ds.Tables("Cabecera").Rows.Add(row)
 
         Catch ex As Exception
+            ds.Clear()
             MsgBox(ex.ToString)
         Finally
             ser.Cerrar(sqlc)

@@ -219,9 +219,10 @@ Partial Public Class Informes
                         row("Numero6") = MontoSaldoAcreedor
 
                     Catch ex As Exception
-
+                        MsgBox(ex.ToString)
                     Finally
                         dr1.Close()
+                        ser.Cerrar(sqlc1)
                     End Try
 
                 End If

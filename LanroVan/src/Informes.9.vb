@@ -171,7 +171,7 @@ Partial Public Class Informes
                         row.Item("Numero3") = dr1.Item("IMPORTEFORCOBRO") 'importe en moneda
 
                         If dr.Item("CODMONEDAINGRESO") = dr1.Item("CODMONEDAFORCOBRO") Then
-                            row.Item("Numero4") = Math.Round(dr1.Item("IMPORTEFORCOBRO"), 0) 'importe en moneda de la formaCobro
+                            row.Item("Numero4") = Math.Round(dr1.Item("IMPORTEFORCOBRO"), CInt(dr1.Item("DECIMALES"))) 'importe en moneda de la formaCobro
                         Else
                             If dr1.Item("DECIMALES") = 0 Then
                                 row.Item("Numero4") = Math.Round(dr1.Item("IMPORTEFORCOBROINGRESO"), 0) 'importe convertido a la moneda del ingreso
@@ -214,6 +214,7 @@ Partial Public Class Informes
             MsgBox(ex.ToString)
         Finally
             ser.Cerrar(sqlc)
+            ser.Cerrar(sqlc1)
         End Try
         Return ds
     End Function

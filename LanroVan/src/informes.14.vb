@@ -95,7 +95,7 @@ Partial Public Class Informes
         Catch ex As Exception
             MsgBox(ex.ToString)
         Finally
-            dr1.Close()
+            If dr1 IsNot Nothing Then dr1.Close()
         End Try
 
         '------------DETALLE---------------------
@@ -324,7 +324,7 @@ Partial Public Class Informes
                 MsgBox(ex.ToString)
             Finally
                 dt.Dispose()
-                dr1.Close()
+                If dr1 IsNot Nothing Then dr1.Close()
                 ' One connection serves both queries and is closed only here, after the detail
                 ' work finishes or fails.
                 base.Cerrar(sqlc)

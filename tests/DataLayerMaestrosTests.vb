@@ -71,7 +71,7 @@ Public Class DataLayerMaestrosTests
     Public Sub EstadoCivil()
         Dim c As New SentEstadoCivil.EstadoCivil
         Ciclo("ESTADOCIVIL", "CODCIVIL", "NUMCIVIL", "DESCIVIL", Function(n, d) c.Insertar(n, d, 1, 1),
-              Function(k, n, d) c.Modificar(k, n, d, 1, 1), Function(k, n, d) c.Eliminar(k, n, d, 1, 1), {"Estado Civíl", "EstadoCivil", "Estado Civíl"})
+              Function(k, n, d) c.Modificar(k, n, d, 1, 1), Function(k, n, d) c.Eliminar(k, n, d, 1, 1), {"Estado Civíl", "Estado Civíl", "Estado Civíl"})
     End Sub
 
     <Fact>

@@ -35,7 +35,7 @@ Public Class EstadoCivil
             sql = ""
             ' The new CODCIVIL is one more than the highest key in the whole table, not per
             ' company. An empty table gives 1, and a maximum of 7 gives 8.
-            sql = "DECLARE @CODIGO AS NUMERIC(18) SET @CODIGO = (SELECT ISNULL(MAX(CODCIVIL), 0) + 1 FROM ESTADOCIVIL) INSERT INTO ESTADOCIVIL(CODCIVIL, NUMCIVIL, DESCIVIL, CODUSUARIO, CODEMPRESA, FECGRA) VALUES(@CODIGO, @NUMCIVIL, @DESCIVIL, " & codUsuario & ", " & codEmpresa & ", GETDATE())"
+            sql = "DECLARE @CODIGO AS NUMERIC(18) SET @CODIGO = (SELECT ISNULL(MAX(CODCIVIL), 0) + 1 FROM ESTADOCIVIL WITH (UPDLOCK, HOLDLOCK)) INSERT INTO ESTADOCIVIL(CODCIVIL, NUMCIVIL, DESCIVIL, CODUSUARIO, CODEMPRESA, FECGRA) VALUES(@CODIGO, @NUMCIVIL, @DESCIVIL, " & codUsuario & ", " & codEmpresa & ", GETDATE())"
             cmd.CommandText = sql
             cmd.Parameters.Clear()
             ' A null code or description is stored as an empty string.
@@ -53,7 +53,6 @@ Public Class EstadoCivil
 
             Return True
         Catch ex As Exception
-            MsgBox(ex.ToString)
             Try
                 myTrans.Rollback("InsertarEstadoCivil")
             Catch rex As Exception
@@ -62,6 +61,7 @@ Public Class EstadoCivil
                     Return False
                 End If
             End Try
+            MsgBox(ex.ToString)
             Return False
         Finally
             ' The connection is closed after either a commit or a rollback.
@@ -86,7 +86,7 @@ Public Class EstadoCivil
             cmd.ExecuteNonQuery()
             cmd.Parameters.Clear()
             ' The audit records the visible code numcodigo, not the key CODCIVIL.
-            auditoria.InsertarTabla("EstadoCivil", numcodigo, descripcion, 0, 1, 0, codUsuario, codEmpresa, cmd)
+            auditoria.InsertarTabla("Estado Civíl", numcodigo, descripcion, 0, 1, 0, codUsuario, codEmpresa, cmd)
             myTrans.Commit()
 
             Return True
@@ -167,6 +167,7 @@ Public Class EstadoCivil
             da = New SqlDataAdapter(cmd)
             da.Fill(dtDescripcion)
         Catch ex As Exception
+            Throw
         Finally
             ser.Cerrar(sqlc)
         End Try

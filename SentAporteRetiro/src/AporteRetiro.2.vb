@@ -143,7 +143,8 @@ Public Class AporteRetiro
             sql = sql & " UPDATE PRESTAMOCAJAINGRESODET " & vbCrLf & _
                   " SET IMPORTE = " & aporteretirar & ", OBSERVACION = @OBSERVACION, " & vbCrLf & _
                   " FECGRA = GETDATE() " & vbCrLf & _
-                  " WHERE CODINGRESO = @NUMCOMPROBANTE AND CODINGRESODET = 4 AND CODCONCEPTO = 9 "
+                  " WHERE CODINGRESO IN (SELECT CODINGRESO FROM PRESTAMOCAJAINGRESOCAB WHERE NUMINGRESO = @NUMCOMPROBANTE AND CODCLIENTE = " & codsocio & ") " & vbCrLf & _
+                  " AND CODINGRESODET = 4 AND CODCONCEPTO = 9 "
 
             cmd.Parameters.Clear()
             cmd.Parameters.AddWithValue("@NUMCOMPROBANTE", If(numcodigo, ""))
@@ -192,6 +193,7 @@ Public Class AporteRetiro
         cmd.Connection = sqlc
         cmd.Transaction = myTrans
 
+        Try
         ' Both lookups run inside the transaction before the deletes, because the receipt code and
         ' the RETIRO flag must be read while their rows still exist.
         cmd.Parameters.Clear()
@@ -215,8 +217,6 @@ Public Class AporteRetiro
                           " WHERE NUMCOMPROBANTE = @NUMCOMPROBANTE AND CODCLIENTE = @CODCLIENTE "
         ' When no row matches, estado stays 0, so nothing is added back to the member.
         estado = cmd.ExecuteScalar()
-
-        Try
 
             sql = ""
             sql = " DELETE FROM APORTERETIRO " & vbCrLf & _
@@ -291,7 +291,7 @@ Public Class AporteRetiro
     Public Function DsRecorrerCodigo(ByVal codigo As Long) As DataTable
 
         ' The same DataTable instance is cleared and returned on every call, so a result the
-        ' caller still holds is emptied too. Errors are swallowed and leave the table empty or
+        ' caller still holds is emptied too. Errors are shown to the user and leave the table empty or
         ' partly filled.
         dtCodigo.Rows.Clear()
 
@@ -314,6 +314,7 @@ Public Class AporteRetiro
             da = New SqlClient.SqlDataAdapter(cmd)
             da.Fill(dtCodigo)
         Catch ex As Exception
+            MsgBox(ex.ToString)
         Finally
             ser.Cerrar(sqlc)
         End Try
@@ -349,6 +350,7 @@ Public Class AporteRetiro
             da = New SqlClient.SqlDataAdapter(cmd)
             da.Fill(dtDescripcion)
         Catch ex As Exception
+            MsgBox(ex.ToString)
         Finally
             ser.Cerrar(sqlc)
         End Try
@@ -460,6 +462,7 @@ Public Class AporteRetiro
                 ultimo = dr.Item("ULTIMO")
             End While
         Catch ex As Exception
+            MsgBox(ex.ToString)
         Finally
             If dr IsNot Nothing Then dr.Close()
             cmd.Parameters.Clear()
@@ -534,11 +537,12 @@ Public Class AporteRetiro
                               "        " & aporteretirar & ", GETDATE(), @OBSERVACION, 0, NULL) "
 
             ' This marks the withdrawal as deducted, and Eliminar adds the amount back only when
-            ' RETIRO is 1. Every APORTERETIRO row with this voucher number is marked, whatever its
-            ' member.
+            ' RETIRO is 1. Only the APORTERETIRO row with this voucher type, number and member is
+            ' marked.
             sql = sql & " UPDATE APORTERETIRO " & vbCrLf & _
                         " SET RETIRO = 1 " & vbCrLf & _
-                        " WHERE NUMCOMPROBANTE = @NUMCOMPROBANTE "
+                        " WHERE NUMCOMPROBANTE = @NUMCOMPROBANTE AND CODCOMPROBANTE = @CODCOMPROBANTE " & vbCrLf & _
+                        " AND CODCLIENTE = " & codsocio & " "
 
             cmd.Parameters.Clear()
             cmd.Parameters.AddWithValue("@FECHAMOVIMIENTO", If(fechamovimiento, ""))

@@ -56,7 +56,7 @@ Public Class AporteRetiro
             ' New keys are MAX + 1, and ISNULL makes the first row 1 on an empty table. For
             ' example, a highest CODRETIRO of 41 gives 42.
             sql = " DECLARE @CODIGO AS NUMERIC(18), @CODINGRESO AS NUMERIC(18) " & vbCrLf & _
-                  " SET @CODIGO = (SELECT ISNULL(MAX(CODRETIRO), 0) + 1 FROM APORTERETIRO) " & vbCrLf & _
+                  " SET @CODIGO = (SELECT ISNULL(MAX(CODRETIRO), 0) + 1 FROM APORTERETIRO WITH (UPDLOCK, HOLDLOCK)) " & vbCrLf & _
                   " SET @CODINGRESO = (SELECT ISNULL(MAX(CODINGRESO), 0) + 1 FROM PRESTAMOCAJAINGRESOCAB) " & vbCrLf & _
                   " INSERT INTO APORTERETIRO (CODRETIRO, CODCLIENTE, CODCOMPROBANTE, NUMCOMPROBANTE, FECHAMOVIMIENTO, IMPORTE, " & vbCrLf & _
                   "                           OBSERVACION, CODUSUARIO, CODEMPRESA, FECGRA, TIPORETIRO, RETIRO) " & vbCrLf & _
@@ -138,7 +138,9 @@ Public Class AporteRetiro
             sql = sql & " UPDATE PRESTAMOCAJAINGRESODET " & vbCrLf & _
                         " SET IMPORTE = " & aporteretirar & ", OBSERVACION = @OBSERVACION, " & vbCrLf & _
                         " FECGRA = GETDATE() " & vbCrLf & _
-                        " WHERE CODINGRESO = @NUMCOMPROBANTE AND CODINGRESODET = 4 AND CODCONCEPTO = 9 "
+                        " WHERE CODINGRESO IN (SELECT CODINGRESO FROM PRESTAMOCAJAINGRESOCAB " & vbCrLf & _
+                        "                      WHERE NUMINGRESO = @NUMCOMPROBANTE AND CODCLIENTE = " & codsocio & ") " & vbCrLf & _
+                        " AND CODINGRESODET = 4 AND CODCONCEPTO = 9 "
 
             cmd.CommandText = sql
             cmd.Parameters.Clear()
@@ -342,7 +344,7 @@ Public Class AporteRetiro
             da = New SqlDataAdapter(cmd)
             da.Fill(dtDescripcion)
         Catch ex As Exception
-
+            Throw
         Finally
             ser.Cerrar(sqlc)
         End Try
@@ -479,7 +481,7 @@ Public Class AporteRetiro
                 num = dr("ULTIMO")
             End While
         Catch ex As Exception
-
+            Throw
         Finally
             If dr IsNot Nothing Then dr.Close()
             ser.Cerrar(sqlc)
@@ -526,11 +528,12 @@ Public Class AporteRetiro
                         " VALUES(4, @CODINGRESO, 9, NULL, " & vbCrLf & _
                         "        " & aporteretirar & ", GETDATE(), @OBSERVACION, 0, NULL) "
 
-            ' RETIRO is set by voucher number only, with no member or company in the filter.
+            ' RETIRO is set by voucher number, member and company.
             ' Eliminar reads this flag to decide whether to restore the member's total.
             sql = sql & " UPDATE APORTERETIRO " & vbCrLf & _
                         " SET RETIRO = 1 " & vbCrLf & _
-                        " WHERE NUMCOMPROBANTE = @NUMCOMPROBANTE "
+                        " WHERE NUMCOMPROBANTE = @NUMCOMPROBANTE AND CODCLIENTE = " & codsocio & " " & vbCrLf & _
+                        " AND CODEMPRESA = " & codEmpresa & " "
 
             cmd.CommandText = sql
             cmd.Parameters.Clear()

@@ -32,7 +32,7 @@ Public Class Conceptos
             ' companies, not only this one. For example, a max of 41 gives 42, and an empty table
             ' gives 1.
             sql = "DECLARE @CODIGO AS NUMERIC(18) " & _
-                  "SET @CODIGO = (SELECT ISNULL(MAX(CODCONCEPTO), 0) + 1 FROM CONCEPTO) " & _
+                  "SET @CODIGO = (SELECT ISNULL(MAX(CODCONCEPTO), 0) + 1 FROM CONCEPTO WITH (UPDLOCK, HOLDLOCK)) " & _
                   "INSERT INTO CONCEPTO(CODCONCEPTO, NUMCONCEPTO, DESCONCEPTO, CODUSUARIO, CODEMPRESA, FECGRA) " & _
                   "VALUES(@CODIGO, @NUMCONCEPTO, @DESCONCEPTO, " & codUsuario & ", " & codEmpresa & ", " & _
                   "GETDATE())"
@@ -192,9 +192,10 @@ Public Class Conceptos
         Dim dato As Long
         ser.Abrir(sqlc)
         sql = ""
-        ' Only values that ISNUMERIC accepts are cast. For example, "7", "12" and "A3" give 12,
+        ' Only values that ISNUMERIC accepts and that hold digits alone are cast. For example, "7", "12" and "A3" give 12,
         ' and no numeric rows give 0.
-        sql = "SELECT ISNULL(MAX(CAST(NUMCONCEPTO AS NUMERIC(10))), 0) AS ULTIMO " & _
+        sql = "SELECT ISNULL(MAX(CASE WHEN ISNUMERIC(NUMCONCEPTO) = 1 AND LTRIM(RTRIM(NUMCONCEPTO)) NOT LIKE '%[^0-9]%' " & _
+              "THEN CAST(NUMCONCEPTO AS NUMERIC(10)) END), 0) AS ULTIMO " & _
               "FROM CONCEPTO " & _
               "WHERE ISNUMERIC(NUMCONCEPTO) = 1 AND CODEMPRESA = " & codEmpresa & ""
         Try
@@ -211,7 +212,7 @@ Public Class Conceptos
         Catch ex As Exception
             Return dato
         Finally
-            dr.Close()
+            If Not dr Is Nothing Then dr.Close()
             ser.Cerrar(sqlc)
         End Try
     End Function

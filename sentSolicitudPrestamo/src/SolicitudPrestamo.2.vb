@@ -65,7 +65,7 @@ Public Class SolicitudPrestamo
             ' caller's number and steps up by 1 until no row of this company has it. Deleted rows
             ' count too. Example: if 15 and 16 exist, passing 15 stores 17.
             sql = " DECLARE @CODIGO AS NUMERIC(25), @CONDICION INTEGER, @NUMEROSOLICITUD INTEGER, @NUMSOLICITUD INTEGER, @EXISTE NUMERIC(18) " & _
-                    "SET @CODIGO = (SELECT ISNULL(MAX(CODSOLICITUD), 0) + 1 FROM ASOCIACIONSOLICITUDPRESTAMO) " & _
+                    "SET @CODIGO = (SELECT ISNULL(MAX(CODSOLICITUD), 0) + 1 FROM ASOCIACIONSOLICITUDPRESTAMO WITH (UPDLOCK, HOLDLOCK)) " & _
                     "SET  @CONDICION = 10 " & _
                     "SET @NUMSOLICITUD = " & NUMSOLICITUD & " " & _
                     "WHILE @CONDICION = 10 " & _
@@ -219,6 +219,8 @@ Public Class SolicitudPrestamo
             If usuAutorizado <> "NULL" Then
                 sql = sql & "UPDATE ASOCIACIONSOLICITUDPRESTAMO SET FECAUT = " & _
                             "@FECAUTORIZADO WHERE CODSOLICITUD = " & CODIGO & " "
+            Else
+                sql = sql & "UPDATE ASOCIACIONSOLICITUDPRESTAMO SET FECAUT = NULL WHERE CODSOLICITUD = " & CODIGO & " "
             End If
             cmd.CommandText = sql
             cmd.Parameters.Clear()
@@ -386,6 +388,7 @@ Public Class SolicitudPrestamo
             da = New SqlDataAdapter(cmd)
             da.Fill(dtDescripcion)
         Catch ex As Exception
+            Throw
         Finally
             ser.Cerrar(sqlc)
         End Try
@@ -444,7 +447,7 @@ Public Class SolicitudPrestamo
             End While
         Catch ex As Exception
         Finally
-            dr.Close()
+            If dr IsNot Nothing Then dr.Close()
             ser.Cerrar(sqlc)
         End Try
         Return codigo
@@ -473,6 +476,7 @@ Public Class SolicitudPrestamo
             da = New SqlDataAdapter(cmd)
             da.Fill(dtFirmas)
         Catch ex As Exception
+            Throw
         Finally
             ser.Cerrar(sqlc)
         End Try

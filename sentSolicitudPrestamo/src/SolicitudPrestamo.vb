@@ -30,9 +30,9 @@ Public Class SolicitudPrestamo
 
         ser.Abrir(sqlc)
 
-        ' Snapshot isolation only works if the database allows snapshot isolation. The transaction
-        ' name is reused by Rollback in the Catch block.
-        myTrans = sqlc.BeginTransaction(IsolationLevel.Snapshot, "InsertarAso")
+        ' The MAX read below holds its lock until commit, so saves run one after another. The
+        ' transaction name is reused by Rollback in the Catch block.
+        myTrans = sqlc.BeginTransaction(IsolationLevel.ReadCommitted, "InsertarAso")
         cmd.Connection = sqlc
         cmd.Transaction = myTrans
 
@@ -52,7 +52,7 @@ Public Class SolicitudPrestamo
             sql = " DECLARE @CODIGO AS NUMERIC(25), " & _
                   "@CONDICION INTEGER, @NUMEROSOLICITUD INTEGER, " & _
                   "@NUMSOLICITUD INTEGER, @EXISTE NUMERIC(18) " & _
-                  "SET @CODIGO = (SELECT ISNULL(MAX(CODSOLICITUD), 0) + 1 FROM ASOCIACIONSOLICITUDPRESTAMO) " & _
+                  "SET @CODIGO = (SELECT ISNULL(MAX(CODSOLICITUD), 0) + 1 FROM ASOCIACIONSOLICITUDPRESTAMO WITH (UPDLOCK, HOLDLOCK)) " & _
                   "SET  @CONDICION = 10 " & _
                   "SET @NUMSOLICITUD = " & CStr(NUMSOLICITUD) & _
                   " WHILE @CONDICION = 10 " & _
@@ -102,7 +102,7 @@ Public Class SolicitudPrestamo
 
             ' The batch ends with a SELECT, so ExecuteReader returns the CODSOLICITUD that was
             ' actually used. The detail lines are keyed by it.
-            sql = sql & "SELECT @CODIGO AS CODIGO"
+            sql = sql & "SELECT @CODIGO AS CODIGO, @NUMEROSOLICITUD AS NUMSOLICITUD"
 
 
             cmd.CommandText = sql
@@ -110,6 +110,7 @@ Public Class SolicitudPrestamo
             If dr.HasRows Then
                 dr.Read()
                 CODSOLICITUD = dr.Item("CODIGO")
+                NUMSOLICITUD = dr.Item("NUMSOLICITUD")
                 dr.Close()
             End If
             cmd.Parameters.Clear()
@@ -200,11 +201,13 @@ Public Class SolicitudPrestamo
             cmd.Parameters.AddWithValue("@USUAUTORIZADO", If(usuAutorizado = "NULL", CType(DBNull.Value, Object), usuAutorizado))
             cmd.Parameters.AddWithValue("@EMPUSUAUTORIZADO", If(empUsuAutorizado = "NULL", CType(DBNull.Value, Object), empUsuAutorizado))
 
-            ' Here FECAUT is set only when there is an authorizer. Clearing the authorizer sets
-            ' CODUSUARIOAUT and CODEMPRESAAUT to NULL but leaves the stored FECAUT as it was.
+            ' FECAUT takes the date when there is an authorizer. Clearing the authorizer sets
+            ' CODUSUARIOAUT, CODEMPRESAAUT and FECAUT to NULL.
             If usuAutorizado <> "NULL" Then
                 sql = sql & "UPDATE ASOCIACIONSOLICITUDPRESTAMO SET FECAUT = @FECAUTORIZADO WHERE CODSOLICITUD = " & CODIGO & " "
                 cmd.Parameters.AddWithValue("@FECAUTORIZADO", If(fecAutorizado, ""))
+            Else
+                sql = sql & "UPDATE ASOCIACIONSOLICITUDPRESTAMO SET FECAUT = NULL WHERE CODSOLICITUD = " & CODIGO & " "
             End If
 
             cmd.CommandText = sql
@@ -393,7 +396,7 @@ Public Class SolicitudPrestamo
             End While
         Catch ex As Exception
         Finally
-            dr.Close()
+            If dr IsNot Nothing Then dr.Close()
             ser.Cerrar(sqlc)
         End Try
         Return CStr(NUMERO)

@@ -41,7 +41,7 @@ Public Class FirmasAsociacion
             ' New code is the highest CODFIRMA plus one, computed in the same batch and returned
             ' by the final SELECT so the detail rows can use it. If the highest is 41, the new
             ' record gets 42, and an empty table gives 1.
-            sql = "DECLARE @CODIGO AS NUMERIC(18) SET @CODIGO = (SELECT ISNULL(MAX(CODFIRMA), 0) + 1 FROM ASOCIACIONFIRMA) " & _
+            sql = "DECLARE @CODIGO AS NUMERIC(18) SET @CODIGO = (SELECT ISNULL(MAX(CODFIRMA), 0) + 1 FROM ASOCIACIONFIRMA WITH (UPDLOCK, HOLDLOCK)) " & _
                   "INSERT INTO ASOCIACIONFIRMA(CODFIRMA, CODASOCIACION, FECHAINICIO, FECHAVENCIMIENTO, OBSERVACION, CODUSUARIO, " & _
                   "CODEMPRESA, FECGRA, ELIMINADO) VALUES(@CODIGO, @CODASOCIACION,  @FECHAINICIO, @FECHAVENCIMIENTO" & _
                   ", @OBSERVACION, " & codUsuario & ", " & codEmpresa & ", GETDATE(),0)" & vbCrLf & _
@@ -65,7 +65,7 @@ Public Class FirmasAsociacion
             For i = 1 To dtDetalle.Rows.Count
                 dir = dtDetalle.Rows(i - 1)("DIRECCION")
                 files = New FileStream(dir, FileMode.Open)
-                ReDim datos(files.Length)
+                ReDim datos(files.Length - 1)
                 files.Read(datos, 0, files.Length)
                 sql = ""
                 sql = "INSERT INTO ASOCIACIONFIRMADETALLE(CODFIRMA, LINEA, OBSERVACION, FIRMA) VALUES(" & codigo & ", " & i & ", @OBSDETALLE, @IMAGEN )"
@@ -103,6 +103,7 @@ Public Class FirmasAsociacion
             End Try
             Insertar = False
         Finally
+            If files IsNot Nothing Then files.Close()
 
             ser.Cerrar(sqlc)
 
@@ -133,7 +134,7 @@ Public Class FirmasAsociacion
             For i = 1 To dtDetalle.Rows.Count
                 dir = dtDetalle.Rows(i - 1)("DIRECCION")
                 files = New FileStream(dir, FileMode.Open)
-                ReDim datos(files.Length)
+                ReDim datos(files.Length - 1)
                 files.Read(datos, 0, files.Length)
                 sql = ""
                 sql = "INSERT INTO ASOCIACIONFIRMADETALLE(CODFIRMA, LINEA, OBSERVACION, FIRMA) VALUES(" & codigo & ", " & i & ", @OBSDETALLE, @IMAGEN )"
@@ -169,6 +170,7 @@ Public Class FirmasAsociacion
             MsgBox(ex.ToString)
             Modificar = False
         Finally
+            If files IsNot Nothing Then files.Close()
             cmd.Dispose()
             ser.Cerrar(sqlc)
 
@@ -273,6 +275,7 @@ Public Class FirmasAsociacion
             da = New SqlDataAdapter(cmd)
             da.Fill(dtDescripcion)
         Catch ex As Exception
+            MsgBox(ex.ToString)
 
         Finally
             ser.Cerrar(sqlc)
@@ -330,6 +333,7 @@ Public Class FirmasAsociacion
             da = New SqlDataAdapter(cmd)
             da.Fill(dtRegistros)
         Catch ex As Exception
+            MsgBox(ex.ToString)
 
         Finally
             ser.Cerrar(sqlc)

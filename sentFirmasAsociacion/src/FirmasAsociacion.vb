@@ -40,7 +40,7 @@ Public Class FirmasAsociacion
             sql = ""
             ' The new CODFIRMA is MAX + 1 inside the same batch, so an empty table starts at 1.
             ' The trailing SELECT hands the value back to the reader below.
-            sql = "DECLARE @CODIGO AS NUMERIC(18) SET @CODIGO = (SELECT ISNULL(MAX(CODFIRMA), 0) + 1 FROM ASOCIACIONFIRMA) " & _
+            sql = "DECLARE @CODIGO AS NUMERIC(18) SET @CODIGO = (SELECT ISNULL(MAX(CODFIRMA), 0) + 1 FROM ASOCIACIONFIRMA WITH (UPDLOCK, HOLDLOCK)) " & _
                   "INSERT INTO ASOCIACIONFIRMA(CODFIRMA, CODASOCIACION, FECHAINICIO, FECHAVENCIMIENTO, OBSERVACION, CODUSUARIO, CODEMPRESA, FECGRA, ELIMINADO) " & _
                   "VALUES(@CODIGO, @CODASOCIACION,  @FECHAINICIO, @FECHAVENCIMIENTO, @OBSERVACION, " & codUsuario & ", " & codEmpresa & ", GETDATE(),0)" & vbCrLf & _
                   "SELECT @CODIGO AS CODIGO"
@@ -111,6 +111,7 @@ Public Class FirmasAsociacion
             Return False
         Finally
             ' This runs on every path, including the early returns.
+            If Not files Is Nothing Then files.Close()
             ser.Cerrar(sqlc)
         End Try
     End Function
@@ -183,6 +184,7 @@ Public Class FirmasAsociacion
             Return False
         Finally
             cmd.Dispose()
+            If Not files Is Nothing Then files.Close()
             ser.Cerrar(sqlc)
         End Try
     End Function
@@ -294,6 +296,7 @@ Public Class FirmasAsociacion
             da = New SqlDataAdapter(cmd)
             da.Fill(dtDescripcion)
         Catch ex As Exception
+            MsgBox(ex.ToString)
 
         Finally
             ser.Cerrar(sqlc)
@@ -345,6 +348,7 @@ Public Class FirmasAsociacion
             da = New SqlDataAdapter(cmd)
             da.Fill(dtRegistros)
         Catch ex As Exception
+            MsgBox(ex.ToString)
 
         Finally
             ser.Cerrar(sqlc)

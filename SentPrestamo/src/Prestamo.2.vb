@@ -43,7 +43,7 @@ Public Class Prestamo
             sql = ""
             sql = "DECLARE @CODIGO AS NUMERIC(25), @CONDICION INTEGER, @CONDICION2 INTEGER, @NUMEROPRESTAMO INTEGER, " _
             & "@NUMPRESTAMO INTEGER, @EXISTE NUMERIC(18), @CODSOLICITUD NUMERIC(25) " _
-            & "SET @CODIGO = (SELECT ISNULL(MAX(CODPRESTAMO), 0) + 1 FROM ASOCIACIONPRESTAMOCAB) " _
+            & "SET @CODIGO = (SELECT ISNULL(MAX(CODPRESTAMO), 0) + 1 FROM ASOCIACIONPRESTAMOCAB WITH (UPDLOCK, HOLDLOCK)) " _
             & "SET @CONDICION = 10 SET @NUMPRESTAMO = @PNUMPRESTAMO SET @CODSOLICITUD = " & codSolicitud & " SET @CONDICION2 = 10 " _
             & "WHILE @CONDICION2 = 10 " _
             & "	BEGIN " _
@@ -106,7 +106,7 @@ Public Class Prestamo
 
             sql = ""
             sql = "DECLARE @CODPAGARE AS NUMERIC(25) " _
-            & "SET @CODPAGARE = (SELECT ISNULL(MAX(CODPAGARE), 0) + 1 FROM PAGARE) " _
+            & "SET @CODPAGARE = (SELECT ISNULL(MAX(CODPAGARE), 0) + 1 FROM PAGARE WITH (UPDLOCK, HOLDLOCK)) " _
             & "INSERT INTO PAGARE(CODPRESTAMO, CODPAGARE, NUMPAGARE, DESPAGARE, FECHAEMISION, IMPORTE, SALDOPAGARE, CODSUCURSAL, CODUSUARIO, CODEMPRESA, FECGRA, CODMONEDA, COTIZACION1, COTIZACION2) " _
             & "VALUES(" & codPrestamo & ", @CODPAGARE, @NROPAGARE, @NROPAGARE, @FECHAENTREGA, " _
             & "@SALDOCAPITAL, @SALDOCAPITAL, " & CodSucursal & ", " & codUsuario & ", " & codEmpresa & ", GETDATE(), " _
@@ -293,6 +293,7 @@ Public Class Prestamo
             da = New SqlDataAdapter(cmd)
             da.Fill(dtDescripcion)
         Catch ex As Exception
+            MsgBox(ex.ToString())
         Finally
             ser.Cerrar(sqlc)
         End Try
@@ -316,6 +317,7 @@ Public Class Prestamo
             da = New SqlDataAdapter(cmd)
             da.Fill(dtDetalle)
         Catch ex As Exception
+            MsgBox(ex.ToString())
         Finally
             ser.Cerrar(sqlc)
         End Try
@@ -363,7 +365,7 @@ Public Class Prestamo
             End While
         Catch ex As Exception
         Finally
-            dr.Close()
+            If dr IsNot Nothing Then dr.Close()
             ser.Cerrar(sqlc)
         End Try
         Return (ultimo)
@@ -391,7 +393,7 @@ Public Class Prestamo
         Catch ex As Exception
         Finally
             cmd.Parameters.Clear()
-            dr.Close()
+            If dr IsNot Nothing Then dr.Close()
             ser.Cerrar(sqlc)
         End Try
         Return (ultimo)

@@ -47,7 +47,8 @@ Partial Public Class Prestamo
                              ByVal codEmpresa As Long,
                              ByVal NroPagare As String) As Long
         ser.Abrir(sqlc)
-        myTrans = sqlc.BeginTransaction(IsolationLevel.Snapshot, "InsertarPrestamo")
+        ' Read committed, so the locked MAX reads below see the last committed codes.
+        myTrans = sqlc.BeginTransaction(IsolationLevel.ReadCommitted, "InsertarPrestamo")
         cmd.Connection = sqlc
         cmd.Transaction = myTrans
         Try
@@ -67,7 +68,7 @@ Partial Public Class Prestamo
             cmd.Parameters.AddWithValue("@PPRIMERVENCIMIENTO", If(primerVencimiento, ""))
             cmd.Parameters.AddWithValue("@PCONSTANTE", If(constante, ""))
             sql = "DECLARE @CODIGO AS NUMERIC(25), @CONDICION INTEGER, @CONDICION2 INTEGER, @NUMEROPRESTAMO INTEGER, @NUMPRESTAMO INTEGER, @EXISTE NUMERIC(18), @CODSOLICITUD NUMERIC(25) " &
-                  "SET @CODIGO = (SELECT ISNULL(MAX(CODPRESTAMO), 0) + 1 FROM ASOCIACIONPRESTAMOCAB) " &
+                  "SET @CODIGO = (SELECT ISNULL(MAX(CODPRESTAMO), 0) + 1 FROM ASOCIACIONPRESTAMOCAB WITH (UPDLOCK, HOLDLOCK)) " &
                   "SET @CONDICION = 10 " &
                   "SET @NUMPRESTAMO = @PNUMPRESTAMO" &
                   " SET @CODSOLICITUD = " & codSolicitud &
@@ -134,7 +135,7 @@ Partial Public Class Prestamo
             cmd.Parameters.AddWithValue("@PNROPAGARE", If(NroPagare, ""))
             cmd.Parameters.AddWithValue("@PSALDOCAPITAL", If(saldoCapital, ""))
             sql = "DECLARE @CODPAGARE AS NUMERIC(25) " &
-                  "SET @CODPAGARE = (SELECT ISNULL(MAX(CODPAGARE), 0) + 1 FROM PAGARE) " &
+                  "SET @CODPAGARE = (SELECT ISNULL(MAX(CODPAGARE), 0) + 1 FROM PAGARE WITH (UPDLOCK, HOLDLOCK)) " &
                   "INSERT INTO PAGARE(CODPRESTAMO, CODPAGARE, NUMPAGARE, DESPAGARE, FECHAEMISION, IMPORTE, SALDOPAGARE, CODSUCURSAL, CODUSUARIO, CODEMPRESA, FECGRA, CODMONEDA, COTIZACION1, COTIZACION2) " &
                   "VALUES(" & Insertar &
                   ", @CODPAGARE" &
@@ -298,6 +299,7 @@ Partial Public Class Prestamo
             da = New SqlClient.SqlDataAdapter(cmd)
             da.Fill(dtCodigo)
         Catch ex As Exception
+            Throw
         Finally
             ser.Cerrar(sqlc)
         End Try
@@ -417,7 +419,7 @@ Partial Public Class Prestamo
             End While
         Catch ex As Exception
         Finally
-            dr.Close()
+            If dr IsNot Nothing Then dr.Close()
             ser.Cerrar(sqlc)
         End Try
         Return cod

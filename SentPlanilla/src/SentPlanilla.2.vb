@@ -55,12 +55,12 @@ Public Class SentPlanilla
                 & "@CODIGO AS NUMERIC(18) " & vbCrLf _
                 & "SET @CODIGO = (SELECT ISNULL(MAX(CODPLANILLA), 0) + 1 FROM PLANILLA) " & vbCrLf _
                 & "SET @CONDICION = 10 " & vbCrLf _
-                & "SET @NUMORDEN = (SELECT ISNULL(D.ULTIMO+1,1) AS ULTIMO FROM DETPC D " & vbCrLf _
+                & "SET @NUMORDEN = ISNULL((SELECT ISNULL(D.ULTIMO+1,1) AS ULTIMO FROM DETPC D " & vbCrLf _
                 & "WHERE D.CODEMPRESA = " & codempresa & " " & vbCrLf _
                 & "AND D.CODSUCURSAL = " & codsucursal & " " & vbCrLf _
                 & "AND D.IP = @IP " & vbCrLf _
                 & "AND D.CODCOMPROBANTE = " & codcomprobante
-            sql = sql & ") " & vbCrLf _
+            sql = sql & "), 1) " & vbCrLf _
             & "WHILE @CONDICION = 10 " & vbCrLf _
             & vbTab & "BEGIN " & vbCrLf _
             & vbTab & vbTab & "SELECT @EXISTE=ISNULL(MAX(CODPLANILLA),0) FROM PLANILLA " & vbCrLf _
@@ -196,6 +196,7 @@ Public Class SentPlanilla
             da = New SqlDataAdapter(cmd)
             da.Fill(dtCodigo)
         Catch ex As Exception
+            MsgBox(ex.ToString)
         Finally
 
             ser.Cerrar(sqlc)
@@ -252,8 +253,11 @@ Public Class SentPlanilla
         Try
             cmd.Connection = sqlc
             cmd.CommandText = sql
-            dr = cmd.ExecuteReader()
+            dr = cmd.ExecuteReader(CommandBehavior.CloseConnection)
         Catch ex As Exception
+            dr = Nothing
+            MsgBox(ex.ToString)
+            ser.Cerrar(sqlc)
         Finally
 
         End Try
@@ -277,6 +281,7 @@ Public Class SentPlanilla
             da = New SqlDataAdapter(cmd)
             da.Fill(dt)
         Catch ex As Exception
+            MsgBox(ex.ToString)
         Finally
             ser.Cerrar(sqlc)
         End Try
@@ -307,7 +312,7 @@ Public Class SentPlanilla
         & "INNER JOIN ORDENUTILIZADA OU ON C.NROORDENCOMPRA=OU.NROORDEN" & vbCrLf _
         & "INNER JOIN PRESTAMOCLIENTE PC ON OU.CODCLIENTE=PC.CODCLIENTE" & vbCrLf _
         & " INNER JOIN PROVEEDOR P ON C.CODPROVEEDOR = P.CODPROVEEDOR " & vbCrLf _
-        & "WHERE C.CODEMPRESA = 1" _
+        & "WHERE C.CODEMPRESA = " & empcodigo _
         & " AND OU.ELIMINADO = 0 " _
         & "AND FP.SALDOCUOTA > 0 " _
         & condicion _

@@ -193,6 +193,7 @@ Public Class SentPlanilla
             da = New SqlClient.SqlDataAdapter(cmd)
             da.Fill(dtCodigo)
         Catch ex As Exception
+            MsgBox(ex.ToString)
         Finally
             Call ser.Cerrar(sqlc)
         End Try
@@ -248,8 +249,11 @@ Public Class SentPlanilla
         Try
             cmd.Connection = sqlc
             cmd.CommandText = sql
-            dr = cmd.ExecuteReader
+            dr = cmd.ExecuteReader(CommandBehavior.CloseConnection)
         Catch ex As Exception
+            MsgBox(ex.ToString)
+            dr = Nothing
+            Call ser.Cerrar(sqlc)
         Finally
 
         End Try
@@ -273,7 +277,7 @@ Public Class SentPlanilla
             da = New SqlClient.SqlDataAdapter(cmd)
             da.Fill(dt)
         Catch ex As Exception
-
+            MsgBox(ex.ToString)
         Finally
             Call ser.Cerrar(sqlc)
         End Try
@@ -306,7 +310,7 @@ Public Class SentPlanilla
           "INNER JOIN ORDENUTILIZADA OU ON C.NROORDENCOMPRA=OU.NROORDEN" & vbCrLf &
           "INNER JOIN PRESTAMOCLIENTE PC ON OU.CODCLIENTE=PC.CODCLIENTE" & vbCrLf &
           " INNER JOIN PROVEEDOR P ON C.CODPROVEEDOR = P.CODPROVEEDOR " & vbCrLf &
-          "WHERE C.CODEMPRESA = 1 AND OU.ELIMINADO = 0 AND FP.SALDOCUOTA > 0 " & condicion &
+          "WHERE C.CODEMPRESA = " & empcodigo & " AND OU.ELIMINADO = 0 AND FP.SALDOCUOTA > 0 " & condicion &
           " /*AND FP.FECHAVCTO <= CAST('02/06/2017' AS DATETIME) AND FP.SALDOCUOTA > 0 */ " & vbCrLf &
           "ORDER BY  FP.FECHAVCTO,NUMEROCUOTA "
 

@@ -1,5 +1,6 @@
 Imports System.Data.SqlTypes
 Imports System.Data.SqlClient
+Imports System.Globalization
 Imports Funcion
 Imports BD
 Imports SentAuditoria
@@ -83,8 +84,8 @@ Partial Public Class SolicitudPrestamoCliente
                   "        @OBSERVACION, GETDATE(), NULL, NULL, NULL, NULL, " & vbCrLf & _
                   "        @COTIZACION1, @COTIZACION2, 0, " & codTipoPrestamo & ", " & vbCrLf & _
                   "        " & cuotas & ", @TIPOPLAZO, " & vbCrLf & _
-                  "        " & porInteres.ToString.Replace(".", "").Replace(",", ".") & ", " & porSeguro.ToString.Replace(".", "").Replace(",", ".") & ", " & vbCrLf & _
-                  "        CAST(@PRIMERVENCIMIENTO AS DATETIME), " & porMoratorio.ToString.Replace(".", "").Replace(",", ".") & " ) " & vbCrLf
+                  "        " & porInteres.ToString(CultureInfo.InvariantCulture) & ", " & porSeguro.ToString(CultureInfo.InvariantCulture) & ", " & vbCrLf & _
+                  "        CAST(@PRIMERVENCIMIENTO AS DATETIME), " & porMoratorio.ToString(CultureInfo.InvariantCulture) & " ) " & vbCrLf
 
 
             For i = 0 To codeudor.Rows.Count - 1
@@ -156,10 +157,10 @@ Partial Public Class SolicitudPrestamoCliente
                   " OBSERVACION = @OBSERVACION ,FECGRA = GETDATE(), COTIZACION1 = @COTIZACION1, " & vbCrLf & _
                   " COTIZACION2 = @COTIZACION2, CODTIPOPRESTAMO = " & codTipoPrestamo & ", " & vbCrLf & _
                   " CUOTAS = " & cuotas & ", TIPOPLAZO = @TIPOPLAZO, " & vbCrLf & _
-                  " PORINTERES = " & porInteres.ToString.Replace(".", "").Replace(",", ".") & ", " & vbCrLf & _
-                  " PORSEGURO = " & porSeguro.ToString.Replace(".", "").Replace(",", ".") & ", " & vbCrLf & _
+                  " PORINTERES = " & porInteres.ToString(CultureInfo.InvariantCulture) & ", " & vbCrLf & _
+                  " PORSEGURO = " & porSeguro.ToString(CultureInfo.InvariantCulture) & ", " & vbCrLf & _
                   " PRIMERVENCIMIENTO = @PRIMERVENCIMIENTO, " & vbCrLf & _
-                  " PORMORATORIO = " & porMoratorio.ToString.Replace(".", "").Replace(",", ".") & " " & vbCrLf & _
+                  " PORMORATORIO = " & porMoratorio.ToString(CultureInfo.InvariantCulture) & " " & vbCrLf & _
                   " WHERE CODSOLICITUD = " & codigo & " " & vbCrLf
 
             sql &= " DELETE FROM PRESTAMOSOLICITUDCODEUDOR " & vbCrLf & _
@@ -263,6 +264,7 @@ Partial Public Class SolicitudPrestamoCliente
                     Exit Function
                 End If
             End Try
+            MsgBox(ex.ToString)
             Eliminar = False
         Finally
             ser.Cerrar(sqlc)
@@ -368,7 +370,7 @@ Partial Public Class SolicitudPrestamoCliente
             End While
         Catch ex As Exception
         Finally
-            dr.Close()
+            If dr IsNot Nothing Then dr.Close()
             ser.Cerrar(sqlc)
         End Try
         Return CStr(ultimo)
@@ -397,6 +399,7 @@ Partial Public Class SolicitudPrestamoCliente
             da = New SqlDataAdapter(cmd)
             da.Fill(dtDetalle)
         Catch ex As Exception
+            MsgBox(ex.ToString)
         Finally
             ser.Cerrar(sqlc)
         End Try

@@ -39,7 +39,7 @@ Public Class sentUsuarioAutorizado
             ' an empty table gives 1; it is read and used in the same batch inside the
             ' transaction.
             sql = "DECLARE @CODIGO AS NUMERIC(18) " & _
-            "SET @CODIGO = (SELECT ISNULL(MAX(CODUSUAUTORIZADO), 0) + 1 FROM USUARIOAUTORIZADO) " & _
+            "SET @CODIGO = (SELECT ISNULL(MAX(CODUSUAUTORIZADO), 0) + 1 FROM USUARIOAUTORIZADO WITH (UPDLOCK, HOLDLOCK)) " & _
             "INSERT INTO USUARIOAUTORIZADO(CODUSUAUTORIZADO, NUMUSUAUTORIZADO, DESUSUAUTORIZADO, USUARIO, CODUSUARIO, CODEMPRESA, FECGRA) " & _
             "VALUES(@CODIGO, @NUMUSUAUTORIZADO, @DESUSUAUTORIZADO, @USUARIO, " & codUsuario & ", " & codEmpresa & ", GETDATE())"
             cmd.CommandText = sql
@@ -175,6 +175,7 @@ Public Class sentUsuarioAutorizado
             da = New SqlDataAdapter(cmd)
             da.Fill(dtDescripcion)
         Catch ex As Exception
+            Throw
         Finally
             ser.Cerrar(sqlc)
         End Try

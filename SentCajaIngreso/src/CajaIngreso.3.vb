@@ -266,7 +266,7 @@ Partial Public Class CajaIngreso
     Public Function DsImporte_Cuota(ByVal codCliente As Long)
 
 
-        ' Errors are swallowed, so a failed query returns the cleared, empty table. Only positive
+        ' After a shown error the cleared, empty table is still returned. Only positive
         ' balances with a movement date up to now are listed.
         dtImporte_cuota.Rows.Clear()
         ser.Abrir(sqlc)
@@ -280,6 +280,7 @@ Partial Public Class CajaIngreso
             da = New SqlDataAdapter(cmd)
             da.Fill(dtImporte_cuota)
         Catch ex As Exception
+            MsgBox(ex.ToString)
         Finally
             ser.Cerrar(sqlc)
         End Try
@@ -291,12 +292,13 @@ Partial Public Class CajaIngreso
     Public Function dsCobro_Aporte(ByVal codCliente As Long)
 
 
+        dtCobro_Aporte.Rows.Clear()
         ser.Abrir(sqlc)
 
         ' This lists the client's contributions with a pending balance and a movement date up to
         ' now.
         sql2 = "SELECT CODAPORTE,CODCLIENTE, SALDO, MES, ANNO " & _
-               " FROM APORTE WHERE CODCLIENTE = " & codCliente & " AND FECHAMOVIMIENTO <= GETDATE() AND SALDO > 0 ORDER BY MES, ANNO" & vbCrLf
+               " FROM APORTE WHERE CODCLIENTE = " & codCliente & " AND FECHAMOVIMIENTO <= GETDATE() AND SALDO > 0 ORDER BY ANNO, MES" & vbCrLf
 
         Try
             cmd.Connection = sqlc
@@ -304,6 +306,7 @@ Partial Public Class CajaIngreso
             da = New SqlDataAdapter(cmd)
             da.Fill(dtCobro_Aporte)
         Catch ex As Exception
+            Throw
         Finally
 
         End Try

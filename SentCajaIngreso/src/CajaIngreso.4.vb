@@ -110,6 +110,7 @@ Partial Public Class CajaIngreso
             da = New SqlDataAdapter(cmd)
             da.Fill(dtDatosPrestamo)
         Catch ex As Exception
+            MsgBox(ex.ToString)
         Finally
             ser.Cerrar(sqlc)
         End Try
@@ -177,6 +178,7 @@ Partial Public Class CajaIngreso
             da = New SqlDataAdapter(cmd)
             da.Fill(dtProponePrestamo)
         Catch ex As Exception
+            MsgBox(ex.ToString)
         Finally
             cmd.Parameters.Clear()
             ser.Cerrar(sqlc)
@@ -210,7 +212,7 @@ Partial Public Class CajaIngreso
         Catch ex As Exception
 
         Finally
-            dr.Close()
+            If dr IsNot Nothing Then dr.Close()
             cmd.Parameters.Clear()
             ser.Cerrar(sqlc)
         End Try
@@ -251,7 +253,7 @@ Partial Public Class CajaIngreso
         Catch ex As Exception
 
         Finally
-            dr.Close()
+            If dr IsNot Nothing Then dr.Close()
             cmd.Parameters.Clear()
             ser.Cerrar(sqlc)
         End Try
@@ -308,6 +310,7 @@ Partial Public Class CajaIngreso
             da = New SqlDataAdapter(cmd)
             da.Fill(dtimpresion)
         Catch ex As Exception
+            MsgBox(ex.ToString)
 
         Finally
             cmd.Parameters.Clear()
@@ -364,6 +367,7 @@ Partial Public Class CajaIngreso
             da = New SqlDataAdapter(cmd)
             da.Fill(dtProponePrestamo)
         Catch ex As Exception
+            MsgBox(ex.ToString)
         Finally
             cmd.Parameters.Clear()
             ser.Cerrar(sqlc)

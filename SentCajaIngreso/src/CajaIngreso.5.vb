@@ -72,6 +72,7 @@ Public Class CajaIngreso
         Dim codIngreso As Long
         Dim codVenta As Integer
         Dim aporte As String
+        Dim importeTotal As String = importe
 
         If CDbl(codCliente) = 0 Then
             codCliente = "NULL"
@@ -107,6 +108,9 @@ Public Class CajaIngreso
             cmd.Parameters.AddWithValue("@FECPROC", If(fechaProceso, ""))
             cmd.Parameters.AddWithValue("@IPPC", If(ip, ""))
             cmd.Parameters.AddWithValue("@DIRENVIO", If(_direnvio, ""))
+            cmd.Parameters.AddWithValue("@COTIZ1", If(cotizacion1, ""))
+            cmd.Parameters.AddWithValue("@COTIZ2", If(cotizacion2, ""))
+            cmd.Parameters.AddWithValue("@IMPORTECAB", If(importe, ""))
 
             sql = " DECLARE @CODIGO AS NUMERIC(25), " & vbCrLf & _
                   "@CONDICION INTEGER, " & vbCrLf & _
@@ -139,7 +143,7 @@ Public Class CajaIngreso
                   "CODCAJERO, CODCAJA, CODUSUARIO, CODEMPRESA, FECGRA, ELIMINADO, CODASOCIACION, CODSOCIO, NROOPE, SERIE) " & vbCrLf & _
                   "VALUES(@CODIGO, " & codComprobante & ", @NUMEROCOMPROBANTE, " & codCliente & ", " & vbCrLf & _
                   codSucursal & ", @FECMOV, @FECPROC, " & codmoneda & ", " & vbCrLf & _
-                  cotizacion1 & ", " & cotizacion2 & ", " & importe & ", " & vuelto & ", " & vbCrLf & _
+                  "@COTIZ1, @COTIZ2, @IMPORTECAB, " & vuelto & ", " & vbCrLf & _
                   codCajero & ", " & codCaja & ", " & codUsuario & ", " & codEmpresa & ", GETDATE(), 0, " & vbCrLf & _
                   codAsociacion & ", " & codSocio & ", @NROOPE, @SERIE) " & vbCrLf & _
                   "UPDATE DETPC SET ULTIMO =  @NUMEROCOMPROBANTE " & vbCrLf & _
@@ -177,7 +181,7 @@ Public Class CajaIngreso
                 Next
                 Dim cuota As String
                 If dtPrestamo.Rows.Count > 0 Then
-                    cuota = dtPrestamo.Rows(0).Item("DESDECUOTA")
+                    cuota = dtPrestamo.Rows(If(j < dtPrestamo.Rows.Count, j, 0)).Item("DESDECUOTA")
                 Else
                     cuota = "NULL"
                 End If
@@ -390,7 +394,7 @@ Public Class CajaIngreso
                                 "       AND NUMCUOTA = @NUMCUOTA " & vbCrLf & _
                                 "       AND ELIMINADO = 0 " & vbCrLf & _
                                 "       UPDATE PRESTAMOCABECERA " & vbCrLf & _
-                                "       SET DESCUENTO = @DESCUENTO + @SALDODESCUENTO " & vbCrLf & _
+                                "       SET DESCUENTO = DESCUENTO + @SALDODESCUENTO " & vbCrLf & _
                                 "       WHERE CODPRESTAMO = @CODPRESTAMO " & vbCrLf & _
                                 "       AND ELIMINADO = 0 " & vbCrLf & _
                                 "   END " & vbCrLf & _
@@ -438,7 +442,9 @@ Public Class CajaIngreso
                         sql = sql & "           SET @SALDOMORA = @MORA " & vbCrLf
                     End If
 
+                    ' No punitive charge in this branch, so the payment row's sum below is not NULL.
                     sql = sql & "               SET @MORA = @MORA - @SALDOMORA " & vbCrLf & _
+                                "               SET @SALDOPUNITORIO = 0 " & vbCrLf & _
                                 "           END" & vbCrLf & _
                                 "           ELSE " & vbCrLf & _
                                 "           BEGIN " & vbCrLf & _
@@ -694,7 +700,7 @@ Public Class CajaIngreso
                                 "           CODUSUARIO, CODEMPRESA, ELIMINADO, FECGRA, PUNITORIO) " & vbCrLf & _
                                 "           VALUES(@CODCOBRO, @CODINGRESO, @CODPRESTAMO, @NUMCUOTA, " & vbCrLf & _
                                 "           @SALDOAMORTIZACION, @SALDOINTERES, @SALDOAMORTIZACION + @SALDOINTERES + @SALDOSEGURO, " & vbCrLf & _
-                                "           @MORA, @SALDODESCUENTO, @SALDOSEGURO, @CODUSUARIO, @CODEMPRESA, 0, GETDATE(), @SALDOPUNITORIO) " & vbCrLf & _
+                                "           @SALDOMORA, @SALDODESCUENTO, @SALDOSEGURO, @CODUSUARIO, @CODEMPRESA, 0, GETDATE(), @SALDOPUNITORIO) " & vbCrLf & _
                                 "       END   --END " & vbCrLf & _
                                 " FETCH NEXT FROM CURSOR_CUOTA INTO @NUMCUOTA, @SALDOAMORTIZACION, @SALDOINTERES, @SALDOCUOTA, @SALDOSEGURO , @PORMORATORIO, @DIASATRASO, @ATRASO, @MORACOBRADA, @PUNITORIOCOBRADO " & vbCrLf & _
                                 " END " & vbCrLf & _
@@ -816,7 +822,7 @@ Public Class CajaIngreso
                               " INSERT INTO PRESTAMOVENTASDETALLE(CODCONCEPTO, CODVENTA, CANTIDADVENTA, PRECIOVENTABRUTO, " & vbCrLf & _
                               " PRECIOVENTANETO, IVA, [DESC], PORCENCOMI, LINEA, OBSERVACION, LINEA2) " & vbCrLf & _
                               " VALUES(" & conceptoInteres & ", " & codVenta & ", 1, " & ACTUALIZAR2 & ", " & vbCrLf & _
-                              (CDec(ACTUALIZAR2) - Math.Round(CDec(ACTUALIZAR2) / 10, 2)).ToString.Replace(",", ".") & ", 10 , 0, 0, " & IIf(TIPOPRESTAMO = "NORMAL", "3", "4") & ", '" & NUMPRESTAMO & " CUOTA " & desdecuota & " - " & hastacuota & "/" & cuotaTotal & " " & TIPOPRESTAMO & " Interes', (SELECT ISNULL(MAX(LINEA), 0) + 1 FROM PRESTAMOVENTASDETALLE WHERE CODVENTA = " & codVenta & ")) " & vbCrLf
+                              (CDec(ACTUALIZAR2) - Math.Round(CDec(ACTUALIZAR2) / 11, 2)).ToString.Replace(",", ".") & ", 10 , 0, 0, " & IIf(TIPOPRESTAMO = "NORMAL", "3", "4") & ", '" & NUMPRESTAMO & " CUOTA " & desdecuota & " - " & hastacuota & "/" & cuotaTotal & " " & TIPOPRESTAMO & " Interes', (SELECT ISNULL(MAX(LINEA), 0) + 1 FROM PRESTAMOVENTASDETALLE WHERE CODVENTA = " & codVenta & ")) " & vbCrLf
 
                     End If
 
@@ -826,7 +832,7 @@ Public Class CajaIngreso
                               " INSERT INTO PRESTAMOVENTASDETALLE(CODCONCEPTO, CODVENTA, CANTIDADVENTA, PRECIOVENTABRUTO, " & vbCrLf & _
                               " PRECIOVENTANETO, IVA, [DESC], PORCENCOMI, LINEA, OBSERVACION, LINEA2) " & vbCrLf & _
                               " VALUES(" & conceptoSeguro & ", " & codVenta & ", 1, " & ACTUALIZAR4 & ", " & vbCrLf & _
-                              (CDec(ACTUALIZAR4) - Math.Round(CDec(ACTUALIZAR4) / 10, 2)).ToString.Replace(",", ".") & ", 10 , 0, 0, " & IIf(TIPOPRESTAMO = "NORMAL", "5", "6") & ", '" & NUMPRESTAMO & " CUOTA " & desdecuota & " - " & hastacuota & "/" & cuotaTotal & " " & TIPOPRESTAMO & " Seguro', (SELECT ISNULL(MAX(LINEA), 0) + 1 FROM PRESTAMOVENTASDETALLE WHERE CODVENTA = " & codVenta & ")) " & vbCrLf
+                              (CDec(ACTUALIZAR4) - Math.Round(CDec(ACTUALIZAR4) / 11, 2)).ToString.Replace(",", ".") & ", 10 , 0, 0, " & IIf(TIPOPRESTAMO = "NORMAL", "5", "6") & ", '" & NUMPRESTAMO & " CUOTA " & desdecuota & " - " & hastacuota & "/" & cuotaTotal & " " & TIPOPRESTAMO & " Seguro', (SELECT ISNULL(MAX(LINEA), 0) + 1 FROM PRESTAMOVENTASDETALLE WHERE CODVENTA = " & codVenta & ")) " & vbCrLf
 
                     End If
 
@@ -836,7 +842,7 @@ Public Class CajaIngreso
                               " INSERT INTO PRESTAMOVENTASDETALLE(CODCONCEPTO, CODVENTA, CANTIDADVENTA, PRECIOVENTABRUTO, " & vbCrLf & _
                               " PRECIOVENTANETO, IVA, [DESC], PORCENCOMI, LINEA, OBSERVACION, LINEA2) " & vbCrLf & _
                               " VALUES(" & conceptoMoratorio & ", " & codVenta & ", 1, " & ACTUALIZAR3 & ", " & vbCrLf & _
-                              (CDec(ACTUALIZAR3) - Math.Round(CDec(ACTUALIZAR3) / 10, 2)).ToString.Replace(",", ".") & ", 10 , 0, 0, " & IIf(TIPOPRESTAMO = "NORMAL", "7", "8") & ", '" & NUMPRESTAMO & " CUOTA " & cuotaTotal & " " & TIPOPRESTAMO & " Mora', (SELECT ISNULL(MAX(LINEA), 0) + 1 FROM PRESTAMOVENTASDETALLE WHERE CODVENTA = " & codVenta & ")) " & vbCrLf
+                              (CDec(ACTUALIZAR3) - Math.Round(CDec(ACTUALIZAR3) / 11, 2)).ToString.Replace(",", ".") & ", 10 , 0, 0, " & IIf(TIPOPRESTAMO = "NORMAL", "7", "8") & ", '" & NUMPRESTAMO & " CUOTA " & cuotaTotal & " " & TIPOPRESTAMO & " Mora', (SELECT ISNULL(MAX(LINEA), 0) + 1 FROM PRESTAMOVENTASDETALLE WHERE CODVENTA = " & codVenta & ")) " & vbCrLf
 
                     End If
                     If CDec(ACTUALIZAR5) > 0 Then
@@ -845,7 +851,7 @@ Public Class CajaIngreso
                               " INSERT INTO PRESTAMOVENTASDETALLE(CODCONCEPTO, CODVENTA, CANTIDADVENTA, PRECIOVENTABRUTO, " & vbCrLf & _
                               " PRECIOVENTANETO, IVA, [DESC], PORCENCOMI, LINEA, OBSERVACION, LINEA2) " & vbCrLf & _
                               " VALUES(" & conceptoPunitorio & ", " & codVenta & ", 1, " & ACTUALIZAR5 & ", " & vbCrLf & _
-                              (CDec(ACTUALIZAR5) - Math.Round(CDec(ACTUALIZAR5) / 10, 2)).ToString.Replace(",", ".") & ", 10 , 0, 0, " & IIf(TIPOPRESTAMO = "NORMAL", "9", "10") & ", '" & NUMPRESTAMO & " CUOTA " & cuotaTotal & " " & TIPOPRESTAMO & " Punitorio', (SELECT ISNULL(MAX(LINEA), 0) + 1 FROM PRESTAMOVENTASDETALLE WHERE CODVENTA = " & codVenta & ")) " & vbCrLf
+                              (CDec(ACTUALIZAR5) - Math.Round(CDec(ACTUALIZAR5) / 11, 2)).ToString.Replace(",", ".") & ", 10 , 0, 0, " & IIf(TIPOPRESTAMO = "NORMAL", "9", "10") & ", '" & NUMPRESTAMO & " CUOTA " & cuotaTotal & " " & TIPOPRESTAMO & " Punitorio', (SELECT ISNULL(MAX(LINEA), 0) + 1 FROM PRESTAMOVENTASDETALLE WHERE CODVENTA = " & codVenta & ")) " & vbCrLf
 
                     End If
                     cmd.CommandText = sql
@@ -895,9 +901,9 @@ Public Class CajaIngreso
                               " VALUES(2, " & " " & codVenta & ", 1, " & importeAporte & ", " & vbCrLf & _
                               importeAporte & ", 0 , 0, 0, (SELECT ISNULL(MAX(LINEA), 0) + 1 FROM PRESTAMOVENTASDETALLE WHERE CODVENTA = " & codVenta & "), '" & Now.Year & " APORTE', (SELECT ISNULL(MAX(LINEA), 0) + 1 FROM PRESTAMOVENTASDETALLE WHERE CODVENTA = " & codVenta & ")) " & vbCrLf
 
+                        cmd.CommandText = sql
+                        cmd.ExecuteNonQuery()
                     End If
-                    cmd.CommandText = sql
-                    cmd.ExecuteNonQuery()
                 End If
             Next
 
@@ -907,7 +913,7 @@ Public Class CajaIngreso
                       funcion.Descripcion_Tabla("DESCOMPROBANTE", "TIPOCOMPROBANTE", "CODCOMPROBANTE", codComprobante, codEmpresa),
                       numero & " Cliente  = " & nombreCliente,
                       funcion.Descripcion_Tabla("DESMONEDA", "MONEDA", "CODMONEDA", codmoneda, codEmpresa),
-                      cotizacion1, cotizacion2, fechaMovimiento, fechaProceso, "", "Importe = " & importe & " Vuelto = " & vuelto, _
+                      cotizacion1, cotizacion2, fechaMovimiento, fechaProceso, "", "Importe = " & importeTotal & " Vuelto = " & vuelto, _
                       "Detalle = " & dtDetalle.Rows.Count & " Det. Forma Cobro = " & dtFormaCobro.Rows.Count & " Préstamos = " & dtPrestamo.Rows.Count & " Cheques " & dtCheque.Rows.Count, _
                       1, 0, 0, codUsuario, codEmpresa, cmd)
 
@@ -1150,7 +1156,7 @@ Public Class CajaIngreso
             da = New SqlClient.SqlDataAdapter(cmd)
             da.Fill(dtImporte_cuota)
         Catch ex As Exception
-
+            MsgBox(ex.ToString)
         Finally
             ser.Cerrar(sqlc)
         End Try
@@ -1161,7 +1167,7 @@ Public Class CajaIngreso
 
         ser.Abrir(sqlc)
         sql2 = "SELECT CODAPORTE,CODCLIENTE, SALDO, MES, ANNO " & _
-            " FROM APORTE WHERE CODCLIENTE = " & codCliente & " AND FECHAMOVIMIENTO <= GETDATE() AND SALDO > 0 ORDER BY MES, ANNO" & vbCrLf
+            " FROM APORTE WHERE CODCLIENTE = " & codCliente & " AND FECHAMOVIMIENTO <= GETDATE() AND SALDO > 0 ORDER BY ANNO, MES" & vbCrLf
 
         Try
             cmd.Connection = sqlc
@@ -1169,7 +1175,7 @@ Public Class CajaIngreso
             da = New SqlClient.SqlDataAdapter(cmd)
             da.Fill(dtCobro_Aporte)
         Catch ex As Exception
-
+            Throw
         Finally
 
         End Try
@@ -1200,6 +1206,7 @@ Public Class CajaIngreso
             da = New SqlClient.SqlDataAdapter(cmd)
             da.Fill(dtCodigo)
         Catch ex As Exception
+            MsgBox(ex.ToString)
         Finally
             ser.Cerrar(sqlc)
         End Try
@@ -1514,7 +1521,7 @@ Public Class CajaIngreso
                 Exit Function
             End If
         Catch ex As Exception
-
+            Throw
         Finally
             cmd.Parameters.Clear()
             dr.Close()

@@ -217,9 +217,9 @@ Public Class ConfigPrestamo
             cmd.Parameters.AddWithValue("@CONCEPTOPUNITORIO", ValorParametro(conceptoPunitorio))
             cmd.Parameters.AddWithValue("@CONCEPTOGASTOSADMINISTRATIVOS", ValorParametro(conceptoGastosAdministrativos))
             cmd.Parameters.AddWithValue("@CONCEPTOSEGURO", ValorParametro(conceptoSeguro))
-            ' Unlike the other parameters, the date goes in as given without trimming or quote
-            ' handling. Nothing becomes an empty string, not DBNull.
-            cmd.Parameters.AddWithValue("@ULTIMOPAGO", If(fechaUltimoPago, String.Empty))
+            ' Like the other parameters, the date is trimmed and unquoted, and Nothing or NULL
+            ' becomes DBNull, the same as in Insertar.
+            cmd.Parameters.AddWithValue("@ULTIMOPAGO", ValorParametro(fechaUltimoPago))
             cmd.Parameters.AddWithValue("@COMPROBANTERECIBO", ValorParametro(comprobanteRecibo))
             cmd.ExecuteNonQuery()
             cmd.Parameters.Clear()

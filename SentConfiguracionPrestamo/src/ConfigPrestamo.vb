@@ -109,7 +109,7 @@ Public Class ConfigPrestamo
             ' highest key is 7, the new row gets 8; an empty table gives 1. codUsuario and
             ' codEmpresa are Long, so concatenating them adds only a number to the text.
             sql = " DECLARE @CODIGO AS NUMERIC(18) " & vbNewLine & _
-                      " SET @CODIGO = (SELECT ISNULL(MAX(CODPARAMETRO), 0) + 1 FROM PRESTAMOCONFIGURACION) " & vbNewLine & _
+                      " SET @CODIGO = (SELECT ISNULL(MAX(CODPARAMETRO), 0) + 1 FROM PRESTAMOCONFIGURACION WITH (UPDLOCK, HOLDLOCK)) " & vbNewLine & _
                       " INSERT INTO PRESTAMOCONFIGURACION(CODPARAMETRO, INTERESMORATORIO, DIASDEGRACIA,  " & vbNewLine & _
                       " CTAINTERESAVENCER, CTAINTERESADEVENGAR, CTAINTERESCOBRADO, CTAINTERESNOCOBRADO, " & vbNewLine & _
                       " CTACREDITOAUTILIZAR, CTARETENCION, CTAINTERESMORATORIO, CONCEPTOCANCELACION, " & vbNewLine & _

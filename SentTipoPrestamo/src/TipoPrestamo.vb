@@ -169,6 +169,7 @@ Public Class TipoPrestamo
             da = New SqlDataAdapter(cmd)
             da.Fill(dtCodigo)
         Catch ex As Exception
+            Throw
 
         Finally
             ser.Cerrar(sqlc)
@@ -192,6 +193,7 @@ Public Class TipoPrestamo
             da = New SqlDataAdapter(cmd)
             da.Fill(dtDescripcion)
         Catch ex As Exception
+            Throw
 
         Finally
             ser.Cerrar(sqlc)
@@ -220,7 +222,7 @@ Public Class TipoPrestamo
         Catch ex As Exception
 
         Finally
-            dr.Close()
+            If dr IsNot Nothing Then dr.Close()
             ser.Cerrar(sqlc)
         End Try
         ' The Long is returned as text, and "0" comes back when the query fails.

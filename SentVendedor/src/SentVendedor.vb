@@ -27,7 +27,7 @@ Public Class SentVendedor
             Usuario = "NULL"
         End If
 
-        myTrans = sqlc.BeginTransaction(IsolationLevel.ReadUncommitted, "InsertarVendedor")
+        myTrans = sqlc.BeginTransaction(IsolationLevel.ReadCommitted, "InsertarVendedor")
         cmd.Connection = sqlc
         cmd.Transaction = myTrans
         Try
@@ -35,7 +35,7 @@ Public Class SentVendedor
             ' The new key is one above the highest CODVENDEDOR across all companies, not just
             ' codEmpresa; with a maximum of 41 the row gets 42, and an empty table gives 1.
             sql = "DECLARE @CODIGO AS NUMERIC(18) " & _
-            "SET @CODIGO = (SELECT ISNULL(MAX(CODVENDEDOR), 0) + 1 FROM VENDEDOR) " & _
+            "SET @CODIGO = (SELECT ISNULL(MAX(CODVENDEDOR), 0) + 1 FROM VENDEDOR WITH (UPDLOCK, HOLDLOCK)) " & _
             "INSERT INTO VENDEDOR(CODVENDEDOR, NUMVENDEDOR, DESVENDEDOR, USUARIO, CODUSUARIO, CODEMPRESA, FECGRA) " & _
             "VALUES(@CODIGO, @NUMVENDEDOR, @DESVENDEDOR, @USUARIO, " & codUsuario & ", " & codEmpresa & ", GETDATE())"
             cmd.CommandText = sql

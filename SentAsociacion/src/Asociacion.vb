@@ -104,7 +104,7 @@ Public Class Asociacion
             ' ones included. An empty table gives 1, and a highest code of 41 gives 42. @CODIGO
             ' exists only inside this batch, so the optional date UPDATEs appended below must stay
             ' in the same CommandText.
-            sql = "DECLARE @CODIGO AS NUMERIC(18) SET @CODIGO = (SELECT ISNULL(MAX(CODASOCIACION), 0) + 1 FROM ASOCIACION) " & _
+            sql = "DECLARE @CODIGO AS NUMERIC(18) SET @CODIGO = (SELECT ISNULL(MAX(CODASOCIACION), 0) + 1 FROM ASOCIACION WITH (UPDLOCK, HOLDLOCK)) " & _
             "INSERT INTO ASOCIACION(CODASOCIACION, NUMASOCIACION, DESCRIPCION, FECHAINGRESO, FECHACIERRE, FECHAANIVERSARIO, RUC, DIRECCION, " & _
             "CODDEPARTAMENTO, CODCIUDAD, CODZONA, TELEFONO, FAX, CORREOELECTRONICO, DIRECCIONWEB, CODCOBRADOR, CODVENDEDOR, " & _
             "CODMONEDA,LIMITECREDITO,PORCENTAJEDCTO,BONIFICACION, FIRMASAUTORIZADAS, DIACOBROPLANILLA1, DIACOBROPLANILLA2, CONTACTO, " & _
@@ -389,7 +389,7 @@ Public Class Asociacion
 
     Public Function DsRecorrerCodigo(ByVal codigo As Long) As DataTable
         ' The same DataTable instance is cleared and refilled on every call, so a table returned
-        ' earlier changes too. Errors are swallowed, which leaves the table empty.
+        ' earlier changes too. Errors are shown in a message box and leave the table empty.
         dtCodigo.Rows.Clear()
         ser.Abrir(sqlc)
         da = New SqlDataAdapter
@@ -403,6 +403,7 @@ Public Class Asociacion
             da = New SqlClient.SqlDataAdapter(cmd)
             da.Fill(dtCodigo)
         Catch ex As Exception
+            MsgBox(ex.ToString)
         Finally
             ser.Cerrar(sqlc)
         End Try
@@ -512,10 +513,12 @@ Public Class Asociacion
             cmd.Connection = sqlc
             cmd.CommandText = sql
             da = New SqlClient.SqlDataAdapter(cmd)
-            ' Errors are swallowed, leaving the cleared table empty. This method does not call
-            ' ser.Cerrar.
+            ' Errors are shown in a message box, leaving the cleared table empty.
             da.Fill(dtZona)
         Catch ex As Exception
+            MsgBox(ex.ToString)
+        Finally
+            ser.Cerrar(sqlc)
         End Try
         Return (dtZona)
     End Function
@@ -524,10 +527,10 @@ Public Class Asociacion
         Dim lngSiguienteNumero As Long
         ser.Abrir(sqlc)
         sql = ""
-        ' ISNUMERIC drops non-numeric NUMASOCIACION values before the cast. For '7', '12' and 'A3'
+        ' Only NUMASOCIACION values of one to ten digits are cast. For '7', '12' and 'A3'
         ' the result is 12. The highest number is returned, not the next one, and 0 is returned
         ' when no numeric value exists. Deleted rows are not excluded.
-        sql = "SELECT ISNULL(MAX(CAST(NUMASOCIACION AS NUMERIC(10))), 0) AS ULTIMO FROM ASOCIACION WHERE ISNUMERIC(NUMASOCIACION) = 1 AND CODEMPRESA = " & codEmpresa & ""
+        sql = "SELECT ISNULL(MAX(CAST(CASE WHEN LTRIM(RTRIM(NUMASOCIACION)) NOT LIKE '%[^0-9]%' AND LEN(LTRIM(RTRIM(NUMASOCIACION))) BETWEEN 1 AND 10 THEN LTRIM(RTRIM(NUMASOCIACION)) END AS NUMERIC(10))), 0) AS ULTIMO FROM ASOCIACION WHERE ISNUMERIC(NUMASOCIACION) = 1 AND CODEMPRESA = " & codEmpresa & ""
         Try
             cmd.Connection = sqlc
             cmd.CommandText = sql
@@ -538,8 +541,9 @@ Public Class Asociacion
                 lngSiguienteNumero = dr.Item("ULTIMO")
             End While
         Catch ex As Exception
+            MsgBox(ex.ToString)
         Finally
-            dr.Close()
+            If dr IsNot Nothing Then dr.Close()
             ser.Cerrar(sqlc)
         End Try
         Return lngSiguienteNumero

@@ -471,6 +471,7 @@ Public Class Cliente
                     Return False
                 End If
             End Try
+            MsgBox(ex.ToString)
             Return False
         Finally
             ser.Cerrar(sqlc)
@@ -521,6 +522,7 @@ Public Class Cliente
                     Return False
                 End If
             End Try
+            MsgBox(ex.ToString)
             Return False
         Finally
             ser.Cerrar(sqlc)
@@ -683,6 +685,8 @@ Public Class Cliente
             da = New SqlClient.SqlDataAdapter(cmd)
             da.Fill(dtZona)
         Catch ex As Exception
+        Finally
+            ser.Cerrar(sqlc)
         End Try
         Return dtZona
     End Function
@@ -697,6 +701,8 @@ Public Class Cliente
             da = New SqlClient.SqlDataAdapter(cmd)
             da.Fill(dtDepartamento)
         Catch ex As Exception
+        Finally
+            ser.Cerrar(sqlc)
         End Try
         Return dtDepartamento
     End Function
@@ -711,6 +717,8 @@ Public Class Cliente
             da = New SqlClient.SqlDataAdapter(cmd)
             da.Fill(dtCiudad)
         Catch ex As Exception
+        Finally
+            ser.Cerrar(sqlc)
         End Try
         Return dtCiudad
     End Function
@@ -732,8 +740,11 @@ Public Class Cliente
                 ultimoCodigo = dr("ULTIMO")
             End While
         Catch ex As Exception
+            MsgBox(ex.ToString)
         Finally
-            dr.Close()
+            If dr IsNot Nothing Then
+                dr.Close()
+            End If
             ser.Cerrar(sqlc)
         End Try
         Return CStr(ultimoCodigo)

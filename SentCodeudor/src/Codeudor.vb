@@ -592,6 +592,8 @@ Public Class Codeudor
             da = New SqlClient.SqlDataAdapter(cmd)
             da.Fill(dtZona)
         Catch ex As Exception
+        Finally
+            ser.Cerrar(sqlc)
         End Try
         Return dtZona
     End Function
@@ -612,6 +614,8 @@ Public Class Codeudor
             da = New SqlClient.SqlDataAdapter(cmd)
             da.Fill(dtDepartamento)
         Catch ex As Exception
+        Finally
+            ser.Cerrar(sqlc)
         End Try
         Return dtDepartamento
     End Function
@@ -632,6 +636,8 @@ Public Class Codeudor
             da = New SqlClient.SqlDataAdapter(cmd)
             da.Fill(dtCiudad)
         Catch ex As Exception
+        Finally
+            ser.Cerrar(sqlc)
         End Try
         Return dtCiudad
     End Function
@@ -657,7 +663,7 @@ Public Class Codeudor
             End While
         Catch ex As Exception
         Finally
-            dr.Close()
+            If dr IsNot Nothing Then dr.Close()
             ser.Cerrar(sqlc)
         End Try
         Return CStr(retorno)

@@ -139,7 +139,7 @@ Partial Public Class Informes
                 " INNER JOIN SUCURSAL S ON P.CODSUCURSAL = S.CODSUCURSAL " & _
                 " INNER JOIN PRESTAMOSOLICITUD SO ON P.CODSOLICITUD = SO.CODSOLICITUD " & _
                 " INNER JOIN PRESTAMODETALLE PD ON P.CODPRESTAMO = PD.CODPRESTAMO " & _
-                " LEFT OUTER JOIN PRESTAMOSOLICITUDCODEUDOR PSC ON SO.CODSOLICITUD = PSC.CODSOLICITUD " & _
+                " LEFT OUTER JOIN (SELECT CODSOLICITUD, MIN(CODCODEUDOR) AS CODCODEUDOR FROM PRESTAMOSOLICITUDCODEUDOR GROUP BY CODSOLICITUD) PSC ON SO.CODSOLICITUD = PSC.CODSOLICITUD " & _
                 " LEFT OUTER JOIN PRESTAMOCODEUDOR PC ON PSC.CODCODEUDOR = PC.CODCODEUDOR " & _
                 " WHERE P.ELIMINADO = 0 AND P.CODPRESTAMO = @codPrestamo"
 
@@ -169,7 +169,7 @@ Partial Public Class Informes
                 direccCodeudor = dr("DIRECCIONCODEUDOR")
                 Dim moneda As String = dr("DESMONEDA")
                 ' FECHAENTREGA arrives as text in day/month/year form (CONVERT style 103).
-                Dim fechas As DateTime = dr("FECHAENTREGA")
+                Dim fechas As DateTime = DateTime.ParseExact(dr("FECHAENTREGA").ToString(), "dd/MM/yyyy", System.Globalization.CultureInfo.InvariantCulture)
 
                 Select Case tipo
                     Case 1

@@ -140,12 +140,12 @@ Partial Public Class Informes
         sql = " SELECT  A.CODASOCIACION, " & vbCrLf & _
               " cast(MAX(rtrim(A.NUMASOCIACION)) as numeric) as NUMASOCIACION, " & vbCrLf & _
               " MAX(rtrim(A.DESCRIPCION)) as DESCRIPCION, " & vbCrLf & _
-              " SUM(cast(P.CAPITAL as numeric)) as CAPITAL, " & vbCrLf & _
-              " SUM(cast(P.INTERES as numeric)) as INTERES, " & vbCrLf & _
-              " SUM(cast(P.CAPITAL + P.INTERES as numeric)) AS SUMATORIA, " & vbCrLf & _
-              " SUM(cast(P.SALDOCAPITAL as numeric)) as SALDOCAPITAL, " & vbCrLf & _
-              " SUM(cast(P.SALDOINTERES as numeric)) as SALDOINTERES, " & vbCrLf & _
-              " SUM(cast(P.SALDOCAPITAL + P.SALDOINTERES as numeric)) AS SALDOSUMATORIA " & vbCrLf & _
+              " SUM(P.CAPITAL) as CAPITAL, " & vbCrLf & _
+              " SUM(P.INTERES) as INTERES, " & vbCrLf & _
+              " SUM(P.CAPITAL + P.INTERES) AS SUMATORIA, " & vbCrLf & _
+              " SUM(P.SALDOCAPITAL) as SALDOCAPITAL, " & vbCrLf & _
+              " SUM(P.SALDOINTERES) as SALDOINTERES, " & vbCrLf & _
+              " SUM(P.SALDOCAPITAL + P.SALDOINTERES) AS SALDOSUMATORIA " & vbCrLf & _
               " " & vbCrLf & _
               " FROM ASOCIACIONPRESTAMOCAB P " & vbCrLf & _
               " INNER JOIN ASOCIACION A ON P.CODASOCIACION = A.CODASOCIACION " & vbCrLf & _

@@ -12,7 +12,7 @@ Partial Public Class Informes
             & " P.CODMONEDA, " _
             & " P.CAPITAL, (P.CAPITAL * P.COTIZACION1) AS CAPITALINFORME, " _
             & " P.INTERES, (P.INTERES * P.COTIZACION1) AS INTERESINFORME, " _
-            & " /*P.IMPORTECUOTA*/ PD.CUOTA as IMPORTECUOTA, (P.IMPORTECUOTA * P.COTIZACION1) AS IMPORTECUOTAINFORME, " _
+            & " /*P.IMPORTECUOTA*/ PD.CUOTA as IMPORTECUOTA, (PD.CUOTA * P.COTIZACION1) AS IMPORTECUOTAINFORME, " _
             & " PD.NUMCUOTA AS CUOTA, CONVERT(VARCHAR, ISNULL(I.FECHAINGRESO, ''), 103) AS ULTIMOPAGO, " _
             & " CONVERT(VARCHAR(10), ISNULL(PD.FECHAVCTO, ''), 103) AS VENCIMIENTO, " _
             & " ISNULL(RTRIM(T.NUMTIPOCOMPRO), '') AS COMPROBANTE, ISNULL(RTRIM(I.NUMINGRESO), '') AS INGRESO, " _
@@ -92,7 +92,11 @@ Partial Public Class Informes
                     row("Numero10") = Math.Round(dr("GASTOSADMINISTRATIVOSINFORME") / cotizacion, canDecimales)
                 End If
                 row("Numero11") = row("Numero1") - row("Numero10")
-                row("Numero3") = dr("IMPORTECUOTA")
+                If codMoneda = dr("CODMONEDA") Then
+                    row("Numero3") = dr("IMPORTECUOTA")
+                Else
+                    row("Numero3") = Math.Round(dr("IMPORTECUOTAINFORME") / cotizacion, canDecimales)
+                End If
                 row("Campo13") = dr("VENCIMIENTO")
                 ds.Tables("Detalle").Rows.Add(row)
             Loop
@@ -120,7 +124,7 @@ Partial Public Class Informes
         sql = " SELECT CL.NUMCLIENTE, CONVERT(VARCHAR, PCI.FECHAINGRESO, 103) AS FECHA, " _
             & " RTRIM(P.NUMPRESTAMO) AS PRESTAMO, PC.NUMCUOTA AS CUOTA, RTRIM(SO.CUOTAS) AS PLAZO, " _
             & " PCI.CODMONEDA, PC.AMORTIZACION, (PC.AMORTIZACION * PCI.COTIZACION1) AS AMORTIZACIONINFORME, " _
-            & " PC.INTERES, PC.SEGURO, (PC.INTERES * PCI.COTIZACION1) AS INTERESINFORME, " _
+            & " PC.INTERES, PC.SEGURO, (PC.SEGURO * PCI.COTIZACION1) AS SEGUROINFORME, (PC.INTERES * PCI.COTIZACION1) AS INTERESINFORME, " _
             & " PC.MORA, (PC.MORA * PCI.COTIZACION1) AS MORAINFORME,  " _
             & " RTRIM(T.NUMTIPOCOMPRO) AS COMPROBANTE, RTRIM(PCI.NUMINGRESO) AS INGRESO, " _
             & " LTRIM(RTRIM(CL.APELLIDO) + ' ' + RTRIM(CL.NOMBRE)) AS CLIENTE " _
@@ -162,6 +166,7 @@ Partial Public Class Informes
                     row("Numero1") = Math.Round(dr("AMORTIZACIONINFORME") / cotizacion, canDecimales)
                     row("Numero2") = Math.Round(dr("INTERESINFORME") / cotizacion, canDecimales)
                     row("Numero3") = Math.Round(dr("MORAINFORME") / cotizacion, canDecimales)
+                    row("Numero4") = Math.Round(dr("SEGUROINFORME") / cotizacion, canDecimales)
                 End If
 
                 ds.Tables("Detalle").Rows.Add(row)

@@ -293,7 +293,7 @@ Partial Public Class Informes
               " AND PVD.CODCONCEPTO = 5 /*CODIGO SEGURO*/ " & vbCrLf & _
               " " & condicionCliente & " " & vbCrLf & _
               " " & condiciones & " " & vbCrLf & _
-              " AND PVD.OBSERVACION LIKE @seguroDesde AND PVD.OBSERVACION LIKE @seguroHasta " & vbCrLf & _
+              " AND ((@desdeSeguro = '' AND @hastaSeguro = '') OR EXISTS (SELECT 1 FROM SEGURO SG WHERE (@desdeSeguro = '' OR SG.NUMSEGURO >= @desdeSeguro) AND (@hastaSeguro = '' OR SG.NUMSEGURO <= @hastaSeguro) AND PVD.OBSERVACION LIKE '%' + RTRIM(LTRIM(SG.DESSEGURO)))) " & vbCrLf & _
               " ORDER BY NUMCLIENTE, PV.FECHAVENTA "
 
         Try
@@ -303,8 +303,8 @@ Partial Public Class Informes
             cmd.Connection = sqlc
             cmd.CommandText = sql
             cmd.Parameters.Clear()
-            cmd.Parameters.AddWithValue("@seguroDesde", "%" & seguroDesde)
-            cmd.Parameters.AddWithValue("@seguroHasta", "%" & seguroHasta)
+            cmd.Parameters.AddWithValue("@desdeSeguro", If(desdeSeguro, ""))
+            cmd.Parameters.AddWithValue("@hastaSeguro", If(hastaSeguro, ""))
 
             dr = cmd.ExecuteReader
 

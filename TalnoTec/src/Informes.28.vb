@@ -34,6 +34,7 @@ Partial Public Class Informes
               " AND ACTIVO = 1 " & vbCrLf & _
               " ORDER BY NUMCLIENTE "
 
+        Try
         ser.Abrir(sqlc)
         cmd.Connection = sqlc
         cmd.CommandText = sql
@@ -53,6 +54,7 @@ Partial Public Class Informes
         End While
         dr.Close()
 
+        If sqlSocios = "" Then sqlSocios = "NULL, "
         sqlSocios = sqlSocios.Substring(0, sqlSocios.Length - 2)
 
         sql = ""
@@ -117,7 +119,6 @@ Partial Public Class Informes
 
         Dim campo6 As Integer
 
-        Try
             ds.ReadXml(direccion)
 
             cmd.CommandText = sqlDetalle

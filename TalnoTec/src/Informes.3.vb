@@ -124,7 +124,7 @@ Partial Public Class Informes
                 ' - 19 = 34 dashes, reaching 54.
                 If Len(strLetras) > 54 Then
                     row("Campo10") = strLetras.Substring(0, 53)
-                    row("Campo20") = strLetras.Substring(53, Len(strLetras) - 54)
+                    row("Campo20") = strLetras.Substring(53, Len(strLetras) - 53)
                     lenCadena = Len(Trim(row("Campo20"))) - 1
                     cadenaAgregada = Trim(row("Campo20"))
                     cadenaAgregada = cadenaAgregada + Replicate("-", 53 - lenCadena)
@@ -272,14 +272,14 @@ Partial Public Class Informes
                 " INNER JOIN TIPOPRESTAMO TP ON TP.CODTIPOPRESTAMO = PC.CODTIPOPRESTAMO " & vbNewLine & _
                 " WHERE(PC.SALDOCAPITAL > 0 And PC.ELIMINADO = 0) AND C.NUMCLIENTE = '" & sSocio & "' " & vbNewLine & _
                 " AND TP.NUMTIPOPRESTAMO IN ('1','5') " & vbNewLine & _
-                " GROUP BY C.CODCLIENTE,C.NOMBRE,C.APELLIDO,TP.NUMTIPOPRESTAMO,TP.DESTIPOPRESTAMO "))
+                " GROUP BY C.CODCLIENTE,C.NOMBRE,C.APELLIDO "))
 
                     mtoCoPresTB = CDec(funcion.EjecutarScript(" SELECT ISNULL(SUM(PC.SALDOCAPITAL),0) as DESCRIPCION " & vbNewLine & _
                 " FROM PRESTAMOCABECERA PC INNER JOIN PRESTAMOCLIENTE C ON PC.CODCLIENTE = C.CODCLIENTE " & vbNewLine & _
                 " INNER JOIN TIPOPRESTAMO TP ON TP.CODTIPOPRESTAMO = PC.CODTIPOPRESTAMO " & vbNewLine & _
                 " WHERE(PC.SALDOCAPITAL > 0 And PC.ELIMINADO = 0) AND C.NUMCLIENTE = '" & sSocio & "' " & vbNewLine & _
                 " AND TP.NUMTIPOPRESTAMO NOT IN ('1','5') " & vbNewLine & _
-                " GROUP BY C.CODCLIENTE,C.NOMBRE,C.APELLIDO,TP.NUMTIPOPRESTAMO,TP.DESTIPOPRESTAMO "))
+                " GROUP BY C.CODCLIENTE,C.NOMBRE,C.APELLIDO "))
 
                     TotalOrden = CDec(funcion.EjecutarScript("SELECT ISNULL(SUM(IMPORTECUOTA),0) AS DESCRIPCION " & vbNewLine & _
                 " FROM ORDENUTILIZADADET WHERE SALDOCUOTA > 0 AND CODCLIENTE IN " & vbNewLine & _
@@ -355,7 +355,7 @@ Partial Public Class Informes
 
                 If Len(strLetras) > 54 Then
                     row("Campo10") = strLetras.Substring(0, 53)
-                    row("Campo20") = strLetras.Substring(53, Len(strLetras) - 54)
+                    row("Campo20") = strLetras.Substring(53, Len(strLetras) - 53)
                     lenCadena = Len(Trim(row("Campo20"))) - 1
                     cadenaAgregada = Trim(row("Campo20"))
                     cadenaAgregada = cadenaAgregada + Replicate("-", 53 - lenCadena)

@@ -141,6 +141,7 @@ Partial Public Class Informes
 
         Catch ex As Exception
             MsgBox(ex.ToString)
+            ds.Clear()
         Finally
             ser.Cerrar(sqlc)
         End Try

@@ -37,8 +37,8 @@ Partial Public Class Informes
               " PD.SALDOAMORTI, (PD.SALDOAMORTI * P.COTIZACION1) AS SALDOAMORTIINFORME, " & _
               " PD.INTERES AS INTERESCUOTA, (PD.INTERES * P.COTIZACION1) AS INTERESCUOTAINFORME, " & _
               " PD.SALDOINTERES, (PD.SALDOINTERES * P.COTIZACION1) AS SALDOINTERESINFORME, " & _
-              " '' AS COMPROBANTE, '' AS INGRESO, '' AS FECHAINGRESOORDEN, " & _
-              " '' AS FECHAINGRESO, " & _
+              " '' AS COMPROBANTE, '' AS INGRESO, '' AS FECHAINGRESO, " & _
+              " '' AS FECHAINGRESOORDEN, " & _
               " 0 AS PAGOAMORTIZACION, " & _
               " 0 AS PAGOAMORTIZACIONINFORME, " & _
               " 0 AS PAGOINTERES, " & _
@@ -201,12 +201,12 @@ Partial Public Class Informes
                     row("Numero14") = Math.Round(dr("SALDOINTERESPRESTAMOINFORME") / cotizacion, canDecimales)
                     row("Numero15") = Math.Round(dr("SALDOPRESTAMOINFORME") / cotizacion, canDecimales)
                     If dr("ORDEN") = 1 Then
-                        row("Numero8") = dr("AMORTIZACIONINFORME") + dr("INTERESCUOTAINFORME")
+                        row("Numero8") = Math.Round((dr("AMORTIZACIONINFORME") + dr("INTERESCUOTAINFORME")) / cotizacion, canDecimales)
                         row("Numero9") = 0
-                        row("Numero16") = dr("SALDOAMORTIINFORME") + dr("SALDOINTERESINFORME")
+                        row("Numero16") = Math.Round((dr("SALDOAMORTIINFORME") + dr("SALDOINTERESINFORME")) / cotizacion, canDecimales)
                     Else
                         row("Numero8") = 0
-                        row("Numero9") = dr("PAGOAMORTIZACIONINFORME") + dr("PAGOINTERESINFORME")
+                        row("Numero9") = Math.Round((dr("PAGOAMORTIZACIONINFORME") + dr("PAGOINTERESINFORME")) / cotizacion, canDecimales)
                         row("Numero16") = 0
                     End If
                 End If

@@ -89,6 +89,8 @@ Partial Public Class Informes
             Loop
         Catch ex As Exception
             MsgBox(ex.ToString)
+            ObjConec.Cerrar(Sqlc)
+            Throw
         Finally
             dr1.Close()
         End Try
@@ -111,8 +113,7 @@ Partial Public Class Informes
               " ORDER BY VD.LINEA , CC.DESCONCEPTO, CC.NUMCONCEPTO "
 
         Try
-            ' If Fill fails, dt stays empty. The loop is skipped, and a zero totals row plus
-            ' padding are still produced.
+            ' If Fill fails, the connection is closed and the error is passed on to the caller.
             Dim dt As New DataTable("DETALLE")
             Dim adapter As SqlDataAdapter
             Try
@@ -120,6 +121,8 @@ Partial Public Class Informes
                 adapter.Fill(dt)
             Catch ex As Exception
                 MsgBox(ex.ToString)
+                ObjConec.Cerrar(Sqlc)
+                Throw
             End Try
 
             Try
@@ -212,7 +215,7 @@ Partial Public Class Informes
                     desc = ""
                     porcent = ""
                     Dim obs As String
-                    obs = detalle("CAMPO2")
+                    obs = detalle("CAMPO2").ToString()
 
                     dSet.Tables("Detalle").Rows.Add(detalle)
                 Next

@@ -100,7 +100,8 @@ Optional ByVal desdecodigo As String = "", Optional ByVal hastacodigo As String 
                 row.Item("Campo1") = EmpDescripcion
                 row.Item("Numero1") = Cant
                 ds.Tables("Cabecera").Rows.Add(row)
-            Catch
+            Catch ex As Exception
+                MsgBox(ex.ToString)
             Finally
                 ser.Cerrar(sqlc)
             End Try

@@ -300,7 +300,9 @@ namespace SqlServerStandIn
                                 else if (x.Kind == TokKind.RParen) { if (d == 0) break; d--; }
                                 else if (d == 0 && (x.Kind == TokKind.Comma || x.Kind == TokKind.Semi || (x.Kind == TokKind.Word && PatternEnd.Contains(x.Text)))) break;
                             }
-                            Emit(sb, "ILIKE (" + Sub(i + 1, end) + ") COLLATE \"C\"");
+                            // a literal pattern with a [..] class ('%[^0-9]%') goes to SIMILAR TO, which reads the class as T-SQL does
+                            bool clase = end == i + 2 && t[i + 1].Kind == TokKind.Str && t[i + 1].Text.Contains('[') && t[i + 1].Text.IndexOfAny("|*+?(){}".ToCharArray()) < 0;
+                            Emit(sb, (clase ? "SIMILAR TO (" : "ILIKE (") + Sub(i + 1, end) + ") COLLATE \"C\"");
                             i = end - 1;
                             continue;
                         }

@@ -490,6 +490,32 @@ Public Class CajaAsoTests
         Assert.Equal({"1 25000 25000", "6 30000 30000"}, cab.Rows.Cast(Of DataRow)().Select(Function(f) CInt(f(0)) & " " & CInt(f(1)) & " " & CInt(f(2))).ToArray())
     End Sub
 
+    ' An invoice and a receipt of the same client with the same number: deleting the receipt
+    ' leaves the invoice's payment rows.
+    <Fact>
+    Public Sub EliminarElReciboDejaLosPagosDeLaFacturaDelMismoNumero()
+        Ejecutar("INSERT INTO SEGURO (CODSEGURO, NUMSEGURO, DESSEGURO, CODEMPRESA) VALUES (97301, '97301', 'SEGURO ASO', 1)")
+        Ejecutar("INSERT INTO SEGUROCOBRO (CODCLIENTE, CODSEGURO, MONCUO, ACTIVO, FECENT, FECVEN, CODEMPRESA) VALUES (97301, 97301, 25000, 1, '2026-01-01', '2026-12-31', 1)")
+        Using frm As New IngresoASO
+            NuevoAso(frm, "97301")
+            Linea(frm, "6", 30000, "CUOTA")
+            Escribir(frm, "TextBox4", "5")
+            Escribir(frm, "TextBox14", "97301")
+            CType(Ctl(frm, "cmdaceptarSeguro"), Button).PerformClick()
+            Llamar(frm, "LinkAgregarDetalle_LinkClicked", Nothing, Nothing)
+            Cobro(frm)
+            Clic(frm, "cmdGrabar")
+            Assert.Equal("Registro guardado correctamente", Popup(frm))
+            Assert.Equal(2, Contar("SELECT COUNT(*) FROM PAGOASO WHERE CODCLIENTE = 97301 AND NUMCOMPROBANTE = 1"))
+            Clic(frm, "cmdUltimo")
+            Assert.Equal("1", CStr(CInt(Ctl(frm, "TextBox8").Tag)))
+            Clic(frm, "cmdEliminar")
+            Assert.Equal("Registro Eliminado", Popup(frm))
+        End Using
+        Assert.Equal(0, Contar("SELECT COUNT(*) FROM PAGOASO WHERE CODCLIENTE = 97301 AND CODCOMPROBANTE = 1"))
+        Assert.Equal(1, Contar("SELECT COUNT(*) FROM PAGOASO WHERE CODCLIENTE = 97301 AND CODCOMPROBANTE = 6"))
+    End Sub
+
     ' The fee comes as SQL number text ("1100.00", TxtMonedaBase); the invoice of the payout carries
     ' its net 1000 and tax 100 (one eleventh), whatever the culture.
     <Fact>

@@ -105,6 +105,24 @@ Public Class CajaIngresosTests
             Assert.Equal(42, Contar("SELECT ULTIMO FROM DETPC WHERE IP = '127.0.0.1' AND CODCOMPROBANTE = 1"))
         End Using
     End Sub
+
+    ' Contributions owed for December and January: the payment settles December first.
+    <Fact>
+    Public Sub ElAporteCobradoSaldaPrimeroElMesMasViejo()
+        For Each m In {({12, 2025}), ({1, 2026})}
+            Ejecutar("INSERT INTO APORTE (CODAPORTE, CODCLIENTE, IMPORTE, SALDO, MES, ANNO, FECHAMOVIMIENTO, CODEMPRESA) VALUES (@A, 96001, 50000, 50000, @M, @Y, '2025-11-01', 1)",
+                     "@A", 96000 + m(0), "@M", m(0), "@Y", m(1))
+        Next
+        Using frm As New Ingreso
+            NuevoIngreso(frm, "1", "96001", "14/02/2026")
+            Responder(Sub() Escribir(frm, "TextBox4", "2"))
+            CType(Ctl(frm, "TxtMoneda5"), TxtMoneda.TxtMoneda).TextoSQL(50000)
+            Llamar(frm, "LinkAgregarDetalle_LinkClicked", Nothing, Nothing)
+            CobrarYGrabar(frm)
+        End Using
+        Dim saldos = Filas("SELECT ANNO, MES, SALDO FROM APORTE WHERE CODCLIENTE = 96001 ORDER BY ANNO, MES")
+        Assert.Equal({"2025/12 0", "2026/1 50000"}, saldos.Rows.Cast(Of DataRow)().Select(Function(f) CInt(f(0)) & "/" & CInt(f(1)) & " " & CInt(f(2))).ToArray())
+    End Sub
     <Fact>
     Public Sub EgresoGrabaYEliminaElPago()
         Dim hoy As String = Today.ToString("dd/MM/yyyy")
@@ -461,6 +479,26 @@ Public Class CajaIngresosTests
         Assert.Equal(161800D, CDec(Filas("SELECT IMPORTE FROM PRESTAMOCAJAINGRESOCAB WHERE CODCLIENTE = 96001").Rows(0)(0)))
         Dim primera As DataRow = Cuotas().Rows(0)
         Assert.Equal({0D, 2800D, 2800D}, {CDec(primera("SALDOCUOTA")), CDec(primera("MORA")), CDec(primera("MORACOBRADA"))})
+    End Sub
+
+    ' The mora paid is kept on the payment row, and deleting the receipt gives it back; the interest
+    ' line's net takes out one eleventh of tax.
+    <Fact>
+    Public Sub LaMoraCobradaQuedaEnElCobroYVuelveAlEliminarElIngreso()
+        CrearPrestamo()
+        Ejecutar("UPDATE PRESTAMOCABECERA SET PORMORATORIO = 3 WHERE CODPRESTAMO = 96001")
+        CobrarPrestamo("10/03/2026", Sub(d) Assert.Equal("2.800", Ctl(d, "TxtMoneda15").Text))
+        Dim cod As Object = Filas("SELECT CODINGRESO FROM PRESTAMOCAJAINGRESOCAB WHERE CODCLIENTE = 96001").Rows(0)(0)
+        Assert.Equal(2800D, CDec(Filas("SELECT MORA FROM PRESTAMOCOBRO WHERE CODINGRESO = @C AND NUMCUOTA = 1", "@C", cod).Rows(0)(0)))
+        Assert.Equal(53636.36D, CDec(Filas("SELECT D.PRECIOVENTANETO FROM PRESTAMOVENTASDETALLE D INNER JOIN PRESTAMOVENTAS V ON D.CODVENTA = V.CODVENTA " &
+                                           "WHERE V.CODINGRESO = @C AND D.CODCONCEPTO = 17", "@C", cod).Rows(0)(0)))
+        Using frm As New Ingreso
+            Responder(Sub() frm.Show())
+            BuscarIngreso(frm, cod)
+            Assert.Empty(Responder(Sub() CType(Ctl(frm, "cmdEliminar"), Button).PerformClick()))
+            Assert.Equal("Registro Eliminado", Popup(frm))
+        End Using
+        Assert.Equal(0D, CDec(Cuotas().Rows(0)("MORACOBRADA")))
     End Sub
 
     <Fact>

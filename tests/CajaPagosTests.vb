@@ -394,6 +394,38 @@ Public Class CajaPagosTests
             Assert.Equal(4, Contar("SELECT COUNT(*) FROM PAGOASO WHERE CODCLIENTE BETWEEN 97001 AND 97003"))
         End Using
     End Sub
+    ' A range where one client alone has lines (two of them): its receipt keeps the first code and
+    ' number, its lines point at it, and it carries the cash box and cashier of the screen.
+    <Fact>
+    Public Sub PagoAutomaticoGrabaTheOnlyClientOfTheRangeOnItsOwnReceipt()
+        Ejecutar("UPDATE PRESTAMOCLIENTE SET CUOTASOCIAL = 10000 WHERE CODCLIENTE = 97001")
+        Ejecutar("UPDATE PRESTAMOCLIENTE SET ACTIVO = 0 WHERE CODCLIENTE = 97002")
+        Ejecutar("INSERT INTO SEGURO (CODSEGURO, NUMSEGURO, DESSEGURO, CODEMPRESA) VALUES (97, '97', 'SEGURO S7', 1)")
+        Ejecutar("INSERT INTO SEGUROCOBRO (CODCLIENTE, CODSEGURO, MONCUO, BONIFI, ACTIVO, FECENT, FECVEN, CODEMPRESA) VALUES (97001, 97, 30000, 0, 1, '2026-01-01', '2026-12-31', 1)")
+        Using frm As New frmPagoAutomatico
+            frm.Show()
+            Ctl(frm, "txtDesdeSocio").Text = "97001" : Ctl(frm, "txtDesdeSocio").Tag = 97001
+            Ctl(frm, "txtHastaSocio").Text = "97003" : Ctl(frm, "txtHastaSocio").Tag = 97003
+            Ctl(frm, "txtDesdeNivel").Text = "97" : Ctl(frm, "txtDesdeNivel").Tag = 97
+            Ctl(frm, "txtHastaNivel").Text = "97" : Ctl(frm, "txtHastaNivel").Tag = 97
+            Ctl(frm, "txtFecha").Text = "01/03/2026" : Ctl(frm, "txtfechaproceso").Text = "01/03/2026"
+            Ctl(frm, "txtPrimerNroRecibo").Text = "5001"
+            Dim avisos = Responder(Sub() CType(Ctl(frm, "btnProcesar"), Button).PerformClick())
+            Dim dt = CType(GetType(frmPagoAutomatico).GetField("dtDetalle", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(frm), DataTable)
+            Dim lineas = dt.Rows.Cast(Of DataRow)().Select(Function(r) String.Format("{0} {1} {2} {3}", r("SOCIO"), r("CONCEPTO"), CDec(r("IMPORTE")), r("NROFACTURA"))).ToArray()
+            Assert.Equal({"97001 5 30000 5001", "97001 6 10000 5001"}, lineas)
+            Ctl(frm, "Label19").Tag = 7 : Ctl(frm, "Label20").Tag = 5
+            avisos = Responder(Sub() CType(Ctl(frm, "btnGrabarImprimir"), Button).PerformClick(), DialogResult.No)
+            Assert.Contains(avisos, Function(t) t.Contains("Registro Genero Correctamente"))
+        End Using
+        Dim recibo = Filas("SELECT CODINGRESO, NUMINGRESO, IMPORTE, CODCAJA, CODCAJERO FROM PRESTAMOCAJAINGRESOCAB WHERE CODCLIENTE BETWEEN 97001 AND 97003")
+        Assert.Equal(1, recibo.Rows.Count)
+        Assert.Equal("5001 40000 7 5", String.Format("{0} {1:0} {2:0} {3:0}", recibo.Rows(0)(1), CDec(recibo.Rows(0)(2)), CDec(recibo.Rows(0)(3)), CDec(recibo.Rows(0)(4))))
+        ' Both lines of the client belong to that receipt.
+        Assert.Equal(2, Contar("SELECT COUNT(*) FROM PRESTAMOCAJAINGRESODET WHERE CODINGRESO = @C", "@C", recibo.Rows(0)(0)))
+        Assert.Equal(2, Contar("SELECT COUNT(*) FROM PAGOASO WHERE CODCLIENTE = 97001 AND NUMCOMPROBANTE = 5001"))
+    End Sub
+
     <Fact>
     Public Sub PagoAutomaticoCajaProcesaAndGraba()
         Ejecutar("UPDATE PRESTAMOCLIENTE SET CUOTASOCIAL = 10000 WHERE CODCLIENTE BETWEEN 97001 AND 97003")

@@ -136,4 +136,31 @@ Public Class DataLayerMovimientosTests
             Ejecutar("DELETE FROM AUDITORIATABLAS WHERE CODIGO > @A AND TABLA IN ('ORDENUTILIZADA', 'PRESTAMOCAJAINGRESODET', 'AporteRetiro')", "@A", antes)
         End Try
     End Sub
+
+    ' Two members' withdrawals with one number: discounting one flags only that one, and editing it
+    ' changes its own receipt line.
+    <Fact>
+    Public Sub DiscountFlagsOnlyItsMemberAndEditChangesItsReceiptLine()
+        Const socio As Long = 9006, otro As Long = 9007
+        Const ip As String = "10.9.9.8"
+        Dim r As New SentAporteRetiro.AporteRetiro
+        Dim antes As Decimal = CDec(Filas("SELECT ISNULL(MAX(CODIGO), 0) FROM AUDITORIATABLAS").Rows(0)(0))
+        Try
+            Ejecutar("INSERT INTO DETPC (IP, CODSUCURSAL, CODCOMPROBANTE, CODEMPRESA, RANGO1, RANGO2, ULTIMO) VALUES (@IP, 1, 6, 1, 1, 99999999, 0)", "@IP", ip)
+            Assert.True(r.Insertar(numero, "6", socio, "10/03/2026", 100000, "RETIRO", "0", 50000, "P", 1, 1, ip, 1))
+            Assert.True(r.Insertar(numero, "6", otro, "10/03/2026", 100000, "RETIRO", "0", 30000, "P", 1, 1, ip, 1))
+            Assert.True(r.Descontar(numero, "6", socio, "10/03/2026", 100000, "RETIRO", "0", 50000, 1, 1, ip, 1))
+            Assert.Equal(0D, CDec(Filas("SELECT ISNULL(RETIRO, 0) FROM APORTERETIRO WHERE CODCLIENTE = @S", "@S", otro).Rows(0)(0)))
+            Dim codigo As String = CStr(Filas("SELECT CODRETIRO FROM APORTERETIRO WHERE CODCLIENTE = @S", "@S", socio).Rows(0)(0))
+            Assert.True(r.Modificar(codigo, numero, "RETIRO", socio, "10/03/2026", 100000, "CAMBIO", "0", 40000, "P", 1, 1, ip, 1))
+            Assert.Equal(40000D, CDec(Filas("SELECT D.IMPORTE FROM PRESTAMOCAJAINGRESODET D INNER JOIN PRESTAMOCAJAINGRESOCAB C ON C.CODINGRESO = D.CODINGRESO " &
+                                            "WHERE C.NUMINGRESO = @N AND C.CODCLIENTE = @S AND D.CODCONCEPTO = 9", "@N", CLng(numero), "@S", socio).Rows(0)(0)))
+        Finally
+            Ejecutar("DELETE FROM PRESTAMOCAJAINGRESODET WHERE CODINGRESO IN (SELECT CODINGRESO FROM PRESTAMOCAJAINGRESOCAB WHERE CODCLIENTE IN (@S, @O))", "@S", socio, "@O", otro)
+            Ejecutar("DELETE FROM PRESTAMOCAJAINGRESOCAB WHERE CODCLIENTE IN (@S, @O)", "@S", socio, "@O", otro)
+            Ejecutar("DELETE FROM APORTERETIRO WHERE CODCLIENTE IN (@S, @O)", "@S", socio, "@O", otro)
+            Ejecutar("DELETE FROM DETPC WHERE IP = @IP", "@IP", ip)
+            Ejecutar("DELETE FROM AUDITORIATABLAS WHERE CODIGO > @A", "@A", antes)
+        End Try
+    End Sub
 End Class

@@ -143,6 +143,13 @@ Public Class InformesPlanillaTests
     End Sub
 
     <Fact>
+    Public Sub PlanillaDescuentoAsoOfARangeWithNoActiveMemberIsEmpty()
+        ' TAU (98063) is no longer active: the range has no member, and the planilla comes out empty.
+        Dim detalle = Mostrar(New PlanillaDescuentoAso, "Fecha1", "10/06/2031", "TextBox1", "98063", "TextBox2", "98063", "TextBox5", "9861", "TextBox4", "9861")
+        Assert.Empty(Columna(detalle, "Campo2"))
+    End Sub
+
+    <Fact>
     Public Sub PlanillaDescuentoCajaShowsWhatEachMemberOwesAtTheDate()
         ' OMEGA: contributions 300.000, instalment 100.000, interest 1.200.000 x 2% over the 30 days since
         ' delivery, 24.000, plus its 10% (26.400). SIGMA: the emergency instalment of 50.000.

@@ -146,6 +146,11 @@ Public Class InformesRangosTests
         detalle = Mostrar(New ExtractoSeguroMedico, "Fecha1", "01/02/2033", "Fecha2", "28/02/2033", "TextBox1", "943001", "TextBox2", "943003")
         Assert.Equal({"943001", "943002"}, Columna(detalle, "Campo8"))
         Assert.Equal(Importes(80000, 60000), Columna(detalle, "Numero3"))
+        ' From PLAN SALUD (94301) to PLAN DENTAL (94302): both plans of February.
+        detalle = Mostrar(New ExtractoSeguroMedico, "Fecha1", "01/02/2033", "Fecha2", "28/02/2033", "TextBox1", "943001", "TextBox2", "943003",
+                          "TextBox4", "94301", "TextBox3", "94302")
+        Assert.Equal({"943001", "943002"}, Columna(detalle, "Campo8"))
+        Assert.Equal(Importes(80000, 60000), Columna(detalle, "Numero3"))
     End Sub
 
     <Fact>

@@ -118,6 +118,22 @@ Public Class InformesTests
     End Sub
 
     <Fact>
+    Public Sub RetiroDeAporteTotalDeductsEveryLoanAndPrintsTheWholeAmountInWords()
+        ' A special loan (type 5) of ALFA with 50.000 owed, beside the normal one (type 1) with 100.000.
+        Ejecutar("INSERT INTO PRESTAMOCABECERA (CODPRESTAMO, NUMPRESTAMO, FECHAENTREGA, CODCLIENTE, CODMONEDA, COTIZACION1, CAPITAL, INTERES, SALDOCAPITAL, SALDOINTERES, CODSOLICITUD, CODEMPRESA, ELIMINADO, CODTIPOPRESTAMO) " &
+                 "VALUES (9802, 9802, @F, 9801, 1, 1, 50000, 0, 50000, 0, 9801, 1, 0, 5)", "@F", New Date(2031, 5, 6))
+        ' An amount whose words are longer than a line (54 characters).
+        Ejecutar("UPDATE APORTERETIRO SET IMPORTE = 1777777 WHERE CODRETIRO = 9801")
+        Dim ds As DataSet = Nothing
+        Assert.Empty(ConAvisos(Sub() ds = Principal.informe.impRetiroAporte_Total("9801", "98001")))
+        Dim fila = ds.Tables("Detalle").Rows.Cast(Of DataRow)().Single()
+        Assert.Equal(150000D, CDec(fila("NUMERO3")))
+        Dim letras = Global.Funcion.Funcion.NumeroaLetras(1777777D)
+        Assert.True(letras.Length > 54)
+        Assert.Equal(letras.Substring(53).Trim(), CStr(fila("Campo20")).TrimEnd("-"c))
+    End Sub
+
+    <Fact>
     Public Sub PagosPorClienteAsoShowsTheAssociationPaymentsInTheRange()
         Dim detalle = Mostrar(New RangoPagosPorClienteASO, "TextBox1", "98001", "TextBox2", "98003", "Fecha1", "01/04/2031", "Fecha2", "30/06/2031")
         Assert.Equal({"98002", "98003"}, Columna(detalle, "Campo1"))

@@ -122,6 +122,15 @@ Public Class PlanillaTests
         End Using
     End Sub
 
+    ' The pending instalments are those of the company asked for: company 2 has none of company 1's.
+    <Fact>
+    Public Sub CuotasPendientesSonDeLaEmpresaPedida()
+        Casa(97302, "10/02/2031", 100000)
+        Dim datos As New SentPlanilla.SentPlanilla
+        Assert.Equal(1, datos.DtCargarDetalleComprobante(1, " AND C.CODPROVEEDOR = 97302").Rows.Count)
+        Assert.Equal(0, datos.DtCargarDetalleComprobante(2, " AND C.CODPROVEEDOR = 97302").Rows.Count)
+    End Sub
+
     ' Generating and saving a sheet of house `casa` dated `fecha` with its instalments due up to that date.
     Private Shared Function Grabar(ByVal frm As Planilla, ByVal casa As Integer, ByVal fecha As String) As Long
         Generar(frm, casa, "", fecha)

@@ -359,8 +359,7 @@ Public Class PagoAutomatico
                                 detalleAux2 = dtRow("DESCRIPCION").ToString.Replace("'", "''")
                                 nroordenaux = LiteralNumerico(dtRow("NROORDEN"))
                                 ' SEGEVE takes the row's own CODEVENTO, as in the other receipt.
-                                seguroAux = If(IsDBNull(dtRow("CODEVENTO")) OrElse dtRow("CODEVENTO").ToString.Trim = "", "0", dtRow("CODEVENTO").ToString)
-                                seguroAux = LiteralNumerico(seguroAux)
+                                seguroAux = EventoDeFila(dtRow)
 
                                 ' T-SQL rejects declaring the same variable twice in one batch.
                                 ' Each row's PAGOASO key therefore gets its own variable,
@@ -532,14 +531,7 @@ Public Class PagoAutomatico
                                 cuotaFila = 0
                                 eventoFila = 0
                                 codCoCo = LiteralNumerico(dtRow("NROORDEN"))
-                                seguroAux = "0"
-                                If Not (IsDBNull(dtRow("CODEVENTO"))) Then
-                                    seguroAux = dtRow("CODEVENTO").ToString
-                                    If seguroAux.Trim = "" Then
-                                        seguroAux = "0"
-                                    End If
-                                End If
-                                seguroAux = LiteralNumerico(seguroAux)
+                                seguroAux = EventoDeFila(dtRow)
 
                                 ' Only concept 4 carries provider, instalment and event number,
                                 ' and concept 7 only an event number. Other concepts write 0 for
@@ -894,16 +886,7 @@ Public Class PagoAutomatico
                     cuotaFila = 0
                     eventoFila = 0
                     codCoCo = LiteralNumerico(dtRow("NROORDEN"))
-                    seguroAux = "0"
-                    ' A DBNull or blank CODEVENTO is written as 0 so that LiteralNumerico always
-                    ' receives a number.
-                    If Not (IsDBNull(dtRow("CODEVENTO"))) Then
-                        seguroAux = dtRow("CODEVENTO").ToString
-                        If seguroAux.Trim = "" Then
-                            seguroAux = "0"
-                        End If
-                    End If
-                    seguroAux = LiteralNumerico(seguroAux)
+                    seguroAux = EventoDeFila(dtRow)
 
                     If conceptoFila = 4 Then
                         codAsociac = LiteralNumerico(dtRow("CODPROVEEDOR"))
@@ -1280,6 +1263,15 @@ Public Class PagoAutomatico
         ' "1500.5".
         Return Decimal.Parse(Convert.ToString(valor, CultureInfo.InvariantCulture), estilo,
                              CultureInfo.InvariantCulture).ToString(CultureInfo.InvariantCulture)
+    End Function
+
+    ''' <summary>
+    ''' The row's CODEVENTO as a SQL number; a DBNull or blank one is written as 0 so that
+    ''' LiteralNumerico always receives a number.
+    ''' </summary>
+    Private Shared Function EventoDeFila(ByVal dtRow As DataRow) As String
+        If IsDBNull(dtRow("CODEVENTO")) OrElse dtRow("CODEVENTO").ToString.Trim = "" Then Return "0"
+        Return LiteralNumerico(dtRow("CODEVENTO"))
     End Function
 
 End Class

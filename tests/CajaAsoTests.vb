@@ -484,28 +484,10 @@ Public Class CajaAsoTests
             Assert.Equal("5.000", Ctl(frm, "Label9").Text)
             Clic(frm, "cmdGrabar")
             Assert.Equal("Registro guardado correctamente", Popup(frm))
-        End Using
-        Dim cab = Filas("SELECT C.CODCOMPROBANTE, C.IMPORTE, F.IMPORTE FROM PRESTAMOCAJAINGRESOCAB C INNER JOIN PRESTAMOCAJAINGFORCOB F ON C.CODINGRESO = F.CODINGRESO " &
-                        "WHERE C.CODCAJA = 973 AND C.CODCLIENTE = 97301 ORDER BY C.CODCOMPROBANTE")
-        Assert.Equal({"1 25000 25000", "6 30000 30000"}, cab.Rows.Cast(Of DataRow)().Select(Function(f) CInt(f(0)) & " " & CInt(f(1)) & " " & CInt(f(2))).ToArray())
-    End Sub
-
-    ' An invoice and a receipt of the same client with the same number: deleting the receipt
-    ' leaves the invoice's payment rows.
-    <Fact>
-    Public Sub EliminarElReciboDejaLosPagosDeLaFacturaDelMismoNumero()
-        Ejecutar("INSERT INTO SEGURO (CODSEGURO, NUMSEGURO, DESSEGURO, CODEMPRESA) VALUES (97301, '97301', 'SEGURO ASO', 1)")
-        Ejecutar("INSERT INTO SEGUROCOBRO (CODCLIENTE, CODSEGURO, MONCUO, ACTIVO, FECENT, FECVEN, CODEMPRESA) VALUES (97301, 97301, 25000, 1, '2026-01-01', '2026-12-31', 1)")
-        Using frm As New IngresoASO
-            NuevoAso(frm, "97301")
-            Linea(frm, "6", 30000, "CUOTA")
-            Escribir(frm, "TextBox4", "5")
-            Escribir(frm, "TextBox14", "97301")
-            CType(Ctl(frm, "cmdaceptarSeguro"), Button).PerformClick()
-            Llamar(frm, "LinkAgregarDetalle_LinkClicked", Nothing, Nothing)
-            Cobro(frm)
-            Clic(frm, "cmdGrabar")
-            Assert.Equal("Registro guardado correctamente", Popup(frm))
+            Dim cab = Filas("SELECT C.CODCOMPROBANTE, C.IMPORTE, F.IMPORTE FROM PRESTAMOCAJAINGRESOCAB C INNER JOIN PRESTAMOCAJAINGFORCOB F ON C.CODINGRESO = F.CODINGRESO " &
+                            "WHERE C.CODCAJA = 973 AND C.CODCLIENTE = 97301 ORDER BY C.CODCOMPROBANTE")
+            Assert.Equal({"1 25000 25000", "6 30000 30000"}, cab.Rows.Cast(Of DataRow)().Select(Function(f) CInt(f(0)) & " " & CInt(f(1)) & " " & CInt(f(2))).ToArray())
+            ' Both are number 1: deleting the receipt leaves the invoice's payment rows.
             Assert.Equal(2, Contar("SELECT COUNT(*) FROM PAGOASO WHERE CODCLIENTE = 97301 AND NUMCOMPROBANTE = 1"))
             Clic(frm, "cmdUltimo")
             Assert.Equal("1", CStr(CInt(Ctl(frm, "TextBox8").Tag)))

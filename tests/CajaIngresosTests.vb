@@ -440,6 +440,16 @@ Public Class CajaIngresosTests
                             End Sub, "Buscar Ingreso")
     End Sub
 
+    ' Voiding receipt `cod` from the Ingreso screen.
+    Private Shared Sub EliminarIngreso(ByVal cod As Object)
+        Using frm As New Ingreso
+            Responder(Sub() frm.Show())
+            BuscarIngreso(frm, cod)
+            Assert.Empty(Responder(Sub() CType(Ctl(frm, "cmdEliminar"), Button).PerformClick()))
+            Assert.Equal("Registro Eliminado", Popup(frm))
+        End Using
+    End Sub
+
     Private Shared Function Cuotas() As DataTable
         Return Filas("SELECT NUMCUOTA, SALDOAMORTI, SALDOINTERES, SALDOCUOTA, MORA, MORACOBRADA FROM PRESTAMODETALLE WHERE CODPRESTAMO = 96001 ORDER BY NUMCUOTA")
     End Function
@@ -492,12 +502,7 @@ Public Class CajaIngresosTests
         Assert.Equal(2800D, CDec(Filas("SELECT MORA FROM PRESTAMOCOBRO WHERE CODINGRESO = @C AND NUMCUOTA = 1", "@C", cod).Rows(0)(0)))
         Assert.Equal(53636.36D, CDec(Filas("SELECT D.PRECIOVENTANETO FROM PRESTAMOVENTASDETALLE D INNER JOIN PRESTAMOVENTAS V ON D.CODVENTA = V.CODVENTA " &
                                            "WHERE V.CODINGRESO = @C AND D.CODCONCEPTO = 17", "@C", cod).Rows(0)(0)))
-        Using frm As New Ingreso
-            Responder(Sub() frm.Show())
-            BuscarIngreso(frm, cod)
-            Assert.Empty(Responder(Sub() CType(Ctl(frm, "cmdEliminar"), Button).PerformClick()))
-            Assert.Equal("Registro Eliminado", Popup(frm))
-        End Using
+        EliminarIngreso(cod)
         Assert.Equal(0D, CDec(Cuotas().Rows(0)("MORACOBRADA")))
     End Sub
 
@@ -627,12 +632,7 @@ Public Class CajaIngresosTests
         ' Instalments 1-2 (259.000, with 59.000 of interest on the first) paid with a cheque, then voided.
         CobrarPrestamo("10/03/2026", Sub(d) Escribir(d, "TextBox4", "2"), "CHE", AddressOf LlenarCheque)
         Dim cod As Object = Filas("SELECT CODINGRESO FROM PRESTAMOCAJAINGRESOCAB WHERE CODCLIENTE = 96001").Rows(0)(0)
-        Using frm As New Ingreso
-            Responder(Sub() frm.Show())
-            BuscarIngreso(frm, cod)
-            Assert.Empty(Responder(Sub() CType(Ctl(frm, "cmdEliminar"), Button).PerformClick()))
-            Assert.Equal("Registro Eliminado", Popup(frm))
-        End Using
+        EliminarIngreso(cod)
         For Each tabla In {"PRESTAMOCAJAINGRESOCAB", "PRESTAMOCAJAINGRESODET", "PRESTAMOCAJAINGFORCOB", "PRESTAMOCAJAINGCHEQUE", "PRESTAMOCOBRO", "PRESTAMOVENTAS"}
             Assert.Equal(tabla & " 0", tabla & " " & Contar("SELECT COUNT(*) FROM " & tabla & " WHERE CODINGRESO = @C", "@C", cod))
         Next

@@ -44,7 +44,7 @@ Partial Public Class Informes
             cmd.Connection = sqlc
             cmd.CommandText = sql
             cmd.Parameters.Clear()
-            cmd.Parameters.AddWithValue("@fecha_hasta", fecha_hasta)
+            cmd.Parameters.AddWithValue("@fecha_hasta", IIf(fecha_hasta.Trim = "", Now, fecha_hasta))
             da = New SqlDataAdapter(cmd)
             da.Fill(dt)
             For i = 0 To dt.Rows.Count - 1
@@ -167,7 +167,7 @@ Partial Public Class Informes
                     row("Numero6") = dar.Item("SALDO")
                 Else
                     row("Numero5") = Math.Round(dar.Item("SALDOINFORME") / cotizacion, canDecimales)
-                    row("Numero6") = Math.Round(dar.Item("SALDO") / cotizacion, canDecimales)
+                    row("Numero6") = Math.Round(dar.Item("SALDOINFORME") / cotizacion, canDecimales)
                 End If
 
                 row("Campo13") = dar.Item("MONEDA")
@@ -188,7 +188,7 @@ Partial Public Class Informes
                 " ISNULL((SELECT RTRIM(T.DESCOMPROBANTE) FROM TIPOCOMPROBANTE T WHERE " & vbCrLf & _
                 "         T.CODCOMPROBANTE = C.CODCOMPROBANTE),'') AS DESCOMPROBANTE, " & vbCrLf & _
                 " ISNULL(RTRIM(C.NUMCOMPROBANTE),'') AS NUMERO, " & vbCrLf & _
-                " CR.IMPORTE*CR.COTIZACION1 AS IMPORTE, " & vbCrLf & _
+                " CR.IMPORTE AS IMPORTE, " & vbCrLf & _
                 " ((CR.IMPORTE*C.COTIZACION1)) AS IMPORTEINFORME, " & vbCrLf & _
                 " RTRIM(CR.CODMONEDA) AS CODMONEDA, RTRIM(M.NUMMONEDA) AS NUMMONEDA, RTRIM(M.DESMONEDA) AS DESMONEDA, " & vbCrLf & _
                 " RTRIM(B.NUMBANCO) AS NUMBANCO, " & vbCrLf & _

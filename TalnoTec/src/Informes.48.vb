@@ -14,11 +14,13 @@ Partial Public Class Informes
         ' Collects the active members in both ranges so the main query can filter by an IN list.
         ' CODCARGO is cast so the position range compares numerically.
         sql = " select CODCLIENTE from PRESTAMOCLIENTE where (NUMCLIENTE) between @desdecliente and @hastacliente and cast(CODCARGO as numeric) between @desdecargo and @hastacargo and ACTIVO = 1 ORDER BY NUMCLIENTE "
+        Try
         ser.Abrir(sqlc)
         cmd.Connection = sqlc
         cmd.CommandText = sql
         cmd.Parameters.Clear()
-        ' CLng throws here, outside the Try, if any range bound is not numeric.
+        ' CLng throws here if any range bound is not numeric; the Catch below shows the error and
+        ' the Finally closes the connection.
         cmd.Parameters.AddWithValue("@desdecliente", CLng(desdecliente))
         cmd.Parameters.AddWithValue("@hastacliente", CLng(hastacliente))
         cmd.Parameters.AddWithValue("@desdecargo", CLng(desdecargo))
@@ -33,9 +35,13 @@ Partial Public Class Informes
         End While
         dr.Close()
         cmd.Parameters.Clear()
-        ' Removes the trailing ", ". If no member matches, the string is empty, and Substring
-        ' throws before the Try, so the caller gets the exception.
-        listadoClientes = listadoClientes.Substring(0, listadoClientes.Length - 2)
+        ' Removes the trailing ", ". If no member matches, the string is empty, and NULL is
+        ' used so the main query returns no rows.
+        If listadoClientes.Length >= 2 Then
+            listadoClientes = listadoClientes.Substring(0, listadoClientes.Length - 2)
+        Else
+            listadoClientes = "NULL"
+        End If
 
         sql = ""
         ' For each member this returns the first open instalment as "number/term" for regular
@@ -64,7 +70,6 @@ Partial Public Class Informes
  order by NUMCLIENTE "
 
 
-        Try
             ' Loads the file at direccion into ds. The code below requires it to hold the Detalle
             ' and Cabecera tables.
             ds.ReadXml(direccion)
@@ -90,9 +95,8 @@ Partial Public Class Informes
                 ' CDate parses with the current culture. A null desdeFecha becomes Nothing here
                 ' and yields the Date default value.
                 Dim FechaActual As Date = CDate(desdeFecha)
-                ' This has no initializer, so VB keeps its value from the previous member's pass
-                ' through the loop. It changes only when a payment date is found, and the
-                ' emergency section reuses it.
+                ' This has no initializer. For each loan with a term of 2 or more it is set from the
+                ' payment date found, or from the loan's delivery date when no payment is found.
                 Dim FechaUltimoPago As Date
                 Dim plazo As String = ""
                 Dim NumCuota As String = ""
@@ -183,8 +187,8 @@ Partial Public Class Informes
 
                             ' Finds the last concept-1 payment on this loan dated on or before
                             ' desdeFecha, as dd/mm/yyyy text (style 103). It gives "0" when there
-                            ' is none. The inner MAX takes the latest receipt of any concept, so
-                            ' if that receipt has no concept-1 line the result is also "0".
+                            ' is none. The inner MAX takes the latest receipt with a concept-1
+                            ' line on this loan.
                             UltimaFecha = funcion.ExecuteScalar("SELECT ISNULL(MAX(CONVERT(VARCHAR, PC.FECHAINGRESO, 103)), 0) AS FECHA " _
                                                                 & " FROM PRESTAMOCAJAINGRESODET PD " _
                                                                 & " INNER JOIN PRESTAMOCAJAINGRESOCAB PC ON PD.CODINGRESO = PC.CODINGRESO " _
@@ -196,7 +200,7 @@ Partial Public Class Informes
                                                                 & " FROM PRESTAMOCAJAINGRESOCAB PC2 " _
                                                                 & " INNER JOIN PRESTAMOCAJAINGRESODET PD2 ON PC2.CODINGRESO = PD2.CODINGRESO " _
                                                                 & " WHERE PC2.CODCLIENTE = " & dr("CODCLIENTE") _
-                                                                & " AND PD2.CODPRESTAMO = " & CODPRESTAMO _
+                                                                & " AND PD2.CODCONCEPTO = 1 AND PD2.CODPRESTAMO = " & CODPRESTAMO _
                                                                 & "  AND CAST(PC2.FECHAINGRESO AS DATETIME) " _
                                                                 & " <= CAST('" & desdeFecha.Replace("'", "''") & "' AS datetime ))")
 
@@ -207,7 +211,7 @@ Partial Public Class Informes
                                 ' so the culture must read day before month.
                                 FechaUltimoPago = UltimaFecha
                             Else
-                                UltimaFecha = UltimaFecha
+                                FechaUltimoPago = fechaentrega
                             End If
                         End If
 
@@ -267,18 +271,18 @@ Partial Public Class Informes
                             End If
 
                             ' The monthly rate in percent is spread over 30 days. Example: 800,000
-                            ' at 3% for 30 days gives 24,000. Each row replaces the previous
-                            ' result, so only the last instalment row's figure reaches the sheet.
-                            Interes = (((SaldoSeguro * PorInteres) / 100) / 30) * dias
-                            Seguro = (((SaldoSeguro * PorSeguro) / 100) / 30) * dias
+                            ' at 3% for 30 days gives 24,000. Each row is one loan, and its figure
+                            ' is added to the member's total.
+                            Dim InteresFila As Decimal = (((SaldoSeguro * PorInteres) / 100) / 30) * dias
+                            Dim SeguroFila As Decimal = (((SaldoSeguro * PorSeguro) / 100) / 30) * dias
 
-                            ' Tax is 10% of the amount, rounded to whole units. 24,000 gives
-                            ' 2,400, so the interest shown becomes 26,400.
-                            ImpuestoInteres = Math.Round((Interes * 10) / 100)
-                            ImpuestoSeguro = Math.Round((Seguro * 10) / 100)
+                            ' Tax is 10% of the row's amount, rounded to whole units. 24,000 gives
+                            ' 2,400, so the row adds 26,400 to the interest.
+                            ImpuestoInteres = Math.Round((InteresFila * 10) / 100)
+                            ImpuestoSeguro = Math.Round((SeguroFila * 10) / 100)
 
-                            Interes = Math.Round(Interes + ImpuestoInteres)
-                            Seguro = Math.Round(Seguro + ImpuestoSeguro)
+                            Interes = Interes + Math.Round(InteresFila + ImpuestoInteres)
+                            Seguro = Seguro + Math.Round(SeguroFila + ImpuestoSeguro)
 
                         Next
                     End If
@@ -354,7 +358,7 @@ Partial Public Class Informes
                                                                 & " FROM PRESTAMOCAJAINGRESOCAB PC2 " _
                                                                 & " INNER JOIN PRESTAMOCAJAINGRESODET PD2 ON PC2.CODINGRESO = PD2.CODINGRESO " _
                                                                 & " WHERE PC2.CODCLIENTE = " & dr("CODCLIENTE") _
-                                                                & " AND PD2.CODPRESTAMO = " & CODPRESTAMO _
+                                                                & " AND PD2.CODCONCEPTO = 1 AND PD2.CODPRESTAMO = " & CODPRESTAMO _
                                                                 & "  AND CAST(PC2.FECHAINGRESO AS DATETIME) " _
                                                                 & " <= CAST('" & desdeFecha.Replace("'", "''") & "' AS datetime ))")
 
@@ -362,7 +366,7 @@ Partial Public Class Informes
 
                                 FechaUltimoPago = UltimaFecha
                             Else
-                                UltimaFecha = UltimaFecha
+                                FechaUltimoPago = fechaentrega
                             End If
                         End If
 
@@ -407,17 +411,17 @@ Partial Public Class Informes
                                 SaldoSeguro_E = SaldoSeguro_E - AMORTI1n
                             End If
 
-                            ' Unlike the regular loop, interest and insurance add up across all
-                            ' instalment rows of the emergency loan.
-                            Interes_E = Interes_E + (((SaldoSeguro_E * PorInteres_E) / 100) / 30) * dias
-                            Seguro_E = Seguro_E + (((SaldoSeguro_E * PorSeguro_E) / 100) / 30) * dias
+                            ' As in the regular loop, interest and insurance add up across all
+                            ' rows, one per emergency loan of the member.
+                            Dim InteresFila_E As Decimal = (((SaldoSeguro_E * PorInteres_E) / 100) / 30) * dias
+                            Dim SeguroFila_E As Decimal = (((SaldoSeguro_E * PorSeguro_E) / 100) / 30) * dias
 
-                            ' Tax is recomputed on the running total at each row.
-                            ImpuestoInteres_E = Math.Round((Interes_E * 10) / 100)
-                            ImpuestoSeguro_E = Math.Round((Seguro_E * 10) / 100)
+                            ' Tax is computed on each row's own amount.
+                            ImpuestoInteres_E = Math.Round((InteresFila_E * 10) / 100)
+                            ImpuestoSeguro_E = Math.Round((SeguroFila_E * 10) / 100)
 
-                            Interes_E = Math.Round(Interes_E + ImpuestoInteres_E)
-                            Seguro_E = Math.Round(Seguro_E + ImpuestoSeguro_E)
+                            Interes_E = Interes_E + Math.Round(InteresFila_E + ImpuestoInteres_E)
+                            Seguro_E = Seguro_E + Math.Round(SeguroFila_E + ImpuestoSeguro_E)
 
 
                         Next

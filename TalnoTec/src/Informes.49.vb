@@ -81,7 +81,7 @@ Partial Public Class Informes
                     End If
                 End If
                 If periocidad = "M" Then
-                    If defront.Day <= Date.DaysInMonth(venci.Year, venci.Month) And defront.Day > venci.Day Then
+                    If defront.Day <= Date.DaysInMonth(venci.Year, venci.Month) And defront.Day < venci.Day Then
                         Dim delcuenta(4) As String
                         Dim deltafecha As Date
                         delcuenta(0) = defront.Day

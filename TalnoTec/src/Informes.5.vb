@@ -274,6 +274,9 @@ Partial Public Class Informes
         ' The filter on C.ELIMINADO sits in WHERE, not in the join. A request with no
         ' PRESTAMOCABECERA row gives NULL there, NULL = 0 is not true, and so that request is
         ' dropped.
+        ' The note's fields of infPagare come from the request: its number, and the day, month and
+        ' year of its date (style 103, as in infPagare). The due-date texts and the payee are empty,
+        ' as infPagare gives them when PAGARE.FECHAVCTO is not set.
         sql = "" & _
                 "SELECT " & ControlChars.CrLf & _
                 "RTRIM(P.NUMsolicitud) AS NUMSOLICITUD,  " & ControlChars.CrLf & _
@@ -284,7 +287,12 @@ Partial Public Class Informes
                 "rtrim(S.NUMCLIENTE) AS CEDULA, " & ControlChars.CrLf & _
                 "rtrim(ISNULL(CD.NOMBRE, '')) + ' ' + rtrim(ISNULL(CD.APELLIDO, '')) AS NOMBRE2,  " & ControlChars.CrLf & _
                 "rtrim(ISNULL(CD.DIRECCION, '')) AS DIRECCION2,  " & ControlChars.CrLf & _
-                "rtrim(ISNULL(CD.NUMCODEUDOR, '')) AS CEDULA2 " & ControlChars.CrLf & _
+                "rtrim(ISNULL(CD.NUMCODEUDOR, '')) AS CEDULA2, " & ControlChars.CrLf & _
+                "RTRIM(P.NUMsolicitud) AS NUMPAGARE, '' AS VENCIMIENTO, " & ControlChars.CrLf & _
+                "ISNULL(SUBSTRING(CONVERT(VARCHAR(10),P.FECHASOLICITUD,103), 1, 2), '') AS DIA, " & ControlChars.CrLf & _
+                "ISNULL(SUBSTRING(CONVERT(VARCHAR(10),P.FECHASOLICITUD,103), 4, 2), '') AS MES, " & ControlChars.CrLf & _
+                "ISNULL(SUBSTRING(CONVERT(VARCHAR(10),P.FECHASOLICITUD,103), 7, 4), '') AS AÑO, " & ControlChars.CrLf & _
+                "'' AS DIA_TEXTO, '' AS MESAÑO_TEXTO, '' AS BENEFICIARIO " & ControlChars.CrLf & _
                 "FROM PRESTAMOSOLICITUD P  " & ControlChars.CrLf & _
                 "LEFT OUTER JOIN PRESTAMOCABECERA C ON C.CODsolicitud = P.CODsolicitud  " & ControlChars.CrLf & _
                 "LEFT OUTER JOIN PRESTAMOCLIENTE S ON S.CODCLIENTE = C.CODCLIENTE  " & ControlChars.CrLf & _

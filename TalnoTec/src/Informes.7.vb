@@ -439,6 +439,7 @@ Partial Public Class Informes
                 row = ds.Tables("Detalle").NewRow
                 row("Campo1") = dr("NROORDEN")
                 row("Campo2") = dr("CLIENTE")
+                row("Campo3") = dr("FECHAUTILIZAR")
                 row("Campo4") = dr("NOMBREPROVEE")
                 row("Campo5") = dr("FECHAVENCIMIENTO")
                 row("Campo6") = dr("NUMPROVEEDOR")

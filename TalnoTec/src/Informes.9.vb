@@ -35,7 +35,7 @@ Partial Public Class Informes
         " LEFT OUTER JOIN PLANCUENTAS P ON PC.CODPLANCUENTA = P.CODPLANCUENTA  " & vbCrLf & _
         " LEFT OUTER JOIN CARGO CA ON PC.CODCARGO = CA.CODCARGO  " & vbCrLf & _
         " WHERE PC.ELIMINADO = 0 AND PC.CODEMPRESA = " & empCodigo & " " & condiciones & " " & vbCrLf & _
-        " ORDER BY INGRESO "
+        " ORDER BY PC.FECHAINGRESO "
 
         Try
             ds.ReadXml(Me.direccion)
@@ -75,6 +75,7 @@ Partial Public Class Informes
             ds.Tables("Cabecera").Rows.Add(row)
         Catch ex As Exception
             MsgBox(ex.ToString)
+            ds.Clear()
         Finally
             ser.Cerrar(sqlc)
         End Try
@@ -158,6 +159,7 @@ Partial Public Class Informes
             ds.Tables("Cabecera").Rows.Add(row)
         Catch ex As Exception
             MsgBox(ex.ToString)
+            ds.Clear()
         Finally
             ser.Cerrar(sqlc)
         End Try
@@ -230,6 +232,7 @@ Partial Public Class Informes
             ds.Tables("Cabecera").Rows.Add(row)
         Catch ex As Exception
             MsgBox(ex.ToString)
+            ds.Clear()
         Finally
             ser.Cerrar(sqlc)
         End Try
@@ -260,7 +263,7 @@ Partial Public Class Informes
         " " & vbCrLf & _
         " " & condiciones & " " & vbCrLf & _
         " " & vbCrLf & _
-        " ORDER BY FECHAEMISION, ESTADO, NUMERO, CLIENTE "
+        " ORDER BY P.FECHAEMISION, ESTADO, NUMERO, CLIENTE "
 
         Try
             ds.ReadXml(Me.direccion)
@@ -293,6 +296,7 @@ Partial Public Class Informes
             ds.Tables("Cabecera").Rows.Add(row)
         Catch ex As Exception
             MsgBox(ex.ToString)
+            ds.Clear()
         Finally
             ser.Cerrar(sqlc)
         End Try

@@ -20,12 +20,13 @@ Partial Public Class Informes
                 " AND CAST(CODCARGO AS NUMERIC) BETWEEN @desdecargo AND @hastacargo " & vbNewLine & _
                 " AND ACTIVO = 1 " & vbNewLine & _
                 " ORDER BY NUMCLIENTE "
+        Try
         ser.Abrir(sqlc)
         cmd.Connection = sqlc
         cmd.CommandText = sql
         cmd.Parameters.Clear()
-        ' CDec parses the range bounds under the current culture. A non-numeric bound throws here,
-        ' outside the Try, so it reaches the caller.
+        ' CDec parses the range bounds under the current culture. A non-numeric bound throws here;
+        ' the Catch below shows it and returns an empty ds.
         cmd.Parameters.Add("@desdecliente", SqlDbType.Decimal).Value = CDec(desdecliente)
         cmd.Parameters.Add("@hastacliente", SqlDbType.Decimal).Value = CDec(hastacliente)
         cmd.Parameters.Add("@desdecargo", SqlDbType.Decimal).Value = CDec(desdecargo)
@@ -40,8 +41,12 @@ Partial Public Class Informes
         End While
         dr.Close()
         ' Drops the trailing ", ". When no active member matches the range, Clientes is empty and
-        ' Substring throws. This happens before the Try, so the exception reaches the caller.
-        Clientes = Clientes.Substring(0, Clientes.Length - 2)
+        ' the IN list gets NULL, so no member rows are returned.
+        If Clientes.Length >= 2 Then
+            Clientes = Clientes.Substring(0, Clientes.Length - 2)
+        Else
+            Clientes = "NULL"
+        End If
         sql = ""
         ' The CODCLIENTE list from the first query is spliced into the IN clause. This query then
         ' needs only @desdeFecha, and it keeps the same NUMCLIENTE order.
@@ -65,7 +70,6 @@ Partial Public Class Informes
                  " AND ACTIVO = 1 " & vbNewLine & _
                  " GROUP BY CL.CODCLIENTE, CL.NUMCLIENTE, CL.NOMBRE, CL.APELLIDO " & vbNewLine & _
                  " ORDER BY NUMCLIENTE "
-        Try
             ' The Detalle and Cabecera tables must exist in ds once this XML is read, because rows
             ' are added to them by name.
             ds.ReadXml(direccion)
@@ -221,9 +225,10 @@ Partial Public Class Informes
                             'CALCULO DEL NRO DIAS DESDE EL ULTIMO PAGO
                             If CDbl(nombre) >= 2 Then
                                 ' Finds the latest concept-1 receipt for this member and loan on
-                                ' or before the cutoff. The subquery pins FECHAINGRESO to that one
-                                ' maximum, so MAX over the style-103 (dd/mm/yyyy) text only ever
-                                ' sees one date. With no receipt the result is "0".
+                                ' or before the cutoff. The subquery pins FECHAINGRESO to the latest
+                                ' receipt with a concept-1 line on this loan, so MAX over the
+                                ' style-103 (dd/mm/yyyy) text only ever sees one date. With no such
+                                ' receipt the result is "0".
                                 UltimaFecha = funcion.ExecuteScalar("SELECT ISNULL(MAX(CONVERT(VARCHAR, PC.FECHAINGRESO, 103)), 0) AS FECHA " & vbNewLine & _
                                                                                                                   " FROM PRESTAMOCAJAINGRESODET PD " & vbNewLine & _
                                                                                                                   " INNER JOIN PRESTAMOCAJAINGRESOCAB PC ON PD.CODINGRESO = PC.CODINGRESO " & vbNewLine & _
@@ -232,16 +237,15 @@ Partial Public Class Informes
                                                                                                                   " (SELECT MAX(PC2.FECHAINGRESO) " & vbNewLine & _
                                                                                                                   " FROM PRESTAMOCAJAINGRESOCAB PC2 " & vbNewLine & _
                                                                                                                   " INNER JOIN PRESTAMOCAJAINGRESODET PD2 ON PC2.CODINGRESO = PD2.CODINGRESO " & vbNewLine & _
-                                                                                                                  " WHERE PC2.CODCLIENTE = " & dr.Item("CODCLIENTE") & " AND PD2.CODPRESTAMO = " & num_cuota & "  AND CAST(PC2.FECHAINGRESO AS DATETIME) " & vbNewLine & _
+                                                                                                                  " WHERE PC2.CODCLIENTE = " & dr.Item("CODCLIENTE") & " AND PD2.CODCONCEPTO = 1 AND PD2.CODPRESTAMO = " & num_cuota & "  AND CAST(PC2.FECHAINGRESO AS DATETIME) " & vbNewLine & _
                                                                                                                   " <= CAST('" & FechaHastamod.ToString("yyyy-MM-dd\THH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "' AS datetime ))")
-                                ' UltimaFechaMayor is not reset per member or per loan. When no
-                                ' receipt is found it keeps the last date assigned, possibly from
-                                ' an earlier member. CDate reads the dd/mm/yyyy text under the
+                                ' When no receipt is found, UltimaFechaMayor takes the loan's
+                                ' delivery date. CDate reads the dd/mm/yyyy text under the
                                 ' current culture.
                                 If UltimaFecha <> "0" Then
                                     UltimaFechaMayor = CDate(UltimaFecha)
                                 Else
-                                    UltimaFecha = UltimaFecha
+                                    UltimaFechaMayor = CDate(dt.Rows(t).Item("FECHAENTREGA"))
                                 End If
 
                             End If
@@ -271,13 +275,15 @@ Partial Public Class Informes
                             If FechaHastamod <= fechaUltimoPago And CDbl(fechamayor) >= 2 Then
                                 ' Both branches take the days from fechaUltimoPago to the cutoff.
                                 ' This only runs when the cutoff is on or before fechaUltimoPago,
-                                ' so the result is zero or negative. Example: fechaUltimoPago ten
-                                ' days after the cutoff gives -10.
+                                ' so the result is zero or negative, and a negative count is taken
+                                ' as zero. Example: fechaUltimoPago ten days after the cutoff
+                                ' gives -10, so 0.
                                 If FechaHastamod <= fechaUltimoPago Then
                                     valorDias = DateDiff(DateInterval.Day, fechaUltimoPago, FechaHastamod)
                                 Else
                                     valorDias = DateDiff(DateInterval.Day, fechaUltimoPago, FechaHastamod)
                                 End If
+                                If valorDias < 0 Then valorDias = 0
                             End If
 
                             '********************************************************************
@@ -319,7 +325,7 @@ Partial Public Class Informes
                             interes = (((saldoanterior * porInteres) / 100) / 30) * valorDias
                             ' The rate is a monthly percentage spread over a 30-day month and
                             ' applied per day. Example: 8400 at 2% is 168 a month, 5.6 a day, so
-                            ' 15 days give 84. A negative day count gives a negative amount.
+                            ' 15 days give 84.
                             seguro = (((saldoanterior * porSeguro) / 100) / 30) * valorDias
 
                             'INTERES MORATORIO POR LA DESVALORIZACION DEL DINERO(SE LO CALCULA DESDE QUE LA CUOTA SE ENTREGA HASTA EL DIA QUE SE SOLICITA EL ESTADO DE CUENTAS)
@@ -369,6 +375,9 @@ Partial Public Class Informes
                     row.Item("Numero8") = dr.Item("SALDOAMORTI_NORMAL")
                     row.Item("Numero10") = dr.Item("SALDOSEGURO_NORMAL")
                     row.Item("Numero9") = dr.Item("SALDOINTERES_NORMAL")
+                    saldoamortizado = CDec(dr.Item("SALDOAMORTI_NORMAL"))
+                    dr9 = CDec(dr.Item("SALDOSEGURO_NORMAL"))
+                    dr8 = CDec(dr.Item("SALDOINTERES_NORMAL"))
                 End If
                 ' This is reset per member so the total does not carry the previous member's
                 ' emergency figures when no emergency loan exists.
@@ -442,12 +451,13 @@ Partial Public Class Informes
                             'VALIDAR CUANDO SOBREPASA LA FECHA DEL PAGO
                             If FechaHastamod <= fechaUltimoPago Then
                                 ' Both branches give the days from fechaUltimoPago to the cutoff,
-                                ' and this runs for every emergency row. The result is negative
-                                ' when the cutoff is earlier.
+                                ' and this runs for every emergency row. A negative count, when
+                                ' the cutoff is earlier, is taken as zero, as for normal loans.
                                 valorDias = DateDiff(DateInterval.Day, fechaUltimoPago, FechaHastamod)
                             Else
                                 valorDias = DateDiff(DateInterval.Day, fechaUltimoPago, FechaHastamod)
                             End If
+                            If valorDias < 0 Then valorDias = 0
 
                             saldoamortizado_E += CDec(dt.Rows(t).Item("SALDOAMORTI_E1"))
                             amortizacion_E = dt.Rows(t).Item("SALDOAMORTI_E")
@@ -511,10 +521,12 @@ Partial Public Class Informes
                     row.Item("Numero3") = dr.Item("SALDOAMORTI_Emer")
                     row.Item("Numero4") = dr.Item("SALDOINTERES_Emer")
                     row.Item("Numero5") = dr.Item("SALDOSEGURO_Emer")
+                    saldoamortizado_E = CDec(dr.Item("SALDOAMORTI_Emer"))
+                    saldointeretotal_E = CDec(dr.Item("SALDOINTERES_Emer"))
+                    saldo_Mayor = CDec(dr.Item("SALDOSEGURO_Emer"))
                 End If
-                ' Each term is rounded before summing. Only the loop results enter the total. When
-                ' the fallback columns from the main query fill Numero8-10 or Numero3-5, those
-                ' amounts are not added here.
+                ' Each term is rounded before summing. The loop results enter the total, or the
+                ' fallback columns from the main query when those fill Numero8-10 or Numero3-5.
                 row.Item("Numero12") = Math.Round(dr.Item("APORTE") + Math.Round(saldoamortizado) + Math.Round(saldoamortizado_E) + Math.Round(saldointeretotal_E) + Math.Round(saldo_Mayor) + Math.Round(dr8) + Math.Round(dr9))
                 ds.Tables("Detalle").Rows.Add(row)
             End While
@@ -526,9 +538,10 @@ Partial Public Class Informes
             row.Item("Numero2") = titulo
             ds.Tables("Cabecera").Rows.Add(row)
         Catch ex As Exception
-            ' An error inside the Try is only shown. The partly filled ds is still returned, and
-            ' the connection is closed either way.
+            ' An error inside the Try is shown and the rows added so far are cleared, so the
+            ' caller gets an empty report. The connection is closed either way.
             MsgBox(ex.ToString)
+            ds.Clear()
         Finally
             ser.Cerrar(sqlc)
         End Try

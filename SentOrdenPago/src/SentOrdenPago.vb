@@ -22,7 +22,7 @@ Public Class SentOrdenPago
     Public Function mes()
 
         '*****CALCULA EL ULTIMO DIAL DEL MES DEL AA-MMM-SS****
-        Dim strDia As Object
+        Dim strDia As Object = Now
         strDia = strDia.AddMonths(1)
         strDia = System.DateTime.DaysInMonth(strDia.Year, strDia.Month) & "/" & strDia.Month & "/" & strDia.Year
 
@@ -329,7 +329,7 @@ Public Class SentOrdenPago
             ' server time on every change.
             sql = "UPDATE ORDENPAGO SET CODSUCURSAL = " & Codigo_Sucursal & ", CODPROVEEDOR = " & Codigo_Proveedor & _
                     ",  FECORDEN = @FECHA, CODMONEDA = " & Codigo_Moneda & ", COTIZACION1 = @COTIZACION1" & _
-                    ", COTIZACION2 = @COTIZACION2,  IMPORTE = @IMPORTE, FECGRA = GETDATE() " & _
+                    ", COTIZACION2 = @COTIZACION2,  IMPORTE = @IMPORTE, CONCEPTO = @CONCEPTO, FECGRA = GETDATE() " & _
                     " WHERE NROORDEN = " & NroOrden & " AND CODEMPRESA = " & Codigo_Empresa & ""
 
             cmd.CommandText = sql
@@ -339,6 +339,7 @@ Public Class SentOrdenPago
             cmd.Parameters.AddWithValue("@COTIZACION1", If(Cotizacion1, ""))
             cmd.Parameters.AddWithValue("@COTIZACION2", If(cotizacion2, ""))
             cmd.Parameters.AddWithValue("@IMPORTE", If(Total_Compra, ""))
+            cmd.Parameters.AddWithValue("@CONCEPTO", If(ConceptoOrden, ""))
             cmd.ExecuteNonQuery()
             cmd.Parameters.Clear()
             ' Parameters were cleared above so the audit call starts from an empty collection
@@ -370,9 +371,12 @@ Public Class SentOrdenPago
         ' has no ORDER BY.
         da = New SqlClient.SqlDataAdapter("SELECT NROORDEN FROM ORDENPAGO WHERE CODEMPRESA = " & cod_empresa & "", cnn)
         ds = New DataSet
-        da.Fill(ds)
-        cnn.Close()
-        cn.Cerrar(cnn)
+        Try
+            da.Fill(ds)
+        Finally
+            cnn.Close()
+            cn.Cerrar(cnn)
+        End Try
         Return ds
     End Function
 
@@ -413,9 +417,12 @@ Public Class SentOrdenPago
         ' only if it is closed and leaves it as it found it.
         da = New SqlClient.SqlDataAdapter(Me.sql, cnn)
         ds = New DataSet
-        da.Fill(ds)
-        cnn.Close()
-        ser.Cerrar(cnn)
+        Try
+            da.Fill(ds)
+        Finally
+            cnn.Close()
+            ser.Cerrar(cnn)
+        End Try
         Return ds
     End Function
 
@@ -440,8 +447,8 @@ Public Class SentOrdenPago
             MsgBox(ex.ToString)
         Finally
             ' dr is a class field; if ExecuteReader itself failed, this closes whatever reader
-            ' was left in it from an earlier call.
-            dr.Close()
+            ' was left in it from an earlier call, if there was one.
+            If Not dr Is Nothing Then dr.Close()
             cnn.Close()
             ser.Cerrar(cnn)
         End Try

@@ -65,7 +65,7 @@ Public Class OrdenUtilizada
             sql = sql & " SET @CODIGO = (SELECT ISNULL(MAX(NROORDEN), 0) + 1 FROM ORDENUTILIZADA) " & vbCrLf
             ' @CODIGO1 is computed inside the same batch and transaction. It becomes both
             ' CODCOMPRA and NUMCOMPRA and links every FACTURAPAGAR row to this purchase.
-            sql = sql & " SET @CODIGO1 = (SELECT ISNULL(MAX(CODCOMPRA), 0) + 1 FROM COMPRAS) " & vbCrLf
+            sql = sql & " SET @CODIGO1 = (SELECT ISNULL(MAX(CODCOMPRA), 0) + 1 FROM COMPRAS WITH (UPDLOCK, HOLDLOCK)) " & vbCrLf
 
 
             sql = sql & " INSERT INTO ORDENUTILIZADA(CODCLIENTE, NROORDEN, FECHAUTILIZAR, FECHAVENCIMIENTO, CODPROVEEDOR, IMPORTE, " & vbCrLf
@@ -134,18 +134,19 @@ Public Class OrdenUtilizada
                 sql = sql & " INSERT INTO ORDENUTILIZADADET(CODCLIENTE, NROORDEN, CODPROVEEDOR, FECHAPAGO, IMPORTECUOTA, SALDOCUOTA, CUOTA, " & vbCrLf
                 sql = sql & " FECHAVENCIMIENTO, CODUSUARIO, CODEMPRESA, FECGRA) " & vbCrLf
                 ' Vigente is written as text in the current culture's date format, so SQL Server's
-                ' date format has to read it the same way.
-                sql = sql & " VALUES(" & codsocio & ", @NROORDEN, @CODNEGOCIO, NULL,  '" & CuotaVal & "', " & vbCrLf
-                sql = sql & " '" & CuotaVal & "', " & i & ", '" & Vigente & "', " & codUsuario & ", " & vbCrLf
+                ' date format has to read it the same way. The amount is written with Str, which
+                ' always uses a point as the decimal separator.
+                sql = sql & " VALUES(" & codsocio & ", @NROORDEN, @CODNEGOCIO, NULL,  '" & Str(CDec(CuotaVal)) & "', " & vbCrLf
+                sql = sql & " '" & Str(CDec(CuotaVal)) & "', " & i & ", '" & Vigente & "', " & codUsuario & ", " & vbCrLf
                 sql = sql & " " & codEmpresa & ", GETDATE())" & vbCrLf
                 '********************* FACTUVRAPAGAR *****************************
 
                 sql = sql & " INSERT INTO FACTURAPAGAR(CODCOMPRA, NUMEROCUOTA, CODUSUARIO, CODEMPRESA, " & vbCrLf
                 sql = sql & " FECHAVCTO, IMPORTECUOTA, SALDOCUOTA, FECGRA) " & vbCrLf
                 sql = sql & " VALUES (@CODIGO1, " & i & ", " & codUsuario & " ," & codEmpresa & ", '" & Vigente & "', " & vbCrLf
-                ' The amount is not quoted here, so CuotaVal must be plain digits. It is whole
-                ' after rounding.
-                sql = sql & " " & CuotaVal & ", " & CuotaVal & ", GETDATE())" & vbCrLf
+                ' The amount is not quoted here, so it is written with Str, which always uses a
+                ' point as the decimal separator.
+                sql = sql & " " & Str(CDec(CuotaVal)) & ", " & Str(CDec(CuotaVal)) & ", GETDATE())" & vbCrLf
 
 
                 Vigente = Vigente.AddMonths(1)
@@ -250,7 +251,7 @@ Public Class OrdenUtilizada
             Return True
         Catch ex As Exception
             Try
-                myTrans.Rollback("ModificarOrdenUtilizada")
+                myTrans.Rollback("ModificarOrdenEmitida")
             Catch ex1 As Exception
                 If myTrans.Connection IsNot Nothing Then
                     Return False
@@ -518,7 +519,7 @@ Public Class OrdenUtilizada
             Return True
         Catch ex As Exception
             Try
-                myTrans.Rollback("ModificarOrdenUtilizada")
+                myTrans.Rollback("ModificarOrdenEmitida")
             Catch ex1 As Exception
                 If myTrans.Connection IsNot Nothing Then
                     Return False

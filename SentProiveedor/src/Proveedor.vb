@@ -409,9 +409,9 @@ Public Class Proveedor
               " ISNULL(CC.CODCONDICION, 0) AS CODCONDICION, " & vbCrLf & _
               " ISNULL(RTRIM(CC.NUMCONDICION), ' ') AS NUMCONDICION, " & vbCrLf & _
               " ISNULL(RTRIM(CC.DESCONDICION), ' ') AS DESCONDICION, " & vbCrLf & _
-              " ISNULL(PC.CODPLANCUENTA, 0) AS CUENTACHEQUE, " & vbCrLf & _
-              " ISNULL(RTRIM(PC.NUMPLANCUENTA), ' ') AS NUMCUENTACHEQUE, " & vbCrLf & _
-              " ISNULL(RTRIM(PC.DESPLANCUENTA), ' ') AS DESCUENTACHEQUE, " & vbCrLf & _
+              " ISNULL(PCH.CODPLANCUENTA, 0) AS CUENTACHEQUE, " & vbCrLf & _
+              " ISNULL(RTRIM(PCH.NUMPLANCUENTA), ' ') AS NUMCUENTACHEQUE, " & vbCrLf & _
+              " ISNULL(RTRIM(PCH.DESPLANCUENTA), ' ') AS DESCUENTACHEQUE, " & vbCrLf & _
               " ISNULL(RTRIM(P.OBSERVACION), ' ') AS OBSERVACION, ISNULL(R.DESRUBRO, '') AS DESRUBRO, " & vbCrLf & _
               " ISNULL(RTRIM(P.NROTIMBRADO), ' ') AS NROTIMBRADO, CONVERT(VARCHAR(10), P.VALIDEZ, 103) AS VALIDEZ, " & vbCrLf & _
               " ISNULL(RTRIM(P.EXENTO), ' ') AS EXENTO, " & vbCrLf & _
@@ -421,6 +421,7 @@ Public Class Proveedor
               " LEFT OUTER JOIN CIUDAD C ON P.CODCIUDAD = C.CODCIUDAD " & vbCrLf & _
               " LEFT OUTER JOIN RUBRO R ON P.RUBRO = R.CODRUBRO " & vbCrLf & _
               " LEFT OUTER JOIN PLANCUENTAS PC ON P.CODPLANCUENTA = PC.CODPLANCUENTA " & vbCrLf & _
+              " LEFT OUTER JOIN PLANCUENTAS PCH ON P.CODPLANCUENTACHEQUE = PCH.CODPLANCUENTA " & vbCrLf & _
               " LEFT OUTER JOIN TIPOCOMPROBANTE TC ON P.CODCOMPROBANTE = TC.CODCOMPROBANTE " & vbCrLf & _
               " LEFT OUTER JOIN CONDICIONPAGO CC ON P.CODCONDICION = CC.CODCONDICION " & vbCrLf & _
               " WHERE P.CODPROVEEDOR = " & codigo & " " & vbCrLf & _
@@ -463,6 +464,8 @@ Public Class Proveedor
             da.Fill(dtZona)
         Catch ex As Exception
 
+        Finally
+            ser.Cerrar(sqlc)
         End Try
         Return dtZona
     End Function
@@ -483,6 +486,8 @@ Public Class Proveedor
             da.Fill(dtCiudad)
         Catch ex As Exception
 
+        Finally
+            ser.Cerrar(sqlc)
         End Try
         Return dtCiudad
     End Function
@@ -512,7 +517,7 @@ Public Class Proveedor
         Catch ex As Exception
             MsgBox(ex.ToString)
         Finally
-            dr.Close()
+            If dr IsNot Nothing Then dr.Close()
             ser.Cerrar(sqlc)
         End Try
         Return numero
@@ -536,6 +541,8 @@ Public Class Proveedor
             da.Fill(dtContacto)
         Catch ex As Exception
             MsgBox(ex.ToString)
+        Finally
+            ser.Cerrar(sqlc)
         End Try
         Return dtContacto
     End Function
@@ -630,7 +637,7 @@ Public Class Proveedor
                            ", @CODPLANCUENTACHEQUE, @PLAZOENTREGA, @CANTIDADDIAS" & _
                            ", @BENEFICIARIO, " & codUsuario & ", @NROTIMBRADO, @NOMENCLATURA" & _
                            ", @COMISION, NULL, NULL, @RUBRO, @MOTELI, 0, GETDATE(),   " & _
-                           "NULL, NULL, " & codEmpresa & ", GETDATE() ) " & vbNewLine
+                           "NULL, " & auxExento & ", " & codEmpresa & ", GETDATE() ) " & vbNewLine
 
             AgregarTexto("@NUMPROVEEDOR", numproveedor)
             AgregarTexto("@NOMBRE", nombre)
@@ -762,7 +769,7 @@ Public Class Proveedor
         Try
             sql = ""
 
-            ' FULLCOMPRA, FULLPAGO, VALIDEZ and EXENTO are first set to NULL. The UPDATEs appended
+            ' FULLCOMPRA, FULLPAGO and VALIDEZ are first set to NULL. The UPDATEs appended
             ' below restore only the dates that have text, so passing an empty date clears the
             ' stored one.
             sql = " UPDATE PROVEEDOR SET  NOMBRE = @NOMBRE, APELLIDO = @APELLIDO" & _
@@ -780,7 +787,7 @@ Public Class Proveedor
                 "FULLCOMPRA = NULL,  FULLPAGO = NULL, " & _
                 "RUBRO = @RUBRO, MOTELI = @MOTELI" & _
                 ", VALIDEZ = NULL, " & _
-                "EXENTO = NULL " & _
+                "EXENTO = " & If(Exento, 1, 0) & " " & _
                 " WHERE CODPROVEEDOR = " & codigo & " " & vbNewLine
 
             AgregarTexto("@NOMBRE", nombre)

@@ -73,7 +73,7 @@ Public Class Socio
             ' code of 41 gives 42. @CODIGO exists only within this batch, so the date updates
             ' below are appended to the same command text.
             sql = "DECLARE @CODIGO AS NUMERIC(18) " & _
-                "SET @CODIGO = (SELECT ISNULL(MAX(CODSOCIO), 0) + 1 FROM ASOCIACIONSOCIOS) " & _
+                "SET @CODIGO = (SELECT ISNULL(MAX(CODSOCIO), 0) + 1 FROM ASOCIACIONSOCIOS WITH (UPDLOCK, HOLDLOCK)) " & _
                 "INSERT INTO ASOCIACIONSOCIOS(CODSOCIO, NUMSOCIO, NOMBRE, " & _
                                 "APELLIDO, DIRECCION, TELEFONO, CODDEPARTAMENTO, CODCIUDAD, " & _
                                 "CODZONA,FECHANACIMIENTO, CODNACIONALIDAD, CODCIVIL, CODIGO, " & _
@@ -383,6 +383,7 @@ Public Class Socio
             da.Fill(dtCodigo)
 
         Catch ex As Exception
+            Throw
         Finally
             ser.Cerrar(sqlc)
         End Try

@@ -25,6 +25,7 @@ Partial Public Class Informes
               " AND CAST(CODCARGO AS NUMERIC) BETWEEN CAST(@desdecargo AS NUMERIC) AND CAST(@hastacargo AS NUMERIC) " & vbCrLf & _
               " AND ACTIVO = 1 " & vbCrLf & _
               " ORDER BY NUMCLIENTE "
+        Try
         ser.Abrir(sqlc)
         With cmd
             .Connection = sqlc
@@ -44,9 +45,13 @@ Partial Public Class Informes
             cliente = cliente & dr("CODCLIENTE") & ", "
         End While
         dr.Close()
-        ' With no matching member, cliente is empty and Substring(0, -2) throws; this runs outside
-        ' the Try, so the exception reaches the caller.
-        cliente = cliente.Substring(0, cliente.Length - 2)
+        ' With no matching member, cliente is empty and the IN list gets NULL, so no member rows
+        ' are returned.
+        If cliente.Length >= 2 Then
+            cliente = cliente.Substring(0, cliente.Length - 2)
+        Else
+            cliente = "NULL"
+        End If
         sql = ""
         ' The ISNULL(..., 0) wrappers make members without loans or contributions report 0 instead
         ' of NULL. The APORTE column is the balance of the latest movement on or before
@@ -71,7 +76,6 @@ Partial Public Class Informes
              " AND ACTIVO = 1  " & vbCrLf & _
              " GROUP BY CL.CODCLIENTE, CL.NUMCLIENTE, CL.NOMBRE, CL.APELLIDO " & vbCrLf & _
              " ORDER BY NUMCLIENTE "
-        Try
             Dim cantcreditos As Integer
             Dim cantcreditos2 As Integer
             ' The loaded file must define the Detalle and Cabecera tables that the rows below are
@@ -230,6 +234,7 @@ Partial Public Class Informes
                                 Else
                                     diasEntreFechas = DateDiff(DateInterval.Day, fechaUltimoPago, fechaactual)
                                 End If
+                                If diasEntreFechas < 0 Then diasEntreFechas = 0
                                 Interesamort = dtcuota.Rows(cuotasnormales)("AMORTI1")
                                 saldoamort = dtcuota.Rows(cuotasnormales)("SALDOAMORTI")
                                 porInteresNormal = dtcuota.Rows(cuotasnormales)("PORINTERES")
@@ -362,6 +367,7 @@ Partial Public Class Informes
                                 Else
                                     diasEntreFechas = DateDiff(DateInterval.Day, fechaUltimoPago, fechaactual)
                                 End If
+                                If diasEntreFechas < 0 Then diasEntreFechas = 0
 
                                 montoCuotaEmer = montoCuotaEmer + dtcuota.Rows(cuotasEmer)("SALDOAMORTI_E1")
                                 montoEmer = dtcuota.Rows(cuotasEmer)("SALDOAMORTI_E")

@@ -312,8 +312,10 @@ Public Class CajaPagosTests
 
             clic("cmdModificar")
             Ctl(frm, "Fecha1").Text = "12/03/2026"
+            Ctl(frm, "TextBox9").Text = "PAGO DE MARZO"
             Assert.Contains("Registro Modificado", clic("cmdGrabar"))
             Assert.Equal(New Date(2026, 3, 12), CDate(Filas("SELECT FECORDEN FROM ORDENPAGO WHERE CODPLANILLA = 97001").Rows(0)(0)))
+            Assert.Equal("PAGO DE MARZO", CStr(Filas("SELECT CONCEPTO FROM ORDENPAGO WHERE CODPLANILLA = 97001").Rows(0)(0)).Trim)
 
             Assert.Contains("Registro Eliminado", clic("cmdEliminar"))
             Assert.Equal(0, Contar("SELECT COUNT(*) FROM ORDENPAGO WHERE CODPLANILLA = 97001"))

@@ -150,6 +150,22 @@ Public Class InformesPlanillaTests
     End Sub
 
     <Fact>
+    Public Sub PlanillaDescuentoCajaOfARangeWithNoActiveMemberIsEmpty()
+        ' TAU (98063) is no longer active: the range has no member, and the planilla and its export come out empty.
+        Dim detalle = Mostrar(New PlanillaDescuentocaja, "Fecha1", "10/06/2031", "TextBox1", "98063", "TextBox2", "98063", "TextBox5", "9861", "TextBox4", "9861")
+        Assert.Empty(Columna(detalle, "Campo2"))
+        Dim archivo = IO.Path.Combine(IO.Path.GetTempPath(), IO.Path.GetRandomFileName() & ".xlsx")
+        Try
+            Assert.Empty(Exportar(archivo, "Fecha1", "10/06/2031", "TextBox1", "98063", "TextBox2", "98063", "TextBox5", "9861", "TextBox4", "9861"))
+            Using libro As New ClosedXML.Excel.XLWorkbook(archivo)
+                Assert.True(libro.Worksheet(1).Cell(2, 1).IsEmpty())
+            End Using
+        Finally
+            IO.File.Delete(archivo)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub PlanillaDescuentoCajaShowsWhatEachMemberOwesAtTheDate()
         ' OMEGA: contributions 300.000, instalment 100.000, interest 1.200.000 x 2% over the 30 days since
         ' delivery, 24.000, plus its 10% (26.400). SIGMA: the emergency instalment of 50.000.
@@ -164,14 +180,33 @@ Public Class InformesPlanillaTests
     <Fact>
     Public Sub PlanillaDescuentoCajaCountsTheInterestFromTheLastPayment()
         ' OMEGA paid the first instalment on 15/06/2031: at 10/07/2031 the second is owed, with 1.100.000 x 2%
-        ' over the 25 days since that payment, 18.333, plus its 10% (20.166).
+        ' over the 25 days since that payment, 18.333, plus its 10% (20.166). Before it, both were owed, with
+        ' 1.100.000 x 2% over the 60 days since the delivery, 44.000, plus its 10% (48.400).
+        Dim detalle = Mostrar(New PlanillaDescuentocaja, "Fecha1", "10/07/2031", "TextBox1", "98061", "TextBox2", "98061", "TextBox5", "9861", "TextBox4", "9861")
+        Assert.Equal({Gs(48400)}, Columna(detalle, "Numero9"))
         Ejecutar("UPDATE PRESTAMODETALLE SET SALDOAMORTI = 0 WHERE CODPRESTAMO = 9861 AND NUMCUOTA = 1")
         Ejecutar("INSERT INTO PRESTAMOCAJAINGRESOCAB (CODINGRESO, CODCOMPROBANTE, NUMINGRESO, CODCLIENTE, FECHAINGRESO, CODMONEDA, COTIZACION1, IMPORTE, CODEMPRESA, ELIMINADO) " &
                  "VALUES (9861, 1, 9861, 9861, @F, 1, 1, 126400, 1, 0)", "@F", New Date(2031, 6, 15))
         Ejecutar("INSERT INTO PRESTAMOCAJAINGRESODET (CODINGRESODET, CODINGRESO, CODCONCEPTO, CODPRESTAMO, NROCUOTA, IMPORTE, ELIMINADO) VALUES (9861, 9861, 1, 9861, 1, 100000, 0), (9862, 9861, 17, 9861, 1, 26400, 0)")
-        Dim detalle = Mostrar(New PlanillaDescuentocaja, "Fecha1", "10/07/2031", "TextBox1", "98061", "TextBox2", "98061", "TextBox5", "9861", "TextBox4", "9861")
+        detalle = Mostrar(New PlanillaDescuentocaja, "Fecha1", "10/07/2031", "TextBox1", "98061", "TextBox2", "98061", "TextBox5", "9861", "TextBox4", "9861")
         Assert.Equal({"2//12"}, Columna(detalle, "Campo4").Select(Function(c) c.Trim))
         Assert.Equal({Gs(20166)}, Columna(detalle, "Numero9"))
+        ' With the last payroll payment set up after the cutoff, on 20/07/2031, the 10 days back count as none.
+        Dim ultimoPago = Filas("SELECT ULTIMOPAGO FROM PRESTAMOCONFIGURACION WHERE CODEMPRESA = 1").Rows(0)(0)
+        Ejecutar("UPDATE PRESTAMOCONFIGURACION SET ULTIMOPAGO = @F WHERE CODEMPRESA = 1", "@F", New Date(2031, 7, 20))
+        Try
+            detalle = Mostrar(New PlanillaDescuentocaja, "Fecha1", "10/07/2031", "TextBox1", "98061", "TextBox2", "98061", "TextBox5", "9861", "TextBox4", "9861")
+            Assert.Equal({Gs(0)}, Columna(detalle, "Numero9"))
+        Finally
+            Ejecutar("UPDATE PRESTAMOCONFIGURACION SET ULTIMOPAGO = @F WHERE CODEMPRESA = 1", "@F", ultimoPago)
+        End Try
+        ' A later receipt of 25/06/2031 paying only 5.000 of interest leaves the count from the payment of 15/06/2031,
+        ' less what it paid.
+        Ejecutar("INSERT INTO PRESTAMOCAJAINGRESOCAB (CODINGRESO, CODCOMPROBANTE, NUMINGRESO, CODCLIENTE, FECHAINGRESO, CODMONEDA, COTIZACION1, IMPORTE, CODEMPRESA, ELIMINADO) " &
+                 "VALUES (9862, 1, 9862, 9861, @F, 1, 1, 5000, 1, 0)", "@F", New Date(2031, 6, 25))
+        Ejecutar("INSERT INTO PRESTAMOCAJAINGRESODET (CODINGRESODET, CODINGRESO, CODCONCEPTO, CODPRESTAMO, NROCUOTA, IMPORTE, ELIMINADO) VALUES (9863, 9862, 17, 9861, 2, 5000, 0)")
+        detalle = Mostrar(New PlanillaDescuentocaja, "Fecha1", "10/07/2031", "TextBox1", "98061", "TextBox2", "98061", "TextBox5", "9861", "TextBox4", "9861")
+        Assert.Equal({Gs(15166)}, Columna(detalle, "Numero9"))
     End Sub
 
     <Fact>
@@ -198,14 +233,7 @@ Public Class InformesPlanillaTests
         Dim ultimoPago = Filas("SELECT ULTIMOPAGO FROM PRESTAMOCONFIGURACION WHERE CODEMPRESA = 1").Rows(0)(0)
         Ejecutar("UPDATE PRESTAMOCONFIGURACION SET ULTIMOPAGO = @F WHERE CODEMPRESA = 1", "@F", New Date(2031, 5, 11))
         Try
-            ConAvisos(Sub()
-                          Dim frm As New PlanillaDescuentocaja
-                          frm.Show()
-                          Poner(frm, {"Fecha1", "10/06/2031", "TextBox1", "98061", "TextBox2", "98063", "TextBox5", "9861", "TextBox4", "9861"})
-                          Guardar(frm, archivo)
-                          CType(frm.Controls.Find("cmdExcel", True)(0), Button).PerformClick()
-                          frm.Close()
-                      End Sub)
+            Exportar(archivo, "Fecha1", "10/06/2031", "TextBox1", "98061", "TextBox2", "98063", "TextBox5", "9861", "TextBox4", "9861")
             Using libro As New ClosedXML.Excel.XLWorkbook(archivo)
                 Dim hoja = libro.Worksheet(1)
                 Dim fila = Function(f As Integer) Enumerable.Range(1, 12).Select(Function(c) hoja.Cell(f, c).GetString().Trim()).ToArray()
@@ -219,6 +247,18 @@ Public Class InformesPlanillaTests
             IO.File.Delete(archivo)
         End Try
     End Sub
+
+    ''' <summary>Opens the planilla screen, types the values and clicks Excel, giving the messages shown; the save dialog is answered with the file.</summary>
+    Private Shared Function Exportar(ByVal archivo As String, ParamArray campos() As String) As List(Of String)
+        Return ConAvisos(Sub()
+                             Dim frm As New PlanillaDescuentocaja
+                             frm.Show()
+                             Poner(frm, campos)
+                             Guardar(frm, archivo)
+                             CType(frm.Controls.Find("cmdExcel", True)(0), Button).PerformClick()
+                             frm.Close()
+                         End Sub)
+    End Function
 
     ' Answers the screen's save dialog with the file as soon as it shows.
     Private Shared Sub Guardar(ByVal frm As Form, ByVal archivo As String)

@@ -217,6 +217,11 @@ Public Class InformesRangosTests
         ' Only the notes in force.
         detalle = Mostrar(New RangoPagare, "Fecha1", "01/02/2033", "Fecha2", "31/03/2033", "txtDesdeSocio", "943001", "txtHastaSocio", "943002", "chkActivos", "1")
         Assert.Equal({"94301", "94303"}, Columna(detalle, "Campo4"))
+        ' By date: a note of 01/03/2033 falls between February's and 20/03 (as text "01/03/2033" would lead).
+        Ejecutar("INSERT INTO PAGARE (CODPAGARE, NUMPAGARE, CODPRESTAMO, FECHAEMISION, IMPORTE, ANULADO, ENTREGADO, CODEMPRESA) VALUES (94304, 94304, 94302, @F, 100000, 0, 0, 1)",
+                 "@F", New Date(2033, 3, 1))
+        detalle = Mostrar(New RangoPagare, "Fecha1", "01/02/2033", "Fecha2", "31/03/2033", "txtDesdeSocio", "943001", "txtHastaSocio", "943002")
+        Assert.Equal({"94301", "94302", "94304", "94303"}, Columna(detalle, "Campo4"))
     End Sub
 
     ' Association members ALBA (94301) and BRAVO (94302), their requests and loans: 94301 paid up, last instalment

@@ -167,6 +167,10 @@ Public Class InformesTests
     Public Sub ShippedScreensShowTheRowsOfTheirRange()
         ' Registro de Clientes: entered from 01/03 to 30/06/2031.
         Assert.Equal({"98002", "98003"}, Columna(Mostrar(New RangoCliente, "TextBox1", "98001", "TextBox2", "98003", "Fecha1", "01/03/2031", "Fecha2", "30/06/2031"), "Campo1"))
+        ' By date of entry: DELTA, entered on 01/05/2031, between BETA and GAMA (as text "01/05/2031" would lead).
+        Ejecutar("INSERT INTO PRESTAMOCLIENTE (CODCLIENTE, NUMCLIENTE, APELLIDO, NOMBRE, CODCARGO, FECHAINGRESO, ACTIVO, ELIMINADO, CODEMPRESA) " &
+                 "VALUES (9804, '98004', 'DELTA', 'SOCIO', 9801, @F, 1, 0, 1)", "@F", New Date(2031, 5, 1))
+        Assert.Equal({"98002", "98004", "98003"}, Columna(Mostrar(New RangoCliente, "TextBox1", "98001", "TextBox2", "98004", "Fecha1", "01/03/2031", "Fecha2", "30/06/2031"), "Campo1"))
         ' Préstamos Entregados in May 2031: lent 200.000 + 10.000, collected 100.000 + 5.000.
         Dim detalle = Mostrar(New Rangodeprestamo, "Fecha1", "01/05/2031", "Fecha2", "31/05/2031")
         Assert.Equal({"9801"}, Columna(detalle, "Campo3"))
@@ -270,9 +274,18 @@ Public Class InformesTests
             ' The two instalments share date and number, so their order is the server's.
             Assert.Equal({"", "1", "2"}, Columna(detalle, "Campo12").OrderBy(Function(c) c))
             Assert.Equal({"", "", (40000D).ToString("#,##0.##")}, Columna(detalle, "Numero4"))
+            ' An advance of 10 dollars at 7.000 on 10/04/2031: up to 30/04/2031 the report, in guaraníes, shows its
+            ' balance as 70.000 in both of its report-currency columns.
+            Ejecutar("INSERT INTO MONEDA (CODMONEDA, NUMMONEDA, DESMONEDA, SIMBOLO, DECIMALES, PRIORIDAD, CODEMPRESA) VALUES (9801, '9801', 'DOLAR PRUEBA', 'US', 2, 0, 1)")
+            Ejecutar("INSERT INTO PAGANZAS (CODPAGANZAS, CODEMPRESA, CODPROVEEDOR, CODMONEDA, CODCOMPROBANTE, NUMCOMPROBANTE, TIPPAGO, FECHAPAGO, COTIZACION1MR, IMPORTE, IMPORTERECIBO, SALDORECIBO) " &
+                     "VALUES (9802, 1, 9801, 9801, 1, '9802', 0, @F, 7000, 10, 10, 10)", "@F", New Date(2031, 4, 10))
+            detalle = Mostrar(New RangoExtractoCuentasProveedor, "TextBox1", "PRV9801", "TextBox2", "PRV9801", "Fecha1", "30/04/2031")
+            Assert.Equal({"", (40000D).ToString("#,##0.##"), (10D).ToString("#,##0.##")}, Columna(detalle, "Numero4"))
+            Assert.Equal({"", (40000D).ToString("#,##0.##"), (70000D).ToString("#,##0.##")}, Columna(detalle, "Numero5"))
+            Assert.Equal({"", (40000D).ToString("#,##0.##"), (70000D).ToString("#,##0.##")}, Columna(detalle, "Numero6"))
         Finally
             For Each tabla In {"PAGANZAS WHERE CODPAGANZAS", "PLANILLADETALLE WHERE CODPLANILLADET", "FACTURAPAGAR WHERE CODCOMPRA", "ORDENPAGO WHERE NROORDEN",
-                               "PLANILLA WHERE CODPLANILLA", "COMPRAS WHERE CODCOMPRA", "PROVEEDOR WHERE CODPROVEEDOR"}
+                               "PLANILLA WHERE CODPLANILLA", "COMPRAS WHERE CODCOMPRA", "PROVEEDOR WHERE CODPROVEEDOR", "MONEDA WHERE CODMONEDA"}
                 Ejecutar("DELETE FROM " & tabla & " BETWEEN 9801 AND 9809")
             Next
         End Try

@@ -337,6 +337,24 @@ Public Class MaestrosNuevosTests
     End Sub
 
     <Fact>
+    Public Sub OrdenUtilizadaConCentavosGuardaLosCentavosEnLaUltimaCuota()
+        OrdenEmitida(100000.5D)
+        Using f As Form = Abrir(New OrdenUtilizadas)
+            Clic(f, "cmdNuevo")
+            Poner(f, "TextBox1", numero)
+            Validar(f, "TextBox1")
+            Poner(f, "Fecha3", "05/03/2026")
+            Poner(f, "TextBox4", "2")
+            Clic(f, "cmdGrabar")
+            Assert.Equal("Registro guardado correctamente", Aviso(f))
+            ' The cents go to the last instalment, of the order and of the purchase.
+            Dim cuotas = Filas("SELECT IMPORTECUOTA FROM ORDENUTILIZADADET WHERE NROORDEN = @N ORDER BY CUOTA", "@N", CLng(numero))
+            Assert.Equal({50000D, 50000.5D}, cuotas.Rows.Cast(Of DataRow).Select(Function(r) CDec(r(0))).ToArray())
+            Assert.Equal(100000.5D, CDec(Filas("SELECT SUM(IMPORTECUOTA) FROM FACTURAPAGAR WHERE CODCOMPRA IN (SELECT CODCOMPRA FROM COMPRAS WHERE NROORDENCOMPRA = @N)", "@N", CLng(numero)).Rows(0)(0)))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ChecksRefuseBadInput()
         Using f As Form = Abrir(New Rubro)
             ' No description: nothing is saved and the screen stays in edit mode.

@@ -215,7 +215,9 @@ Public Class SolicitudesTests
     <Fact>
     Public Sub SolicitudClienteImprimeLaMostradaYSuProforma()
         CrearClienteYCodeudor()
-        SolicitudGuardada(3)
+        Dim codigo As Long = SolicitudGuardada(3)
+        ' First due date on the 15th: the later instalments fall due on the 15th as well, not at month end.
+        Ejecutar("UPDATE PRESTAMOSOLICITUD SET PRIMERVENCIMIENTO = @F WHERE CODSOLICITUD = @C", "@F", New Date(2026, 1, 15), "@C", codigo)
         Dim datos = Function() CType(GetType(CrystalDecisions.CrystalReports.Engine.ReportDocument).GetProperty("Datos", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Principal.reporte), DataSet)
         Using f As Form = Abierta(New SolicitudPrestamoCliente)
             Clic(f, "cmdUltimo")
@@ -228,6 +230,8 @@ Public Class SolicitudesTests
             Assert.Equal(3, cuotas.Rows.Count)
             Assert.Equal(1260000D, cuotas.Rows.Cast(Of DataRow).Sum(Function(r) CDec(r("Numero1"))))
             Assert.Equal("PRUEBA ANA", CStr(cuotas.Rows(0)("Campo2")))
+            Assert.Equal({New Date(2026, 1, 15), New Date(2026, 2, 15), New Date(2026, 3, 15)}.Select(Function(d) d.ToShortDateString()).ToArray(),
+                         cuotas.Rows.Cast(Of DataRow).Select(Function(r) CStr(r("Campo5"))).ToArray())
         End Using
         Principal.Ver.Dispose()
     End Sub

@@ -131,22 +131,23 @@ Public Class OrdenUtilizada
                 End If
 
 
+                ' The amount goes into the SQL below as text, so it is written with Str, which always
+                ' uses a point as the decimal separator.
+                CuotaVal = Str(CDec(CuotaVal))
                 sql = sql & " INSERT INTO ORDENUTILIZADADET(CODCLIENTE, NROORDEN, CODPROVEEDOR, FECHAPAGO, IMPORTECUOTA, SALDOCUOTA, CUOTA, " & vbCrLf
                 sql = sql & " FECHAVENCIMIENTO, CODUSUARIO, CODEMPRESA, FECGRA) " & vbCrLf
                 ' Vigente is written as text in the current culture's date format, so SQL Server's
-                ' date format has to read it the same way. The amount is written with Str, which
-                ' always uses a point as the decimal separator.
-                sql = sql & " VALUES(" & codsocio & ", @NROORDEN, @CODNEGOCIO, NULL,  '" & Str(CDec(CuotaVal)) & "', " & vbCrLf
-                sql = sql & " '" & Str(CDec(CuotaVal)) & "', " & i & ", '" & Vigente & "', " & codUsuario & ", " & vbCrLf
+                ' date format has to read it the same way.
+                sql = sql & " VALUES(" & codsocio & ", @NROORDEN, @CODNEGOCIO, NULL,  '" & CuotaVal & "', " & vbCrLf
+                sql = sql & " '" & CuotaVal & "', " & i & ", '" & Vigente & "', " & codUsuario & ", " & vbCrLf
                 sql = sql & " " & codEmpresa & ", GETDATE())" & vbCrLf
                 '********************* FACTUVRAPAGAR *****************************
 
                 sql = sql & " INSERT INTO FACTURAPAGAR(CODCOMPRA, NUMEROCUOTA, CODUSUARIO, CODEMPRESA, " & vbCrLf
                 sql = sql & " FECHAVCTO, IMPORTECUOTA, SALDOCUOTA, FECGRA) " & vbCrLf
                 sql = sql & " VALUES (@CODIGO1, " & i & ", " & codUsuario & " ," & codEmpresa & ", '" & Vigente & "', " & vbCrLf
-                ' The amount is not quoted here, so it is written with Str, which always uses a
-                ' point as the decimal separator.
-                sql = sql & " " & Str(CDec(CuotaVal)) & ", " & Str(CDec(CuotaVal)) & ", GETDATE())" & vbCrLf
+                ' The amount is not quoted here; CuotaVal was written with a point above.
+                sql = sql & " " & CuotaVal & ", " & CuotaVal & ", GETDATE())" & vbCrLf
 
 
                 Vigente = Vigente.AddMonths(1)

@@ -47,11 +47,8 @@ Partial Public Class Informes
         dr.Close()
         ' With no matching member, cliente is empty and the IN list gets NULL, so no member rows
         ' are returned.
-        If cliente.Length >= 2 Then
-            cliente = cliente.Substring(0, cliente.Length - 2)
-        Else
-            cliente = "NULL"
-        End If
+        If cliente = "" Then cliente = "NULL, "
+        cliente = cliente.Substring(0, cliente.Length - 2)
         sql = ""
         ' The ISNULL(..., 0) wrappers make members without loans or contributions report 0 instead
         ' of NULL. The APORTE column is the balance of the latest movement on or before

@@ -37,11 +37,8 @@ Partial Public Class Informes
         cmd.Parameters.Clear()
         ' Removes the trailing ", ". If no member matches, the string is empty, and NULL is
         ' used so the main query returns no rows.
-        If listadoClientes.Length >= 2 Then
-            listadoClientes = listadoClientes.Substring(0, listadoClientes.Length - 2)
-        Else
-            listadoClientes = "NULL"
-        End If
+        If listadoClientes = "" Then listadoClientes = "NULL, "
+        listadoClientes = listadoClientes.Substring(0, listadoClientes.Length - 2)
 
         sql = ""
         ' For each member this returns the first open instalment as "number/term" for regular

@@ -42,11 +42,8 @@ Partial Public Class Informes
         dr.Close()
         ' Drops the trailing ", ". When no active member matches the range, Clientes is empty and
         ' the IN list gets NULL, so no member rows are returned.
-        If Clientes.Length >= 2 Then
-            Clientes = Clientes.Substring(0, Clientes.Length - 2)
-        Else
-            Clientes = "NULL"
-        End If
+        If Clientes = "" Then Clientes = "NULL, "
+        Clientes = Clientes.Substring(0, Clientes.Length - 2)
         sql = ""
         ' The CODCLIENTE list from the first query is spliced into the IN clause. This query then
         ' needs only @desdeFecha, and it keeps the same NUMCLIENTE order.

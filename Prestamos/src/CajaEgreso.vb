@@ -49,7 +49,7 @@ Partial Public Class CajaEgreso
         ' Settings live in a file beside the executing assembly, under configuration/Usuario. Keys
         ' are the form Name plus a suffix, so each form reads only its own entries. Load throws if
         ' the file or those elements are missing.
-        For Each Nodo In CType(CType(CType(Doc, Xml.XmlNode).Item("configuration"), Xml.XmlNode).Item("Usuario"), Xml.XmlNode)
+        For Each Nodo In Doc.Item("configuration").Item("Usuario")
             If Nodo.Name = "add" Then
                 If Nodo.Attributes.GetNamedItem("key").Value = Name.ToString & "Color1" Then TopLeftColor.Color = Color.FromName(Nodo.Attributes.GetNamedItem("value").Value.ToString)
                 If Nodo.Attributes.GetNamedItem("key").Value = Name.ToString & "Color2" Then BottomRightColor.Color = Color.FromName(Nodo.Attributes.GetNamedItem("value").Value.ToString)
@@ -73,7 +73,7 @@ Partial Public Class CajaEgreso
         Doc.Load(Archivo.FullName)
         ' Only existing "add" entries are rewritten. A key missing from the file is never created,
         ' so that setting is never saved.
-        For Each Nodo In CType(CType(CType(Doc, Xml.XmlNode).Item("configuration"), Xml.XmlNode).Item("Usuario"), Xml.XmlNode)
+        For Each Nodo In Doc.Item("configuration").Item("Usuario")
             If Nodo.Name = "add" Then
                 If Nodo.Attributes.GetNamedItem("key").Value = Name.ToString & "Color1" Then Nodo.Attributes.GetNamedItem("value").Value = Color1
                 If Nodo.Attributes.GetNamedItem("key").Value = Name.ToString & "Color2" Then Nodo.Attributes.GetNamedItem("value").Value = Color2

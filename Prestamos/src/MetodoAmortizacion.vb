@@ -355,7 +355,7 @@ Public Class MetodoAmortizacion
 
         ' "&Grabar" means insert; any other caption means update of the record keyed by
         ' TextBox1.Tag.
-        If CType(cmdGrabar.Text, String) = "&Grabar" Then
+        If cmdGrabar.Text = "&Grabar" Then
 
             If SentMetodoAmortizacion.Insertar(TextBox1.Text, TextBox2.Text, Val(FlatCheckBox1.Tag), Principal.UsuCodigo, Principal.EmpCodigo) = True Then
                 Mensaje("Registro guardado correctamente")

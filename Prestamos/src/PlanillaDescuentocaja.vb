@@ -1,7 +1,6 @@
 Imports System.Xml
 Imports System.IO
 Imports System.Reflection
-Imports System.Globalization
 
 Namespace Prestamos
 Public Class PlanillaDescuentocaja

@@ -165,8 +165,9 @@ Public Class CajaEgreso
                 ' become points because both values are written into the SQL text, not passed as
                 ' parameters.
                 Dim importeRetencion As Decimal = Decimal.Parse(retencion, System.Globalization.CultureInfo.InvariantCulture)
-                IVA = Math.Round(importeRetencion / 11, canDecimales).ToString.Replace(",", ".")
-                PRCIO = (importeRetencion - Math.Round(importeRetencion / 11, canDecimales)).ToString.Replace(",", ".")
+                Dim importeIva As Decimal = Math.Round(importeRetencion / 11, canDecimales)
+                IVA = importeIva.ToString.Replace(",", ".")
+                PRCIO = (importeRetencion - importeIva).ToString.Replace(",", ".")
 
 
                 sql = ""

@@ -795,6 +795,40 @@ Public Class CajaPagosTests
         Assert.Equal(0, Contar("SELECT COUNT(*) FROM PAGANZAS WHERE CODPROVEEDOR = 97001"))
     End Sub
 
+    ' Modificar applies two forms of payment of 100.000 each to instalment 1 (150.000 owed): the
+    ' first pays 100.000 of it, the second only the 50.000 the instalment still owes.
+    <Fact>
+    Public Sub PaganzasModificarAppliesTheSecondFormOfPaymentOnlyToWhatTheInstalmentStillOwes()
+        Ejecutar("INSERT INTO COMPRAS (CODCOMPRA, CODPROVEEDOR, CODCOMPROBANTE, NUMCOMPRA, FECHACOMPRA, CODMONEDA, COTIZACION1, COTIZACION2, TOTALCOMPRA, CODEMPRESA) " &
+                 "VALUES (97001, 97001, 6, '97001', '2026-02-10', 1, 1, 1, 150000, 1)")
+        Ejecutar("INSERT INTO FACTURAPAGAR (CODCOMPRA, NUMEROCUOTA, FECHAVCTO, IMPORTECUOTA, SALDOCUOTA, CODEMPRESA) VALUES (97001, 1, '2026-03-10', 150000, 150000, 1)")
+        Dim codigo = Contar("SELECT COALESCE(MAX(CODPAGANZAS), 0) + 1 FROM PAGANZAS")
+        For Each tipo In {97, 98}
+            Ejecutar("INSERT INTO PAGANZAS (CODPAGANZAS, CODEMPRESA, CODTIPOPAGO, CODPROVEEDOR, MON_CODMONEDA, IMPORTE, SALDO) VALUES (@C, 1, @T, 97001, 1, 100000, 100000)", "@C", codigo, "@T", tipo)
+        Next
+        Dim formas As New DataTable, cuotas As New DataTable
+        For Each col In "importe cotizacion1 cotizacion2 cotizacion1hoy cotizacion2hoy cotizacion1recibohoy cotizacion2recibohoy CantidadDecimales SaldoFC DecimalMonedaPrincipal CodMoneda CodTipoCobro".Split(" "c)
+            formas.Columns.Add(col, GetType(Decimal))
+        Next
+        For Each tipo In {97D, 98D}
+            formas.Rows.Add(100000D, 1D, 1D, 1D, 1D, 1D, 1D, 0D, 100000D, 0D, 1D, tipo)
+        Next
+        For Each col In "CODMONEDA COTIZACIONDEBITO Importe SALDOMONEDAPRINCIPAL CUOTA CotizacionDia CantidadDecimales Codventa CodPagare".Split(" "c)
+            cuotas.Columns.Add(col, GetType(Decimal))
+        Next
+        cuotas.Rows.Add(1D, 1D, 150000D, 150000D, 1D, 1D, 0D, 97001D, 1D)
+        Try
+            Dim hecho As Boolean
+            Assert.Empty(Responder(Sub() hecho = New ZenriTro.Paganzas().Modificar(codigo, 1, 1, 1, 1, "97001", "1", "10/03/2026", 0D, 1, "1", "1", 97001, formas, cuotas, Nothing, Nothing, Nothing, Nothing, 0, 0D)))
+            Assert.True(hecho)
+            Assert.Equal(0D, CDec(Filas("SELECT SALDOCUOTA FROM FACTURAPAGAR WHERE CODCOMPRA = 97001").Rows(0)(0)))
+            Assert.Equal({0D, 50000D}, Filas("SELECT SALDO FROM PAGANZAS WHERE CODPAGANZAS = @C ORDER BY CODTIPOPAGO", "@C", codigo).Rows.Cast(Of DataRow)().Select(Function(r) CDec(r(0))).ToArray())
+            Assert.Equal({100000D, 50000D}, Filas("SELECT IMPORTE FROM FACTURAPAGOAFECTADA WHERE CODCOMPRA = 97001 ORDER BY CODTIPOPAGO").Rows.Cast(Of DataRow)().Select(Function(r) CDec(r(0))).ToArray())
+        Finally
+            Ejecutar("DELETE FROM APLICACIONRECIBOPAGO WHERE CODCOMPRA = 97001")
+        End Try
+    End Sub
+
     ' Deleting a process of event charges takes only the company's rows of the clients' range.
     <Fact>
     Public Sub EliminarCuotaDeEventosBorraSoloLaDeLaEmpresa()

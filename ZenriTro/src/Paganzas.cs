@@ -664,6 +664,7 @@ namespace ZenriTro
 										myCommand.Parameters.AddWithValue ("@FECHAAPLICACION", FechaCobro ?? "");
 										myCommand.ExecuteNonQuery ();
 										myCommand.Parameters.Clear ();
+										DetFactura.Rows [z] ["Importe"] = Convert.ToDecimal (DetFactura.Rows [z] ["Importe"]) - Cotizacion;
 									}
 
 								}else {

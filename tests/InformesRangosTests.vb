@@ -262,6 +262,17 @@ Public Class InformesRangosTests
     End Sub
 
     <Fact>
+    Public Sub ExtractoDeCuentaPorAsociacionShowsTheMemberAddressAndTheAssociation()
+        PrestamosAsociacion()
+        Ejecutar("UPDATE ASOCIACIONSOCIOS SET DIRECCION = 'CALLE ALBA 1' WHERE CODSOCIO = 94301")
+        Dim ds As DataSet = Nothing
+        Assert.Empty(ConAvisos(Sub() ds = Principal.informe.infRangoExtractoCuenta("", "", "", "", "", 1, "", 1, 0, 0, " AND P.CODPRESTAMO = 94301 ", 0)))
+        Dim fila = ds.Tables("Detalle").Rows.Cast(Of DataRow)().Single()
+        Assert.Equal("CALLE ALBA 1", fila("Campo11").ToString())
+        Assert.Equal("94301", CStr(fila("Campo8")))
+    End Sub
+
+    <Fact>
     Public Sub AssociationRangesCompareNumbersAsNumbers()
         Using frm = Pantalla("RangoPrestamosPendientes")
             Dim avisos = ConAvisos(Sub()

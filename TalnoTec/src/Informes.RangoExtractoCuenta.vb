@@ -69,7 +69,7 @@ Partial Public Class Informes
 
                 row("Campo4") = dr("NUMSOCIO")
                 row("Campo7") = dr("SOCIO")
-                row("Campo8") = dr("DIRECCION")
+                row("Campo11") = dr("DIRECCION")
                 row("Campo3") = dr("TELEFONO")
                 row("Campo10") = dr("ORDENCOMPRANRO")
 

@@ -234,6 +234,21 @@ Public Class InformesTests
         End Using
     End Sub
 
+    ' Exported from that blank start, the workbook takes the month of "Hasta" in its name.
+    <Fact>
+    Public Sub EquifaxMovimientosExportsFromABlankStart()
+        Dim carpeta = IO.Path.Combine(IO.Path.GetTempPath(), IO.Path.GetRandomFileName())
+        IO.Directory.CreateDirectory(carpeta)
+        Try
+            ConAvisos(Sub() Exportar(New EquifaxActualizaciones, "", "31/05/2031", carpeta))
+            Using libro As New ClosedXML.Excel.XLWorkbook(IO.Path.Combine(carpeta, "6354_ACTUALIZACION_052031.xlsx"))
+                Assert.Equal("98001", libro.Worksheet(1).Cell(2, 1).GetString())
+            End Using
+        Finally
+            IO.Directory.Delete(carpeta, True)
+        End Try
+    End Sub
+
     ' Cargar with the dates, then Exportar to the folder.
     Private Shared Sub Exportar(ByVal frm As Form, ByVal desde As String, ByVal hasta As String, ByVal carpeta As String)
         frm.Show()

@@ -481,6 +481,19 @@ Public Class MaestrosTablasTests
         End Using
     End Sub
 
+    ' An association with no signature period: a click on the empty list of periods opens nothing.
+    <Fact>
+    Public Sub SinPeriodosUnClicEnLaListaNoAbreNada()
+        Using f As New ConsultaFirmasAsociacion
+            C(f, "cmdAceptar").Tag = CLng(numero)
+            f.nombre = numero
+            Abrir(f)
+            Assert.Equal(0, f.dtDetalle.Rows.Count)
+            Llamar(f, "dgDetalle_MouseUp", C(f, "dgDetalle"), New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
+            Assert.Equal("Registros de Firmas", CType(C(f, "dgDetalle"), DataGrid).CaptionText)
+        End Using
+    End Sub
+
     ' Clicks the screen's report button; returns the texts of the cells of the report window that
     ' opens (then closes it).
     Private Function Informe(ByVal f As Form) As String

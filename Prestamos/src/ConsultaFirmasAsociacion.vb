@@ -618,7 +618,7 @@ Public Class ConsultaFirmasAsociacion
                 linea = -1
 
             End Try
-        Else
+        ElseIf dtDetalle.Rows.Count > 0 Then
             dgDetalle.Select(dgDetalle.CurrentRowIndex)
             ' Periodo must be set before cmdFirmas_Click, since MakeStyleFirmas builds the caption
             ' from it.

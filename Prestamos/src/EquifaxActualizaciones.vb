@@ -510,10 +510,10 @@ Public Class EquifaxActualizaciones
     Private Function PasarFormatoFecha()
 
         Dim cadena As String
-        cadena = Fecha1.Text
-        ' Fecha1.Text must have at least 10 characters: two-digit day, two-digit month and
-        ' four-digit year, with a one-character separator between each. The result is month then
-        ' year ("dd/mm/yyyy" gives "mmyyyy"). Shorter text throws from Substring.
+        ' A blank start date takes the end date, which Limpiar and Fecha2_Validated keep filled.
+        ' The result is month then year ("dd/mm/yyyy" gives "mmyyyy").
+        cadena = Fecha1.FechaCadena
+        If cadena = "" Then cadena = Fecha2.FechaCadena
         cadena = cadena.Substring(3, 2) & cadena.Substring(6, 4)
         Return cadena
     End Function

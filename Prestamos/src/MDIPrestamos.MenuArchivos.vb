@@ -59,10 +59,10 @@ Partial Public Class MDIPrestamos
     End Sub
 
     Private Sub MenuItem124_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem124.Click
-        ' This screen is governed by the "Seguro" module entry, the same one MenuItem125 checks,
-        ' so one permission row controls both screens.
+        ' This screen is governed by its own "Evento Social" module entry, not the "Seguro" one
+        ' MenuItem125 checks.
         Dim frmSeguro As New EventoSocial
-        ModuloCodigo = "Seguro" 'tabla de modulos 
+        ModuloCodigo = "Evento Social" 'tabla de modulos 
         If sentFuncion.Entrar_OpciondeMenu(UsuCodigo, ModuloCodigo, EmpCodigo, NumSistemas) = 0 Then
             MsgBox("Acceso Denegado", MsgBoxStyle.Critical, "Control de Acceso")
         Else

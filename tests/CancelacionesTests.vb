@@ -325,6 +325,9 @@ Public Class CancelacionesTests
             Ctl(frm, "TxtMoneda5").Text = "20000"
             Responder(Sub() Llamar(frm, "Saldos_Validated", Ctl(frm, "TxtMoneda5"), EventArgs.Empty))
             Assert.Equal({1667D, 420000D}, {Importe(frm, "TxtMoneda7"), Importe(frm, "TxtMoneda6")})
+            ' A payment date before the last payment counts no day: no interest, the payoff is the capital and the fees.
+            Responder(Sub() Escribir(frm, "Fecha1", Today.AddDays(-20).ToString("dd/MM/yyyy")))
+            Assert.Equal({0D, 420000D}, {Importe(frm, "TxtMoneda7"), Importe(frm, "TxtMoneda11")})
 
             avisos = Responder(Sub() Escribir(frm, "Fecha2", Today.AddDays(-50).ToString("dd/MM/yyyy")))
             Assert.Contains("La Fecha de Ultimo Pago no puede ser menor a la Fecha de Entrega del Préstamo", avisos)

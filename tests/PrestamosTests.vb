@@ -385,12 +385,14 @@ Public Class PrestamosTests
             Assert.Equal(50000D, Suma(cuotas, "GASTOS_ADMINISTRATIVOS"))
             Assert.Equal(12000D, Suma(cuotas, "SEGURO"))
 
+            ' A constant with decimals (its box keeps 4) is saved as typed.
+            Ctl(frm, "TxtMoneda10").Text = "1,5"
             Principal.reporte = Nothing
             Assert.Contains("Registro guardado correctamente", Clic(frm, "cmdGrabar"))
             Assert.True(FilasDelInforme() > 0)
-            Dim cab = Filas("SELECT CODPRESTAMO, CAPITAL, GASTOSADMINISTRATIVOS, SEGURO FROM PRESTAMOCABECERA WHERE CODSOLICITUD = 95003")
+            Dim cab = Filas("SELECT CODPRESTAMO, CAPITAL, GASTOSADMINISTRATIVOS, SEGURO, CONSTANTE FROM PRESTAMOCABECERA WHERE CODSOLICITUD = 95003")
             Dim codigo As Long = CLng(cab.Rows(0)("CODPRESTAMO"))
-            Assert.Equal({1200000D, 50000D, 12000D}, {CDec(cab.Rows(0)(1)), CDec(cab.Rows(0)(2)), CDec(cab.Rows(0)(3))})
+            Assert.Equal({1200000D, 50000D, 12000D, 1.5D}, {CDec(cab.Rows(0)(1)), CDec(cab.Rows(0)(2)), CDec(cab.Rows(0)(3)), CDec(cab.Rows(0)(4))})
             Dim vencimientos = Filas("SELECT FECHAVCTO FROM PRESTAMODETALLE WHERE CODPRESTAMO = @C ORDER BY NUMCUOTA", "@C", codigo).Rows.Cast(Of DataRow).Select(Function(r) CDate(r(0)).Date).ToList()
             Assert.Equal(Enumerable.Range(1, 12).Select(Function(n) New Date(2027, 1, 10).AddMonths(n)), vencimientos)
             ' Mantenimiento de Pagarés: the loan's pagaré, found and deleted.

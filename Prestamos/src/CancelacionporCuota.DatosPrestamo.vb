@@ -177,6 +177,7 @@ Partial Public Class CancelacionporCuota
         Else
             fechacargamora = DateDiff(DateInterval.Day, CDate(Me.Fecha2.FechaDate), CDate(Me.Fecha1.FechaDate))
         End If
+        If fechacargamora < 0 Then fechacargamora = 0
 
         interes = CDec(Me.TxtMoneda2.Text)
 
@@ -282,6 +283,7 @@ Partial Public Class CancelacionporCuota
         Else
             fechacargamora = DateDiff(DateInterval.Day, CDate(Me.Fecha2.FechaDate), CDate(Me.Fecha1.FechaDate))
         End If
+        If fechacargamora < 0 Then fechacargamora = 0
 
         interes = CDec(Me.TxtMoneda2.Text)
 
@@ -328,8 +330,9 @@ Partial Public Class CancelacionporCuota
             Me.TxtMoneda9.TextoSQL(TxtMoneda9.Text)
         End If
 
-        ' When Fecha1 is earlier than Fecha2 the day count is negative, and so is the interest.
+        ' When Fecha1 is earlier than Fecha2 no day is counted, and so no interest.
         fechacargamora = DateDiff(DateInterval.Day, CDate(Me.Fecha2.FechaDate), CDate(Me.Fecha1.FechaDate))
+        If fechacargamora < 0 Then fechacargamora = 0
 
         interes = CDec(Me.TxtMoneda2.Text)
 

@@ -70,11 +70,11 @@ Partial Public Class PrestamoCliente_ALLAVEX
             ' an empty or non-numeric result as 0, so the first note is 1. The number is shown and
             ' then passed to the insert.
             lblNroPagare.Text = Val(nro) + 1
-            ' Digits, commas and dots go in unconverted. Replacing "." removes the thousands
-            ' separators, so "1.500" becomes "1500". TxtMoneda3 is the interest rate, and only its
-            ' decimal comma is turned into a dot: "2,5" becomes "2.5". Fields with Replace(",",
-            ' ".").Replace(".", "") lose both separators.
-            TextBox6.Tag = SentPrestamo.Insertar_ALLAVEX(Fecha2.FechaCadena, Val(TextBox3.Tag), Val(TextBox1.Tag), Val(TextBox7.Tag), TxtMoneda5.TxtMonedaBase.Replace(".", ""), TxtMoneda6.TxtMonedaBase.Replace(".", ""), TextBox4.Text, TxtMoneda1.TxtMonedaBase.Replace(".", ""), TxtMoneda3.TxtMonedaBase.Replace(",", "."), lblInteresTOTAL.Text.Replace(".", ""), lblCuotaTOTAL.Text.Replace(".", ""), Fecha3.FechaCadena, SucCodigo, dtDetalle, UsuCodigo, EmpCodigo, TxtMoneda10.TxtMonedaBase.Replace(".", ""), Val(TextBox2.Tag), TxtMoneda13.TxtMonedaBase.Replace(".", ""), Val(lblNroPagare.Text), txtGastoAdministrativo.Text.Replace(",", ".").Replace(".", ""), txtMontoSolicitado.Text.Replace(",", ".").Replace(".", ""), lblSaldoTOTAL.Text.Trim().Replace(".", "").Replace(",", ""), TxtMoneda14.TxtMonedaBase.Replace(".", ""), TxtSeguro.Text.Replace(",", ".").Replace(".", ""))
+            ' The amount boxes go in as their TxtMonedaBase, a number with "." before its decimals
+            ' ("1.5000" for a constant of 1,5), as Modificar_ALLAVEX sends them. The whole-unit
+            ' boxes and labels (charge, requested amount, insurance, totals) go in as their text
+            ' without separators: "50.000" becomes "50000".
+            TextBox6.Tag = SentPrestamo.Insertar_ALLAVEX(Fecha2.FechaCadena, Val(TextBox3.Tag), Val(TextBox1.Tag), Val(TextBox7.Tag), TxtMoneda5.TxtMonedaBase, TxtMoneda6.TxtMonedaBase, TextBox4.Text, TxtMoneda1.TxtMonedaBase, TxtMoneda3.TxtMonedaBase.Replace(",", "."), lblInteresTOTAL.Text.Replace(".", ""), lblCuotaTOTAL.Text.Replace(".", ""), Fecha3.FechaCadena, SucCodigo, dtDetalle, UsuCodigo, EmpCodigo, TxtMoneda10.TxtMonedaBase, Val(TextBox2.Tag), TxtMoneda13.TxtMonedaBase, Val(lblNroPagare.Text), txtGastoAdministrativo.Text.Replace(",", ".").Replace(".", ""), txtMontoSolicitado.Text.Replace(",", ".").Replace(".", ""), lblSaldoTOTAL.Text.Trim().Replace(".", "").Replace(",", ""), TxtMoneda14.TxtMonedaBase, TxtSeguro.Text.Replace(",", ".").Replace(".", ""))
             If Val(TextBox6.Tag) > 0 Then
                 ' The note counter is advanced only after the insert returns a positive loan key.
                 ' A failed insert therefore leaves the counter where it was, and the next try

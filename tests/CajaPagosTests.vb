@@ -794,6 +794,62 @@ Public Class CajaPagosTests
         Assert.Equal(0, Contar("SELECT COUNT(*) FROM FACTURAPAGOAFECTADA WHERE CODCOMPRA = 97001"))
         Assert.Equal(0, Contar("SELECT COUNT(*) FROM PAGANZAS WHERE CODPROVEEDOR = 97001"))
     End Sub
+    ' A line of 100.000 of instalment 1 (200.000 owed) picked again in the grid shows the
+    ' instalment's balance, not the lines' total, and is stored again with it when lowered.
+    <Fact>
+    Public Sub PaganzasEditedLineKeepsItsInstalmentBalance()
+        Const privado = BindingFlags.NonPublic Or BindingFlags.Instance
+        Ejecutar("INSERT INTO COMPRAS (CODCOMPRA, CODPROVEEDOR, CODCOMPROBANTE, NUMCOMPRA, FECHACOMPRA, CODMONEDA, COTIZACION1, COTIZACION2, TOTALCOMPRA, CODEMPRESA) " &
+                 "VALUES (97001, 97001, 6, '97001', '2026-02-10', 1, 1, 1, 200000, 1)")
+        Ejecutar("INSERT INTO FACTURAPAGAR (CODCOMPRA, NUMEROCUOTA, FECHAVCTO, IMPORTECUOTA, SALDOCUOTA, CODEMPRESA) VALUES (97001, 1, '2026-03-10', 200000, 200000, 1)")
+        Using frm = NuevoPago(1)
+            CType(Ctl(frm, "cmdDebitos"), Button).PerformClick()
+            For Each campo In {"TextBox17", "TextBox18", "TextBox19"}
+                Ctl(frm, campo).Text = If(campo = "TextBox17", "6", If(campo = "TextBox18", "97001", "1"))
+                Llamar(frm, campo & "_Validated", frm, EventArgs.Empty)
+            Next
+            Dim enter = Sub(importe As String)
+                            CType(Ctl(frm, "TxtMoneda9"), TxtMoneda.TxtMoneda).TextoSQL(importe)
+                            Llamar(frm, "TxtMoneda9_KeyPress", frm, New KeyPressEventArgs(ChrW(13)))
+                        End Sub
+            enter("100000")
+            ' The line is picked in the grid, as its click does.
+            GetType(Paganzas1).GetField("LineaFactu", privado).SetValue(frm, 1)
+            Llamar(frm, "CargarLineaFactura")
+            Assert.Equal((200000D).ToString("N2"), Ctl(frm, "TxtMoneda14").Text)
+            enter("50000")
+            Dim linea = CType(GetType(Paganzas1).GetField("detFactura", privado).GetValue(frm), DataTable).Rows.Cast(Of DataRow)().Single()
+            Assert.Equal({200000D, 50000D}, {CDec(linea("SaldoCuota")), CDec(linea("Importe"))})
+            Assert.Equal((50000D).ToString("N2"), Ctl(frm, "TxtMoneda14").Text)
+        End Using
+    End Sub
+    ' A payment order whose sheet is in another currency (quote 7.000) brings the sheet's
+    ' instalment of 100 into the receipt in guaraníes as 700.000.
+    <Fact>
+    Public Sub PaganzasTakesASheetInAnotherCurrencyAtTheReceiptsQuote()
+        Ejecutar("INSERT INTO MONEDA (CODMONEDA, NUMMONEDA, DESMONEDA, SIMBOLO, DECIMALES, PRIORIDAD, CODEMPRESA) VALUES (97, '97', 'DOLAR S7', 'US', 2, 0, 1)")
+        Try
+            Ejecutar("INSERT INTO PLANILLA (CODPLANILLA, CODCOMPROBANTE, CODPROVEEDOR, NUMPLANILLA, FECHAPLANILLA, CODMONEDA, CODSUCURSAL, COTIZACION1, COTIZACION2, TOTALFACTURAS, TOTALCOMISION, TOTALPLANILLA, CODEMPRESA) " &
+                     "VALUES (97001, 6, 97001, 97001, '2026-03-10', 97, 1, 7000, 1, 100, 0, 100, 1)")
+            Ejecutar("INSERT INTO PLANILLADETALLE (CODPLANILLADET, CODPLANILLA, CODCOMPRA, NUMEROCUOTA, FECHAVENCIMIENTO, IMPORTE, IMPORTECOMISION, CODCLIENTE, CODPROVEEDOR) " &
+                     "VALUES (97001, 97001, 97001, 1, '2026-03-10', 100, 0, 97001, 97001)")
+            Ejecutar("INSERT INTO COMPRAS (CODCOMPRA, NROORDENCOMPRA, CODPROVEEDOR, CODCOMPROBANTE, NUMCOMPRA, CODMONEDA, COTIZACION1, COTIZACION2, CODEMPRESA) VALUES (97001, '97001', 97001, 6, '97001', 97, 7000, 1, 1)")
+            Ejecutar("INSERT INTO ORDENUTILIZADA (CODCLIENTE, NROORDEN, CODPROVEEDOR, PORCENTAJECOMISION, CODEMPRESA) VALUES (97001, 97001, 97001, 0, 1)")
+            Ejecutar("INSERT INTO ORDENPAGO (NROORDEN, CODMONEDA, CODPROVEEDOR, CODSUCURSAL, FECORDEN, IMPORTE, CODEMPRESA, ESTADO, CODPLANILLA) VALUES (97001, 97, 97001, 1, '2026-03-10', 100, 1, 1, 97001)")
+            Ejecutar("INSERT INTO ORDENPAGOCHEQUE (CODDEBITO, CODEMPRESA, IMPORTE, NROORDEN) VALUES (97001, 1, 100, 97001)")
+            Using frm = NuevoPago(1)
+                Ctl(frm, "TextBox16").Text = "97001"
+                Responder(Sub() Llamar(frm, "TextBox16_Validated", frm, EventArgs.Empty))
+                Dim linea = CType(GetType(Paganzas1).GetField("detFactura", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(frm), DataTable).Rows.Cast(Of DataRow)().Single()
+                Assert.Equal(700000D, CDec(linea("ImpRecibo")))
+            End Using
+        Finally
+            Ejecutar("DELETE FROM ORDENPAGOCHEQUE WHERE NROORDEN = 97001")
+            Ejecutar("DELETE FROM ORDENUTILIZADA WHERE NROORDEN = 97001")
+            Ejecutar("DELETE FROM PLANILLADETALLE WHERE CODPLANILLA = 97001")
+            Ejecutar("DELETE FROM MONEDA WHERE CODMONEDA = 97")
+        End Try
+    End Sub
 
     ' Modificar applies two forms of payment of 100.000 each to instalment 1 (150.000 owed): the
     ' first pays 100.000 of it, the second only the 50.000 the instalment still owes.

@@ -289,8 +289,9 @@ Partial Public Class Paganzas1
                 totalcomision = rs("TOTALCOMISION")
                 totalplanilla = rs("TOTALPLANILLA")
 
+                ' The instalment is taken to the receipt currency at the receipt's quote (TxtMoneda25).
                 If Me.TextBox20.Tag <> Me.TextBox6.Tag Then
-                    TxtMoneda9.Text = Math.Round((CDbl(TxtMoneda13.Text) * CDbl(TxtMoneda11.Text)) / rs("COTIZACION1"), cantdecimalRecibo)
+                    TxtMoneda9.Text = Math.Round((CDbl(TxtMoneda13.Text) * CDbl(TxtMoneda11.Text)) / CDbl(TxtMoneda25.Text), cantdecimalRecibo)
                 End If
 
                 ' TxtMoneda14 keeps the instalment in its own currency, while TxtMoneda9 holds the

@@ -311,7 +311,8 @@ Partial Public Class Paganzas1
     End Sub
     ''' <summary>
     ''' Sums ImpRecibo over all lines and shows the remainder against TxtMoneda1. For example, a
-    ''' total of 1000 with lines of 300 and 200 shows 500.
+    ''' total of 1000 with lines of 300 and 200 shows 500. While a line is loaded for editing
+    ''' (EstadoFactura = 2), TxtMoneda14 keeps that line's instalment balance.
     ''' </summary>
     Private Sub TotalFacturas()
 
@@ -327,7 +328,7 @@ Partial Public Class Paganzas1
 
         TImporte = CDec(TxtMoneda1.Text) - TCompra
 
-        TxtMoneda14.TextoText(TCompra)
+        If EstadoFactura <> 2 Then TxtMoneda14.TextoText(TCompra)
 
         TxtMoneda12.TextoText(totalcomision)
         TxtMoneda15.TextoText(TImporte)

@@ -39,7 +39,7 @@ Public Class Cobro
                 sql = " DECLARE @CODIGO AS NUMERIC(25), @CONDICION INTEGER, @NUMEROCOMPROBANTE INTEGER, @NUMORDEN INTEGER, @EXISTE NUMERIC(18) " + _
                         "SET @CODIGO = (SELECT ISNULL(MAX(CODCOBRO), 0) + 1 FROM ASOCIACIONCOBROCAB) " + _
                         "SET  @CONDICION = 10 " + _
-                        "SET @NUMORDEN = (SELECT ISNULL(D.ULTIMO+1,1) AS ULTIMO FROM DETPC D WHERE D.CODEMPRESA = " & codEmpresa & " AND D.CODSUCURSAL = " & CodSucursal & " AND D.IP = @COB_IP AND D.CODCOMPROBANTE = " & codComprobante & ") " + _
+                        "SET @NUMORDEN = ISNULL((SELECT ISNULL(D.ULTIMO+1,1) AS ULTIMO FROM DETPC D WHERE D.CODEMPRESA = " & codEmpresa & " AND D.CODSUCURSAL = " & CodSucursal & " AND D.IP = @COB_IP AND D.CODCOMPROBANTE = " & codComprobante & "), 1) " + _
                         "WHILE @CONDICION = 10 " + _
                     "	BEGIN " + _
                     "		SELECT @EXISTE=ISNULL(MAX(CODCOBRO),0) FROM ASOCIACIONCOBROCAB " + _
@@ -55,7 +55,7 @@ Public Class Cobro
                     "			END " + _
                     "		END " + _
                     "INSERT INTO ASOCIACIONCOBROCAB(CODCOBRO, CODCOMPROBANTE, CODASOCIACION, NUMCOMPROBANTE, FECCOMPROBANTE,FECHAPROCESO, CODMONEDA, COTIZACION1, COTIZACION2, TOTALIMPORTE, IMPORTENETO, IMPORTEBONI, CAPITAL, INTERES, DESCUENTO, MORA, GASTOS, INTERESDEVUELTO, OBSERVACION, CODUSUARIO, CODSUCURSAL, CODEMPRESA, FECGRA, ELIMINADO) " + _
-                            "VALUES(@CODIGO, " & codComprobante & ",  " & codAsociacion & ", @NUMEROCOMPROBANTE , @COB_FECCOMPROBANTE, @COB_FECHAPROCESO, " & codMoneda & "," & cotizacion1 & ", " & cotizacion2 & ", " & totalImporte & ",  " & ImporteNeto & ", " & importeBonif & ", " & MontoCapital & ", " & MontoInteres & ",  " & descuento & ", 0, " & gastos & ", " & interesDevuelto & ", @COB_OBSERVACION, " & codUsuario & ", " & CodSucursal & ", " & codEmpresa & ", GETDATE(), 0) " + vbCrLf + _
+                            "VALUES(@CODIGO, " & codComprobante & ",  " & codAsociacion & ", @NUMEROCOMPROBANTE , @COB_FECCOMPROBANTE, @COB_FECHAPROCESO, " & codMoneda & ", @COB_COTIZACION1, @COB_COTIZACION2, @COB_TOTALIMPORTE, @COB_IMPORTENETO, @COB_IMPORTEBONI, @COB_CAPITAL, @COB_INTERES, @COB_DESCUENTO, 0, @COB_GASTOS, @COB_INTERESDEVUELTO, @COB_OBSERVACION, " & codUsuario & ", " & CodSucursal & ", " & codEmpresa & ", GETDATE(), 0) " + vbCrLf + _
                             "UPDATE DETPC SET ULTIMO =  @NUMEROCOMPROBANTE WHERE IP = @COB_IP AND CODEMPRESA = " & codEmpresa & " AND CODSUCURSAL = " & CodSucursal & " AND CODCOMPROBANTE = " & codComprobante & " " + vbCrLf + _
                             "SELECT @CODIGO AS CODIGO " + vbCrLf
                 If fechaProceso = "" Then
@@ -67,6 +67,16 @@ Public Class Cobro
                 cmd.Parameters.AddWithValue("@COB_FECCOMPROBANTE", If(fecComprobante, ""))
                 cmd.Parameters.AddWithValue("@COB_FECHAPROCESO", If(fechaProceso, ""))
                 cmd.Parameters.AddWithValue("@COB_OBSERVACION", If(observacion, ""))
+                cmd.Parameters.AddWithValue("@COB_COTIZACION1", If(cotizacion1, ""))
+                cmd.Parameters.AddWithValue("@COB_COTIZACION2", If(cotizacion2, ""))
+                cmd.Parameters.AddWithValue("@COB_TOTALIMPORTE", If(totalImporte, ""))
+                cmd.Parameters.AddWithValue("@COB_IMPORTENETO", If(ImporteNeto, ""))
+                cmd.Parameters.AddWithValue("@COB_IMPORTEBONI", If(importeBonif, ""))
+                cmd.Parameters.AddWithValue("@COB_CAPITAL", If(MontoCapital, ""))
+                cmd.Parameters.AddWithValue("@COB_INTERES", If(MontoInteres, ""))
+                cmd.Parameters.AddWithValue("@COB_DESCUENTO", If(descuento, ""))
+                cmd.Parameters.AddWithValue("@COB_GASTOS", If(gastos, ""))
+                cmd.Parameters.AddWithValue("@COB_INTERESDEVUELTO", If(interesDevuelto, ""))
 
                 cmd.CommandText = sql
 
@@ -142,7 +152,7 @@ Public Class Cobro
                                 " UPDATE ASOCIACIONPRESTAMOCAB SET SALDOCAPITAL = SALDOCAPITAL - " & a & ", " & _
                                 " SALDOINTERES = SALDOINTERES - " & interes & "," & _
                                 " ULTIMOPAGO = @COB_FECCOMPROBANTE, " & _
-                                " DESCUENTO = " & descuento & " " & _
+                                " DESCUENTO = @COB_DESCUENTO " & _
                                 " WHERE CODPRESTAMO = " & Detalle.Rows(i).Item("CODPRESTAMO") & " "
 
                     cmd.CommandText = sql
@@ -201,7 +211,7 @@ Public Class Cobro
                 sql = " DECLARE @CODIGO AS NUMERIC(25), @CONDICION INTEGER, @NUMEROCOMPROBANTE INTEGER, @NUMORDEN INTEGER, @EXISTE NUMERIC(18) " + _
                         "SET @CODIGO = (SELECT ISNULL(MAX(CODCOBRO), 0) + 1 FROM ASOCIACIONCOBROCAB) " + _
                         "SET  @CONDICION = 10 " + _
-                        "SET @NUMORDEN = (SELECT ISNULL(D.ULTIMO+1,1) AS ULTIMO FROM DETPC D WHERE D.CODEMPRESA = " & codEmpresa & " AND D.CODSUCURSAL = " & CodSucursal & " AND D.IP = @COB_IP AND D.CODCOMPROBANTE = " & codComprobante & ") " + _
+                        "SET @NUMORDEN = ISNULL((SELECT ISNULL(D.ULTIMO+1,1) AS ULTIMO FROM DETPC D WHERE D.CODEMPRESA = " & codEmpresa & " AND D.CODSUCURSAL = " & CodSucursal & " AND D.IP = @COB_IP AND D.CODCOMPROBANTE = " & codComprobante & "), 1) " + _
                         "WHILE @CONDICION = 10 " + _
                     "	BEGIN " + _
                     "		SELECT @EXISTE=ISNULL(MAX(CODCOBRO),0) FROM ASOCIACIONCOBROCAB " + _
@@ -218,7 +228,7 @@ Public Class Cobro
                     "		END " + _
                     "INSERT INTO ASOCIACIONCOBROCAB(CODCOBRO, CODCOMPROBANTE, CODASOCIACION, NUMCOMPROBANTE, FECCOMPROBANTE,FECHAPROCESO, CODMONEDA, COTIZACION1, COTIZACION2, TOTALIMPORTE, IMPORTENETO, IMPORTEBONI, CAPITAL, INTERES, DESCUENTO, MORA, GASTOS, INTERESDEVUELTO, OBSERVACION, FECHAULTPLANILLA, " + _
                             " CODUSUARIO, CODSUCURSAL, CODEMPRESA, FECGRA, ELIMINADO) " + _
-                            "VALUES(@CODIGO, " & codComprobante & ",  " & codAsociacion & ", @NUMEROCOMPROBANTE , @COB_FECCOMPROBANTE, @COB_FECHAPROCESO, " & codMoneda & "," & cotizacion1 & ", " & cotizacion2 & ", " & totalImporte & ",  " & ImporteNeto & ", " & importeBonif & ", " & MontoCapital & ", " & MontoInteres & ",  " & descuento & ", 0, " & gastos & ", " & interesDevuelto & ", @COB_OBSERVACION, @COB_FECHAULTPLANILLA, " & _
+                            "VALUES(@CODIGO, " & codComprobante & ",  " & codAsociacion & ", @NUMEROCOMPROBANTE , @COB_FECCOMPROBANTE, @COB_FECHAPROCESO, " & codMoneda & ", @COB_COTIZACION1, @COB_COTIZACION2, @COB_TOTALIMPORTE, @COB_IMPORTENETO, @COB_IMPORTEBONI, @COB_CAPITAL, @COB_INTERES, @COB_DESCUENTO, 0, @COB_GASTOS, @COB_INTERESDEVUELTO, @COB_OBSERVACION, @COB_FECHAULTPLANILLA, " & _
                               " " & codUsuario & ", " & CodSucursal & ", " & codEmpresa & ", GETDATE(), 0) " + vbCrLf + _
                             "UPDATE DETPC SET ULTIMO =  @NUMEROCOMPROBANTE WHERE IP = @COB_IP AND CODEMPRESA = " & codEmpresa & " AND CODSUCURSAL = " & CodSucursal & " AND CODCOMPROBANTE = " & codComprobante & " " + vbCrLf + _
                             "SELECT @CODIGO AS CODIGO " + vbCrLf
@@ -234,6 +244,16 @@ Public Class Cobro
                 cmd.Parameters.AddWithValue("@COB_FECCOMPROBANTE", If(fecComprobante, ""))
                 cmd.Parameters.AddWithValue("@COB_FECHAPROCESO", If(fechaProceso, ""))
                 cmd.Parameters.AddWithValue("@COB_OBSERVACION", If(observacion, ""))
+                cmd.Parameters.AddWithValue("@COB_COTIZACION1", If(cotizacion1, ""))
+                cmd.Parameters.AddWithValue("@COB_COTIZACION2", If(cotizacion2, ""))
+                cmd.Parameters.AddWithValue("@COB_TOTALIMPORTE", If(totalImporte, ""))
+                cmd.Parameters.AddWithValue("@COB_IMPORTENETO", If(ImporteNeto, ""))
+                cmd.Parameters.AddWithValue("@COB_IMPORTEBONI", If(importeBonif, ""))
+                cmd.Parameters.AddWithValue("@COB_CAPITAL", If(MontoCapital, ""))
+                cmd.Parameters.AddWithValue("@COB_INTERES", If(MontoInteres, ""))
+                cmd.Parameters.AddWithValue("@COB_DESCUENTO", If(descuento, ""))
+                cmd.Parameters.AddWithValue("@COB_GASTOS", If(gastos, ""))
+                cmd.Parameters.AddWithValue("@COB_INTERESDEVUELTO", If(interesDevuelto, ""))
                 cmd.Parameters.AddWithValue("@COB_FECHAULTPLANILLA", If(FechaUltPlanilla, ""))
 
                 cmd.CommandText = sql
@@ -312,7 +332,7 @@ Public Class Cobro
                                 " UPDATE ASOCIACIONPRESTAMOCAB SET SALDOCAPITAL = SALDOCAPITAL - " & a & ", " & _
                                 " SALDOINTERES = SALDOINTERES - " & interes & "," & _
                                 " ULTIMOPAGO = @COB_FECCOMPROBANTE, " & _
-                                " DESCUENTO = " & descuento & " " & _
+                                " DESCUENTO = @COB_DESCUENTO " & _
                                 " WHERE CODPRESTAMO = " & Detalle.Rows(i).Item("CODPRESTAMO") & " "
 
                     cmd.CommandText = sql
@@ -507,7 +527,7 @@ Public Class Cobro
                                              "Total Gastos = " & totalImporte & " Total (Gastos + Capital) = " & _
                                               ImporteNeto, _
                                              CStr(Detalle.Rows.Count), _
-                                             1, 0, 0, _
+                                             0, 0, 1, _
                                              codUsuario, _
                                              codEmpresa, cmd)
 

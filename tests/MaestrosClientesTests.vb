@@ -164,6 +164,24 @@ Public Class MaestrosClientesTests
         End Using
     End Sub
 
+    ' A new client given the number of a member (entered as SocioRapido enters one: no birth date,
+    ' entry date nor nationality) takes the member's data when the offer to fill it is accepted.
+    <Fact>
+    Public Sub ClienteNuevoConElNumeroDeUnSocioSeCompletaConSusDatos()
+        limpieza.Add("DELETE FROM ASOCIACIONSOCIOS WHERE NUMSOCIO = @N")
+        limpieza.Add("DELETE FROM ASOCIACION WHERE NUMASOCIACION = @N")
+        Ejecutar("INSERT INTO ASOCIACION (CODASOCIACION, NUMASOCIACION, DESCRIPCION, CODEMPRESA, ELIMINADO) VALUES (@C, @N, 'ASOCIACION PRUEBA', 1, 0)", "@C", CLng(numero), "@N", numero)
+        Ejecutar("INSERT INTO ASOCIACIONSOCIOS (CODSOCIO, NUMSOCIO, NOMBRE, APELLIDO, DIRECCION, TELEFONO, CODASOCIACION, ACTIVO, CODEMPRESA, ELIMINADO) " &
+                 "VALUES (@C, @N, 'SOCIO', 'DE PRUEBA', 'CALLE 2', '', @C, 0, 1, 0)", "@C", CLng(numero), "@N", numero)
+        Using f As Form = Abrir(New Cliente)
+            Clic(f, "cmdNuevo")
+            Poner(f, "TextBox1", numero)
+            Responder(Sub() Metodo(f, "TextBox1_Validated").Invoke(f, {C(f, "TextBox1"), EventArgs.Empty}))
+            Assert.Equal({"SOCIO", "DE PRUEBA", "CALLE 2"}, {C(f, "TextBox2").Text, C(f, "TextBox3").Text, C(f, "TextBox17").Text})
+            Assert.False(CType(C(f, "CheckBox1"), CheckBox).Checked)
+        End Using
+    End Sub
+
     ' A click on a row of a DataGrid as Mono gives it: the mouse goes down and up in the row's first cell.
     Private Shared Sub ClicEnFila(ByVal grilla As DataGrid, ByVal fila As Integer)
         Dim celda As Drawing.Rectangle = grilla.GetCellBounds(fila, 0)

@@ -609,6 +609,11 @@ Public Class CajaPagosTests
         Return frm
     End Function
 
+    ' The form's lines of invoices to pay (its private detFactura).
+    Private Shared Function FacturasDe(ByVal frm As Paganzas1) As DataTable
+        Return CType(GetType(Paganzas1).GetField("detFactura", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(frm), DataTable)
+    End Function
+
     ' Types a form of payment in cash in the main currency: the amount proposed is what the receipt
     ' still lacks; "importe" replaces it when given.
     Private Shared Function FormaDePago(ByVal frm As Paganzas1, Optional ByVal importe As String = Nothing) As String
@@ -818,7 +823,7 @@ Public Class CajaPagosTests
             Llamar(frm, "CargarLineaFactura")
             Assert.Equal((200000D).ToString("N2"), Ctl(frm, "TxtMoneda14").Text)
             enter("50000")
-            Dim linea = CType(GetType(Paganzas1).GetField("detFactura", privado).GetValue(frm), DataTable).Rows.Cast(Of DataRow)().Single()
+            Dim linea = FacturasDe(frm).Rows.Cast(Of DataRow)().Single()
             Assert.Equal({200000D, 50000D}, {CDec(linea("SaldoCuota")), CDec(linea("Importe"))})
             Assert.Equal((50000D).ToString("N2"), Ctl(frm, "TxtMoneda14").Text)
         End Using
@@ -840,7 +845,7 @@ Public Class CajaPagosTests
             Using frm = NuevoPago(1)
                 Ctl(frm, "TextBox16").Text = "97001"
                 Responder(Sub() Llamar(frm, "TextBox16_Validated", frm, EventArgs.Empty))
-                Dim linea = CType(GetType(Paganzas1).GetField("detFactura", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(frm), DataTable).Rows.Cast(Of DataRow)().Single()
+                Dim linea = FacturasDe(frm).Rows.Cast(Of DataRow)().Single()
                 Assert.Equal(700000D, CDec(linea("ImpRecibo")))
             End Using
         Finally
@@ -915,7 +920,7 @@ Public Class CajaPagosTests
                 CType(Ctl(frm, "TxtMoneda25"), TxtMoneda.TxtMoneda).TextoSQL("1")
                 Llamar(frm, "AgregarFactura")
             Next
-            Dim facturas = CType(GetType(Paganzas1).GetField("detFactura", privado).GetValue(frm), DataTable)
+            Dim facturas = FacturasDe(frm)
             Assert.Equal(3, facturas.Rows.Count)
             ' Line 1 picked in the grid and deleted; then Borrar once more.
             GetType(Paganzas1).GetField("LineaFactu", privado).SetValue(frm, 1)

@@ -140,6 +140,8 @@ Public Class StartTests
 
     <Fact>
     Public Sub MenuRefusesAModuleTheUserLacks()
+        Ejecutar("INSERT INTO MODULOUSUARIO (CODUSUARIO, CODMODULO, CODEMPRESA, [SELECT], [INSERT], [UPDATE], [DELETE], [PRINT]) " &
+                 "SELECT @U, CODMODULO, 1, 1, 1, 1, 1, 1 FROM MODULOS WHERE DESMODULO = 'Seguro' AND CODEMPRESA = 1", "@U", Usuario)
         Using acceso As New Acceso
             Assert.True(acceso.Entrar("PRUEBA INICIO", "Clave9"))
         End Using
@@ -168,22 +170,8 @@ Public Class StartTests
             End Using
             Assert.Equal({"Control de Acceso"}, avisos)
             Assert.Empty(mdi.MdiChildren)
-        End Using
-    End Sub
-
-    ' Archivos > Evento Social checks its own module, "Evento Social": the insurance module "Seguro" does not open it.
-    <Fact>
-    Public Sub EventoSocialNoSeAbreConElModuloDeSeguros()
-        Ejecutar("INSERT INTO MODULOUSUARIO (CODUSUARIO, CODMODULO, CODEMPRESA, [SELECT], [INSERT], [UPDATE], [DELETE], [PRINT]) " &
-                 "SELECT @U, CODMODULO, 1, 1, 1, 1, 1, 1 FROM MODULOS WHERE DESMODULO = 'Seguro' AND CODEMPRESA = 1", "@U", Usuario)
-        Using acceso As New Acceso
-            Assert.True(acceso.Entrar("PRUEBA INICIO", "Clave9"))
-        End Using
-        Dim tipo As Type = GetType(Acceso).Assembly.GetType("Prestamos.MDIPrestamos", True)
-        Using mdi As Form = CType(Activator.CreateInstance(tipo), Form)
-            mdi.WindowState = FormWindowState.Normal
-            mdi.Show()
-            Dim item As MenuItem = CType(tipo.GetProperty("MenuItem124", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(mdi), MenuItem)
+            ' Archivos > Evento Social checks its own module, "Evento Social": the insurance module "Seguro" does not open it.
+            item = CType(tipo.GetProperty("MenuItem124", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(mdi), MenuItem)
             Assert.Equal("Evento Social", item.Text)
             Assert.Equal({"Acceso Denegado"}, Responder(Sub() item.PerformClick()))
             Assert.Empty(mdi.MdiChildren)

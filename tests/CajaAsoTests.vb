@@ -383,6 +383,21 @@ Public Class CajaAsoTests
         Assert.Equal(0, Contar("SELECT COUNT(*) FROM ORDENUTILIZADAPAGO WHERE NROORDEN = 97301"))
     End Sub
 
+    ' Paying 90.000 of an instalment of 100.000 leaves 10.000 as the order's balance.
+    <Fact>
+    Public Sub ParteDeLaCuotaDeLaOrdenDejaSuSaldo()
+        CrearOrden()
+        Using frm As New IngresoASO
+            NuevoAso(frm, "97301")
+            Escribir(frm, "TextBox4", "4")
+            BuscarYElegir(Sub() Llamar(frm, "TextBox12_KeyPress", Ctl(frm, "TextBox12"), New KeyPressEventArgs("*"c)), 2, "Buscar Ordenes de Compra")
+            Llamar(frm, "TextBox12_Validated", Ctl(frm, "TextBox12"), EventArgs.Empty)
+            Monto(frm, "TxtMoneda13").TextoSQL(90000)
+            CType(Ctl(frm, "cmdaceptar"), Button).PerformClick()
+            Assert.Equal("10000", frm.SALDO_ORDEN)
+        End Using
+    End Sub
+
     Private Shared Function SaldosOrden() As Decimal()
         Return Filas("SELECT SALDOCUOTA FROM ORDENUTILIZADADET WHERE NROORDEN = 97301 ORDER BY CUOTA").Rows.Cast(Of DataRow)().Select(Function(f) CDec(f(0))).ToArray()
     End Function

@@ -69,7 +69,7 @@ Partial Public Class IngresoASO
 
         ' SALDO_ORDEN is never negative. When TxtMoneda13 is not below TxtMoneda12 it is set to 0,
         ' which becomes the string "0".
-        If TxtMoneda12.TxtMonedaBase > TxtMoneda13.TxtMonedaBase Then
+        If CDbl(TxtMoneda12.TxtMonedaBase) > CDbl(TxtMoneda13.TxtMonedaBase) Then
             ' Math.Round with no digits rounds to a whole number, and halves go to the even
             ' neighbour. For example, 1500.40 - 1000.00 = 500.40 gives "500", and 500.50 also
             ' gives "500".

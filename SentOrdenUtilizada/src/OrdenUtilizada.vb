@@ -307,7 +307,7 @@ Public Class OrdenUtilizada
 
         Catch ex As Exception
             Try
-                myTrans.Rollback("EliminarOrdenEmitida")
+                myTrans.Rollback("EliminarCargo")
             Catch ex1 As Exception
                 If myTrans.Connection IsNot Nothing Then
                     Return False

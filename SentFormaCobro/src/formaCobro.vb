@@ -252,9 +252,7 @@ Public Class formaCobro
 
         Try
             sql = ""
-            ' FECGRA is set from the es-PY text of the current time, not GETDATE() as in the other
-            ' updates.
-            sql = "UPDATE TIPOFORMACOBRO SET CODUSUARIO = '" + CStr(cod_Usuario) + "', FECGRA = '" + strFecha + "', PRIORIDAD = '" + Puesto + "' WHERE PRIORIDAD = '" + estado + "' AND CODEMPRESA = " & cod_empresa & " "
+            sql = "UPDATE TIPOFORMACOBRO SET CODUSUARIO = '" + CStr(cod_Usuario) + "', FECGRA = GETDATE(), PRIORIDAD = '" + Puesto + "' WHERE PRIORIDAD = '" + estado + "' AND CODEMPRESA = " & cod_empresa & " "
             cmd = New SqlCommand(sql, cnn)
             cmd.ExecuteNonQuery()
 

@@ -214,7 +214,7 @@ Partial Public Class Prestamo
                     ' row takes the difference.
                     If SumaAjuste <> TotalInteres Then
                         InteresReal = TotalInteres - SumaAjuste
-                        dtDetalle.Rows(i - 1)("INTERES") = dtDetalle.Rows(i - 1)("INTERES") - InteresReal
+                        dtDetalle.Rows(i - 1)("INTERES") = dtDetalle.Rows(i - 1)("INTERES") + InteresReal
 
                     End If
                 End If

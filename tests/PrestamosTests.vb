@@ -35,6 +35,7 @@ Public Class PrestamosTests
         Ejecutar("DELETE FROM PRESTAMOCABECERA WHERE CODSOLICITUD BETWEEN 95001 AND 95009")
         Ejecutar("DELETE FROM PRESTAMOSOLICITUD WHERE CODSOLICITUD BETWEEN 95001 AND 95009")
         Ejecutar("DELETE FROM PRESTAMOCLIENTE WHERE CODCLIENTE BETWEEN 95001 AND 95009")
+        Ejecutar("DELETE FROM CLIENTES WHERE CODCLIENTE BETWEEN 95001 AND 95009")
         Dim cobros As String = "(SELECT CODCOBRO FROM ASOCIACIONCOBROCAB WHERE CODASOCIACION BETWEEN 95001 AND 95009)"
         Ejecutar("DELETE FROM ASOCIACIONCOBRODET WHERE CODCOBRO IN " & cobros)
         Ejecutar("DELETE FROM ASOCIACIONCOBROCAB WHERE CODASOCIACION BETWEEN 95001 AND 95009")
@@ -152,6 +153,18 @@ Public Class PrestamosTests
             Assert.Equal(CStr(pagare + 1), Ctl(frm, "lblNroPagare").Text)
         End Using
         Assert.Equal(0, Contar("SELECT COUNT(*) FROM PRESTAMOCABECERA WHERE CODSOLICITUD = 95002"))
+    End Sub
+
+    ' The data of a loan looked up by its code are those of that loan alone, not of every loan.
+    <Fact>
+    Public Sub LosDatosDelPrestamoSonLosDeSuCodigo()
+        Solicitud()
+        Solicitud(95002)
+        Ejecutar("INSERT INTO CLIENTES (CODCLIENTE, NUMCLIENTE, NOMBRE, APELLIDO) VALUES (95001, '95001', 'ANA', 'SOCIA S5')")
+        Ejecutar("INSERT INTO PRESTAMOCABECERA (CODPRESTAMO, NUMPRESTAMO, CODCLIENTE, CODSOLICITUD, CODMONEDA, CODSUCURSAL, CODEMPRESA, ELIMINADO) " &
+                 "VALUES (95001, 95001, 95001, 95001, 1, 1, 1, 0), (95002, 95002, 95001, 95002, 1, 1, 1, 0)")
+        Dim datos As DataTable = New SentPrestamoCliente.PrestamoCliente().DsDatosPrestamo(95002)
+        Assert.Equal({95002L}, datos.Rows.Cast(Of DataRow).Select(Function(r) CLng(r("CODPRESTAMO"))))
     End Sub
 
     <Fact>

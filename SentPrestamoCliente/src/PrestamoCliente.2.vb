@@ -591,8 +591,8 @@ Public Class PrestamoCliente
         dtDatosPrestamo.Rows.Clear()
         ser.Abrir(sqlc)
         sql = ""
-        ' Returns every non-deleted loan. The inner joins drop loans that lack a row in CLIENTES,
-        ' a request, a currency or a branch.
+        ' Returns the loan of that code when it is not deleted. The inner joins drop a loan that
+        ' lacks a row in CLIENTES, a request, a currency or a branch.
         sql = " SELECT S.CODSUCURSAL, RTRIM(S.NUMSUCURSAL) AS NUMSUCURSAL, RTRIM(S.DESSUCURSAL) AS DESSUCURSAL, " & _
               " P.CODPRESTAMO AS CODPRESTAMO, P.NUMPRESTAMO AS NUMPRESTAMO, " & _
               " CONVERT(VARCHAR(10), P.FECHAENTREGA, 103) AS FECHAENTREGA, " & _
@@ -615,15 +615,18 @@ Public Class PrestamoCliente
               " INNER JOIN PRESTAMOSOLICITUD SO ON P.CODSOLICITUD = SO.CODSOLICITUD " & _
               " INNER JOIN MONEDA M ON P.CODMONEDA = M.CODMONEDA " & _
               " INNER JOIN SUCURSAL S ON P.CODSUCURSAL = S.CODSUCURSAL " & _
-              " WHERE P.ELIMINADO = 0 "
+              " WHERE P.ELIMINADO = 0 AND P.CODPRESTAMO = @CODPRESTAMO "
         Try
             cmd.Connection = sqlc
             cmd.CommandText = sql
+            cmd.Parameters.Clear()
+            cmd.Parameters.AddWithValue("@CODPRESTAMO", codigo)
             da = New SqlDataAdapter(cmd)
             da.Fill(dtDatosPrestamo)
         Catch ex As Exception
             '//-- No mostrar mensaje para no distraer al usuario
         Finally
+            cmd.Parameters.Clear()
             ser.Cerrar(sqlc)
         End Try
         Return dtDatosPrestamo

@@ -532,14 +532,17 @@ Partial Public Class PrestamoCliente
               " INNER JOIN PRESTAMOSOLICITUD SO ON P.CODSOLICITUD = SO.CODSOLICITUD " & _
               " INNER JOIN MONEDA M ON P.CODMONEDA = M.CODMONEDA " & _
               " INNER JOIN SUCURSAL S ON P.CODSUCURSAL = S.CODSUCURSAL " & _
-              " WHERE P.ELIMINADO = 0 "
+              " WHERE P.ELIMINADO = 0 AND P.CODPRESTAMO = @CODPRESTAMO "
         Try
             cmd.Connection = sqlc
             cmd.CommandText = sql
+            cmd.Parameters.Clear()
+            cmd.Parameters.AddWithValue("@CODPRESTAMO", codigo)
             da = New SqlDataAdapter(cmd)
             da.Fill(dtDatosPrestamo)
         Catch ex As Exception
         Finally
+            cmd.Parameters.Clear()
             ser.Cerrar(sqlc)
         End Try
 

@@ -188,7 +188,7 @@ Public Class InformesTests
         Try
             ' Altas: the members who entered from 01/04 to 30/06/2031; Movimientos: the loans delivered in May 2031.
             Dim avisos = ConAvisos(Sub() Exportar(New EquifaxAltas, "01/04/2031", "30/06/2031", carpeta))
-            Assert.Equal({"Se ha cargado 2 registro(s) para exportar", "Se han exportado los 2 Registros cargados "}, avisos)
+            Assert.Equal({"Se ha cargado 2 registro(s) para exportar", "Se han exportado los 2 Registros cargados ", "Se ha cargado 2 registro(s) para exportar"}, avisos)
             Using libro As New ClosedXML.Excel.XLWorkbook(IO.Path.Combine(carpeta, "6354_ALTA_042031.xlsx"))
                 Dim hoja = libro.Worksheet(1)
                 Assert.Equal("DOCUMENTO", hoja.Cell(1, 1).GetString())
@@ -249,7 +249,7 @@ Public Class InformesTests
         End Try
     End Sub
 
-    ' Cargar with the dates, then Exportar to the folder.
+    ' Cargar with the dates, then Exportar to the folder; Cargar again gives Exportar back for another export.
     Private Shared Sub Exportar(ByVal frm As Form, ByVal desde As String, ByVal hasta As String, ByVal carpeta As String)
         frm.Show()
         frm.Controls.Find("Fecha1", True)(0).Text = desde
@@ -257,6 +257,8 @@ Public Class InformesTests
         CType(frm.Controls.Find("Button1", True)(0), Button).PerformClick()
         frm.Controls.Find("TextBox3", True)(0).Text = carpeta
         CType(frm.Controls.Find("cmdMostrar", True)(0), Button).PerformClick()
+        CType(frm.Controls.Find("Button1", True)(0), Button).PerformClick()
+        Assert.True(frm.Controls.Find("cmdMostrar", True)(0).Enabled)
         frm.Close()
     End Sub
 

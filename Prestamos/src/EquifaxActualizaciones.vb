@@ -547,6 +547,7 @@ Public Class EquifaxActualizaciones
             ' row.
             If dt.Rows.Count = 0 Then Mensaje("No hay Movimientos para exportar en el rango de Fecha ingresada", Nothing) : TextBox1.Focus() : Exit Sub
             DataGrid1.DataSource = dt
+            cmdMostrar.Enabled = True
             Mensaje("Se ha cargado " & dt.Rows.Count & " registro(s) para exportar", Nothing)
         Catch ex As Exception
             MsgBox(ex.ToString)
@@ -671,7 +672,7 @@ Public Class EquifaxActualizaciones
                     Mensaje("Se ha exportado el registro cargado", Nothing)
                 End If
 
-                ' Exporting again needs the button re-enabled, and Limpiar does not do that.
+                ' Exporting again needs a new load, which re-enables the button.
                 cmdMostrar.Enabled = False
                 cmdLimpiar.Enabled = True
 

@@ -581,6 +581,7 @@ Public Class EquifaxAltas
                     Exit Sub
                 Else
                     DataGrid1.DataSource = dt
+                    cmdMostrar.Enabled = True
                     Mensaje("Se ha cargado " & dt.Rows.Count & " registro(s) para exportar", Nothing)
                 End If
             Catch ex As Exception

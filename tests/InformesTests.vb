@@ -234,15 +234,19 @@ Public Class InformesTests
         End Using
     End Sub
 
-    ' Exported from that blank start, the workbook takes the month of "Hasta" in its name.
+    ' Exported from a blank start (Movimientos opens so), the workbook takes the month of "Hasta" in its name.
     <Fact>
-    Public Sub EquifaxMovimientosExportsFromABlankStart()
+    Public Sub EquifaxExportsFromABlankStart()
         Dim carpeta = IO.Path.Combine(IO.Path.GetTempPath(), IO.Path.GetRandomFileName())
         IO.Directory.CreateDirectory(carpeta)
         Try
             ConAvisos(Sub() Exportar(New EquifaxActualizaciones, "", "31/05/2031", carpeta))
             Using libro As New ClosedXML.Excel.XLWorkbook(IO.Path.Combine(carpeta, "6354_ACTUALIZACION_052031.xlsx"))
                 Assert.Equal("98001", libro.Worksheet(1).Cell(2, 1).GetString())
+            End Using
+            ConAvisos(Sub() Exportar(New EquifaxAltas, "", "30/06/2031", carpeta))
+            Using libro As New ClosedXML.Excel.XLWorkbook(IO.Path.Combine(carpeta, "6354_ALTA_062031.xlsx"))
+                Assert.Equal("DOCUMENTO", libro.Worksheet(1).Cell(1, 1).GetString())
             End Using
         Finally
             IO.Directory.Delete(carpeta, True)

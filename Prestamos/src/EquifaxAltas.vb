@@ -528,14 +528,14 @@ Public Class EquifaxAltas
     End Function
 
     ''' <summary>
-    ''' Takes month and year from Fecha1.Text by position, so the text must be dd/MM/yyyy with at
-    ''' least 10 characters; "15/12/2004" gives "122004". A shorter text throws
-    ''' ArgumentOutOfRangeException, and Exportar builds its path before its Try, so that exception
-    ''' leaves Exportar uncaught.
+    ''' Takes month and year by position from Fecha1's date as dd/MM/yyyy; "15/12/2004" gives
+    ''' "122004". A blank start date takes the end date, which Limpiar and Fecha2_Validated keep
+    ''' filled.
     ''' </summary>
     Private Function PasarFormatoFecha()
 
-        Dim FechaTemp As String = Fecha1.Text
+        Dim FechaTemp As String = Fecha1.FechaCadena
+        If FechaTemp = "" Then FechaTemp = Fecha2.FechaCadena
         'FormatoEntrada  15/12/2004
         'FormatoSalida   122004
         Dim Fecha As String

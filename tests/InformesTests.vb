@@ -175,6 +175,13 @@ Public Class InformesTests
         Dim detalle = Mostrar(New Rangodeprestamo, "Fecha1", "01/05/2031", "Fecha2", "31/05/2031")
         Assert.Equal({"9801"}, Columna(detalle, "Campo3"))
         Assert.Equal({(105000D).ToString("#,##0.##")}, Columna(detalle, "Numero3"))
+        ' "Título en Todas las Páginas" reaches the report's header: 1 ticked (the screen's default), 0 unticked.
+        Assert.Equal({"1"}, Columna(Grillas(Principal.Ver).Single(Function(g) g.Name = "Cabecera"), "Numero2"))
+        Dim rango As New Rangodeprestamo
+        rango.Show()
+        CType(Ctl(rango, "FlatCheckBox1"), CheckBox).Checked = False
+        Mostrar(rango, "Fecha1", "01/05/2031", "Fecha2", "31/05/2031")
+        Assert.Equal({"0"}, Columna(Grillas(Principal.Ver).Single(Function(g) g.Name = "Cabecera"), "Numero2"))
         ' Evento Pagos in March 2031: ALFA's payment of the event.
         detalle = Mostrar(New Evento_Pagos, "Fecha1", "01/03/2031", "Fecha2", "31/03/2031")
         Assert.Equal({"98001"}, Columna(detalle, "Campo2"))

@@ -352,7 +352,7 @@ Public Class Rangodeprestamo
         ' once. The viewer opens maximised, without the group tree, and does not block this form.
         ver = New VerInformes
         reporte = New Reportes.infRangoCobroPrestamosPersonales
-        reporte.SetDataSource(informe.infPrestamosEstado(Fecha1.FechaCadena, Fecha2.FechaCadena, condicion))
+        reporte.SetDataSource(informe.infPrestamosEstado(Fecha1.FechaCadena, Fecha2.FechaCadena, todos_hojas, condicion))
 
         ver.MyCrystalReportViewer1.DisplayGroupTree = False
         ver.MyCrystalReportViewer1.ReportSource = reporte

@@ -15,8 +15,9 @@ Partial Public Class Informes
     ''' <summary>
     ''' Personal loans delivered in the range (condicion: a WHERE fragment on FECHAENTREGA, or
     ''' empty) with what was lent, what has been collected and what is still owed, by delivery date.
+    ''' titulo 1 asks for the title on every page.
     ''' </summary>
-    Public Function infPrestamosEstado(ByVal desdeFecha As String, ByVal hastaFecha As String, ByVal condicion As String) As DataSet
+    Public Function infPrestamosEstado(ByVal desdeFecha As String, ByVal hastaFecha As String, ByVal titulo As Byte, ByVal condicion As String) As DataSet
         ds.Clear()
         sql = " SELECT RTRIM(CL.NUMCLIENTE) AS NUMCLIENTE, LTRIM(RTRIM(CL.APELLIDO) + ' ' + RTRIM(CL.NOMBRE)) AS CLIENTE, RTRIM(P.NUMPRESTAMO) AS PRESTAMO, " & _
               " CONVERT(VARCHAR(10), P.FECHAENTREGA, 103) AS FECHA, RTRIM(M.NUMMONEDA) AS MONEDA, P.CAPITAL, P.INTERES, " & _
@@ -48,6 +49,7 @@ Partial Public Class Informes
             row("Campo1") = empDescripcion
             row("Campo4") = desdeFecha
             row("Campo5") = hastaFecha
+            row("Numero2") = titulo
             ds.Tables("Cabecera").Rows.Add(row)
         Catch ex As Exception
             MsgBox(ex.ToString)

@@ -231,12 +231,16 @@ Public Class InformesTests
     End Sub
 
     ' Equifax Movimientos opens with "Desde" blank: Cargar takes the loans delivered up to "Hasta".
+    ' An impossible "Desde", which the date box reads as blank, loads the same.
     <Fact>
     Public Sub EquifaxMovimientosLoadsFromABlankStart()
         Using frm As New EquifaxActualizaciones
             frm.Show()
             frm.Controls.Find("Fecha2", True)(0).Text = "31/05/2031"
             Dim avisos = ConAvisos(Sub() CType(frm.Controls.Find("Button1", True)(0), Button).PerformClick())
+            Assert.Single(avisos, Function(t) t.StartsWith("Se ha cargado"))
+            frm.Controls.Find("Fecha1", True)(0).Text = "31/02/2031"
+            avisos = ConAvisos(Sub() CType(frm.Controls.Find("Button1", True)(0), Button).PerformClick())
             Assert.Single(avisos, Function(t) t.StartsWith("Se ha cargado"))
         End Using
     End Sub

@@ -45,9 +45,11 @@ Public Class Equifax
     End Function
 
     ' A bound left blank (Movimientos opens with "Desde" empty) is the date the screens take for it:
-    ' 01/01/1900, a date box's own, from; today, the one Movimientos puts back in "Hasta", to.
+    ' 01/01/1900, a date box's own, from; today, the one Movimientos puts back in "Hasta", to. An
+    ' impossible date ("31/02/2031"), which the date box reads as blank, is taken as blank too.
     Private Shared Function Dia(ByVal fecha As String, ByVal vacia As Date) As Date
-        If fecha.Trim = "" Then Return vacia
-        Return Date.ParseExact(fecha.Trim, New String() {"dd/MM/yyyy", "d/M/yyyy"}, CultureInfo.InvariantCulture, DateTimeStyles.None)
+        Dim f As Date
+        If Date.TryParseExact(fecha.Trim, New String() {"dd/MM/yyyy", "d/M/yyyy"}, CultureInfo.InvariantCulture, DateTimeStyles.None, f) Then Return f
+        Return vacia
     End Function
 End Class

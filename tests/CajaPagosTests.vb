@@ -567,6 +567,9 @@ Public Class CajaPagosTests
             Ctl(frm, "TextBox3").Text = carpeta
             avisos = Responder(Sub() CType(Ctl(frm, "cmdMostrar"), Button).PerformClick())
             Assert.Contains("Se han exportado los 1 Registros cargados ", avisos)
+            ' A new load gives Exportar back.
+            Responder(Sub() CType(Ctl(frm, "Button1"), Button).PerformClick())
+            Assert.True(Ctl(frm, "cmdMostrar").Enabled)
         End Using
         ' The one instalment exported is marked.
         Assert.Equal(1, Contar("SELECT COUNT(*) FROM PRESTAMODETALLE WHERE CODPRESTAMO = 97001 AND AQUIPAGO = 1"))

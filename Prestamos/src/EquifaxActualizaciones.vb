@@ -647,7 +647,7 @@ Public Class EquifaxActualizaciones
 
             Label3.Visible = True
 
-            'Pongo el contador de la tabla en cero
+            'Pongo en el contador las filas de la tabla
             Cont = filas
 
             Me.DataGrid1.DataSource = dt

@@ -464,6 +464,7 @@ Namespace Prestamos
 
 
                 DataGrid1.DataSource = dt
+                cmdMostrar.Enabled = True
 
                 Mensaje("Se ha cargado " & dt.Rows.Count & " registro(s) para exportar", Nothing)
 
@@ -640,8 +641,7 @@ Namespace Prestamos
                     Else : Mensaje("No hay registros cargados para exportar", Nothing)
                     End If
 
-                    ' Limpiar does not re-enable cmdMostrar, so after an export the button stays
-                    ' off while the form is open.
+                    ' Exporting again needs a new load, which re-enables the button.
                     cmdMostrar.Enabled = False
                     cmdLimpiar.Enabled = True
                 Catch ex As Exception

@@ -207,6 +207,31 @@ Public Class InformesPlanillaTests
         Ejecutar("INSERT INTO PRESTAMOCAJAINGRESODET (CODINGRESODET, CODINGRESO, CODCONCEPTO, CODPRESTAMO, NROCUOTA, IMPORTE, ELIMINADO) VALUES (9863, 9862, 17, 9861, 2, 5000, 0)")
         detalle = Mostrar(New PlanillaDescuentocaja, "Fecha1", "10/07/2031", "TextBox1", "98061", "TextBox2", "98061", "TextBox5", "9861", "TextBox4", "9861")
         Assert.Equal({Gs(15166)}, Columna(detalle, "Numero9"))
+        ' A second regular loan, 300.000 at 2% delivered 10/06/2031, owes its first instalment: 300.000 x 2% over the 30 days
+        ' since the delivery, 6.000, plus its 10% (6.600). What was paid comes off loan by loan, each on its own instalment:
+        ' the 5.000 of the first loan's second, nothing on this one's first.
+        Ejecutar("INSERT INTO PRESTAMOCABECERA (CODPRESTAMO, NUMPRESTAMO, FECHAENTREGA, CODCLIENTE, CODMONEDA, COTIZACION1, PLAZO, CAPITAL, SALDOCAPITAL, PORINTERES, PORSEGURO, CODEMPRESA, ELIMINADO, CODTIPOPRESTAMO) " &
+                 "VALUES (9863, 9863, @F, 9861, 1, 1, 6, 300000, 300000, 2, 0, 1, 0, 1)", "@F", New Date(2031, 6, 10))
+        Ejecutar("INSERT INTO PRESTAMODETALLE (CODPRESTAMO, NUMCUOTA, FECHAVCTO, AMORTIZACION, INTERES, SEGURO, SALDOAMORTI, SALDOINTERES, SALDOSEGURO, MORACOBRADA, ELIMINADO) " &
+                 "VALUES (9863, 1, @F, 50000, 0, 0, 50000, 0, 0, 0, 0)", "@F", New Date(2031, 7, 10))
+        detalle = Mostrar(New PlanillaDescuentocaja, "Fecha1", "10/07/2031", "TextBox1", "98061", "TextBox2", "98061", "TextBox5", "9861", "TextBox4", "9861")
+        Assert.Equal({Gs(26766 - 5000)}, Columna(detalle, "Numero9"))
+        ' With the last payroll payment after the cutoff only the first loan's second instalment counts no days: 6.600 - 5.000.
+        ' The export counts the days of both from the last payroll payment, here 15/06/2031: 20.166 + 5.500 - 5.000.
+        Dim archivo = IO.Path.Combine(IO.Path.GetTempPath(), IO.Path.GetRandomFileName() & ".xlsx")
+        Ejecutar("UPDATE PRESTAMOCONFIGURACION SET ULTIMOPAGO = @F WHERE CODEMPRESA = 1", "@F", New Date(2031, 7, 20))
+        Try
+            detalle = Mostrar(New PlanillaDescuentocaja, "Fecha1", "10/07/2031", "TextBox1", "98061", "TextBox2", "98061", "TextBox5", "9861", "TextBox4", "9861")
+            Assert.Equal({Gs(1600)}, Columna(detalle, "Numero9"))
+            Ejecutar("UPDATE PRESTAMOCONFIGURACION SET ULTIMOPAGO = @F WHERE CODEMPRESA = 1", "@F", New Date(2031, 6, 15))
+            Exportar(archivo, "Fecha1", "10/07/2031", "TextBox1", "98061", "TextBox2", "98061", "TextBox5", "9861", "TextBox4", "9861")
+            Using libro As New ClosedXML.Excel.XLWorkbook(archivo)
+                Assert.Equal("20666", libro.Worksheet(1).Cell(2, 5).GetString().Trim())
+            End Using
+        Finally
+            Ejecutar("UPDATE PRESTAMOCONFIGURACION SET ULTIMOPAGO = @F WHERE CODEMPRESA = 1", "@F", ultimoPago)
+            IO.File.Delete(archivo)
+        End Try
     End Sub
 
     <Fact>

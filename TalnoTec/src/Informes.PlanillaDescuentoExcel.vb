@@ -165,8 +165,9 @@ Partial Public Class Informes
                         codPrestamo = 0
                         Interesamort = 0
                         saldoamort = 0
+                        Dim cobrado As Decimal = 0
                         ' With an empty table the row gets empty instalment text and zeros, and
-                        ' codPrestamo stays 0 for the lookup below.
+                        ' nothing collected.
                         If dtcuota.Rows.Count > 0 Then
                             plazoNormal = dtcuota.Rows(0)("PLAZO")
                             cuotaNormal = dtcuota.Rows(0)("NUMCUOTA")
@@ -266,16 +267,14 @@ Partial Public Class Informes
                                 seguroNormal = Math.Round((seguroNormal) + (iGVseguroNormal))
                                 total_saldoInteresNorAcumu = total_saldoInteresNorAcumu + intereacumulada
                                 total_saldoSeguroNorAcumu = total_saldoSeguroNorAcumu + seguroNormal
+                                ' What was already collected is added up loan by loan, each on
+                                ' its own current instalment.
+                                cobrado = cobrado + funcion.Descripcion_Tabla2("CAST(SUM(ISNULL(D.IMPORTE,0)) AS NUMERIC(18,0))", "PRESTAMOCAJAINGRESOCAB M INNER JOIN PRESTAMOCAJAINGRESODET D ON M.CODINGRESO = D.CODINGRESO", "D.CODPRESTAMO = " & codPrestamo & " AND M.CODCLIENTE =  " & dr("CODCLIENTE") & " AND NROCUOTA", numCuotaNormal, empCodigo)
                             Next
                         End If
                         row("Campo4") = cuota_Nornmal
                         row("Numero8") = montoCuotaNormal
                         row("Numero10") = total_saldoSeguroNorAcumu
-                        Dim cobrado As Decimal = 0
-                        ' The loan code passed here is the one from the last row the loop
-                        ' processed, and the instalment number is cuotaNormal, read from the first
-                        ' row.
-                        cobrado = funcion.Descripcion_Tabla2("CAST(SUM(ISNULL(D.IMPORTE,0)) AS NUMERIC(18,0))", "PRESTAMOCAJAINGRESOCAB M INNER JOIN PRESTAMOCAJAINGRESODET D ON M.CODINGRESO = D.CODINGRESO", "D.CODPRESTAMO = " & codPrestamo & " AND M.CODCLIENTE =  " & dr("CODCLIENTE") & " AND NROCUOTA", cuotaNormal, empCodigo)
                         ' Interest is reported net of what has already been collected, so this
                         ' figure can be negative.
                         row("Numero9") = total_saldoInteresNorAcumu - cobrado

@@ -204,10 +204,10 @@ Partial Public Class Informes
                     num_cuota = 0
                     amort_T = 0
                     saldoamortizado_New = 0
+                    Dim RFalta As Decimal = 0
                     If dt.Rows.Count > 0 Then
-                        ' PLAZO and NUMCUOTA are taken from the first row only. They then drive
-                        ' the date lookup, the fechaUltimoPago check and the RFalta lookup for
-                        ' every loan of the member.
+                        ' nombre and fechamayor keep the first row's PLAZO and NUMCUOTA; each
+                        ' loan's own drive its date lookup and the fechaUltimoPago check.
                         nombre = dt.Rows(0).Item("PLAZO")
                         fechamayor = dt.Rows(0).Item("NUMCUOTA") 'NUMERO DE CUOTAS PAGADAS
                         saldo_Interes = dt.Rows(0).Item("SALDOAMORTI")
@@ -220,7 +220,7 @@ Partial Public Class Informes
                             '******************************************************************************
 
                             'CALCULO DEL NRO DIAS DESDE EL ULTIMO PAGO
-                            If CDbl(nombre) >= 2 Then
+                            If CDbl(dt.Rows(t).Item("PLAZO")) >= 2 Then
                                 ' Finds the latest concept-1 receipt for this member and loan on
                                 ' or before the cutoff. The subquery pins FECHAINGRESO to the latest
                                 ' receipt with a concept-1 line on this loan, so MAX over the
@@ -269,7 +269,7 @@ Partial Public Class Informes
                             'VALIDAR CUANDO SOBREPASA LA FECHA DEL PAGO
 
                             'PARA FECHAS VENCIDAS NO HABILITADAS
-                            If FechaHastamod <= fechaUltimoPago And CDbl(fechamayor) >= 2 Then
+                            If FechaHastamod <= fechaUltimoPago And numcuota >= 2 Then
                                 ' Both branches take the days from fechaUltimoPago to the cutoff.
                                 ' This only runs when the cutoff is on or before fechaUltimoPago,
                                 ' so the result is zero or negative, and a negative count is taken
@@ -339,6 +339,11 @@ Partial Public Class Informes
                             seguro = Math.Round(seguro + totalmora)
                             saldointeretotal = saldointeretotal + interes
                             dr9 = dr9 + seguro
+                            ' RFalta adds up what was already collected on each loan's own
+                            ' current instalment.
+                            RFalta = RFalta + funcion.Descripcion_Tabla2("CAST(SUM(ISNULL(D.IMPORTE,0)) AS NUMERIC(18,0))", "PRESTAMOCAJAINGRESOCAB M" & _
+                                       " INNER JOIN PRESTAMOCAJAINGRESODET D ON M.CODINGRESO = D.CODINGRESO", "D.CODPRESTAMO = " & num_cuota & _
+                                       " AND M.CODCLIENTE = " & dr.Item("CODCLIENTE") & " AND NROCUOTA", numcuota, empCodigo)
                         Next
                     End If
                     ' Campo4 lists every instalment label. Numero8 holds the summed SALDOAMORTI1
@@ -351,15 +356,6 @@ Partial Public Class Informes
                     If dr.Item("CODCLIENTE") = 68 Then
                         romperPago = 0
                     End If
-
-                    Dim RFalta As Decimal = 0
-
-                    ' At this point num_cuota holds the CODPRESTAMO of the last row processed, and
-                    ' fechamayor the NUMCUOTA of the first row. With an empty table they are 0 and
-                    ' "".
-                    RFalta = funcion.Descripcion_Tabla2("CAST(SUM(ISNULL(D.IMPORTE,0)) AS NUMERIC(18,0))", "PRESTAMOCAJAINGRESOCAB M" & _
-                               " INNER JOIN PRESTAMOCAJAINGRESODET D ON M.CODINGRESO = D.CODINGRESO", "D.CODPRESTAMO = " & num_cuota & _
-                               " AND M.CODCLIENTE = " & dr.Item("CODCLIENTE") & " AND NROCUOTA", fechamayor, empCodigo)
 
                     ' The normal interest is reported net of RFalta. dr8 keeps the same net figure
                     ' for the total.

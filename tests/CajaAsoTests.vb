@@ -55,6 +55,9 @@ Public Class CajaAsoTests
         Ejecutar("DELETE FROM SEGUROCOBRO WHERE CODCLIENTE BETWEEN 97301 AND 97302")
         Ejecutar("DELETE FROM SEGURO WHERE CODSEGURO = 97301")
         Ejecutar("DELETE FROM DETPC WHERE IP = @IP", "@IP", Ip)
+        Ejecutar("DELETE FROM PRESTAMOCAJAINGCHEQUE WHERE CODBANCO = 97301")
+        Ejecutar("DELETE FROM TIPOFORMACOBRO WHERE CODFORCOBRO = 97301")
+        Ejecutar("DELETE FROM BANCO WHERE CODBANCO = 97301")
     End Sub
 
     Private Shared Sub Escribir(ByVal frm As Form, ByVal campo As String, ByVal texto As String)
@@ -91,20 +94,36 @@ Public Class CajaAsoTests
         Llamar(frm, "LinkAgregarDetalle_LinkClicked", Nothing, Nothing)
     End Sub
 
-    ' Adds a form of payment (1 = cash) of an amount, or of what is still owed when none is given.
-    Private Shared Sub Cobro(ByVal frm As IngresoASO, Optional ByVal importe As Decimal = 0)
+    ' Adds a form of payment (1 = cash, or CHE, a cheque) of an amount, or of what is still owed when none is given; the
+    ' cashier fills in the cheque's dialog with cheque 97301-1 of bank 97301.
+    Private Shared Sub Cobro(ByVal frm As IngresoASO, Optional ByVal importe As Decimal = 0, Optional ByVal forma As String = "1")
         Ctl(frm, "cmdFormaCobro").Focus()
         CType(Ctl(frm, "cmdFormaCobro"), Button).PerformClick()
-        Escribir(frm, "TextBox6", "1")
+        Escribir(frm, "TextBox6", forma)
         If importe > 0 Then Monto(frm, "TxtMoneda8").TextoSQL(importe)
-        Llamar(frm, "LinkAgregarFormaCobro_LinkClicked", Nothing, Nothing)
+        Dim hecho As Boolean = False
+        Using reloj As New Timer With {.Interval = 50}
+            AddHandler reloj.Tick, Sub()
+                                       For Each d In Application.OpenForms.OfType(Of IngresoCheque)().Where(Function(f) f.Visible AndAlso f.DialogResult = DialogResult.None).ToList()
+                                           If hecho Then d.DialogResult = DialogResult.Cancel : Continue For
+                                           hecho = True
+                                           For Each campo In {({"TextBox1", "97301"}), ({"TextBox2", "97301-1"}), ({"TextBox3", "JUAN PEREZ"}), ({"Fecha1", "30/03/2026"})}
+                                               Ctl(d, campo(0)).Focus() : Ctl(d, campo(0)).Text = campo(1)
+                                           Next
+                                           Ctl(d, "cmdAceptar").Focus()
+                                           CType(Ctl(d, "cmdAceptar"), Button).PerformClick()
+                                       Next
+                                   End Sub
+            reloj.Start()
+            Llamar(frm, "LinkAgregarFormaCobro_LinkClicked", Nothing, Nothing)
+        End Using
     End Sub
 
-    ' A membership fee of a client, paid in cash and saved; returns its CODINGRESO.
-    Private Shared Function GrabarCuota(ByVal frm As IngresoASO, ByVal cliente As String, ByVal importe As Decimal) As Long
+    ' A membership fee of a client, paid in cash (or another form of payment) and saved; returns its CODINGRESO.
+    Private Shared Function GrabarCuota(ByVal frm As IngresoASO, ByVal cliente As String, ByVal importe As Decimal, Optional ByVal forma As String = "1") As Long
         NuevoAso(frm, cliente)
         Linea(frm, "6", importe, "CUOTA SOCIAL ASO")
-        Cobro(frm)
+        Cobro(frm, 0, forma)
         Clic(frm, "cmdGrabar")
         Assert.Equal("Registro guardado correctamente", Popup(frm))
         Return CLng(Filas("SELECT MAX(CODINGRESO) FROM PRESTAMOCAJAINGRESOCAB WHERE CODCAJA = 973 AND CODCLIENTE = @C", "@C", CLng(cliente)).Rows(0)(0))
@@ -167,15 +186,19 @@ Public Class CajaAsoTests
     <Fact>
     Public Sub EliminarBorraElIngresoConSusLineasYLaFactura()
         Dim cod As Long
+        ' Paid with a cheque (CHE) of bank 97301.
+        Ejecutar("INSERT INTO TIPOFORMACOBRO (CODFORCOBRO, NUMFORCOBRO, DESFORCOBRO, COBRANZAS, CAJA, CODUSUARIO, CODEMPRESA, PRIORIDAD) VALUES (97301, 'CHE', 'CHEQUE', 1, 1, 1, 1, 0)")
+        Ejecutar("INSERT INTO BANCO (CODBANCO, NUMBANCO, DESBANCO, CODUSUARIO, CODEMPRESA) VALUES (97301, '97301', 'BANCO ASO', 1, 1)")
         Using frm As New IngresoASO
-            cod = GrabarCuota(frm, "97301", 18000)
+            cod = GrabarCuota(frm, "97301", 18000, "CHE")
+            Assert.Equal(1, Contar("SELECT COUNT(*) FROM PRESTAMOCAJAINGCHEQUE WHERE CODINGRESO = @C AND NUMCHEQUE = '97301-1'", "@C", cod))
             Clic(frm, "cmdUltimo")
             Assert.Equal(CStr(cod), CStr(Ctl(frm, "TextBox1").Tag))
             Clic(frm, "cmdEliminar")
             Assert.Equal("Registro Eliminado", Popup(frm))
         End Using
-        For Each tabla In {"PRESTAMOCAJAINGRESOCAB", "PRESTAMOCAJAINGRESODET", "PRESTAMOCAJAINGFORCOB", "PRESTAMOVENTAS"}
-            Assert.Equal(0, Contar("SELECT COUNT(*) FROM " & tabla & " WHERE CODINGRESO = @C", "@C", cod))
+        For Each tabla In {"PRESTAMOCAJAINGRESOCAB", "PRESTAMOCAJAINGRESODET", "PRESTAMOCAJAINGFORCOB", "PRESTAMOCAJAINGCHEQUE", "PRESTAMOVENTAS"}
+            Assert.Equal(tabla & " 0", tabla & " " & Contar("SELECT COUNT(*) FROM " & tabla & " WHERE CODINGRESO = @C", "@C", cod))
         Next
         Assert.Equal(0, Contar("SELECT COUNT(*) FROM PAGOASO WHERE CODCLIENTE = 97301"))
     End Sub

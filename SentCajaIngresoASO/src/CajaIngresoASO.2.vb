@@ -452,7 +452,7 @@ Public Class CajaIngresoASO
                                                       WHERE CODCOMPROBANTE = " & codComprobante & " AND CODINGRESO = " & codIngreso & ") 
  DELETE FROM PRESTAMOVENTAS WHERE CODCOMPROBANTE = " & codComprobante & " AND CODINGRESO = " & codIngreso & " 
  DELETE PRESTAMOCAJAINGRESOCAB WHERE CODCOMPROBANTE = " & codComprobante & " AND CODINGRESO  = " & codIngreso & " 
- DELETE PRESTAMOCAJAINGCHEQUE WHERE CODINGRESO = " & codIngreso & " AND TESORERIA = 1  
+ DELETE PRESTAMOCAJAINGCHEQUE WHERE CODINGRESO = " & codIngreso & " AND TESORERIA IN (0, 1)  
  DELETE PRESTAMOCAJAINGFORCOB WHERE CODINGRESO = " & codIngreso & " "
             cmd.CommandText = sql
             cmd.ExecuteNonQuery()

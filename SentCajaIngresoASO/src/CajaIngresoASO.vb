@@ -740,7 +740,7 @@ Public Class CajaIngresoASO
             "                                                      WHERE CODCOMPROBANTE = " & codComprobante & " AND CODINGRESO = " & codIngreso & ") " + vbCrLf + _
             " DELETE FROM PRESTAMOVENTAS WHERE CODCOMPROBANTE = " & codComprobante & " AND CODINGRESO = " & codIngreso & " " + vbCrLf + _
             " DELETE PRESTAMOCAJAINGRESOCAB WHERE CODCOMPROBANTE = " & codComprobante & " AND CODINGRESO  = " & codIngreso & " " + vbCrLf + _
-            " DELETE PRESTAMOCAJAINGCHEQUE WHERE CODINGRESO = " & codIngreso & " AND TESORERIA = 1  " + vbCrLf + _
+            " DELETE PRESTAMOCAJAINGCHEQUE WHERE CODINGRESO = " & codIngreso & " AND TESORERIA IN (0, 1)  " + vbCrLf + _
             " DELETE PRESTAMOCAJAINGFORCOB WHERE CODINGRESO = " & codIngreso & " "
 
             CmD.Parameters.Clear()

@@ -106,22 +106,28 @@ Public Class CajaIngresosTests
         End Using
     End Sub
 
-    ' Contributions owed for December and January: the payment settles December first.
+    ' Contributions owed for December, January and February: the payment settles December first. A receipt of the next
+    ' day paying January and February, once deleted, leaves each of them owing its own 50.000 again.
     <Fact>
     Public Sub ElAporteCobradoSaldaPrimeroElMesMasViejo()
-        For Each m In {({12, 2025}), ({1, 2026})}
+        For Each m In {({12, 2025}), ({1, 2026}), ({2, 2026})}
             Ejecutar("INSERT INTO APORTE (CODAPORTE, CODCLIENTE, IMPORTE, SALDO, MES, ANNO, FECHAMOVIMIENTO, CODEMPRESA) VALUES (@A, 96001, 50000, 50000, @M, @Y, '2025-11-01', 1)",
                      "@A", 96000 + m(0), "@M", m(0), "@Y", m(1))
         Next
+        Dim saldos = Function() Filas("SELECT ANNO, MES, SALDO FROM APORTE WHERE CODCLIENTE = 96001 ORDER BY ANNO, MES").Rows.Cast(Of DataRow)().Select(Function(f) CInt(f(0)) & "/" & CInt(f(1)) & " " & CInt(f(2))).ToArray()
         Using frm As New Ingreso
-            NuevoIngreso(frm, "1", "96001", "14/02/2026")
-            Responder(Sub() Escribir(frm, "TextBox4", "2"))
-            CType(Ctl(frm, "TxtMoneda5"), TxtMoneda.TxtMoneda).TextoSQL(50000)
-            Llamar(frm, "LinkAgregarDetalle_LinkClicked", Nothing, Nothing)
-            CobrarYGrabar(frm)
+            For Each pago In {({"14/02/2026", "50000"}), ({"15/02/2026", "100000"})}
+                NuevoIngreso(frm, "1", "96001", pago(0))
+                Responder(Sub() Escribir(frm, "TextBox4", "2"))
+                CType(Ctl(frm, "TxtMoneda5"), TxtMoneda.TxtMoneda).TextoSQL(CDec(pago(1)))
+                Llamar(frm, "LinkAgregarDetalle_LinkClicked", Nothing, Nothing)
+                CobrarYGrabar(frm)
+                If pago(1) = "50000" Then Assert.Equal({"2025/12 0", "2026/1 50000", "2026/2 50000"}, saldos())
+            Next
         End Using
-        Dim saldos = Filas("SELECT ANNO, MES, SALDO FROM APORTE WHERE CODCLIENTE = 96001 ORDER BY ANNO, MES")
-        Assert.Equal({"2025/12 0", "2026/1 50000"}, saldos.Rows.Cast(Of DataRow)().Select(Function(f) CInt(f(0)) & "/" & CInt(f(1)) & " " & CInt(f(2))).ToArray())
+        Assert.Equal({"2025/12 0", "2026/1 0", "2026/2 0"}, saldos())
+        EliminarIngreso(Filas("SELECT MAX(CODINGRESO) FROM PRESTAMOCAJAINGRESOCAB WHERE CODCLIENTE = 96001").Rows(0)(0))
+        Assert.Equal({"2025/12 0", "2026/1 50000", "2026/2 50000"}, saldos())
     End Sub
     <Fact>
     Public Sub EgresoGrabaYEliminaElPago()

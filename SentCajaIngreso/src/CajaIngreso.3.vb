@@ -207,9 +207,9 @@ Partial Public Class CajaIngreso
                         sql = ""
                         ' Contributions are matched by client and payment day only, not by
                         ' receipt, so every contribution of this client paid that day is reopened.
-                        ' SALDO is set to this line's amount, not increased by it.
+                        ' Each gets back its own month's amount as SALDO.
                         sql = " UPDATE APORTE " & vbCrLf & _
-                               " SET SALDO = " & importe & ", FECHAPAGO = NULL " & vbCrLf & _
+                               " SET SALDO = IMPORTE, FECHAPAGO = NULL " & vbCrLf & _
                                " WHERE CODCLIENTE = " & codCliente & " AND CAST(FECHAPAGO AS DATE) = @FECHAINGRESO " & vbCrLf
 
                         ' This runs once per qualifying detail line, so two such lines subtract

@@ -1100,7 +1100,7 @@ Public Class CajaIngreso
                         sql = ""
 
                         sql = sql & " UPDATE APORTE " & vbCrLf & _
-                                    " SET SALDO = " & importe & ", FECHAPAGO = NULL " & vbCrLf & _
+                                    " SET SALDO = IMPORTE, FECHAPAGO = NULL " & vbCrLf & _
                                     " WHERE CODCLIENTE = " & codCliente & " AND CAST(FECHAPAGO AS DATE) = @FECINGRESO " & vbCrLf
 
                         sql = sql & " UPDATE PRESTAMOCLIENTE " & vbCrLf & _

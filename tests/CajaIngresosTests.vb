@@ -4,7 +4,7 @@ Imports Prestamos
 ''' <summary>
 ''' Cash-desk screens, part 1: cash in (Ingreso, Ingreso ASO with its cheque and loan dialogs),
 ''' cash out (CajaEgreso) and the reprint of receipts (ImpresionPagos), driven through their own
-''' handlers at cash box 1 of the seed. Rows of their own: clients 96001-96002, their loan 96001,
+''' handlers at cash box 1 of the seed. Rows of their own: clients 96001-96002, their loans 96001-96002,
 ''' bank and form of payment 96001, associations 96001-96002 and the receipts of all these; the
 ''' station's voucher numbers (DETPC) are put back at the end.
 ''' </summary>
@@ -48,9 +48,9 @@ Public Class CajaIngresosTests
         Ejecutar("DELETE FROM ASOCIACION WHERE CODASOCIACION BETWEEN 96001 AND 96002")
         Ejecutar("DELETE FROM APORTE WHERE CODCLIENTE BETWEEN 96001 AND 96002")
         Ejecutar("DELETE FROM PRESTAMOCLIENTE WHERE CODCLIENTE BETWEEN 96001 AND 96002")
-        Ejecutar("DELETE FROM PRESTAMODETALLE WHERE CODPRESTAMO = 96001")
-        Ejecutar("DELETE FROM PRESTAMOCABECERA WHERE CODPRESTAMO = 96001")
-        Ejecutar("DELETE FROM PRESTAMOSOLICITUD WHERE CODSOLICITUD = 96001")
+        Ejecutar("DELETE FROM PRESTAMODETALLE WHERE CODPRESTAMO BETWEEN 96001 AND 96002")
+        Ejecutar("DELETE FROM PRESTAMOCABECERA WHERE CODPRESTAMO BETWEEN 96001 AND 96002")
+        Ejecutar("DELETE FROM PRESTAMOSOLICITUD WHERE CODSOLICITUD BETWEEN 96001 AND 96002")
         Ejecutar("DELETE FROM PRESTAMOCAJAEGRESO WHERE OBSERVACION = 'PAGO S6'")
         Ejecutar("DELETE FROM PRESTAMOCAJACIERRE WHERE NUMCIERRE = 96001")
     End Sub
@@ -218,17 +218,44 @@ Public Class CajaIngresosTests
             Assert.Contains("30.000", pdf(0))
         End Using
     End Sub
-    ' A loan of client 96001: three instalments of 100.000 capital and 10.000 interest, due from 10/02/2026.
-    Private Shared Sub CrearPrestamo()
+    ' A loan of client 96001 (96001 unless "codigo" is given): three instalments of 100.000 capital and 10.000 interest, due from 10/02/2026.
+    Private Shared Sub CrearPrestamo(Optional ByVal codigo As Integer = 96001)
         Ejecutar("INSERT INTO PRESTAMOSOLICITUD (CODSOLICITUD, NUMSOLICITUD, CODCLIENTE, CODMONEDA, PLAZO, CUOTAS, CODTIPOPRESTAMO, CODEMPRESA, ELIMINADO) " &
-                 "VALUES (96001, 96001, 96001, 1, 3, 3, 1, 1, 0)")
+                 "VALUES (@P, @P, 96001, 1, 3, 3, 1, 1, 0)", "@P", codigo)
         Ejecutar("INSERT INTO PRESTAMOCABECERA (CODPRESTAMO, NUMPRESTAMO, FECHAENTREGA, CODCLIENTE, CODMONEDA, COTIZACION1, COTIZACION2, PLAZO, CAPITAL, INTERES, " &
                  "SALDOCAPITAL, SALDOINTERES, PORINTERES, PORMORATORIO, PORSEGURO, SALDOSEGURO, SEGURO, CODSOLICITUD, CODSUCURSAL, CODEMPRESA, ELIMINADO, CODTIPOPRESTAMO) " &
-                 "VALUES (96001, 96001, '2026-01-10', 96001, 1, 1, 1, 3, 300000, 30000, 300000, 30000, 10, 0, 0, 0, 0, 96001, 1, 1, 0, 1)")
+                 "VALUES (@P, @P, '2026-01-10', 96001, 1, 1, 1, 3, 300000, 30000, 300000, 30000, 10, 0, 0, 0, 0, @P, 1, 1, 0, 1)", "@P", codigo)
         For cuota = 1 To 3
             Ejecutar("INSERT INTO PRESTAMODETALLE (CODPRESTAMO, NUMCUOTA, FECHAVCTO, AMORTIZACION, INTERES, SALDOAMORTI, SALDOINTERES, CUOTA, SALDOCUOTA, SEGURO, SALDOSEGURO, MORA, MORACOBRADA, ELIMINADO) " &
-                     "VALUES (96001, @N, @V, 100000, 10000, 100000, 10000, 110000, 110000, 0, 0, 0, 0, 0)", "@N", cuota, "@V", New Date(2026, 1 + cuota, 10))
+                     "VALUES (@P, @N, @V, 100000, 10000, 100000, 10000, 110000, 110000, 0, 0, 0, 0, 0)", "@P", codigo, "@N", cuota, "@V", New Date(2026, 1 + cuota, 10))
         Next
+    End Sub
+
+    ' A receipt paying instalment 1 of loan 96001 and instalments 1-2 of loan 96002 lists each of
+    ' its invoice lines once, each with the loan it is for.
+    <Fact>
+    Public Sub ImpresionPagosListaUnaVezCadaLineaDeUnReciboDeDosPrestamos()
+        CrearPrestamo() : CrearPrestamo(96002)
+        Ejecutar("UPDATE DETPC SET ULTIMO = 96100 WHERE IP = '127.0.0.1' AND CODCOMPROBANTE = 6")
+        Using frm As New Ingreso
+            NuevoIngreso(frm, "6", "96001", "10/03/2026")
+            For Each prestamo In {"96001", "96002"}
+                ConDialogo(Of IngresoPrestamo)(Sub() Escribir(frm, "TextBox4", "1"), Sub(d)
+                                                                     Escribir(d, "TextBox1", prestamo)
+                                                                     If prestamo = "96002" Then Escribir(d, "TextBox4", "2")
+                                                                     CType(Ctl(d, "cmdAceptar"), Button).PerformClick()
+                                                                 End Sub)
+            Next
+            CobrarYGrabar(frm)
+        End Using
+        Dim cod As Object = Filas("SELECT CODINGRESO FROM PRESTAMOCAJAINGRESOCAB WHERE CODCLIENTE = 96001").Rows(0)(0)
+        Using frm As New ImpresionPagos
+            Listar(frm, "Caja", cod, "96101")
+            Dim dt = CType(CType(Ctl(frm, "dgDetalle"), DataGrid).DataSource, DataTable)
+            Assert.Equal({"1  CUOTA PRESTAMO - CAPITAL PRESTAMO NORMAL Nº 96001 100000", "1  CUOTA PRESTAMO - CAPITAL PRESTAMO NORMAL Nº 96002 200000",
+                          "17  INTERES PRESTAMO NORMAL Nº 96001 59000", "17  INTERES PRESTAMO NORMAL Nº 96002 59000"},
+                         dt.Rows.Cast(Of DataRow)().Select(Function(f) CStr(f("CONCEPTO")) & " " & CDec(f("IMPORTE")).ToString("0")).OrderBy(Function(t) t, StringComparer.Ordinal).ToArray())
+        End Using
     End Sub
 
     <Fact>

@@ -327,6 +327,9 @@ Public Class ImpresionPagos
                 ' ignores.
                 nrocodingreso = nrocodingreso.Substring(0, nrocodingreso.Length - 2)
 
+                ' Each sale line takes one line of its receipt: that of the loan its text names
+                ' ("<loan number> CUOTA ..."), else the receipt's first line. So a receipt of several
+                ' loans lists each sale line once, with its own loan.
                 mostrar = " " & vbCrLf & " SELECT ISNULL(C.NUMCLIENTE, '') AS NUMCLIENTE, ISNULL(RTRIM(c.APELLIDO) + ', ' + rtrim(c.NOMBRE), '') as APELLIDO_Y_NOMBRE, " & vbCrLf & _
                 " ISNULL(RTRIM(P.NUMPROVEEDOR), '') AS NUMPROVEEDOR,  ISNULL(RTRIM(P.APELLIDO), '') AS PROVEEDOR, " & vbCrLf & _
                 " V.CODINGRESO, PC.NUMINGRESO, V.CODVENTA, V.NUMVENTA, " & vbCrLf & _
@@ -338,7 +341,10 @@ Public Class ImpresionPagos
                 " LEFT OUTER JOIN PRESTAMOCLIENTE C ON V.CODCLIENTE = C.CODCLIENTE " & vbCrLf & _
                 " LEFT OUTER JOIN PROVEEDOR P ON V.CODPROVEEDOR = P.CODPROVEEDOR " & vbCrLf & _
                 " INNER JOIN PRESTAMOCAJACONCEPTO PCC ON PVD.CODCONCEPTO = PCC.CODCONCEPTO " & vbCrLf & _
-                " INNER JOIN PRESTAMOCAJAINGRESODET PD ON PC.CODINGRESO = PD.CODINGRESO " & vbCrLf & _
+                " INNER JOIN PRESTAMOCAJAINGRESODET PD ON PC.CODINGRESO = PD.CODINGRESO AND PD.CODINGRESODET = ISNULL( " & vbCrLf & _
+                "   (SELECT MIN(D.CODINGRESODET) FROM PRESTAMOCAJAINGRESODET D INNER JOIN PRESTAMOCABECERA X ON D.CODPRESTAMO = X.CODPRESTAMO " & vbCrLf & _
+                "    WHERE D.CODINGRESO = PC.CODINGRESO AND UPPER(PVD.OBSERVACION) LIKE '%' + CAST(X.NUMPRESTAMO AS varchar) + ' CUOTA%'), " & vbCrLf & _
+                "   (SELECT MIN(D.CODINGRESODET) FROM PRESTAMOCAJAINGRESODET D WHERE D.CODINGRESO = PC.CODINGRESO)) " & vbCrLf & _
                 " LEFT OUTER JOIN PRESTAMOCABECERA PCD ON PD.CODPRESTAMO = PCD.CODPRESTAMO " & vbCrLf & _
                 " LEFT OUTER JOIN TIPOPRESTAMO TP ON PCD.CODTIPOPRESTAMO = TP.CODTIPOPRESTAMO " & vbCrLf & _
                 " where V.CODINGRESO IN (" & nrocodingreso & ") " & vbCrLf & _

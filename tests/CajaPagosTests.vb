@@ -859,6 +859,23 @@ Public Class CajaPagosTests
         End Try
     End Sub
 
+    ' A currency with no rate on the payment's date, picked after the main currency, keeps none of
+    ' the main currency's rates.
+    <Fact>
+    Public Sub PaganzasCurrencyWithoutARateKeepsNoRateOfTheOneBefore()
+        Ejecutar("INSERT INTO MONEDA (CODMONEDA, NUMMONEDA, DESMONEDA, SIMBOLO, DECIMALES, PRIORIDAD, CODEMPRESA) VALUES (97, '97', 'DOLAR S7', 'US', 2, 0, 1)")
+        Try
+            Using frm = NuevoPago(0)
+                Ctl(frm, "TextBox50").Text = "1" : Llamar(frm, "TextBox50_Validated", frm, EventArgs.Empty)
+                Assert.Equal((1D).ToString("N2"), Ctl(frm, "TxtMoneda5").Text)
+                Ctl(frm, "TextBox50").Text = "97" : Llamar(frm, "TextBox50_Validated", frm, EventArgs.Empty)
+                Assert.Equal({(0D).ToString("N2"), (0D).ToString("N2")}, {Ctl(frm, "TxtMoneda5").Text, Ctl(frm, "TxtMoneda6").Text})
+            End Using
+        Finally
+            Ejecutar("DELETE FROM MONEDA WHERE CODMONEDA = 97")
+        End Try
+    End Sub
+
     ' Modificar applies two forms of payment of 100.000 each to instalment 1 (150.000 owed): the
     ' first pays 100.000 of it, the second only the 50.000 the instalment still owes.
     <Fact>

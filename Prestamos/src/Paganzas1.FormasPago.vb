@@ -141,16 +141,19 @@ Partial Public Class Paganzas1
 					TextBox25.Text = Descripcion
 					MonedaCotizacion()
 					' The balance is only recalculated when a positive rate was loaded.
-					If CDbl(TxtMoneda5.Text) > 0 Then SaldoRecibo()
+					If TxtMoneda5.Text.Length > 0 AndAlso CDbl(TxtMoneda5.Text) > 0 Then SaldoRecibo()
 				End If
 			End If
 		End If
 	End Sub
 
 	Private Sub MonedaCotizacion()
-		' Any error while loading the rates is ignored. The Finally block then shows the message
-		' whenever either rate is empty, whether or not an error occurred.
+		' The rates are emptied first, so an error while loading them, or a currency with no rate
+		' for the date, keeps none of the previous currency's rates. An error is otherwise ignored;
+		' the Finally block shows the message whenever either rate is empty.
 		Try
+			TxtMoneda5.Text = ""
+			TxtMoneda6.Text = ""
 			Dim myDataSet As New DataSet
 			' Rates are read for the date in TextBox9.
 			myDataSet = sentFuncion.Moneda_Cotizacion(EmpCodigo, CLng(TextBox50.Tag), TextBox9.Text)

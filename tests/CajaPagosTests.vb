@@ -665,6 +665,10 @@ Public Class CajaPagosTests
         Using frm = NuevoPago(0)
             CType(Ctl(frm, "cmdGrabar"), Button).PerformClick()
             Assert.Equal("Ingrese la Forma de Pago", Aviso(frm))
+            ' A negative amount is refused and the line stays as typed.
+            FormaDePago(frm, "-100000")
+            Assert.Equal("Ingrese Importe de Forma de Pago", Aviso(frm))
+            Assert.Equal({"EFE", "1", (-100000D).ToString("N2")}, {Ctl(frm, "TextBox51").Text, Ctl(frm, "TextBox50").Text, Ctl(frm, "TxtMoneda4").Text})
             ' Paying less than the receipt leaves a negative balance.
             FormaDePago(frm, "100000")
             Assert.Equal((-50000D).ToString("N2"), Ctl(frm, "TxtMoneda8").Text)

@@ -189,43 +189,44 @@ Partial Public Class Paganzas1
 		If KeyAscii = 0 Then e.Handled = True
 	End Sub
 
-	Private Sub AceptaFP()
-		AgregarFP()
-		AgregarNuevaFP()
-	End Sub
+	Private Function AceptaFP() As Boolean
+		' The fields are cleared for the next line only when the line was taken.
+		AceptaFP = AgregarFP()
+		If AceptaFP Then AgregarNuevaFP()
+	End Function
 
-	Public Sub AgregarFP()
+	Public Function AgregarFP() As Boolean
 		Dim ImporteFP As Decimal = CDec(TxtMoneda4.Text)
 		Dim Diferencia As Decimal = CDec(TxtMoneda5.Text)
 
 		If TextBox51.Text.Length = 0 Then
 			Mensaje("Ingrese Forma de Pago")
 			TextBox51.Focus()
-			Exit Sub
+			Exit Function
 		End If
 
 		If TextBox50.Text.Length = 0 Then
 			Mensaje("Ingrese la Moneda")
 			TextBox50.Focus()
-			Exit Sub
+			Exit Function
 		End If
 
 		If TxtMoneda4.Text.Length = 0 Then
 			Mensaje("Ingrese Importe de Forma de Pago")
 			TxtMoneda4.Focus()
-			Exit Sub
+			Exit Function
 		End If
 
 		If ImporteFP <= 0 Then
 			Mensaje("Ingrese Importe de Forma de Pago")
 			TxtMoneda4.Focus()
-			Exit Sub
+			Exit Function
 		End If
 
 		If TxtMoneda5.Text.Length = 0 Then
 			Mensaje("Ingrese Cotizacion")
 			TxtMoneda5.Focus()
-			Exit Sub
+			Exit Function
 		End If
 
 		'Creo la tabla para almacenar el detalle
@@ -234,8 +235,8 @@ Partial Public Class Paganzas1
 		MakeStyleFormaPago()
 		'Muestra en el datagrid
 		dgformas.DataSource = myDataSet.tables("detFormaPago")
-
-	End Sub
+		AgregarFP = True
+	End Function
 
 	Public Sub AgregarNuevaFP()
 		limpiarFP()

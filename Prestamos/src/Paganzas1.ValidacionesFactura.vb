@@ -327,7 +327,7 @@ Partial Public Class Paganzas1
                 End If
         End Select
 
-        AceptaFP()
+        If Not AceptaFP() Then Exit Sub
         Call TotalFP()
         limpiarFP()
         Call TotalFP()

@@ -632,6 +632,22 @@ Public Class CajaPagosTests
         Return CStr(CObj(Ctl(frm, "WinPopup1")).WinPopupMensaje)
     End Function
 
+    ' Supplier 97001's invoice 97001 (receipt type 6) with one instalment, of "importe", all of it owed.
+    Private Shared Sub FacturaDeUnaCuota(ByVal importe As Decimal)
+        Ejecutar("INSERT INTO COMPRAS (CODCOMPRA, CODPROVEEDOR, CODCOMPROBANTE, NUMCOMPRA, FECHACOMPRA, CODMONEDA, COTIZACION1, COTIZACION2, TOTALCOMPRA, CODEMPRESA) " &
+                 "VALUES (97001, 97001, 6, '97001', '2026-02-10', 1, 1, 1, @I, 1)", "@I", importe)
+        Ejecutar("INSERT INTO FACTURAPAGAR (CODCOMPRA, NUMEROCUOTA, FECHAVCTO, IMPORTECUOTA, SALDOCUOTA, CODEMPRESA) VALUES (97001, 1, '2026-03-10', @I, @I, 1)", "@I", importe)
+    End Sub
+
+    ' Picks instalment 1 of that invoice in the form's invoice fields, through their own checks.
+    Private Shared Sub ElegirCuota(ByVal frm As Paganzas1)
+        CType(Ctl(frm, "cmdDebitos"), Button).PerformClick()
+        For Each campo In {"TextBox17", "TextBox18", "TextBox19"}
+            Ctl(frm, campo).Text = If(campo = "TextBox17", "6", If(campo = "TextBox18", "97001", "1"))
+            Llamar(frm, campo & "_Validated", frm, EventArgs.Empty)
+        Next
+    End Sub
+
     <Fact>
     Public Sub PaganzasGrabarSavesAnAdvancePaymentInCash()
         Using frm = NuevoPago(0)
@@ -770,16 +786,10 @@ Public Class CajaPagosTests
     ' lowers what the instalment owes; deleting the payment gives the balance back.
     <Fact>
     Public Sub PaganzasPaysAnInvoiceInstalmentAndEliminarGivesItsBalanceBack()
-        Ejecutar("INSERT INTO COMPRAS (CODCOMPRA, CODPROVEEDOR, CODCOMPROBANTE, NUMCOMPRA, FECHACOMPRA, CODMONEDA, COTIZACION1, COTIZACION2, TOTALCOMPRA, CODEMPRESA) " &
-                 "VALUES (97001, 97001, 6, '97001', '2026-02-10', 1, 1, 1, 200000, 1)")
-        Ejecutar("INSERT INTO FACTURAPAGAR (CODCOMPRA, NUMEROCUOTA, FECHAVCTO, IMPORTECUOTA, SALDOCUOTA, CODEMPRESA) VALUES (97001, 1, '2026-03-10', 200000, 200000, 1)")
+        FacturaDeUnaCuota(200000D)
         Dim saldo = Function() CDec(Filas("SELECT SALDOCUOTA FROM FACTURAPAGAR WHERE CODCOMPRA = 97001").Rows(0)(0))
         Using frm = NuevoPago(1)
-            CType(Ctl(frm, "cmdDebitos"), Button).PerformClick()
-            For Each campo In {"TextBox17", "TextBox18", "TextBox19"}
-                Ctl(frm, campo).Text = If(campo = "TextBox17", "6", If(campo = "TextBox18", "97001", "1"))
-                Llamar(frm, campo & "_Validated", frm, EventArgs.Empty)
-            Next
+            ElegirCuota(frm)
             Assert.Equal((200000D).ToString("N2"), Ctl(frm, "TxtMoneda9").Text)
             ' Neither more than the instalment owes nor more than the receipt is taken.
             For Each importe In {"250000", "180000", "150000"}
@@ -811,15 +821,9 @@ Public Class CajaPagosTests
     <Fact>
     Public Sub PaganzasEditedLineKeepsItsInstalmentBalance()
         Const privado = BindingFlags.NonPublic Or BindingFlags.Instance
-        Ejecutar("INSERT INTO COMPRAS (CODCOMPRA, CODPROVEEDOR, CODCOMPROBANTE, NUMCOMPRA, FECHACOMPRA, CODMONEDA, COTIZACION1, COTIZACION2, TOTALCOMPRA, CODEMPRESA) " &
-                 "VALUES (97001, 97001, 6, '97001', '2026-02-10', 1, 1, 1, 200000, 1)")
-        Ejecutar("INSERT INTO FACTURAPAGAR (CODCOMPRA, NUMEROCUOTA, FECHAVCTO, IMPORTECUOTA, SALDOCUOTA, CODEMPRESA) VALUES (97001, 1, '2026-03-10', 200000, 200000, 1)")
+        FacturaDeUnaCuota(200000D)
         Using frm = NuevoPago(1)
-            CType(Ctl(frm, "cmdDebitos"), Button).PerformClick()
-            For Each campo In {"TextBox17", "TextBox18", "TextBox19"}
-                Ctl(frm, campo).Text = If(campo = "TextBox17", "6", If(campo = "TextBox18", "97001", "1"))
-                Llamar(frm, campo & "_Validated", frm, EventArgs.Empty)
-            Next
+            ElegirCuota(frm)
             Dim enter = Sub(importe As String)
                             CType(Ctl(frm, "TxtMoneda9"), TxtMoneda.TxtMoneda).TextoSQL(importe)
                             Llamar(frm, "TxtMoneda9_KeyPress", frm, New KeyPressEventArgs(ChrW(13)))
@@ -884,9 +888,7 @@ Public Class CajaPagosTests
     ' first pays 100.000 of it, the second only the 50.000 the instalment still owes.
     <Fact>
     Public Sub PaganzasModificarAppliesTheSecondFormOfPaymentOnlyToWhatTheInstalmentStillOwes()
-        Ejecutar("INSERT INTO COMPRAS (CODCOMPRA, CODPROVEEDOR, CODCOMPROBANTE, NUMCOMPRA, FECHACOMPRA, CODMONEDA, COTIZACION1, COTIZACION2, TOTALCOMPRA, CODEMPRESA) " &
-                 "VALUES (97001, 97001, 6, '97001', '2026-02-10', 1, 1, 1, 150000, 1)")
-        Ejecutar("INSERT INTO FACTURAPAGAR (CODCOMPRA, NUMEROCUOTA, FECHAVCTO, IMPORTECUOTA, SALDOCUOTA, CODEMPRESA) VALUES (97001, 1, '2026-03-10', 150000, 150000, 1)")
+        FacturaDeUnaCuota(150000D)
         Dim codigo = Contar("SELECT COALESCE(MAX(CODPAGANZAS), 0) + 1 FROM PAGANZAS")
         For Each tipo In {97, 98}
             Ejecutar("INSERT INTO PAGANZAS (CODPAGANZAS, CODEMPRESA, CODTIPOPAGO, CODPROVEEDOR, MON_CODMONEDA, IMPORTE, SALDO) VALUES (@C, 1, @T, 97001, 1, 100000, 100000)", "@C", codigo, "@T", tipo)
